@@ -1,0 +1,2 @@
+Public Class QBOAPIV3
+End Class

@@ -1,0 +1,113 @@
+Imports System.IO
+Imports System.Text
+Imports System.Security.Cryptography
+
+Public NotInheritable Class StringCipher
+
+    Private Const initVector As String = "tu89geji340t89u2"
+    Private Const keysize As Integer = 256
+
+    Private Sub New()
+    End Sub
+
+    Public Shared Function Encrypt(
+    ByVal plainText As String,
+    ByVal passPhrase As String) As String
+
+        Dim initVectorBytes As Byte()
+        initVectorBytes = Encoding.UTF8.GetBytes(initVector)
+
+
+        Dim plainTextBytes As Byte()
+        plainTextBytes = Encoding.UTF8.GetBytes(plainText)
+
+        Dim password As PasswordDeriveBytes
+        password = New PasswordDeriveBytes(passPhrase, Nothing)
+
+        Dim KeyBytes As Byte()
+        KeyBytes = password.GetBytes(keysize \ 8)
+
+        Dim symmetricKey As RijndaelManaged
+        symmetricKey = New RijndaelManaged()
+
+        symmetricKey.Mode = CipherMode.CBC
+
+        Dim encryptor As ICryptoTransform
+        encryptor = symmetricKey.CreateEncryptor(KeyBytes, initVectorBytes)
+
+        Dim memoryStream As MemoryStream
+        memoryStream = New MemoryStream()
+
+        Dim cryptoStream As CryptoStream
+        cryptoStream = New CryptoStream(memoryStream,
+        encryptor,
+        CryptoStreamMode.Write)
+
+        cryptoStream.Write(plainTextBytes, 0, plainTextBytes.Length)
+
+        cryptoStream.FlushFinalBlock()
+
+        Dim cipherTextBytes As Byte()
+        cipherTextBytes = memoryStream.ToArray()
+
+        memoryStream.Close()
+        cryptoStream.Close()
+
+        Dim cipherText As String
+        cipherText = Convert.ToBase64String(cipherTextBytes)
+
+        Return cipherText
+    End Function
+
+    Public Shared Function Decrypt(
+    ByVal cipherText As String,
+    ByVal passPhrase As String) As String
+
+        Dim initVectorBytes As Byte()
+        initVectorBytes = Encoding.ASCII.GetBytes(initVector)
+
+        Dim cipherTextBytes As Byte()
+        cipherTextBytes = Convert.FromBase64String(cipherText)
+
+
+        Dim password As PasswordDeriveBytes
+        password = New PasswordDeriveBytes(passPhrase, Nothing)
+
+        Dim KeyBytes As Byte()
+        KeyBytes = password.GetBytes(keysize \ 8)
+
+        Dim symmetricKey As RijndaelManaged
+        symmetricKey = New RijndaelManaged()
+
+        symmetricKey.Mode = CipherMode.CBC
+
+        Dim decryptor As ICryptoTransform
+        decryptor = symmetricKey.CreateDecryptor(KeyBytes, initVectorBytes)
+
+        Dim memoryStream As MemoryStream
+        memoryStream = New MemoryStream(cipherTextBytes)
+
+        Dim cryptoStream As CryptoStream
+        cryptoStream = New CryptoStream(memoryStream,
+        decryptor,
+        CryptoStreamMode.Read)
+
+        Dim plainTextBytes As Byte()
+        ReDim plainTextBytes(cipherTextBytes.Length - 1)
+
+        Dim decryptedByteCount As Integer
+        decryptedByteCount = cryptoStream.Read(plainTextBytes,
+        0,
+        plainTextBytes.Length)
+
+        memoryStream.Close()
+        cryptoStream.Close()
+
+        Dim plainText As String
+        plainText = Encoding.UTF8.GetString(plainTextBytes,
+        0,
+        decryptedByteCount)
+
+        Return plainText
+    End Function
+End Class
