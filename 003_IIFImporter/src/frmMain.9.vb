@@ -59,6 +59,7 @@ Partial Friend Class frmMain
 
             If MyTesting Then
                 cmdTest.Visible = True
+                cmdQueryTest.Visible = True
                 cmdDeletes.Visible = True
                 cmdSpecial.Visible = True
             End If
