@@ -108,6 +108,9 @@ Public Class FtpTests
         Assert.Equal({"a.iif"}, Files)
         Assert.Equal({"sub"}, FTP.GetDirectories(Nothing, Reason, True))
         Assert.Empty(FTP.GetDirectories("sub", Reason, True))
+        ' A failed listing gives one Nothing entry, which the form reads as the failure.
+        Assert.Equal({CStr(Nothing)}, FTP.GetDirectories("nosuch", Reason, True))
+        Assert.Contains("nosuch", Reason)
 
         Assert.True(FTP.Download("/b.csv", Path.Combine(Lcl, "one.csv"), Nothing, Nothing, Reason), Reason)
         Assert.Equal("b", File.ReadAllText(Path.Combine(Lcl, "one.csv")))
