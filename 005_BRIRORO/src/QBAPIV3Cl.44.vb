@@ -2,7 +2,6 @@ Option Compare Text
 Imports Intuit.Ipp.Data
 
 Partial Public Class QBAPIV3Cl
-    Public Shared ClassListOf As List(Of [Class])
     Private Shared Function FindAccountByNum(ByVal pNum As String, Optional ByRef pOutFndNdx As Integer = -4, Optional ByRef pOutFndId As Integer = -4, Optional ByRef pOutReason As String = "") As String
         Dim L As Integer
         Dim UCaseNum, [TO], RV As String

@@ -17,64 +17,7 @@ Imports System.Data.SqlClient
 Imports System.Web
 Partial Public Class QBAPIV3Cl
 
-    Public Const CustFldsMax = 31
-
-    Public Shared Item As String
-    Public Shared MyTesting As Boolean
-
 #Region "QuickBooks Employee"
-
-    Public Shared EmployeeNameAR() As String
-    Public Shared EmployeeFNameAR() As String
-    Public Shared EmployeeLNameAR() As String
-    Public Shared EmployeeMNameAR() As String
-    Public Shared EmployeeIDAR() As String
-    Public Shared EmployeeAccntNoAR() As String
-    Public Shared EmployeeSyncTokenAR() As String
-    Public Shared EmployeeCollection As Collection
-    Public Shared EmployeeNdx As Integer
-
-    Public Shared ItemXNameAR() As String
-    Public Shared ItemXFNAR() As String
-    Public Shared ItemXIDAR() As String
-    Public Shared ItemXDescAR() As String
-    Public Shared ItemXSyncTokenAR() As String
-    Public Shared ItemXPriceAR() As String
-    Public Shared ItemXCostAR() As String
-    Public Shared ItemXTypeStrAR() As String
-    Public Shared ItemXTypeCodeAR() As String
-    Public Shared ItemXPrefVendorAR() As String
-    Public Shared ItemXDBProdIDAR() As String
-    Public Shared ItemXTaxCodeAR() As String
-    Public Shared ItemXMPNAR() As String
-    Public Shared ItemXCustomFldValuesAR(,) As String
-    Public Shared ItemXCustomFldNamesAR(,) As String
-    Public Shared ItemXUOMAR() As String
-    Public Shared ItemXUOMPOAR() As String
-    Public Shared ItemXUOMPOEDIAR() As String
-    Public Shared ItemXTypeAR() As ItemTypeEnum
-    Public Shared ItemXSalesAndPurchaseAR() As Boolean
-    Public Shared ItemXConfirmedRecentAR() As Boolean
-    Public Shared ItemXIsDupAR() As Boolean
-    Public Shared ItemXConfirmedAR() As Boolean
-    Public Shared ItemXPickQtyDblAR() As String
-    Public Shared ItemXQtyOnHandDblAR() As String
-    Public Shared ItemXQtyOnOrderDblAR() As String
-    Public Shared ItemXQtyOnSalesOrderDblAR() As String
-    Public Shared ItemXMICQtyDeltaThisCycleDBLAR() As String
-    Public Shared ItemXMICQtyDeltaThisOrderDBLAR() As String
-    Public Shared ItemXAccntIncomeAR() As String
-    Public Shared ItemXAccntCOGSExpAR() As String
-    Public Shared ItemXAccntAssetAR() As String
-    Public Shared ItemXDateTimeCreatedStrAR() As String
-    Public Shared ItemXDateTimeModStrAR() As String
-    Public Shared ItemXSKUAR() As String
-    Public Shared ItemXClassAR() As String
-    Public Shared ItemXClassIDAR() As String
-    Public Shared ItemXParentAR() As String
-    Public Shared ItemXNameUCAR() As String
-    Public Shared ItemXParentUCAR() As String
-    Public Shared ItemXndx As Integer
 
     ''' <summary>
     ''' Appends one employee at EmployeeNdx across the parallel Employee lists and keys it into

@@ -13,10 +13,6 @@ Imports System.Reflection
 
 Partial Public Class QBAPIV3Cl
 
-    ''' <summary>
-    ''' Compared with Err.Number in the line handler, alongside 438.
-    ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B
 
 
     ''' <summary>

@@ -21,7 +21,6 @@ Imports BRIRORO.CommonStubNew
 
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725 'Field %1 is not in Version %2 or Version lower than %2
     Public TrnsAddObj As Object
 
     Public SalesCommonAdd As Object

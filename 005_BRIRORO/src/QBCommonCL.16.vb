@@ -25,7 +25,6 @@ Imports System.Web.ApplicationServices
 
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
 
     ''' <summary>

@@ -8,7 +8,6 @@ Imports Intuit.Ipp.DataService
 
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     ''' <summary>
     ''' Updates an existing customer by Id and SyncToken. Returns True only when QBAPICustomerModSub

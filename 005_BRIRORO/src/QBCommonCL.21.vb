@@ -12,11 +12,6 @@ Imports Intuit.Ipp.Security
 
 Partial Public Class QBCommonCL
 
-    ''' <summary>
-    ''' The handlers below compare Err.Number with this to skip the failing statement with Resume
-    ''' Next.
-    ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030BI
 
     Function ItemGroupAddSub(ByRef pItem As String, ByRef pDesc As String, ByRef pPrice As String, ByRef pAccnt As String _
     , Optional ByRef pAccntExpense As Object = "" _

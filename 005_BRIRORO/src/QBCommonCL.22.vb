@@ -17,7 +17,6 @@ Imports SyveFen
 ' ReSharper disable RedundantNameQualifier
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     Public Function ReceivePaymentLineAddSub_Wrong(ByRef pName As String, ByRef pLineAR As List(Of Intuit.Ipp.Data.Line),
                                                    Optional ByRef pOutReceivePaymentAdd As Intuit.Ipp.Data.Payment = Nothing,

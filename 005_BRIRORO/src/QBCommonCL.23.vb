@@ -14,7 +14,6 @@ Imports System.Xml.Serialization
 
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
 #Region "SalesReceipt"
 

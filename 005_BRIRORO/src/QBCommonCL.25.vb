@@ -6,21 +6,15 @@ Imports Intuit.Ipp.Data
 
 Partial Public Class QBCommonCL
 
-    Public aQB As QBAPIV3Cl
 
 
     ''' <summary>
     ''' CostStr and CostDbl are shared across calls and rewritten by doItemInventoryCommon.
     ''' </summary>
-    Public CostStr As String 'input
-    Public CostDbl As Double ' use this for checking/compairing
-    Public TaxCode As String
     ''' <summary>
     ''' SalesTaxCodeQuerySub treats this error number as a quiet failure and skips the continue/stop
     ''' prompt.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
-    Public Item As String
     Public RequestMsgSetI As Object
     Public ResponseMsgSetI As Object
 
@@ -266,7 +260,6 @@ Done:
 
     End Function
 
-    Public Const Payment = "PAYMENT"
     Function TxnDelSub(ByRef pTxnID As Object,
                         ByRef pTransType As Object,
                         Optional ByRef pOutReason As String = ""

@@ -3,7 +3,6 @@ Imports Intuit.Ipp.Data
 
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725 'this version of QuickBooks doesn't support the data type or messageset specified in the request
     Private ae As Short
 
     ''' <summary>

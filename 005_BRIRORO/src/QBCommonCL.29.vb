@@ -3,8 +3,6 @@ Option Compare Text
 Partial Public Class QBCommonCL
 
     Public InvDate As Object
-    Public RequestMsgSetI As Object
-    Public ResponseMsgSetI As Object
 
     Public Function BillQuerySub(Optional ByVal pName As String = "", Optional ByVal pRefNo As String = "", Optional ByVal pTxnID As String = "", Optional ByVal pFromTxnDate As String = "", _
                                       Optional ByVal pToTxnDate As String = "", Optional ByVal pMaxNum As String = "", Optional ByVal pFromModDate As String = "", _

@@ -4,10 +4,6 @@ Imports Intuit.Ipp.Data
 
 Partial Public Class QBCommonCL
 
-    ''' <summary>
-    ''' Error number that the handlers below pass over with Resume Next instead of reporting.
-    ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     ''' <summary>
     ''' Adds one expense line to pLineAR, built from an item or else an account. Returns False, with

@@ -10,10 +10,6 @@ Imports Microsoft.VisualBasic.FileIO
 
 Partial Public Class QBCommonCL
 
-    ''' <summary>
-    ''' The error handlers treat this error number as skippable and resume at the next statement.
-    ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 #Region "Journal Entry Line Add Sub"
     Public Function JournalEntryDebitLineAddSub(ByVal pAmt As String,
         ByRef pLineAR As List(Of Line),

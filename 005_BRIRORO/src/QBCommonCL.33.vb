@@ -15,8 +15,6 @@ Imports System.Xml.XPath
 
 
 Partial Public Class QBCommonCL
-    Public Const qbErrNotInVer As Integer = -2147220725
-    Public Const qbErrStringTooLong As Integer = -2147220732
 
 #Region "Vendor,Items,Name Lists"
 

@@ -12,12 +12,6 @@ Imports System.Math
 Imports System.Web.Configuration
 Partial Public Class QBCommonCL
     ''' <summary>
-    ''' Err.Number is compared with this code in LError1, where it makes the handler resume at the
-    ''' next statement instead of reporting an error.
-    ''' </summary>
-    Public Const qbErrNotInVer As Int32 = &H8004030B
-    Public Const qbErrStringTooLong As Int32 = &H80040304
-    ''' <summary>
     ''' Records a credit card credit as a Purchase through QBAPIPurchaseAddSub and returns that
     ''' call's result. It returns False, with pOutReason set, when the account is blank or the
     ''' amount is not numeric.

@@ -14,7 +14,6 @@ Imports Microsoft.VisualBasic.ApplicationServices
 
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725 'qbErrNotInVer  "Does not exist in this version of QuickBooks"
 
     Public Function CheckIfNotInList(ByVal pStatusCode As Integer, Optional ByVal pStatusMessage As String = "",
                     Optional ByVal pAddItem As Boolean = True, Optional ByVal pItemNotFoundAsk As Boolean = False,

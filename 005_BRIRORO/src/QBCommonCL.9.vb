@@ -14,7 +14,6 @@ Imports Intuit.Ipp.Security
 Imports Intuit.Ipp.GlobalTaxService
 
 Partial Public Class QBCommonCL
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     Public RequestMsgSetQ As Object
     Public ResponseMsgSetQ As Object

@@ -14,11 +14,6 @@ Imports System.Web.ApplicationServices
 
 Partial Public Class QBCommonCL
 
-    ''' <summary>
-    ''' Errors with this number, like error 438, are skipped by the handler with Resume Next, so the
-    ''' field being read is left as it was.
-    ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     Public Function AddCustomerToARFromRetMoved(ByRef pRet As Customer, ByRef pNdx As Integer, Optional ByRef pMarkConfirmed As Boolean = True, Optional ByRef pCustomerDeltaRet As Customer = Nothing, Optional ByRef pAddToCOl As Boolean = True, Optional ByVal pFrmSettings_cboExternalLinkCustomer_Text As String = "", Optional ByRef pOutReason As String = "") As Boolean
 

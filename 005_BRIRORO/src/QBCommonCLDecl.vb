@@ -14,7 +14,6 @@ Imports DevDefined.OAuth.Consumer
 
 
 Partial Public Class QBCommonCL
-	Public Const qbErrNotInVer As Integer = -2147220725
 
 
 

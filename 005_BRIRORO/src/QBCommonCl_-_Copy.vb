@@ -9,7 +9,6 @@ Imports Intuit.Ipp.QueryFilter
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     Public Function StandardTermsAddSub3(ByRef pName As String, Optional ByRef pDueDays As String = "0", Optional ByRef pDiscDays As String = "", Optional ByRef pDiscPct As String = "", Optional ByRef pOutRetObj As Object = Nothing, Optional ByRef pOutListID As String = "", Optional ByRef pOutEditSequence As String = "", Optional ByRef pOutReason As String = "") As Boolean
         On Error GoTo ErrorHandler
