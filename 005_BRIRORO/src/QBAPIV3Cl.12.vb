@@ -25,7 +25,7 @@ Partial Public Class QBAPIV3Cl
                                                          Optional pDiscountCode As String = Nothing, Optional pDiscountCodeID As String = Nothing, Optional pDiscountAmt As String = Nothing, Optional pApplyTaxAfterDiscount As Boolean = False,
                                                          Optional pTemplate As String = "", Optional pTemplateListId As String = "", Optional pOutId As String = "", Optional pOutSyncToken As String = "", Optional pGlobalTaxCalculation As GlobalTaxCalculationEnum = GlobalTaxCalculationEnum.NotApplicable, Optional pAllowDupDocNum As Boolean = False,
                                                          Optional pIncludeQueryParam As List(Of String) = Nothing,
-                                                         Optional pCFAR() As String = Nothing, Optional pAllowOnlineACHPayment = Nothing, Optional pAllowOnlineCreditCardPayment = Nothing, Optional pProjectID As String = "", Optional ByRef pOutInCustomerRet As Intuit.Ipp.Data.Customer = Nothing, Optional ByRef pOutInCustId As String = "", Optional ByRef pOutIsProject As Boolean = False, Optional ByRef pOutReason As String = "") As Boolean
+                                                         Optional pCFAR() As String = Nothing, Optional pAllowOnlineACHPayment As Object = Nothing, Optional pAllowOnlineCreditCardPayment As Object = Nothing, Optional pProjectID As String = "", Optional ByRef pOutInCustomerRet As Intuit.Ipp.Data.Customer = Nothing, Optional ByRef pOutInCustId As String = "", Optional ByRef pOutIsProject As Boolean = False, Optional ByRef pOutReason As String = "") As Boolean
 
         Dim did As Integer = 0
         Dim DT As Date

@@ -76,7 +76,7 @@ Partial Public Class QBAPIV3Cl
 			' Val("") is 0, so this test is also true when MinorVersion is blank; the override
 			' runs whether or not a version was set.
 			If MinorVersion <> "" OrElse Val(MinorVersion) <= 70 Then
-				pOutContext.IppConfiguration.MinorVersion.Qbo = "70'    ' [[ 2024-02-20 Bכ¬¼ ]] ' was 41  "
+				pOutContext.IppConfiguration.MinorVersion.Qbo = "70"    ' [[ 2024-02-20 Bכ¬¼ ]] ' was 41
 			End If
 			WhereWasI = 1
 			' The DataService is built again here from the context after its minor version was

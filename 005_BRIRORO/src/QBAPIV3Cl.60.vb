@@ -327,7 +327,7 @@ Partial Public Class QBAPIV3Cl
                            TheConsumerSecret,
                            _ippRealmOAuthProfile.accessToken,
                            _ippRealmOAuthProfile.accessSecret,
-                           TheRealmID(),
+                           TheRealmID,
                                SQL, "https://quickbooks.api.intuit.com/v3/company/{0}/", "Query", "AgedPayables", "", "", False, pOutReason)
             If myResponse = "" Then
                 pOutReason = "Response is blank " & pOutReason

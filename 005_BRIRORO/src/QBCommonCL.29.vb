@@ -155,7 +155,7 @@ Handler:
     Optional ByRef pMaxNum As String = "", _
     Optional ByRef pPaidStatus As String = "", _
     Optional ByRef pItemTypeStrAR As String() = Nothing, _
-    Optional ByRef pVendorAR = Nothing, _
+    Optional ByRef pVendorAR As Object = Nothing, _
     Optional ByRef pVendorListIDar As String() = Nothing, _
     Optional ByRef pRefNoAR As String() = Nothing, _
     Optional ByRef pClear As Boolean = True, _
@@ -172,7 +172,7 @@ Handler:
       Optional ByRef pGetLines As Boolean = True, Optional ByRef pGetLinkedTxns As Boolean = True, Optional ByRef pClosed As String = "", Optional ByRef pReceived As String = "", _
       Optional ByRef pLineClosed As String = "", Optional ByRef pOwner As String = "0", Optional ByRef pCol As Collection = Nothing, Optional ByVal pColClear As Boolean = True, _
        Optional ByVal pDoCollection As Boolean = True, Optional ByRef pColLines As Collection = Nothing, Optional pGetLinked As Boolean = True, _
-       Optional ByVal pShipMeth As String = "", Optional ByVal pListId As String = "", Optional ByRef pOutPurchaseOrderRetList = Nothing, Optional ByRef pOutRetObj As Intuit.Ipp.Data.PurchaseOrder = Nothing, _
+       Optional ByVal pShipMeth As String = "", Optional ByVal pListId As String = "", Optional ByRef pOutPurchaseOrderRetList As Object = Nothing, Optional ByRef pOutRetObj As Intuit.Ipp.Data.PurchaseOrder = Nothing, _
        Optional ByRef pOutTxnID As String = "", Optional ByRef pOutEditSequence As String = "", Optional ByVal pUseIteration As Boolean = False, Optional ByVal pIterationMax As Integer = 500, _
        Optional ByRef pTxnIDAR As String() = Nothing, Optional ByRef pOutReason As String = "") As Boolean
     End Function

@@ -65,7 +65,7 @@ Partial Public Class QBCommonCL
             ' ago gives -10.
             If DoingQBOE AndAlso QBOpenTimer > 0 AndAlso QBOpenTime <> CommonStubNew.DateNull Then
                 On Error Resume Next
-                CommonStubNew.D3 = Timer - QBOpenTimer
+                CommonStubNew.D3 = DateAndTime.Timer - QBOpenTimer
                 CommonStubNew.D = DateDiff(DateInterval.Minute, Now, QBOpenTime)
                 On Error GoTo ErrRequest
                 CommonStubNew.D2 = 0

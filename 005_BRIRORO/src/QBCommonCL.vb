@@ -304,9 +304,9 @@ Partial Public Class QBCommonCL
     Public RepPaymentStatusAR() As String
     Public RepPaymentStatusNdx As Integer
 
-    Public CurrencyQuery As Currency
-    Public CurrencyRet As Currency
-    Public CurrencyRetList As List(Of Currency)
+    Public CurrencyQuery As Intuit.Ipp.Data.Currency
+    Public CurrencyRet As Intuit.Ipp.Data.Currency
+    Public CurrencyRetList As List(Of Intuit.Ipp.Data.Currency)
 
     Public ORJournalLineList As JournalEntryLineDetail
 
