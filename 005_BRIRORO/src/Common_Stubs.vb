@@ -192,4 +192,25 @@ End Class
             m_expirationDateTime = value
         End Set
     End Property
+
+    ' The same token under the names QBAPIHouseKeeper reads; read-only, so the saved profile
+    ' keeps one copy of each.
+    Public ReadOnly Property OAuthAccessToken As String
+        Get
+            Return m_accessToken
+        End Get
+    End Property
+
+    Public ReadOnly Property OAuthAccessTokenSecret As String
+        Get
+            Return m_accessSecret
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The profile the shared QBAPIV3Cl calls sign in with (set by QBOpen or LoadIppOauthCopyFromDisk).
+    ''' </summary>
+    Public Shared Function GetRestProfile() As IppRealmOAuthProfile
+        Return QBAPIV3Cl._ippRealmOAuthProfile
+    End Function
 End Class

@@ -604,4 +604,14 @@ L2:
         Return (Addr)
     End Function
 
+    ''' <summary>
+    ''' The address named by pSubClass, built from an array laid out as for DoCommonAddr. Nothing
+    ''' when no array or only blanks are given.
+    ''' </summary>
+    Public Shared Function QBAPIAddressAdd(ByVal pAddrAR As String(), ByVal pSubClass As SubClassEnum) As PhysicalAddress
+        If pAddrAR Is Nothing OrElse Trim(Join(pAddrAR, "")) = "" Then Return Nothing
+        If UBound(pAddrAR) < 16 Then ReDim Preserve pAddrAR(16)
+        Return DoCommonAddr(pAddrAR)
+    End Function
+
 End Class

@@ -92,15 +92,15 @@ Partial Public Class QBAPIV3Cl
         Return T
     End Function
 
-    Public Shared Function GetMyRestProfile() As RestProfile
-        Dim T As RestProfile
+    Public Shared Function GetMyRestProfile() As IppRealmOAuthProfile
+        Dim T As IppRealmOAuthProfile
         T = TheRestProfile
         ' A cached profile is returned when either shared field is set. So when theContext exists
         ' but TheRestProfile is Nothing, the result is Nothing and no new profile is fetched.
         If T IsNot Nothing OrElse theContext IsNot Nothing Then
             Return T
         End If
-        T = RestProfile.GetRestProfile()
+        T = IppRealmOAuthProfile.GetRestProfile()
         Return T
     End Function
 

@@ -178,7 +178,7 @@ Partial Public Class QBAPIV3Cl
 		Dim theSubClass As SubClassEnum
 
 		theSubClass = SubClassEnum.VendorCreditAddr
-		Dim theAddress As Address = QBAPIAddressAdd(pVendorCreditAddrAR, theSubClass)
+		Dim theAddress As PhysicalAddress = QBAPIAddressAdd(pVendorCreditAddrAR, theSubClass)
 		If theAddress IsNot Nothing Then
 			pVendorCredit.VendorAddr = theAddress
 		Else

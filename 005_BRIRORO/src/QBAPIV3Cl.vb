@@ -50,7 +50,7 @@ Partial Public Class QBAPIV3Cl
 
     'V3 Globals
     Public Shared TheDataService As Intuit.Ipp.DataService.DataService = Nothing
-    Public Shared TheRestProfile As RestProfile = Nothing
+    Public Shared TheRestProfile As IppRealmOAuthProfile = Nothing
     Public Shared _ippRealmOAuthProfile As IppRealmOAuthProfile = Nothing
     Public Shared TheRealmID As String = ""
     Public Shared accessToken As String = ""

@@ -75,7 +75,7 @@ Partial Public Class QBCommonCL
     ''' context, data service and profiles.
     ''' </summary>
     Public TheDataService As DataService
-    Public TheRestProfile As RestProfile
+    Public TheRestProfile As IppRealmOAuthProfile
     Public _IppRealmOAuthProfile As IppRealmOAuthProfile
     ''' <summary>
     ''' No As clause, so under Option Strict Off this is Object and every member call on it is late

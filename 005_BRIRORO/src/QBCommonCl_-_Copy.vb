@@ -306,6 +306,10 @@ ErrorHandler:
         mcStartsWith = 0
         mcContains = 1
         mcEndsWith = 2
+        mcNone = -1
+        None = mcNone
+        StartMatch = mcStartsWith
+        StartsWith = mcStartsWith
     End Enum
     Public Structure PrintStatusEn
         Public Const NotSet As String = "NotSet"
@@ -321,12 +325,27 @@ ErrorHandler:
         asActiveOnly = 0
         asAll = 1
         asInActiveOnly = 2
+        ActiveOnly = asActiveOnly
+        All = asAll
+        EitherActiveOrNonActive = asAll
     End Enum
 
     Public Enum enPaidStatus
         psAll = 0
         psPaidOnly = 1
         psNotPaidOnly = 2
+        None = psAll
+        All = psAll
+        NA = psAll
+        qboDontCare = psAll
+        PaidStatusNotset = psAll
+        cTSAll = psAll
+        Paid = psPaidOnly
+        PaidOnly = psPaidOnly
+        Closed = psPaidOnly
+        Unpaid = psNotPaidOnly
+        UnpaidOnly = psNotPaidOnly
+        Open = psNotPaidOnly
     End Enum
     Structure CheckStruct
         Public _Id As String

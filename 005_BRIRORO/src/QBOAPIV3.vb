@@ -48,13 +48,51 @@ Partial Public Class QBAPIV3Cl
         mcStartsWith
         mcContains
         mcEndsWith
+        mcNone = -1
+        None = mcNone
+        StartMatch = mcStartsWith
+        StartsWith = mcStartsWith
     End Enum
     Public Enum enPaidStatus
         psAll
         psPaidOnly
         psNotPaidOnly
+        None = psAll
+        All = psAll
+        NA = psAll
+        qboDontCare = psAll
+        PaidStatusNotset = psAll
+        cTSAll = psAll
+        Paid = psPaidOnly
+        PaidOnly = psPaidOnly
+        Closed = psPaidOnly
+        Unpaid = psNotPaidOnly
+        UnpaidOnly = psNotPaidOnly
+        Open = psNotPaidOnly
     End Enum
 
+
+    Public Enum qbxmlNamesT
+        ItemInventoryAssembly = ItemTypeEnum.Assembly
+        ItemInventory = ItemTypeEnum.Inventory
+        ItemNonInventory = ItemTypeEnum.NonInventory
+        ItemService = ItemTypeEnum.Service
+        ItemDiscount = ItemTypeEnum.Discount
+        ItemGroup = ItemTypeEnum.Group
+        ItemSalesTaxGroup = ItemTypeEnum.TaxGroup
+        ItemSalesTax = ItemTypeEnum.Tax
+        ItemPayment = ItemTypeEnum.Payment
+        ItemOtherCharge = ItemTypeEnum.OtherCharge
+        ItemSubtotal = ItemTypeEnum.Subtotal
+        ItemFixedAsset = ItemTypeEnum.FixedAsset
+    End Enum
+    Public Enum kindOfData
+        kAll
+    End Enum
+    Public Enum SubClassEnum
+        VendorCreditAddr
+        VendorCreditShipToAddr
+    End Enum
 
     Public Enum QBOFldMaxLen
         Names = 100
