@@ -2,7 +2,7 @@ Option Compare Text
 Imports System.Web
 
 
-Module CommonStubNew
+Public Module CommonStubNew
 
 
     Public iNop As Int32
@@ -231,6 +231,13 @@ Module CommonStubNew
     Public Ern As Int32
     Public Erd As String
     Public Msg As String
+    Public ErrorMessage, SkipExit, BuildB, LastEVar, xWhere, Ctl As String
+
+    ''' <summary>
+    ''' The choices offered with a DoErrors prompt, and the answer that aborts the operation.
+    ''' </summary>
+    Public NextTimePrompt As String = MsgYesNoCancelStop
+    Public Const ENT_USR_RESPONSE_FOR_OPER_ABORT As Int16 = MsgBoxResult.Cancel
 
     ''' <summary>
     ''' Several names share an index (11 for notes, 14 for state and subdivision), so both names
@@ -673,6 +680,19 @@ L0:
         Return DoErrorsNoReturn(pMsg, sDet, pMsgYesNo, pVbYesNo, pTermOn, pForce, pUseMyBox, pDoDontAsk, pRetBDefault, pSetSkip, pForm)
     End Function
 
+    ''' <summary>
+    ''' Logs the message like the other DoErrors calls and answers with pRetBDefault, which is
+    ''' also left in RetB.
+    ''' </summary>
+    Public Function DoErrors(ByRef pMsg As String, ByRef pErrCode As String,
+                               Optional ByRef pMsgYesNo As String = MsgYesNo,
+      Optional ByRef pVbYesNo As Int16 = MsgBoxStyle.YesNo,
+                               Optional ByRef pRetBDefault As Int16 = MsgBoxResult.Yes) As MsgBoxResult
+        DoErrorsNoReturnStd(pMsg, pErrCode, pMsgYesNo, pVbYesNo)
+        RetB = pRetBDefault
+        Return pRetBDefault
+    End Function
+
     Public Sub CloseWMsg(pMsg As String)
 
         CloseEnd()                 'SHow they quit then close it
@@ -913,4 +933,14 @@ L0:
     End Function
 
 
+End Module
+
+''' <summary>
+''' Slot numbers the transaction builders take from the product header: one linked transaction
+''' per line (LinkedTxn upper bound 0), and the placeholder passed for a vendor lookup's unused
+''' sync-token output.
+''' </summary>
+Friend Module ProductCommonHdr
+    Public Const pgmFAddToEachPrice10 As Short = 0
+    Public Const pgmFCCRAVSStreet As String = ""
 End Module

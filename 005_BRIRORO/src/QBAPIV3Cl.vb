@@ -35,6 +35,14 @@ Partial Public Class QBAPIV3Cl
     '       Company Support Option Globals
     '****************************************************
     Public Shared MinorVersion As String = ""
+    ''' <summary>
+    ''' This library's own version, logged beside the host program's AppVer.
+    ''' </summary>
+    Public Shared QBAPIV3AppVer As String = GetType(QBAPIV3Cl).Assembly.GetName().Version.ToString
+    ''' <summary>
+    ''' Passed as fnDebug's pJustData by the company queries.
+    ''' </summary>
+    Public Shared blTESTDEBUG As Boolean
     Public Shared ThePreferences As Intuit.Ipp.Data.Preferences = Nothing
     Public Shared ThePreferencesOtherPrefsDict As Dictionary(Of String, String) = Nothing
     'For now just Product US/UK/CA/AU/AS/ etc

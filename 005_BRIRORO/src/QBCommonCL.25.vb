@@ -299,7 +299,7 @@ Done:
         Dim ErrStr As String = ""
 
 
-        MyRetList = QBAPIV3Cl.QBAPIPaymentQuerySub(pName, pTxnID, pRefNum:=pRefNum, pFromTxnDate:=pFromTxnDate, pToTxnDate:=pToTxnDate, pFromModDate:=pFromModDate, pToModDate:=pToModTime, pPaidStatus:=QBAPIV3Cl.enPaidStatus.All, pOutErrStr:=ErrStr, pOutRetObj:=Nothing, pColTrnsRet:=pColTrns, pColClear:=True, pReportErr:=False, pOutReason:=pOutReason)
+        MyRetList = QBAPIV3Cl.QBAPIPaymentQuerySub(pName, pTxnID, pDocNum:=pRefNum, pTxnDateFrom:=pFromTxnDate, pTxnDateTo:=pToTxnDate, pModDateFrom:=pFromModDate, pModDateTo:=pToModDate, pPaidStatus:=QBAPIV3Cl.enPaidStatus.All, pOutRetObj:=Nothing, pOutCollection:=pColTrns, pOutReason:=pOutReason)
 
         ' MyRet is True only when the query returned at least one payment.
         MyRet = Not aIsNothingOrEmpty(MyRetList, ErrStr)

@@ -316,6 +316,26 @@ ErrorHandler:
         Public Const NeedTo As String = "NeedToPrint"
         Public Const Completed As String = "PrintComplete"
     End Structure
+    ''' <summary>
+    ''' Print status texts CheckAddSub accepts; ANone is what the importer passes for no status.
+    ''' </summary>
+    Public Const ANone As String = "--NONE--"
+    Public Const NotSet As String = PrintStatusEn.NotSet
+    Public Const NeedToPrint As String = PrintStatusEn.NeedTo
+    Public Const PrintCompleted As String = PrintStatusEn.Completed
+    Public Const DontSetValue As String = "DontSetValue"
+    Public Const GetOrSetValue As String = "GetOrSetValue"
+    Public Const GetValue As String = "GetValue"
+    Public Enum ENPrintStatus
+        asNA = -1
+    End Enum
+    Public Enum ENPaymentType
+        ptCreditCard = PaymentTypeEnum.CreditCard
+    End Enum
+    Public Enum ingId
+        Inventory = ItemTypeEnum.Inventory
+        Discount = ItemTypeEnum.Discount
+    End Enum
     Public Structure EmailStatusEn
         Public Const NotSet As String = "NotSet"
         Public Const NeedTo As String = "NeedToSend"

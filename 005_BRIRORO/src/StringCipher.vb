@@ -110,4 +110,20 @@ Public NotInheritable Class StringCipher
 
         Return plainText
     End Function
+
+    ''' <summary>
+    ''' As Decrypt, but a text that does not decrypt gives "" with the cause in pOutReason, which
+    ''' is also logged when pLogErr is True.
+    ''' </summary>
+    Public Shared Function Decrypt(ByVal cipherText As String, ByVal passPhrase As String,
+                                   ByVal pLogErr As Boolean, ByRef pOutReason As String) As String
+        pOutReason = ""
+        Try
+            Return Decrypt(cipherText, passPhrase)
+        Catch ex As Exception
+            pOutReason = "Decrypt failed " & ex.Message
+            If pLogErr Then fnDebug(pOutReason, 5, False, True, True, False, False)
+            Return ""
+        End Try
+    End Function
 End Class
