@@ -246,6 +246,140 @@ ErrorHandler:
     End Function
 
     ''' <summary>
+    ''' Adds one item line to pLineAR for the invoice in InvoiceAdd, creating that invoice first unless
+    ''' Doing is "L". Returns False with the cause in pOutReason when the header or the line fails.
+    ''' </summary>
+    Public Function InvoiceLineAddSub(ByRef pName As String, ByRef pLineAR As List(Of Intuit.Ipp.Data.Line),
+                                      Optional pDate As String = "", Optional pServiceDate As String = "",
+                                      Optional pSetToPrint As String = "", Optional pSetToEmail As String = "",
+                                      Optional pItem As String = "", Optional pIsTaxable As Boolean = True,
+                                      Optional pQty As String = "", Optional pPrice As String = "", Optional pAmt As String = "",
+                                      Optional pDesc As String = "", Optional pUOM As String = "", Optional pDoTax As Boolean = True,
+                                      Optional pPending As String = "", Optional pShipMethod As String = "", Optional pTemplate As String = "",
+                                      Optional pRep As String = "", Optional pClass As String = "", Optional pClassListID As String = "",
+                                      Optional pLineClass As String = "", Optional pLineClassListID As String = "",
+                                      Optional pGroup As Boolean = False, Optional pPONum As String = "", Optional pMemo As String = "",
+                                      Optional ByRef pOutInListID As String = "", Optional pBlanksOK As Boolean = False,
+                                      Optional pRefNo As String = "", Optional pCFAR As Object = Nothing,
+                                      Optional ByRef pOutInItemListID As String = "", Optional pTaxCode As String = "",
+                                      Optional pInventorySite As String = "", Optional ByRef pOutInTaxCodeId As String = "",
+                                      Optional pAllowBlankRefNO As Boolean = False, Optional pTaxableStr As String = "",
+                                      Optional pAccntRec As String = "", Optional ByRef pOutInAccntRecId As String = "",
+                                      Optional pAllowDupDocNum As Boolean = False, Optional pAmtIncludesTax As Boolean = False,
+                                      Optional pIncludeQueryParam As List(Of String) = Nothing,
+                                      Optional pDepartment As String = "", Optional pDepartmentId As String = "",
+                                      Optional ByRef pOutReason As String = "") As Boolean
+        Return SalesDocLineAddSub("Invoice", pName, pLineAR, pDate, pServiceDate, pSetToPrint, pSetToEmail, pItem, pIsTaxable, pQty, pPrice, pAmt, pDesc, pUOM, pDoTax,
+                                  pPending, pShipMethod, pTemplate, pRep, pClass, pClassListID, pLineClass, pLineClassListID, pGroup, pPONum, pMemo,
+                                  pOutInListID, pBlanksOK, pRefNo, pCFAR, pOutInItemListID, pTaxCode, pInventorySite, pOutInTaxCodeId,
+                                  pAllowBlankRefNO, pTaxableStr, pAccntRec, pOutInAccntRecId, pAllowDupDocNum, pAmtIncludesTax, pIncludeQueryParam,
+                                  pDepartment, pDepartmentId, pOutReason)
+    End Function
+
+    ''' <summary>
+    ''' As InvoiceLineAddSub, for the estimate in EstimateAdd.
+    ''' </summary>
+    Public Function EstimateLineAddSub(ByRef pName As String, ByRef pLineAR As List(Of Intuit.Ipp.Data.Line),
+                                      Optional pDate As String = "", Optional pServiceDate As String = "",
+                                      Optional pSetToPrint As String = "", Optional pSetToEmail As String = "",
+                                      Optional pItem As String = "", Optional pIsTaxable As Boolean = True,
+                                      Optional pQty As String = "", Optional pPrice As String = "", Optional pAmt As String = "",
+                                      Optional pDesc As String = "", Optional pUOM As String = "", Optional pDoTax As Boolean = True,
+                                      Optional pPending As String = "", Optional pShipMethod As String = "", Optional pTemplate As String = "",
+                                      Optional pRep As String = "", Optional pClass As String = "", Optional pClassListID As String = "",
+                                      Optional pLineClass As String = "", Optional pLineClassListID As String = "",
+                                      Optional pGroup As Boolean = False, Optional pPONum As String = "", Optional pMemo As String = "",
+                                      Optional ByRef pOutInListID As String = "", Optional pBlanksOK As Boolean = False,
+                                      Optional pRefNo As String = "", Optional pCFAR As Object = Nothing,
+                                      Optional ByRef pOutInItemListID As String = "", Optional pTaxCode As String = "",
+                                      Optional pInventorySite As String = "", Optional ByRef pOutInTaxCodeId As String = "",
+                                      Optional pAllowBlankRefNO As Boolean = False, Optional pTaxableStr As String = "",
+                                      Optional pAccntRec As String = "", Optional ByRef pOutInAccntRecId As String = "",
+                                      Optional pAllowDupDocNum As Boolean = False, Optional pAmtIncludesTax As Boolean = False,
+                                      Optional pIncludeQueryParam As List(Of String) = Nothing,
+                                      Optional pDepartment As String = "", Optional pDepartmentId As String = "",
+                                      Optional ByRef pOutReason As String = "") As Boolean
+        Return SalesDocLineAddSub("Estimate", pName, pLineAR, pDate, pServiceDate, pSetToPrint, pSetToEmail, pItem, pIsTaxable, pQty, pPrice, pAmt, pDesc, pUOM, pDoTax,
+                                  pPending, pShipMethod, pTemplate, pRep, pClass, pClassListID, pLineClass, pLineClassListID, pGroup, pPONum, pMemo,
+                                  pOutInListID, pBlanksOK, pRefNo, pCFAR, pOutInItemListID, pTaxCode, pInventorySite, pOutInTaxCodeId,
+                                  pAllowBlankRefNO, pTaxableStr, pAccntRec, pOutInAccntRecId, pAllowDupDocNum, pAmtIncludesTax, pIncludeQueryParam,
+                                  pDepartment, pDepartmentId, pOutReason)
+    End Function
+
+    Private Function SalesDocLineAddSub(ByVal pDocType As String, ByRef pName As String, ByRef pLineAR As List(Of Intuit.Ipp.Data.Line),
+                                      Optional pDate As String = "", Optional pServiceDate As String = "",
+                                      Optional pSetToPrint As String = "", Optional pSetToEmail As String = "",
+                                      Optional pItem As String = "", Optional pIsTaxable As Boolean = True,
+                                      Optional pQty As String = "", Optional pPrice As String = "", Optional pAmt As String = "",
+                                      Optional pDesc As String = "", Optional pUOM As String = "", Optional pDoTax As Boolean = True,
+                                      Optional pPending As String = "", Optional pShipMethod As String = "", Optional pTemplate As String = "",
+                                      Optional pRep As String = "", Optional pClass As String = "", Optional pClassListID As String = "",
+                                      Optional pLineClass As String = "", Optional pLineClassListID As String = "",
+                                      Optional pGroup As Boolean = False, Optional pPONum As String = "", Optional pMemo As String = "",
+                                      Optional ByRef pOutInListID As String = "", Optional pBlanksOK As Boolean = False,
+                                      Optional pRefNo As String = "", Optional pCFAR As Object = Nothing,
+                                      Optional ByRef pOutInItemListID As String = "", Optional pTaxCode As String = "",
+                                      Optional pInventorySite As String = "", Optional ByRef pOutInTaxCodeId As String = "",
+                                      Optional pAllowBlankRefNO As Boolean = False, Optional pTaxableStr As String = "",
+                                      Optional pAccntRec As String = "", Optional ByRef pOutInAccntRecId As String = "",
+                                      Optional pAllowDupDocNum As Boolean = False, Optional pAmtIncludesTax As Boolean = False,
+                                      Optional pIncludeQueryParam As List(Of String) = Nothing,
+                                      Optional pDepartment As String = "", Optional pDepartmentId As String = "",
+                                      Optional ByRef pOutReason As String = "") As Boolean
+        Dim QBv3Stat As Boolean = False
+        Dim TaxCodeNdx As Integer
+        Dim LogIt As String = pDocType & " Line Add Sub entered " & pName & "," & pDate & "," & pItem & " LineClass=" & pLineClass & "///" & pLineClassListID
+        fnDebug(LogIt, 5, False, True, True, False, False)
+        Try
+            ' A taxable flag such as "Yes", "True" or "1" with no tax code or Id takes the default
+            ' tax code; with an Id, that Id's code name is used.
+            If pTaxableStr <> "" AndAlso (pTaxableStr.ToUpper.StartsWith("Y") OrElse pTaxableStr.ToUpper.StartsWith("T") OrElse pTaxableStr.ToUpper.StartsWith("1")) Then
+                If pTaxCode = "" AndAlso pOutInTaxCodeId = "" Then
+                    pTaxCode = TaxCodeTaxDefault
+                ElseIf pOutInTaxCodeId <> "" Then
+                    TaxCodeNdx = GetTaxCodeNdx("", False, pOutInTaxCodeId, "")
+                    If TaxCodeNdx < 0 Then
+                        pOutReason = "Tax Code Id not found " & pOutInTaxCodeId & " " & pName
+                        GoTo Done
+                    End If
+                    pTaxCode = TaxCodeAR(TaxCodeNdx)
+                End If
+            End If
+            ' "L" means the header already exists and only a line is wanted.
+            If Doing <> "L" Then
+                If pDocType = "Estimate" Then
+                    QBv3Stat = EstimateAddSub(pName, pDate, pMemo, "", pPending, pOutInListID, pTemplate, "", pShipMethod, "", pRep, pClass, pClassListID, pPONum, "", pRefNo, pAllowBlankRefNO,
+                                              pPrintStatus:=pSetToPrint, pEmailStatus:=pSetToEmail, pOutAddObj:=EstimateAdd, pDoTax:=pDoTax, pAllowDupDocNum:=pAllowDupDocNum,
+                                              pIncludeQueryParam:=pIncludeQueryParam, pDepartment:=pDepartment, pDepartmentId:=pDepartmentId, pOutReason:=pOutReason)
+                Else
+                    QBv3Stat = InvoiceAddSub(pName, pDate, pMemo, "", pPending, pOutInListID, pTemplate, "", pShipMethod, "", pRep, pClass, pClassListID, pPONum, "", pRefNo, pAllowBlankRefNO,
+                                             pPrintStatus:=pSetToPrint, pEmailStatus:=pSetToEmail, pOutAddObj:=InvoiceAdd, pAccntRec:=pAccntRec, pOutInAccntRecId:=pOutInAccntRecId,
+                                             pDoTax:=pDoTax, pAllowDupDocNum:=pAllowDupDocNum, pIncludeQueryParam:=pIncludeQueryParam, pDepartment:=pDepartment,
+                                             pDepartmentId:=pDepartmentId, pOutReason:=pOutReason)
+                End If
+                ' The header call has already set pOutReason.
+                If Not QBv3Stat Then GoTo Done
+            End If
+            ' A cleared item result keeps the previous line's item from carrying over.
+            ORItemRet = Nothing
+            QBv3Stat = QBAPIAddSalesLine(ORItemRet, pLineAR, pItem, pOutInItemListID, pDesc, pPrice, pQty, pAmt, Nothing,
+                                         pTaxCode, pOutInTaxCodeId, "", pServiceDate, pLineClass, pLineClassListID, Nothing, Nothing, Nothing,
+                                         Nothing, False, "", pGroup, pAmtIncludesTax, pOutReason)
+            If QBv3Stat AndAlso Not bQBLineDEsNotSupported AndAlso Not IsNothing(pCFAR) Then QBCustomerFields.DEAddSub(InvoiceLineAdd, pCFAR, "")
+        Catch ex As Exception
+            QBv3Stat = False
+            pOutReason = pDocType & " Line Add Sub Err=" & Err.Number & " " & ex.Message
+            If ex.InnerException IsNot Nothing Then pOutReason &= " " & ex.InnerException.Message
+            If MyTesting Then Stop
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        End Try
+Done:
+        LogIt = pDocType & " Line Add Sub Exit " & QBv3Stat & " " & pOutReason
+        fnDebug(LogIt, 5, False, True, True, False, False)
+        Return QBv3Stat
+    End Function
+
+    ''' <summary>
     ''' General sales add for the type in pType. Unlike the invoice add it has no stop check, no
     ''' duplicate check and no blank name or id check. The customer reference is set only when an id
     ''' or a name is given.
