@@ -19,7 +19,6 @@ Imports RestSharp
 Partial Module CommonM
 #Region "DoWriteLog"
 
-    Public Const t = ControlChars.Tab
 
     'Source: http://stackoverflow.com/questions/13933802/qb-desktop-get-vendor-list-not-performing-well-very-slow/13934024#13934024
     'Source: http://codeeffects.com/quickbooks-in-depth-resource-item-adds/report-list-items

@@ -12,7 +12,6 @@ Partial Module CommonM
         CloseEnd("")
     End Sub
 
-    Public Const DDQ As String = """"""
 
     ''' <summary>
     ''' Purpose is to Parse the string into array

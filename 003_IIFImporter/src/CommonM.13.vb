@@ -2,25 +2,6 @@ Imports System.IO
 Imports System.Xml.Serialization
 
 Partial Module CommonM
-    Public MyTesting As Boolean
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
-    Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags_ As Integer) As Integer
-    Public Declare Sub Sleep Lib "Kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
-    Public Const ReasonCon = ", Reason="
-    Public CLST As CheckedListBox
-    Public CTL As Control
-    Public TabPage As TabPage
-    Public L As Integer
-    Public sAR() As String
-    Public sarCnt As Short
-    Public Const SP2 As String = "  "
-    Public Const SP3 As String = "   "
-    Public Const t As String = vbTab
-    Public Msg As String
-    Public retB As Integer
-    Public iniChanged As Boolean
-    Public InCnt As Integer
-    Public Ern As Integer, Erd As String
 #Region "Xml"
     Public Function XmlSerializeObj2String(pMyAddObj As Object, Optional pFFn As String = "", Optional ByRef pOutReason As String = "") As String
         Dim itemAddXML As String = "" ' XML
@@ -126,9 +107,6 @@ Err_Renamed:
         Next
 92: End Sub
 
-Public ProductDBPV As Integer  '
-    Public thisPV As Int16  '
-    Public pvLevelsAR() As String '
     Public Function DecodePSWD(pPSWD As String, Optional ByRef pOutReason As String = "") As String
 1:      Dim out As String = pPSWD : pOutReason = ""
 11:     DecodePSWD = pPSWD

@@ -4,7 +4,6 @@ Imports BRIRORO.BRIRORO
 
 Partial Module CommonM
 
-    Public Const NL As String = vbCrLf
     '==================================
     Public Function RemoveSpecChar(ByVal pS As String, Optional ByRef pOutReason As String = "") As String
 

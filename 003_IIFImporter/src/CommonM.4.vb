@@ -24,8 +24,6 @@ Partial Module CommonM
 
 
 
-    Public Const NL$ = vbNewLine
-    Public Const t$ = vbTab
 
     Public InCntWorkingOn%
 

@@ -2,7 +2,6 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Module CommonM
 #Region "Declarations"
-    Public Const t As String = ControlChars.Tab
 
     'for PVs
 #End Region

@@ -3,7 +3,6 @@ Imports Microsoft.VisualBasic.Compatibility
 
 Partial Module CommonM
     'do not clear these Globals
-    Public Const NL As String = vbCrLf
 
     Public Function CustomerSetup(ByVal pCust As String, Optional ByVal pReportErr As Boolean = False) As Integer
 

@@ -16,7 +16,6 @@ Imports System.Data.SqlClient
 Imports BRIRORO
 
 Partial Module DoExportsM
-    Public HdrUserFldNamesAR As String()
 
     ''' <summary>
     ''' Returns Ans, which is set only from WriteFile. It stays False after a stop, an empty or

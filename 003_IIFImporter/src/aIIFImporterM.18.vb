@@ -12,16 +12,8 @@ Partial Module aIIFImporterM
     ''' These are shared across the add routines. CreditMemoAddSubIIF overwrites TheName with the
     ''' matched customer's full name, and ReceivePaymentAddSubIIF then reads TheName and TheDate.
     ''' </summary>
-    Public TheRefNo As String
-    Public TheName As String
-    Public TheDate As String
-    Public DoingCMAppliesBol As Boolean
 
-    Public SpecCMName As String
-    Public bStop As Boolean
 
-    Public RPDoing As String
-    Public FormMain As frmMain
     ''' <summary>
     ''' Returns True only when the credit memo was added. A bad tax amount, a failed add, a cancel
     ''' or an exception all return False. Cancel at the tax prompt also sets bStop.

@@ -8,10 +8,6 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Module aIIFImporterM
 
-    Public Obj As Object
-    Public Addr As String
-    Public CityIn As Int16
-    Public FormMain As frmMain
 
     ''' <summary>
     ''' Reads up to five address lines ending at field pStart, pulls a line that exactly names a

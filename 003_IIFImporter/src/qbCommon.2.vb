@@ -14,11 +14,6 @@ Imports Newtonsoft.Json
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' Tested with error 438 in CurrencyConvertPurchase to switch currency conversion off for the
-    ''' session.
-    ''' </summary>
-    Public Const qbErrNotInVer As Int32 = -2147220725
 
     Public Function CurrencyConvertPurchase(ByRef pAmtStr As String, ByRef pName As String, Optional ByRef pCurrencyFromNdx As Int32 = -3, Optional ByRef pCurrencyToNdx As Int32 = -3, Optional ByRef pOutAmtStr As String = "", Optional ByRef pCurrencyInHome As Boolean = False, Optional ByRef pItem As String = "", Optional ByRef pOutReason As String = "") As Double
 

@@ -9,7 +9,6 @@ Imports BRIRORO
 Partial Module qbCommon
 
 
-    Public Const qbErrNotInVer = -2147220725
 
     ''' <summary>
     ''' Copies the company record into the shared Company* fields and logs them. Returns True only

@@ -4,7 +4,6 @@ Imports Microsoft.VisualBasic.Compatibility
 Imports Interop.Scripting
 Partial Module qbCommon
 
-    Public Const qbErrNotInVer As Integer = -2147220725
     Public Response As Object
 
 
