@@ -205,7 +205,7 @@ Err_Renamed:
     fnDebug(Msg, 5, False, True, True, False, "")
     Resume Next
 End Sub
-    Public Sub MakeCtlArray(ByRef pCtl As Control, ByRef pListOf As Object, pNo As Integer, pMainControl As Control)
+    Public Sub MakeCtlArray(ByRef pCtl As Control, ByRef pListOf As Object, Optional pNo As Integer = -1, Optional pMainControl As Control = Nothing)
 59:     ' This will load A list of controls for that Table for that Control type
 60:     Dim J As Integer = 0 : Dim ctlName As String = "" : Dim tabNo As String = ""
 61:     On Error GoTo Err_Renamed
@@ -225,6 +225,13 @@ End Sub
 75:     ElseIf TypeOf pCtl Is NumericUpDown Then : pListOf = New List(Of NumericUpDown)
 77:     Else : MsgBox("Unknown control type for " & pCtl.Name) : J = J : Exit Sub
 82:     End If
+        ' Called with the first control and the list alone: the others are the controls of its form
+        ' named like it, counted up from 0 until a number is missing.
+        If pMainControl Is Nothing Then pMainControl = pCtl.FindForm()
+        If pNo < 0 Then
+            pNo = 0
+            Do While pMainControl.Controls.Find("_" & tabNo & "_" & (pNo + 1), True).Length > 0 : pNo += 1 : Loop
+        End If
 83:     For J = 0 To pNo
 91:         ctlName = "_" & tabNo & "_" & J
 92:         Dim foundCtls() As Control = pMainControl.Controls.Find(ctlName, True)

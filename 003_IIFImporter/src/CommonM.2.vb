@@ -8,7 +8,9 @@ Partial Module CommonM
                           Optional ByRef pOpen As Boolean = True,
                           Optional ByRef pClose As Boolean = True,
                           Optional pReset As Boolean = False,
-                          Optional ByRef pOutReason As String = "") As Boolean
+                          Optional ByRef pOutReason As String = "",
+                          Optional flgIsError As Boolean = False,
+                          Optional Verbose As Short = -1) As Boolean
     Static staticStarted As Boolean                 'so we do not do multi-Start of the debug file
     Dim D2, D3, D6 As String                        'enough for 6 digit decimal secs and decimal secs
     Static staticInHere As Boolean
@@ -19,6 +21,8 @@ Partial Module CommonM
     Dim TmrD_Num As Double
     Dim Right6D As String
     On Error GoTo DoErrorMsg
+    ' Verbose is the level under its other name; an error line says so first.
+    If Verbose >= 0 Then pLevel = Verbose
     newID2 = pID
     ' Re-entry guard. It also blocks all logging after the give-up path has set it.
     If staticInHere Then Return False
@@ -31,7 +35,7 @@ Partial Module CommonM
     If staticTmrLast = 0 Then D6 = "0000.00" Else D6 = Format(TmrD_Num - staticTmrLast, "0000.00000")
     Right6D = " chkUseAmtIfDiff="
     If FormMain IsNot Nothing Then Right6D &= FormMain.chkUseAmtIfDiff.Checked
-    newID2 = Format(Now, "yyyy-MM-dd HH:mm:ss.ffff") & " " & D6 & "-" & pID & " where=" & WhereAT & "//Skip=" & SkipSPLs &
+    newID2 = Format(Now, "yyyy-MM-dd HH:mm:ss.ffff") & " " & D6 & "-" & If(flgIsError, "ERROR ", "") & pID & " where=" & WhereAT & "//Skip=" & SkipSPLs &
       "//AErrs=" & bAnyTransErrs & " row=" & InCntWorkingOn & " T=" & pvTrial & "/" & thisPV &
       " Main Comp=" & MainComplete & Right6D
     If aQB IsNot Nothing Then newID2 &= " Comp=" & QBAPIV3Cl.QBCompanyName

@@ -49,6 +49,7 @@ Partial Module CommonM
         Dim DL1 As DirListBox
         Dim DT1 As DateTimePicker
         Dim FileNo As Double
+        Static q As Boolean
 
         On Error GoTo Rerr2
         pOutReason = ""

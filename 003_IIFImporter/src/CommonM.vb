@@ -286,6 +286,8 @@ Partial Module CommonM
     ''' </summary>
     Public Const DQ As String = Chr(34)
     Public Const DDQ As String = Chr(34) & Chr(34)
+    Public Const cASTERISK As String = "*"
+    Public Const cUNDERSCORE As String = "_"
     Public Const SQ As String = Chr(39) '39 = Single Quote
     Public Const TDQ As String = Chr(34) & Chr(34) & Chr(34)
 
@@ -307,6 +309,7 @@ Partial Module CommonM
     Public RedoFFN As String
 
     Public Const SW_SHOWNORMAL As Int16 = 1 ' Displays a window in its most recent size and
+    Public Const SW_NORMAL As Int16 = SW_SHOWNORMAL
 
     Public bGoodAll As Boolean
     Public bGood As Boolean
@@ -442,6 +445,17 @@ Partial Module CommonM
     Public retB As Int32
     Public SysFileObj As Scripting.FileSystemObject
     Public Const retBExit As Int16 = -9000
+    ''' <summary>
+    ''' The answer in retB that stops the run: the Cancel button of the message boxes.
+    ''' </summary>
+    Public Const ERRCANCEL As Int32 = MsgBoxResult.Cancel
+    ''' <summary>
+    ''' The same answers under their upgraded names: Cancel stops the run, Continue is Yes.
+    ''' </summary>
+    Public Enum Retval
+        Cancel_Renamed = MsgBoxResult.Cancel
+        Continue_Renamed = MsgBoxResult.Yes
+    End Enum
 
     Public OutCnt As Int32
 
@@ -465,6 +479,16 @@ Partial Module CommonM
     Public Const pvGold As Int16 = 7
     Public Const pvPlatinum As Int16 = 8
     Public Const pvDiamond As Int16 = 9
+    ''' <summary>
+    ''' The editions by the desktop product's names, on the scale of thisPV: Basic is the journal-only
+    ''' Lite, Premier is Gold and the full service edition is Diamond.
+    ''' </summary>
+    Public Enum PV As Int16
+        Basic = pvLite
+        Standard = pvStandard
+        Premier = pvGold
+        FSA = pvDiamond
+    End Enum
     Public TransInThisEditionLO As List(Of String)
 
     Public FreeTransCnt As Int16

@@ -68,13 +68,13 @@ Partial Module DoExportsM
 
             '-----------------------------------------------------------------------------
             '---------------------------------------------------------------------------
-            Dim PaidStatus As enPaidStatus = enPaidStatus.None
+            Dim PaidStatus As QBAPIV3Cl.enPaidStatus = QBAPIV3Cl.enPaidStatus.None
             ' If both boxes are checked, UnPaid wins because it is tested first. If neither is
             ' checked, PaidStatus stays None.
             If FormMailDelExp.chkUnPaidOnly.Checked Then
-                PaidStatus = enPaidStatus.UnPaid
+                PaidStatus = QBAPIV3Cl.enPaidStatus.UnPaid
             ElseIf FormMailDelExp.chkPaidOnly.Checked Then
-                PaidStatus = enPaidStatus.Paid
+                PaidStatus = QBAPIV3Cl.enPaidStatus.Paid
             End If
 
             ' The only filters passed are FromDateStr and PaidStatus; every other criterion is

@@ -233,7 +233,7 @@ Partial Module DoQueriesM
                 End If
 
                 'these repeat 
-                If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(ExportOptions.OnlyHeader) Then
+                If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(lstOptExportOptionsEn.ExcludeLines) Then
                     Dim LineNum As Integer = 0
                     ' A bill whose Line list is empty adds no row at all unless header-only output
                     ' is chosen. A Line that is Nothing raises an exception here, which ends the

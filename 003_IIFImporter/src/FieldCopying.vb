@@ -126,6 +126,17 @@ csvexit:
 
     End Sub
 
+    ''' <summary>
+    ''' What a caller copies (a heading's value, a value kept as it is) in Copy2Fld's place
+    ''' argument: each is negative, so the value goes to the next free slot.
+    ''' </summary>
+    Public Enum QBCFT
+        Heading = -3
+    End Enum
+    Public Enum FieldTypes
+        enCasNC = -3
+    End Enum
+
     ''' <summary>copy the data into the out array, gets the next field so the calling program
     ''' does not have to keep track</summary>
     ''' <param name="pData">Current value</param>

@@ -117,6 +117,14 @@ Module OSCommon
   Public RootDrive As String 'what drive QB is on C usually 
   Public WinDir As String 'C:\Windows
   Public AaaTeXEXEPath As String
+  ''' <summary>
+  ''' The program's own folder under the name the About box uses.
+  ''' </summary>
+  Public ReadOnly Property LorveTorExePath As String
+    Get
+      Return AaaTeXEXEPath
+    End Get
+  End Property
   Public LorveTorWorkingPath As String
   Public LorveTorPath As String
   Public RegistryDateFormat As String

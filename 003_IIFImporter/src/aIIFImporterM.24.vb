@@ -163,7 +163,7 @@ vbErrorHandler:
                 False, _
                 Nothing, _
                 pBillingStatus, _
-                pReason:=pOutReason)
+                pOutReason:=pOutReason)
 
         ' A failed purchase line add is reported and the function returns False, leaving the rest
         ' of the line unset.

@@ -41,6 +41,7 @@ Partial Module qbCommon
         tdtTransferInventory
         tdtVehicleMilage
         tdtVendorCredit
+        DelSelectedInTxnDelColl
     End Enum
 
     Public Enum EnTemplateType

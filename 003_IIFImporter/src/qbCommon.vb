@@ -849,7 +849,7 @@ Partial Module qbCommon
 
     'V4.5 Contains some Duplicate For Class
     Public DepartmentRet As Department
-    Public DepartmentSalesRet As DepartmentSales
+    Public DepartmentSalesRet As Department
     Public DepartmentCollection As Collection
     Public SalesTaxCodeQuery As TaxCode
     Public SalesTaxCodeRet As TaxCode
