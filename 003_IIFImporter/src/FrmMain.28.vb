@@ -15,7 +15,6 @@ Imports System.Windows.Forms.VisualStyles
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.TextBox
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Window
-Imports System.Runtime.InteropServices.ComTypes.IDataObject
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Button
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Button.CheckBox
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Menu

@@ -586,7 +586,8 @@ GetOut:
 
     End Sub
 
-    Private Sub mnuFenbeTix_Click(sender As Object, e As EventArgs) Handles mnuFenbeTix.Click
+    ' The partner instructions menu item ("ConsignPro Instructions") opens the partner's page.
+    Private Sub mnuFenbeTix_Click(sender As Object, e As EventArgs) Handles mnuConsignPro.Click
         Dim Scratch As String = "https://partner.example/qbinfo.php#QBO"
 
         retB = ShellExecute(0, vbNullString, Scratch, vbNullString, LorveTorPath, SW_NORMAL)
