@@ -11,6 +11,8 @@ Partial Friend Class frmMain
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
 	End Sub
+	' Set once Form_Terminate_Renamed has run, so Dispose runs it only once.
+	Private af As Boolean
 	'Form overrides dispose to clean up the component list.
 	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
 		If Disposing Then

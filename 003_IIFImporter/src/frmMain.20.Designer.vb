@@ -1012,7 +1012,7 @@ Partial Class frmMain
         Me._fraBase_0.Location = New System.Drawing.Point(3, 3)
         Me._fraBase_0.Name = "_fraBase_0"
         Me._fraBase_0.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me._fraBase_0.Size = New System.Drawing.Size(777, 508)
+        Me._fraBase_0.Size = New System.Drawing.Size(770, 506)
         Me._fraBase_0.TabIndex = 0
         Me._fraBase_0.TabStop = False
         Me._fraBase_0.Text = ""

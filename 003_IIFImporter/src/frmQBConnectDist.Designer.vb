@@ -53,7 +53,6 @@ Partial Class frmQBConnectDist
         Me.cmdConnect.Size = New System.Drawing.Size(223, 45)
         Me.cmdConnect.TabIndex = 0
         Me.cmdConnect.Text = "Connect to QuickBooks"
-        Me.cmdConnect.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
         Me.ToolTip1.SetToolTip(Me.cmdConnect, "Sign in to QuickBooks Online and pick the company to use")
         Me.cmdConnect.UseVisualStyleBackColor = False
         '
