@@ -33,6 +33,43 @@ namespace Intuit.Ipp.Data
         public bool BalanceSpecified { get; set; }
     }
 
+    // Base of the sales forms (Invoice, SalesReceipt, Estimate, CreditMemo, RefundReceipt).
+    public class SalesTransaction : Transaction
+    {
+        public ReferenceType CustomerRef { get; set; }
+        public ReferenceType ClassRef { get; set; }
+        public ReferenceType DepartmentRef { get; set; }
+        public ReferenceType SalesTermRef { get; set; }
+        public ReferenceType SalesRepRef { get; set; }
+        public MemoRef CustomerMemo { get; set; }
+        public PhysicalAddress BillAddr { get; set; }
+        public PhysicalAddress ShipAddr { get; set; }
+        public DateTime ShipDate { get; set; }
+        public bool ShipDateSpecified { get; set; }
+        public TxnTaxDetail TxnTaxDetail { get; set; }
+    }
+
+    // Base of the people lists (Customer, Vendor, Employee).
+    public class NameBase : IntuitEntity
+    {
+        public string DisplayName { get; set; }
+        public string FullyQualifiedName { get; set; }
+        public string CompanyName { get; set; }
+        public string Title { get; set; }
+        public string GivenName { get; set; }
+        public string MiddleName { get; set; }
+        public string FamilyName { get; set; }
+        public string Suffix { get; set; }
+        public string PrintOnCheckName { get; set; }
+        public bool Active { get; set; }
+        public TelephoneNumber PrimaryPhone { get; set; }
+        public TelephoneNumber AlternatePhone { get; set; }
+        public TelephoneNumber Mobile { get; set; }
+        public TelephoneNumber Fax { get; set; }
+        public EmailAddress PrimaryEmailAddr { get; set; }
+        public WebSiteAddress WebAddr { get; set; }
+    }
+
     public class Account : IntuitEntity
     {
         public string Name { get; set; }
@@ -49,6 +86,13 @@ namespace Intuit.Ipp.Data
         public DateTime OpeningBalanceDate { get; set; }
         public bool OpeningBalanceDateSpecified { get; set; }
         public ReferenceType ParentRef { get; set; }
+        public string AccountAlias { get; set; }
+        public bool ActiveSpecified { get; set; }
+        public AccountClassificationEnum Classification { get; set; }
+        public bool ClassificationSpecified { get; set; }
+        public ReferenceType CurrencyRef { get; set; }
+        public decimal CurrentBalance { get; set; }
+        public bool CurrentBalanceSpecified { get; set; }
     }
 
     public class Attachable : IntuitEntity
@@ -70,6 +114,10 @@ namespace Intuit.Ipp.Data
         public string Memo { get; set; }
         public PhysicalAddress ShipAddr { get; set; }
         public TxnTaxDetail TxnTaxDetail { get; set; }
+        public ReferenceType PayerRef { get; set; }
+        public ReferenceType CurrencyRef { get; set; }
+        public EmailAddress BillEmail { get; set; }
+        public EmailAddress ReplyEmail { get; set; }
     }
 
     public class BillPayment : Transaction
@@ -116,24 +164,17 @@ namespace Intuit.Ipp.Data
         public string CompanyName { get; set; }
         public string Country { get; set; }
         public NameValue[] NameValue { get; set; }
+        public PhysicalAddress CompanyAddr { get; set; }
+        public string CompanyUserId { get; set; }
+        public string CompanyUserAdminEmail { get; set; }
     }
 
-    public class CreditMemo : Transaction
+    public class CreditMemo : SalesTransaction
     {
-        public ReferenceType CustomerRef { get; set; }
-        public ReferenceType ClassRef { get; set; }
-        public ReferenceType DepartmentRef { get; set; }
-        public ReferenceType SalesTermRef { get; set; }
         public ReferenceType ShipMethodRef { get; set; }
         public ReferenceType InvoiceRef { get; set; }
-        public MemoRef CustomerMemo { get; set; }
         public EmailAddress BillEmail { get; set; }
-        public PhysicalAddress BillAddr { get; set; }
-        public PhysicalAddress ShipAddr { get; set; }
-        public DateTime ShipDate { get; set; }
-        public bool ShipDateSpecified { get; set; }
         public LinkedTxn[] LinkedTxn { get; set; }
-        public TxnTaxDetail TxnTaxDetail { get; set; }
     }
 
     public class Currency : IntuitEntity
@@ -143,23 +184,14 @@ namespace Intuit.Ipp.Data
         public bool ActiveSpecified { get; set; }
     }
 
-    public class Customer : IntuitEntity
+    public class Customer : NameBase
     {
-        public string DisplayName { get; set; }
-        public string FullyQualifiedName { get; set; }
-        public string CompanyName { get; set; }
-        public string Title { get; set; }
-        public string GivenName { get; set; }
-        public string MiddleName { get; set; }
-        public string FamilyName { get; set; }
-        public string Suffix { get; set; }
         public string AltContactName { get; set; }
         public string AcctNum { get; set; }
         public string ResaleNum { get; set; }
         public string Notes { get; set; }
         public string PreferredDeliveryMethod { get; set; }
         public string TaxExemptionReasonId { get; set; }
-        public bool Active { get; set; }
         public bool ActiveSpecified { get; set; }
         public bool Job { get; set; }
         public bool JobSpecified { get; set; }
@@ -177,12 +209,8 @@ namespace Intuit.Ipp.Data
         public ReferenceType SalesTermRef { get; set; }
         public PhysicalAddress BillAddr { get; set; }
         public PhysicalAddress ShipAddr { get; set; }
-        public TelephoneNumber PrimaryPhone { get; set; }
-        public TelephoneNumber AlternatePhone { get; set; }
-        public TelephoneNumber Mobile { get; set; }
-        public TelephoneNumber Fax { get; set; }
-        public EmailAddress PrimaryEmailAddr { get; set; }
-        public WebSiteAddress WebAddr { get; set; }
+        public string NameAndId { get; set; }
+        public decimal BalanceWithJobs { get; set; }
     }
 
     public class CustomerType : IntuitEntity
@@ -198,6 +226,7 @@ namespace Intuit.Ipp.Data
         public string FullyQualifiedName { get; set; }
         public bool Active { get; set; }
         public ReferenceType ParentRef { get; set; }
+        public bool ActiveSpecified { get; set; }
     }
 
     public class Deposit : Transaction
@@ -207,49 +236,25 @@ namespace Intuit.Ipp.Data
         public ReferenceType CurrencyRef { get; set; }
         public CashBackInfo CashBack { get; set; }
         public string TxnSource { get; set; }
+        public string TxnStatus { get; set; }
+        public TxnTaxDetail TxnTaxDetail { get; set; }
     }
 
-    public class Employee : IntuitEntity
+    public class Employee : NameBase
     {
-        public string DisplayName { get; set; }
-        public string FullyQualifiedName { get; set; }
-        public string CompanyName { get; set; }
-        public string Title { get; set; }
-        public string GivenName { get; set; }
-        public string MiddleName { get; set; }
-        public string FamilyName { get; set; }
-        public string Suffix { get; set; }
-        public string PrintOnCheckName { get; set; }
         public string EmployeeNumber { get; set; }
         public string SSN { get; set; }
-        public bool Active { get; set; }
         public PhysicalAddress PrimaryAddr { get; set; }
-        public TelephoneNumber PrimaryPhone { get; set; }
-        public TelephoneNumber AlternatePhone { get; set; }
-        public TelephoneNumber Mobile { get; set; }
-        public TelephoneNumber Fax { get; set; }
-        public EmailAddress PrimaryEmailAddr { get; set; }
-        public WebSiteAddress WebAddr { get; set; }
     }
 
-    public class Estimate : Transaction
+    public class Estimate : SalesTransaction
     {
-        public ReferenceType CustomerRef { get; set; }
-        public ReferenceType ClassRef { get; set; }
-        public ReferenceType DepartmentRef { get; set; }
-        public ReferenceType SalesTermRef { get; set; }
         public ReferenceType ShipMethodRef { get; set; }
-        public MemoRef CustomerMemo { get; set; }
         public EmailAddress BillEmail { get; set; }
-        public PhysicalAddress BillAddr { get; set; }
-        public PhysicalAddress ShipAddr { get; set; }
         public DateTime DueDate { get; set; }
         public bool DueDateSpecified { get; set; }
-        public DateTime ShipDate { get; set; }
-        public bool ShipDateSpecified { get; set; }
         public string TxnStatus { get; set; }
         public LinkedTxn[] LinkedTxn { get; set; }
-        public TxnTaxDetail TxnTaxDetail { get; set; }
     }
 
     public class ExchangeRate : IntuitEntity
@@ -259,22 +264,13 @@ namespace Intuit.Ipp.Data
         public DateTime AsOfDate { get; set; }
     }
 
-    public class Invoice : Transaction
+    public class Invoice : SalesTransaction
     {
-        public ReferenceType CustomerRef { get; set; }
-        public ReferenceType ClassRef { get; set; }
-        public ReferenceType DepartmentRef { get; set; }
         public ReferenceType ProjectRef { get; set; }
-        public ReferenceType SalesTermRef { get; set; }
         public ReferenceType ShipMethodRef { get; set; }
-        public MemoRef CustomerMemo { get; set; }
         public EmailAddress BillEmail { get; set; }
-        public PhysicalAddress BillAddr { get; set; }
-        public PhysicalAddress ShipAddr { get; set; }
         public DateTime DueDate { get; set; }
         public bool DueDateSpecified { get; set; }
-        public DateTime ShipDate { get; set; }
-        public bool ShipDateSpecified { get; set; }
         public string PONumber { get; set; }
         public string FOB { get; set; }
         public string TrackingNum { get; set; }
@@ -286,7 +282,14 @@ namespace Intuit.Ipp.Data
         public bool AllowOnlineCreditCardPayment { get; set; }
         public bool AllowOnlineCreditCardPaymentSpecified { get; set; }
         public LinkedTxn[] LinkedTxn { get; set; }
-        public TxnTaxDetail TxnTaxDetail { get; set; }
+        public ReferenceType ARAccountRef { get; set; }
+        public ReferenceType CurrencyRef { get; set; }
+        public ReferenceType PaymentMethodRef { get; set; }
+        public EmailAddress BillEmailCc { get; set; }
+        public EmailAddress BillEmailBcc { get; set; }
+        public PrintStatusEnum PrintStatus { get; set; }
+        public bool PrintStatusSpecified { get; set; }
+        public string invoiceStatus { get; set; }
     }
 
     public class Item : IntuitEntity
@@ -329,6 +332,10 @@ namespace Intuit.Ipp.Data
         public ReferenceType PrefVendorRef { get; set; }
         public ReferenceType SalesTaxCodeRef { get; set; }
         public ReferenceType PurchaseTaxCodeRef { get; set; }
+        public ReferenceType COGSAccountRef { get; set; }
+        public bool PurchaseTaxIncluded { get; set; }
+        public decimal AbatementRate { get; set; }
+        public bool AbatementRateSpecified { get; set; }
     }
 
     public class JournalEntry : Transaction
@@ -352,6 +359,8 @@ namespace Intuit.Ipp.Data
         public bool ExchangeRateSpecified { get; set; }
         public decimal UnappliedAmt { get; set; }
         public bool UnappliedAmtSpecified { get; set; }
+        public ReferenceType DepartmentRef { get; set; }
+        public TxnTaxDetail TxnTaxDetail { get; set; }
     }
 
     public class PaymentMethod : IntuitEntity
@@ -359,6 +368,7 @@ namespace Intuit.Ipp.Data
         public string Name { get; set; }
         public bool Active { get; set; }
         public bool ActiveSpecified { get; set; }
+        public string Type { get; set; }
     }
 
     public class Preferences : IntuitEntity
@@ -399,53 +409,39 @@ namespace Intuit.Ipp.Data
         public PhysicalAddress ShipAddr { get; set; }
     }
 
-    public class RefundReceipt : Transaction
+    public class RefundReceipt : SalesTransaction
     {
-        public ReferenceType CustomerRef { get; set; }
-        public ReferenceType ClassRef { get; set; }
-        public ReferenceType DepartmentRef { get; set; }
-        public ReferenceType SalesTermRef { get; set; }
         public ReferenceType DepositToAccountRef { get; set; }
         public ReferenceType PaymentMethodRef { get; set; }
-        public MemoRef CustomerMemo { get; set; }
-        public PhysicalAddress BillAddr { get; set; }
-        public PhysicalAddress ShipAddr { get; set; }
         public DateTime DueDate { get; set; }
         public bool DueDateSpecified { get; set; }
-        public DateTime ShipDate { get; set; }
-        public bool ShipDateSpecified { get; set; }
         public GlobalTaxCalculationEnum GlobalTaxCalculation { get; set; }
         public bool GlobalTaxCalculationSpecified { get; set; }
-        public TxnTaxDetail TxnTaxDetail { get; set; }
     }
 
     public class SalesOrder : Transaction
     {
         public ReferenceType CustomerRef { get; set; }
+        public TxnTaxDetail TxnTaxDetail { get; set; }
     }
 
-    public class SalesReceipt : Transaction
+    public class SalesReceipt : SalesTransaction
     {
-        public ReferenceType CustomerRef { get; set; }
-        public ReferenceType ClassRef { get; set; }
-        public ReferenceType DepartmentRef { get; set; }
-        public ReferenceType SalesTermRef { get; set; }
         public ReferenceType ShipMethodRef { get; set; }
         public ReferenceType PaymentMethodRef { get; set; }
-        public MemoRef CustomerMemo { get; set; }
         public EmailAddress BillEmail { get; set; }
-        public PhysicalAddress BillAddr { get; set; }
-        public PhysicalAddress ShipAddr { get; set; }
         public DateTime DueDate { get; set; }
         public bool DueDateSpecified { get; set; }
-        public DateTime ShipDate { get; set; }
-        public bool ShipDateSpecified { get; set; }
         public string PONumber { get; set; }
         public string FOB { get; set; }
         public string TrackingNum { get; set; }
         public GlobalTaxCalculationEnum GlobalTaxCalculation { get; set; }
         public bool GlobalTaxCalculationSpecified { get; set; }
-        public TxnTaxDetail TxnTaxDetail { get; set; }
+        public ReferenceType CurrencyRef { get; set; }
+        public EmailAddress BillEmailCc { get; set; }
+        public EmailAddress BillEmailBcc { get; set; }
+        public PrintStatusEnum PrintStatus { get; set; }
+        public bool PrintStatusSpecified { get; set; }
     }
 
     public class SalesRep : IntuitEntity
@@ -536,6 +532,7 @@ namespace Intuit.Ipp.Data
         public DateTime EndTime { get; set; }
         public bool EndTimeSpecified { get; set; }
         public string Description { get; set; }
+        public bool TaxableSpecified { get; set; }
     }
 
     public class Transfer : Transaction
@@ -550,23 +547,13 @@ namespace Intuit.Ipp.Data
         public string TxnSource { get; set; }
     }
 
-    public class Vendor : IntuitEntity
+    public class Vendor : NameBase
     {
-        public string DisplayName { get; set; }
-        public string FullyQualifiedName { get; set; }
-        public string CompanyName { get; set; }
-        public string Title { get; set; }
-        public string GivenName { get; set; }
-        public string MiddleName { get; set; }
-        public string FamilyName { get; set; }
-        public string Suffix { get; set; }
         public string ContactName { get; set; }
-        public string PrintOnCheckName { get; set; }
         public string AcctNum { get; set; }
         public string TaxIdentifier { get; set; }
         public string BusinessNumber { get; set; }
         public string Notes { get; set; }
-        public bool Active { get; set; }
         public bool ActiveSpecified { get; set; }
         public bool Organization { get; set; }
         public bool OrganizationSpecified { get; set; }
@@ -578,12 +565,7 @@ namespace Intuit.Ipp.Data
         public ReferenceType TermRef { get; set; }
         public ReferenceType CurrencyRef { get; set; }
         public PhysicalAddress BillAddr { get; set; }
-        public TelephoneNumber PrimaryPhone { get; set; }
-        public TelephoneNumber AlternatePhone { get; set; }
-        public TelephoneNumber Mobile { get; set; }
-        public TelephoneNumber Fax { get; set; }
-        public EmailAddress PrimaryEmailAddr { get; set; }
-        public WebSiteAddress WebAddr { get; set; }
+        public PhysicalAddress ShipAddr { get; set; }
     }
 
     public class VendorCredit : Transaction

@@ -2,6 +2,8 @@
 // that the importer (003_IIFImporter) and its library (005_BRIRORO) use, with the members they use.
 namespace Intuit.Ipp.Data
 {
+    public enum AccountClassificationEnum { Asset, Equity, Expense, Liability, Revenue }
+
     public enum AccountTypeEnum
     {
         Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard,

@@ -50,6 +50,7 @@ namespace Intuit.Ipp.Data
         public string City { get; set; }
         public string CountrySubDivisionCode { get; set; }
         public string PostalCode { get; set; }
+        public string PostalCodeSuffix { get; set; }
         public string Country { get; set; }
         public string CountryCode { get; set; }
         public string Note { get; set; }
@@ -81,6 +82,17 @@ namespace Intuit.Ipp.Data
         // the line's detail, of the type DetailType names
         public object AnyIntuitObject { get; set; }
         public LinkedTxn[] LinkedTxn { get; set; }
+        public bool Received { get; set; }
+        public bool ReceivedSpecified { get; set; }
+        // read and written by the importer's purchase-line code as on an item line
+        public ReferenceType ItemRef { get; set; }
+        public ReferenceType AccountRef { get; set; }
+        public ReferenceType ClassRef { get; set; }
+        public ReferenceType CustomerRef { get; set; }
+        public decimal Qty { get; set; }
+        public decimal Cost { get; set; }
+        public decimal TotalAmt { get; set; }
+        public string PrivateNote { get; set; }
     }
 
     public class LinkedTxn
@@ -146,7 +158,10 @@ namespace Intuit.Ipp.Data
         public ReferenceType AccountRef { get; set; }
         public ReferenceType ClassRef { get; set; }
         public ReferenceType PaymentMethodRef { get; set; }
+        public ReferenceType TaxCodeRef { get; set; }
         public string CheckNum { get; set; }
+        public TxnTypeEnum TxnType { get; set; }
+        public bool TxnTypeSpecified { get; set; }
     }
 
     public class DiscountLineDetail
