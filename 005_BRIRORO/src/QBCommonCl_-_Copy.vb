@@ -9,7 +9,6 @@ Imports Intuit.Ipp.QueryFilter
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
 Partial Public Class QBCommonCL
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     Public Function StandardTermsAddSub3(ByRef pName As String, Optional ByRef pDueDays As String = "0", Optional ByRef pDiscDays As String = "", Optional ByRef pDiscPct As String = "", Optional ByRef pOutRetObj As Object = Nothing, Optional ByRef pOutListID As String = "", Optional ByRef pOutEditSequence As String = "", Optional ByRef pOutReason As String = "") As Boolean
         On Error GoTo ErrorHandler
@@ -307,12 +306,36 @@ ErrorHandler:
         mcStartsWith = 0
         mcContains = 1
         mcEndsWith = 2
+        mcNone = -1
+        None = mcNone
+        StartMatch = mcStartsWith
+        StartsWith = mcStartsWith
     End Enum
     Public Structure PrintStatusEn
         Public Const NotSet As String = "NotSet"
         Public Const NeedTo As String = "NeedToPrint"
         Public Const Completed As String = "PrintComplete"
     End Structure
+    ''' <summary>
+    ''' Print status texts CheckAddSub accepts; ANone is what the importer passes for no status.
+    ''' </summary>
+    Public Const ANone As String = "--NONE--"
+    Public Const NotSet As String = PrintStatusEn.NotSet
+    Public Const NeedToPrint As String = PrintStatusEn.NeedTo
+    Public Const PrintCompleted As String = PrintStatusEn.Completed
+    Public Const DontSetValue As String = "DontSetValue"
+    Public Const GetOrSetValue As String = "GetOrSetValue"
+    Public Const GetValue As String = "GetValue"
+    Public Enum ENPrintStatus
+        asNA = -1
+    End Enum
+    Public Enum ENPaymentType
+        ptCreditCard = PaymentTypeEnum.CreditCard
+    End Enum
+    Public Enum ingId
+        Inventory = ItemTypeEnum.Inventory
+        Discount = ItemTypeEnum.Discount
+    End Enum
     Public Structure EmailStatusEn
         Public Const NotSet As String = "NotSet"
         Public Const NeedTo As String = "NeedToSend"
@@ -322,12 +345,27 @@ ErrorHandler:
         asActiveOnly = 0
         asAll = 1
         asInActiveOnly = 2
+        ActiveOnly = asActiveOnly
+        All = asAll
+        EitherActiveOrNonActive = asAll
     End Enum
 
     Public Enum enPaidStatus
         psAll = 0
         psPaidOnly = 1
         psNotPaidOnly = 2
+        None = psAll
+        All = psAll
+        NA = psAll
+        qboDontCare = psAll
+        PaidStatusNotset = psAll
+        cTSAll = psAll
+        Paid = psPaidOnly
+        PaidOnly = psPaidOnly
+        Closed = psPaidOnly
+        Unpaid = psNotPaidOnly
+        UnpaidOnly = psNotPaidOnly
+        Open = psNotPaidOnly
     End Enum
     Structure CheckStruct
         Public _Id As String
