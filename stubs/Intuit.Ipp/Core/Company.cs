@@ -338,6 +338,7 @@ namespace Intuit.Ipp.Core
                 case "TaxRateRef": return new[] { "TaxRate" };
                 case "ParentRef": return new[] { owner };
                 case "EntityRef":
+                case "Entity":
                     return string.IsNullOrEmpty(type) ? new[] { "Customer", "Vendor", "Employee" } : new[] { type };
             }
             if (property.EndsWith("AccountRef", StringComparison.Ordinal)) return new[] { "Account" };
@@ -355,7 +356,7 @@ namespace Intuit.Ipp.Core
         {
             Type type = entity.GetType();
             if (!Entity.Has(type, "Active")) return;
-            bool person = Entity.Has(type, "DisplayName");
+            bool person = type.Name == "Customer" || type.Name == "Vendor" || type.Name == "Employee";
             if (person && string.IsNullOrEmpty(Entity.Text(entity, "DisplayName")))
             {
                 string made = Entity.Text(entity, "CompanyName");
@@ -363,7 +364,7 @@ namespace Intuit.Ipp.Core
                     made = string.Join(" ", new[] { "GivenName", "FamilyName" }.Select(n => Entity.Text(entity, n)).Where(n => !string.IsNullOrEmpty(n)));
                 Entity.Set(entity, "DisplayName", made);
             }
-            string own = person ? Entity.Text(entity, "DisplayName") : Entity.Text(entity, "Name");
+            string own = person ? Entity.Text(entity, "DisplayName") : Entity.Text(entity, "Name") ?? Entity.Text(entity, "DisplayName");
             if (string.IsNullOrEmpty(own))
             {
                 if (Entity.Has(type, "Name") || person) throw Invalid("Required Param Missing: " + type.Name + " needs a " + (person ? "DisplayName" : "Name") + ".");
@@ -386,8 +387,7 @@ namespace Intuit.Ipp.Core
                 {
                     if (listType == type && Entity.Text(row, "Id") == id) continue;
                     if (Entity.Get(row, "Active") as bool? == false) continue;
-                    string other = person && Entity.Has(listType, "DisplayName") ? Entity.Text(row, "FullyQualifiedName") ?? Entity.Text(row, "DisplayName")
-                        : Entity.Text(row, "FullyQualifiedName") ?? Entity.Text(row, "Name");
+                    string other = Entity.Text(row, "FullyQualifiedName") ?? (person ? Entity.Text(row, "DisplayName") : Entity.Text(row, "Name"));
                     if (string.Equals(other, key, StringComparison.OrdinalIgnoreCase))
                         throw Invalid("Duplicate Name Exists Error: the name '" + key + "' already exists; another " + listType.Name + " (Id " + Entity.Text(row, "Id") + ") is already using this name.");
                 }
@@ -416,7 +416,7 @@ namespace Intuit.Ipp.Core
                 if (line == null) continue;
                 decimal amount = Entity.Number(line, "Amount");
                 object detail = Entity.Parts(line).Select(p => p.Value).FirstOrDefault(v => v.GetType().Name.EndsWith("LineDetail", StringComparison.Ordinal));
-                string kind = Entity.Text(line, "DetailType") ?? (detail == null ? "" : detail.GetType().Name);
+                string kind = Entity.Specified(line, "DetailType") ? Entity.Text(line, "DetailType") : detail == null ? "" : detail.GetType().Name;
                 if (kind.Contains("SubTotal")) continue;
                 if (type.Name == "JournalEntry" && Entity.Text(detail, "PostingType") != "Debit") continue;
                 if (kind.Contains("Discount")) amount = -amount;
