@@ -279,7 +279,10 @@ namespace Intuit.Ipp.Core
         private void Prepare(object entity, object before)
         {
             Type type = entity.GetType();
-            if (Entity.Has(type, "Active") && !Entity.Specified(entity, "Active")) Entity.Set(entity, "Active", true);
+            // A list entry is active unless the request says otherwise (where Active has no
+            // Specified flag, a new entry is active).
+            object given = Entity.Get(entity, "ActiveSpecified");
+            if (Entity.Has(type, "Active") && !(given is bool && (bool)given) && (before == null || given is bool)) Entity.Set(entity, "Active", true);
             Resolve(entity, type.Name, 0);
             Name(entity, before);
             Totals(entity, before);

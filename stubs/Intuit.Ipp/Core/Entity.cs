@@ -135,7 +135,7 @@ namespace Intuit.Ipp.Core
         {
             if (v == null) return false;
             Type t = v.GetType();
-            return t.IsClass && t.Namespace != null && t.Namespace.StartsWith("Intuit.Ipp", StringComparison.Ordinal);
+            return t.IsClass && !(v is IEnumerable) && t.Namespace != null && t.Namespace.StartsWith("Intuit.Ipp", StringComparison.Ordinal);
         }
 
         // Copies what a sparse update gives onto the stored entity: the values it specifies.
