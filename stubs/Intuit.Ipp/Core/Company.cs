@@ -296,7 +296,8 @@ namespace Intuit.Ipp.Core
             if (depth > 10) return;
             foreach (KeyValuePair<string, object> part in Entity.Parts(o))
             {
-                if (part.Value.GetType().Name == "ReferenceType") Reference(part.Key, part.Value, owner);
+                if (part.Value.GetType().Name == "ReferenceType")
+                    Reference(part.Key == "AnyIntuitObject" ? Entity.Choice(o) ?? part.Key : part.Key, part.Value, owner);
                 else Resolve(part.Value, owner, depth + 1);
             }
         }

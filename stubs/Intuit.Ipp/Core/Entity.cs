@@ -41,7 +41,15 @@ namespace Intuit.Ipp.Core
         {
             if (o == null) return null;
             PropertyInfo p = Prop(o.GetType(), name);
+            if (p == null && string.Equals(Choice(o), name, StringComparison.OrdinalIgnoreCase)) return Get(o, "AnyIntuitObject");
             return p == null || !p.CanRead ? null : p.GetValue(o, null);
+        }
+
+        // The name of the reference an entity holds in AnyIntuitObject as its NameOf tells
+        // (a time activity's EmployeeRef or VendorRef); null for other entities.
+        public static string Choice(object o)
+        {
+            return Has(o.GetType(), "NameOf") && Has(o.GetType(), "AnyIntuitObject") ? Text(o, "NameOf") + "Ref" : null;
         }
 
         public static string Text(object o, string name)

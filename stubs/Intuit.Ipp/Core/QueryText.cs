@@ -212,6 +212,10 @@ namespace Intuit.Ipp.Core
                 foreach (string part in field.Split('.'))
                 {
                     PropertyInfo p = at == null ? null : Core.Entity.Prop(at, part);
+                    PropertyInfo nameOf = at == null ? null : Core.Entity.Prop(at, "NameOf");
+                    if (p == null && nameOf != null && nameOf.PropertyType.IsEnum
+                        && Enum.GetNames(nameOf.PropertyType).Any(n => string.Equals(n + "Ref", part, StringComparison.OrdinalIgnoreCase)))
+                        p = Core.Entity.Prop(at, "AnyIntuitObject");
                     if (p == null)
                         throw IdsException.Refusal("QueryValidationError", "Property '" + field + "' is not queryable on " + type.Name + ".");
                     at = p.PropertyType;
