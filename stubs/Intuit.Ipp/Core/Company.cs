@@ -286,6 +286,9 @@ namespace Intuit.Ipp.Core
             Resolve(entity, type.Name, 0);
             Name(entity, before);
             Totals(entity, before);
+            // Sparse belongs to the request, not to what is kept.
+            Entity.Set(entity, "sparse", false);
+            Entity.Set(entity, "sparseSpecified", false);
         }
 
         // ---- References ----------------------------------------------------------------------
