@@ -409,7 +409,7 @@ namespace Intuit.Ipp.Core
         }
 
         // A transaction's total is the sum of its lines (less discounts, without subtotals; a
-        // journal entry's is its debits) and its tax. A payment keeps the total it is given and
+        // journal entry's is its debits) and its tax, unless the lines include it. A payment keeps the total it is given and
         // leaves unapplied what its linked lines do not take. An invoice or bill owes its total
         // less what payments took from it.
         private void Totals(object entity, object before)
@@ -438,7 +438,8 @@ namespace Intuit.Ipp.Core
                 return;
             }
             object tax = Entity.Get(entity, "TxnTaxDetail");
-            if (tax != null && Entity.Specified(tax, "TotalTax")) total += Entity.Number(tax, "TotalTax");
+            bool inclusive = Entity.Specified(entity, "GlobalTaxCalculation") && Entity.Text(entity, "GlobalTaxCalculation") == "TaxInclusive";
+            if (tax != null && Entity.Specified(tax, "TotalTax") && !inclusive) total += Entity.Number(tax, "TotalTax");
             Entity.Set(entity, "TotalAmt", total);
             if (type.Name == "Invoice" || type.Name == "Bill")
             {
