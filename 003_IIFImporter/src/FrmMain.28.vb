@@ -116,7 +116,7 @@ Partial Friend Class frmMain
         ' With pWriteIt False the fields are built but not written. The function returns True
         ' either way.
         If pWriteIt Then
-            WriteLog(Join(ErrLogFldsAR, vbTab), False, False, "", pAmt, pRefNo, "", "", "", "")
+            WriteLog(VB.Join(ErrLogFldsAR, vbTab), False, False, "", pAmt, pRefNo, "", "", "", "")
         End If
         Return True
     End Function
@@ -239,7 +239,7 @@ Partial Friend Class frmMain
         DoErrorsNoReturn(pOutReason, "INFO" & vbTab & vbTab & vbTab & pOutReason, "", MsgBoxStyle.YesNo, 7, True, False, True, True)
         Dim EXEPath As String
         If retB = vbYes Then
-            EXEPath = AppPath()
+            EXEPath = AppPath
             ' A trailing backslash is added so the assembly name is joined as a file in that
             ' folder.
             If VB.Right(EXEPath, 1) <> "\" Then EXEPath = EXEPath & "\"
@@ -252,7 +252,7 @@ Partial Friend Class frmMain
                 ' starts, then this instance ends.
                 CloseSS()
                 QBClose(False, "", "")
-                Filename = AppPath()
+                Filename = AppPath
                 If VB.Right(Filename, 1) <> "\" Then Filename = Filename & "\"
                 ' EXEPath is cleared, so the command is folder plus assembly name plus "
                 ' restarting". For example "C:\App\" with "Importer" gives "C:\App\Importer

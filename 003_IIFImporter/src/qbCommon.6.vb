@@ -169,7 +169,7 @@ ErrHand:
             DoneOne = Ndx = CMTrnsToPostNdx - 1
             ' When the first misc option is checked, every entry is posted as a finished unit with
             ' rollback on. Otherwise only the last entry closes the batch.
-            If frmSettings.lstOptMisc.GetItemChecked(0) Then DoneOne = True : RollBackErr = True
+            If FormSettingsBase.lstOptMisc.GetItemChecked(0) Then DoneOne = True : RollBackErr = True
             If TxnID <> "" And EditSeq <> "" Then
                 If Not PostCreditToInvoice(TxnID, EditSeq, True, D, TheCMTxnID, 'runs DoErrors internally
                                     RollBackErr, DoneOne, "", "", True, True, pOutReason) Then 'revert to before. 3/9/20
