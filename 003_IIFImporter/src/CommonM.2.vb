@@ -29,7 +29,7 @@ Partial Module CommonM
     ThisModName = pID       'save so we can use in errcheck and other places
     ' A filtered-out level still counts as success.
     If pLevel > DebugLevel Then Return True
-    TmrD_Num = Timer                                'Ever 24 hrs seconds from midnite back to 0 so diff are good
+    TmrD_Num = DateAndTime.Timer                    'Ever 24 hrs seconds from midnite back to 0 so diff are good
     ' Timer counts seconds since midnight, so D6 is the time since the last call: 100.5 then
     ' 102.75 gives "0002.25000".
     If staticTmrLast = 0 Then D6 = "0000.00" Else D6 = Format(TmrD_Num - staticTmrLast, "0000.00000")

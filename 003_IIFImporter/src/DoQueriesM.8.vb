@@ -61,9 +61,9 @@ Partial Module DoQueriesM
             ' Unpaid takes precedence when both boxes are checked. With neither checked, PStatus
             ' stays 0.
             If FromDeleteDT.FormMailDelExp.chkUnPaidOnly.Checked Then
-                PStatus = enPaidStatus.Open
+                PStatus = BRIRORO.QBCommonCL.enPaidStatus.Open
             ElseIf FromDeleteDT.FormMailDelExp.chkPaidOnly.Checked Then
-                PStatus = enPaidStatus.Paid
+                PStatus = BRIRORO.QBCommonCL.enPaidStatus.Paid
             End If
 
             ' pOutReason is passed through so the query can report its own reason. That text is

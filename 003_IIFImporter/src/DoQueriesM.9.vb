@@ -42,11 +42,11 @@ Partial Module DoQueriesM
             ' year 1) is still passed on as the cutoff.
             CutOff = pFromCreateDateTime.ToString
             LabelUpdate($"{qbCommon.DoingTrns} Export Started - query {AccntAP}")
-            Dim TxnStatus As enPaidStatus
+            Dim TxnStatus As QBAPIV3Cl.enPaidStatus
             ' Unpaid-only wins when both boxes are checked. With neither box checked, TxnStatus
             ' keeps the enum's default value.
-            If FormMailDelExp.chkUnPaidOnly.Checked Then TxnStatus = enPaidStatus.UnpaidOnly _
-                Else If FormMailDelExp.chkPaidOnly.Checked Then TxnStatus = enPaidStatus.PaidOnly
+            If FormMailDelExp.chkUnPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.UnpaidOnly _
+                Else If FormMailDelExp.chkPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.PaidOnly
 
             BillRets = QBAPIBillQuerySub(, , , CutOff, , , , , , , , , , TxnStatus, "", "", Nothing, Nothing, , pOutReason)
             ' When no bills come back, no file is written and False is returned. pOutReason keeps

@@ -70,4 +70,45 @@ ExitFunction:
         fnDebug("QB Open It Exit " & QBOpenIt & " " & pOutReason & " Comp=" & QBCompanyName & " Realm=" & Realm, 5, False, True, True, False, "")
     End Function
 
+    ''' <summary>
+    ''' Removes a connected company from the user's list: the sign-in service lets go of its tokens
+    ''' (DisconnectService for pEmail and the company's realm, "*" meaning the realm of
+    ''' pCompanyName), and its profile and saved profile file go too. pOutCnt counts the profiles
+    ''' removed. pAppNo is the program's number at the service.
+    ''' </summary>
+    Public Function MemberShipDeleteTokens(ByVal pEmail As String, ByVal pRealmID As String, ByVal pCompanyName As String,
+                                           Optional ByVal pAppNo As Short = 1, Optional ByRef pOutCnt As Integer = 0,
+                                           Optional ByRef pOutReason As String = "") As Boolean
+        Dim ProfileFFn As String
+        pOutReason = ""
+        pOutCnt = 0
+        Try
+            If pRealmID = "*" OrElse pRealmID = "" Then
+                pRealmID = ""
+                If Oauth2Profiles IsNot Nothing Then
+                    For Each pf As Oauth2Profile In Oauth2Profiles
+                        If UCase(pf.CompanyName) = UCase(pCompanyName) Then pRealmID = pf.Realmid : Exit For
+                    Next
+                End If
+            End If
+            If Not DisconnectService(pEmail, pRealmID, pCompanyName, pOutReason) Then
+                pOutReason = "Service did not remove " & pCompanyName & " " & pOutReason
+                GoTo ExitFunction
+            End If
+            If Oauth2Profiles IsNot Nothing Then
+                pOutCnt = Oauth2Profiles.RemoveAll(Function(pf) UCase(pf.CompanyName) = UCase(pCompanyName) OrElse (pRealmID <> "" AndAlso pf.Realmid = pRealmID))
+            End If
+            ProfileFFn = ProdPath & MakeCleanFileName(pCompanyName, "\/:*?""<>|", "_") & "_" & OAuthProfileFn
+            If My.Computer.FileSystem.FileExists(ProfileFFn) Then My.Computer.FileSystem.DeleteFile(ProfileFFn)
+            If FormMain.cboCompanyCurr.Items.Contains(pCompanyName) Then FormMain.cboCompanyCurr.Items.Remove(pCompanyName)
+            WriteLog("INFO" & vbTab & vbTab & vbTab & "Company " & pCompanyName & " removed for " & pEmail, False)
+            MemberShipDeleteTokens = True
+        Catch ex As Exception
+            pOutReason = "MemberShip Delete Tokens Err=" & Err.Number & " " & ex.Message
+            If MyTesting Then Stop
+        End Try
+ExitFunction:
+        fnDebug("MemberShip Delete Tokens Exit " & MemberShipDeleteTokens & " " & pCompanyName & " Cnt=" & pOutCnt & " " & pOutReason, 5, False, True, True, False, "")
+    End Function
+
 End Module
