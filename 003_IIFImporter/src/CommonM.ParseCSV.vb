@@ -71,4 +71,12 @@ Partial Module CommonM
         Return pState = CheckState.Checked
     End Function
 
+    ''' <summary>
+    ''' The amount value of a field, under the name the forms call it by (CommonM.FixVal); the
+    ''' library keeps the function itself (CommonStubNew.FixVal).
+    ''' </summary>
+    Public Function FixVal(ByRef pAmt As Object, Optional ByRef pbGood As Boolean = False, Optional ByRef pBlankIsErr As Object = True) As Double
+        Return BRIRORO.CommonStubNew.FixVal(pAmt, pbGood, pBlankIsErr)
+    End Function
+
 End Module

@@ -367,7 +367,7 @@ Optional ByRef pOutReason As String = "") As Object 'Export List of Vendors
 
                 ' Flds holds the values Copy2Fld placed for this vendor. They are joined with pDLM
                 ' into one line per vendor, in the order the calls above were made.
-                AllLines.Add(Join(Flds, pDLM))
+                AllLines.Add(Strings.Join(Flds, pDLM))
 
             Next VendorRet
             ' With pDoExport False the lines are built but not written, and bContinue stays False.

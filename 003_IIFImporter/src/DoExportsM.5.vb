@@ -32,11 +32,11 @@ Partial Module DoExportsM
             fnDebug("Do Export Cust Entered DLM=" & pDLM & " " & pFromCreateDateTime & "/" & pFromModDate & "/" & pDoStartingWith, 5, False, True, True, False, "")
 
             If bStop Then
-                LabelUpdate(DoingTrns & " Export Stopped", vbNullString, True, False, 5)
+                LabelUpdate(DoingTrns & " Export Stopped", Nothing, True, False, 5)
                 GoTo DoneExit
             End If
 
-            LabelUpdate(DoingTrns & " Export Started - query " & AccntAP, vbNullString, True, False, 5)
+            LabelUpdate(DoingTrns & " Export Started - query " & AccntAP, Nothing, True, False, 5)
 
             ' A Nothing or empty result ends the export before any header or line is built.
             xRet = BRIRORO.QBAPIV3Cl.QBAPIClassQuerySub("", Nothing, Nothing, "", Nothing, Nothing, Nothing, False, pOutReason)
@@ -50,12 +50,12 @@ Partial Module DoExportsM
             ' Resets the header slots to 501 entries (0 to 500) before any record is processed.
             ReDim HdrFlds(500)
 
-            LabelUpdate("Process " & DoingTrns & " from " & AccntAP, vbNullString, True, False, 5)
+            LabelUpdate("Process " & DoingTrns & " from " & AccntAP, Nothing, True, False, 5)
 
             '---------------------------------
             For Each ClassRet In xRet
                 If bStop Then
-                    LabelUpdate(DoingTrns & " Export Stopped", vbNullString, True, False, 5)
+                    LabelUpdate(DoingTrns & " Export Stopped", Nothing, True, False, 5)
                     GoTo DoneExit
                 End If
                 i = i + 1
@@ -159,11 +159,11 @@ DoneExit:
             fnDebug("Do Export Payment Method Entered DLM=" & pDLM & " " & pFromCreateDateTime & "/" & pFromModDate & "/" & pDoStartingWith, 5, False, True, True, False, "")
 
             If bStop Then
-                LabelUpdate(DoingTrns & " Export Stopped", vbNullString, True, False, 5)
+                LabelUpdate(DoingTrns & " Export Stopped", Nothing, True, False, 5)
                 GoTo DoneExit
             End If
 
-            LabelUpdate(DoingTrns & " Export Started - query " & AccntAP, vbNullString, True, False, 5)
+            LabelUpdate(DoingTrns & " Export Started - query " & AccntAP, Nothing, True, False, 5)
 
             xRet = BRIRORO.QBAPIV3Cl.QBAPIPaymentMethodQuerySub("", Nothing, Nothing, pOutReason)
 
@@ -172,14 +172,14 @@ DoneExit:
                 GoTo DoneExit
             End If
 
-            LabelUpdate("Process " & DoingTrns & " from " & AccntAP, vbNullString, True, False, 5)
+            LabelUpdate("Process " & DoingTrns & " from " & AccntAP, Nothing, True, False, 5)
 
             '---------------------------------
             For Each PaymentMethodRet In xRet
                 ' Reset for every record, not just once per export.
                 FldPtr = 0
                 If bStop Then
-                    LabelUpdate(DoingTrns & " Export Stopped", vbNullString, True, False, 5)
+                    LabelUpdate(DoingTrns & " Export Stopped", Nothing, True, False, 5)
                     GoTo DoneExit
                 End If
                 i = i + 1

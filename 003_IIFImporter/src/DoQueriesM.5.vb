@@ -134,7 +134,7 @@ Partial Module DoQueriesM
                 ' gives a single row per payment with header fields only.
                 If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then
                     rowline = 0
-                    For Each row In ReceivePaymentRet.Line : rowline += 1 'rowline>1 means has rest of the "Lines"
+                    For Each row As Intuit.Ipp.Data.Line In ReceivePaymentRet.Line : rowline += 1 'rowline>1 means has rest of the "Lines"
                         InValue = ""
                         InFld = "Line.Description"
                         ' The description is written only when the line's detail type is set.

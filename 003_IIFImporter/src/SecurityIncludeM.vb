@@ -904,7 +904,7 @@ CapD_Err:
                 Mid(sKey62NotCoded, I, 1) = Mid(AlfaNum, WrkNum, 1)
             Next I
             sMM = Format(Month(UseTodaysDate), "00")
-            sDD = Format(Day(UseTodaysDate), "00")
+            sDD = Format(DateAndTime.Day(UseTodaysDate), "00")
             I = Year(UseTodaysDate)
             If I > 2000 Then I = I - 2000
             sYY = Format(I, "00")

@@ -196,7 +196,7 @@ DoneDeleteFromLog:
             pType = pType.ToUpper.Replace(" ", "")
             If pType = "" Then Exit Try
             If pType.Contains("JOURNAL") Then
-                Dim pList As List(Of JournalEntry) = aQB.QBAPIJournalEntryQuerySub(Nothing, pID, Nothing, CType(-3, PaymentTypeEnum), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "", "", Nothing, ENMatchCriterion.None, "", pOutReason)
+                Dim pList As List(Of JournalEntry) = aQB.QBAPIJournalEntryQuerySub(Nothing, pID, Nothing, CType(-3, PaymentTypeEnum), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "", "", Nothing, BRIRORO.QBAPIV3Cl.ENMatchCriterion.None, "", pOutReason)
                 ' Only the first match is kept.
                 If pList IsNot Nothing AndAlso pList.Count > 0 Then pQBO.Add(pList(0))
             ElseIf pType.StartsWith("INV") Then
@@ -225,7 +225,7 @@ DoneDeleteFromLog:
                 Dim pList As List(Of VendorCredit) = aQB.QBAPIVendorCreditQuerySub(Nothing, pID, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, enPaidStatus.None, "", "", Nothing, pOutReason)
                 If pList IsNot Nothing AndAlso pList.Count > 0 Then pQBO.Add(pList(0))
             ElseIf pType.StartsWith("DEPOSIT") Then
-                Dim pList As List(Of Deposit) = aQB.QBAPIDepositQuerySub("", pID, "", "", "", CType(-3, PaymentTypeEnum), "", "", "", "", "", "", Nothing, "", "", Nothing, "", "", False, False, Nothing, ENMatchCriterion.None, "1000", pOutReason)
+                Dim pList As List(Of Deposit) = aQB.QBAPIDepositQuerySub("", pID, "", "", "", CType(-3, PaymentTypeEnum), "", "", "", "", "", "", Nothing, "", "", Nothing, "", "", False, False, Nothing, BRIRORO.QBAPIV3Cl.ENMatchCriterion.None, "1000", pOutReason)
                 If pList IsNot Nothing AndAlso pList.Count > 0 Then pQBO.Add(pList(0))
             Else
                 pOutReason = "Unsupported type " & sAR(n)
@@ -305,7 +305,7 @@ DoneDeleteT:
             ElseIf pType.StartsWith("VEND") Then
                 pQBO.Add((aQB.QBAPIVendorQuerySub("", pID, "", "", "", "", pRefNoF, pCName, Nothing, pOutReason))(0))
             ElseIf pType.StartsWith("ITEMS") Then
-                pQBO.Add((aQB.QBAPIItemQuerySub("", pID, "", False, -1, "", Nothing, True, True, False, ENMatchCriterion.None, "", "", False, "", False, Nothing, 0, -33, CType(-3, ItemTypeEnum), Nothing, Nothing, False,
+                pQBO.Add((aQB.QBAPIItemQuerySub("", pID, "", False, -1, "", Nothing, True, True, False, BRIRORO.QBAPIV3Cl.ENMatchCriterion.None, "", "", False, "", False, Nothing, 0, -33, CType(-3, ItemTypeEnum), Nothing, Nothing, False,
                                                 pCName, pRefNoF, "", "", "", "", "", "", "", "", False, "", pOutReason))(0))
             ElseIf pType.StartsWith("EMP") Then
                 pQBO.Add((aQB.QBAPIEmployeeQuerySub("", pID, "", Nothing, pRefNoF, pOutReason))(0))

@@ -29,59 +29,56 @@ Partial Module aIIFImporterM
 
             WhereAT = "ILASIIF Entered " + CStr(QBAPIV3Cl.ThisItemNdx)
 
-            With qbCommon
-                .Item = GetInvItem(Flds, sNdxAR, (False), B3, pOutReason)
+                qbCommon.Item = GetInvItem(Flds, sNdxAR, (False), B3, pOutReason)
                 GetIfThere(ExtraDesc, sNdxAR, pgmfEXTRA, Flds, True, 0, False, True, True, "")
-                GetIfThere(.Desc, sNdxAR, pgmfMEMO, Flds, False, 0, False, True, True, "")
-                If .Desc = "" AndAlso ThisItemNdx > -1 Then
-                    .Desc = ItemXDescAR(ThisItemNdx)
+                GetIfThere(qbCommon.Desc, sNdxAR, pgmfMEMO, Flds, False, 0, False, True, True, "")
+                If qbCommon.Desc = "" AndAlso ThisItemNdx > -1 Then
+                    qbCommon.Desc = ItemXDescAR(ThisItemNdx)
                 End If
 
-                GetFldSNdxIfThere(.LineAmtStr, pgmfAMOUNT, (False), False, Nothing)
+                GetFldSNdxIfThere(qbCommon.LineAmtStr, pgmfAMOUNT, (False), False, Nothing)
 
-                GetFldSNdxIfThere(.PriceStr, pgmfPRICE, (False), False, Nothing)
+                GetFldSNdxIfThere(qbCommon.PriceStr, pgmfPRICE, (False), False, Nothing)
 
-                GetFldSNdxIfThere(.QtyStr, pgmFQNTY, (False), False, Nothing)
+                GetFldSNdxIfThere(qbCommon.QtyStr, pgmFQNTY, (False), False, Nothing)
 
-                .PriceStr = FixAmt(.PriceStr, False, True)
-                .LineAmtStr = FixAmt(.LineAmtStr, (False), True)
-                .QtyStr = FixAmt(.QtyStr, False, True)
+                qbCommon.PriceStr = FixAmt(qbCommon.PriceStr, False, True)
+                qbCommon.LineAmtStr = FixAmt(qbCommon.LineAmtStr, (False), True)
+                qbCommon.QtyStr = FixAmt(qbCommon.QtyStr, False, True)
 
                 ' With no amount column mapped, the line amount is price times quantity. A price
                 ' ending in % counts as a percentage, so "12.50" with qty "3" gives 37.50, and
                 ' "5%" with no qty gives 0.05.
                 If sNdxAR(pgmfAMOUNT) < 0 Then
-                    If .PriceStr <> "" AndAlso .PriceStr.Contains("%") Then
-                        CommonM.D = FixVal(Replace(.PriceStr, "%", ""), False, True)
+                    If qbCommon.PriceStr <> "" AndAlso qbCommon.PriceStr.Contains("%") Then
+                        CommonM.D = FixVal(Replace(qbCommon.PriceStr, "%", ""), False, True)
                         CommonM.D /= 100
                     Else
-                        CommonM.D = FixVal(.PriceStr, False, True)
+                        CommonM.D = FixVal(qbCommon.PriceStr, False, True)
                     End If
                     ' An empty quantity counts as 1.
-                    If .QtyStr = "" Then
+                    If qbCommon.QtyStr = "" Then
                         D2 = 1
                     Else
-                        D2 = FixVal(.QtyStr, False, True)
+                        D2 = FixVal(qbCommon.QtyStr, False, True)
                     End If
                     ' AwayFromZero rounds 2.345 up to 2.35 rather than to the even 2.34.
                     D3 = Math.Round(CommonM.D * D2, 2, MidpointRounding.AwayFromZero)
-                    .LineAmtStr = Format(D3, FormatAmt)
+                    qbCommon.LineAmtStr = Format(D3, FormatAmt)
                 End If
 
                 GetIfThere(ThisItemTaxYN, sNdxAR, pgmfTAXABLE, Flds, True, 0, False, True, True, "") 'Y can invoice line taxable you stupid moron?
 
                 If Not AutomatedSalesTaxSupported AndAlso (taxstring = "AUTOSTAX") OrElse
-                        ((.qbCountry = "CA") AndAlso ((AutoTax = "GST") OrElse (AutoTax = "PST"))) Then
+                        ((qbCommon.qbCountry = "CA") AndAlso ((AutoTax = "GST") OrElse (AutoTax = "PST"))) Then
 
                     'Make sure Automated Sales Tax code is always added
-                    With qbCommon
-                        If DoAutoStax(.InvoiceAdd, .orInvoiceLineAdd, .InvoiceLineAdd, .PriceStr, .LineAmtStr, TrnsFlds(tNdxAR(pgmfAMOUNT)), TaxBehavior, pOutReason) Then
+                        If DoAutoStax(qbCommon.InvoiceAdd, qbCommon.orInvoiceLineAdd, qbCommon.InvoiceLineAdd, qbCommon.PriceStr, qbCommon.LineAmtStr, TrnsFlds(tNdxAR(pgmfAMOUNT)), TaxBehavior, pOutReason) Then
                             InvoiceLineAddSubIIF = True
                         End If
                         ' The automated tax path skips the default item and the common line add.
                         ' It returns True only if DoAutoStax succeeds.
                         GoTo PreReturn
-                    End With
 
                 Else
                     ' This sentinel stays unless CheckRegItem replaces it below.
@@ -89,36 +86,35 @@ Partial Module aIIFImporterM
                 End If
 
                 ' Strip the percent sign so the price goes on as a plain number.
-                If Right(.PriceStr, 1) = "%" Then
-                    .PriceStr = Left(.PriceStr, Len(.PriceStr) - 1)
+                If Right(qbCommon.PriceStr, 1) = "%" Then
+                    qbCommon.PriceStr = Left(qbCommon.PriceStr, Len(qbCommon.PriceStr) - 1)
                 Else
                     If taxstring <> "" Then
                         ' Val reads only the leading numeric part, so text gives 0. The result is
                         ' rounded to QBPriceDecs places.
-                        .PriceStr = CStr(Math.Round(CDbl(Val(.PriceStr)), CInt(.QBPriceDecs), MidpointRounding.AwayFromZero))
+                        qbCommon.PriceStr = CStr(Math.Round(CDbl(Val(qbCommon.PriceStr)), CInt(qbCommon.QBPriceDecs), MidpointRounding.AwayFromZero))
                     End If
                 End If
 
                 ' A blank item with any non-zero price, amount or cost takes the default item from
                 ' settings. It is also written back to the field so later steps see it. If the
                 ' setting is blank, the item stays empty.
-                If .Item = "" Then
-                    If CDbl(Val(.PriceStr)) <> 0 OrElse
-                        CDbl(Val(.LineAmtStr)) <> 0 OrElse
-                        CDbl(Val(.CostStr)) <> 0 Then
+                If qbCommon.Item = "" Then
+                    If CDbl(Val(qbCommon.PriceStr)) <> 0 OrElse
+                        CDbl(Val(qbCommon.LineAmtStr)) <> 0 OrElse
+                        CDbl(Val(qbCommon.CostStr)) <> 0 Then
                         If FormSettings.cboItemBlank.Text <> "" Then
-                            .Item = FormSettings.cboItemBlank.Text
-                            PutFldSNdxIfThere(.Item, pgmfInvItem, False)
+                            qbCommon.Item = FormSettings.cboItemBlank.Text
+                            PutFldSNdxIfThere(qbCommon.Item, pgmfInvItem, False)
                         End If
                     End If
                 End If
 
-                If Len(.Item) > 0 AndAlso CDbl(Val(.PriceStr)) > 0 Then
+                If Len(qbCommon.Item) > 0 AndAlso CDbl(Val(qbCommon.PriceStr)) > 0 Then
                     'Only if amounts on line
 
-                    TaxBehavior = CheckRegItem(.Item)
+                    TaxBehavior = CheckRegItem(qbCommon.Item)
                 End If
-            End With
             ' A new Line replaces any line left from the previous call.
             qbCommon.orInvoiceLineAdd = New Line
 

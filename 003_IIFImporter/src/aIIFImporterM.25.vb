@@ -135,9 +135,9 @@ Bad:
         Resume bye
     End Function
 
-    Public Sub DoTrnsAddr(ByVal pObj As Object, ByRef pAddr1 As Short, ByRef pAddr2 As Short,
+    Public Function DoTrnsAddr(ByVal pObj As Object, ByRef pAddr1 As Short, ByRef pAddr2 As Short,
                              ByRef pAddr3 As Short, ByRef pAddr4 As Short, ByRef pAddr5 As Short,
-                             pNdxar() As Short, pFlds() As String, Optional ByRef pOutReason As String = "")
+                             pNdxar() As Short, pFlds() As String, Optional ByRef pOutReason As String = "") As Boolean
 
         Const ST As String = "T"
 
@@ -179,7 +179,7 @@ Bad:
 
         End If
 
-        Exit Sub
+        Return True
 
 Bad:
         Ern = Err.Number : Erd = Err.Description : Msg = "Trns Ship Addr err=" & Ern & " " & Erd
@@ -187,7 +187,7 @@ Bad:
         ErrLogHandling.DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & Msg,
                 "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
 
-    End Sub
+    End Function
 
 End Module
 #End If

@@ -212,7 +212,7 @@ ErrorHandler:
       RtnB = QBAPIV3Cl.QBAPIItemAddSub(ItemCategory, pName, ItemTypeEnum.Category,
                                        Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
                                        Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "",
-                                       Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
+                                       Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
                                        False, True, "", DateTime.MinValue, Nothing, "", "", "", "", "", pOutReason)
       ' An "already exists" reply counts as success, so a rerun does not fail on categories that
       ' are already there. Both checks ignore case.
