@@ -142,8 +142,12 @@ ExitFunction:
             ProcessIt_Cnt = 0
             prevIIFType = ""
             TrnsFlds = Nothing
-            For i = 0 To UBound(sNdxAR) : sNdxAR(i) = -1 : Next
-            For i = 0 To UBound(tNdxAR) : tNdxAR(i) = -1 : Next
+            If sNdxAR IsNot Nothing Then
+                For i = 0 To UBound(sNdxAR) : sNdxAR(i) = -1 : Next
+            End If
+            If tNdxAR IsNot Nothing Then
+                For i = 0 To UBound(tNdxAR) : tNdxAR(i) = -1 : Next
+            End If
 
             AllRecsAR = Lines
             AllRecsNdx = UBound(AllRecsAR)
