@@ -33,20 +33,43 @@ namespace Intuit.Ipp.Data
         public bool BalanceSpecified { get; set; }
     }
 
-    // Base of the sales forms (Invoice, SalesReceipt, Estimate, CreditMemo, RefundReceipt).
+    // Base of the sales forms (Invoice, SalesReceipt, Estimate, CreditMemo, RefundReceipt, SalesOrder):
+    // what the callers' common sales-form code sets on any of them.
     public class SalesTransaction : Transaction
     {
         public ReferenceType CustomerRef { get; set; }
         public ReferenceType ClassRef { get; set; }
         public ReferenceType DepartmentRef { get; set; }
+        public ReferenceType ProjectRef { get; set; }
         public ReferenceType SalesTermRef { get; set; }
         public ReferenceType SalesRepRef { get; set; }
+        public ReferenceType ShipMethodRef { get; set; }
+        public ReferenceType PaymentMethodRef { get; set; }
+        public ReferenceType CurrencyRef { get; set; }
+        public ReferenceType ARAccountRef { get; set; }
+        public ReferenceType DepositToAccountRef { get; set; }
         public MemoRef CustomerMemo { get; set; }
+        public EmailAddress BillEmail { get; set; }
         public PhysicalAddress BillAddr { get; set; }
         public PhysicalAddress ShipAddr { get; set; }
         public DateTime ShipDate { get; set; }
         public bool ShipDateSpecified { get; set; }
+        public DateTime DueDate { get; set; }
+        public bool DueDateSpecified { get; set; }
+        public string PONumber { get; set; }
+        public string TrackingNum { get; set; }
+        public CustomField[] CustomField { get; set; }
+        public GlobalTaxCalculationEnum GlobalTaxCalculation { get; set; }
+        public bool GlobalTaxCalculationSpecified { get; set; }
         public TxnTaxDetail TxnTaxDetail { get; set; }
+        public decimal Deposit { get; set; }
+        public bool DepositSpecified { get; set; }
+        public decimal ExchangeRate { get; set; }
+        public bool ExchangeRateSpecified { get; set; }
+        public PrintStatusEnum PrintStatus { get; set; }
+        public bool PrintStatusSpecified { get; set; }
+        public EmailStatusEnum EmailStatus { get; set; }
+        public bool EmailStatusSpecified { get; set; }
     }
 
     // Base of the people lists (Customer, Vendor, Employee).
@@ -171,9 +194,7 @@ namespace Intuit.Ipp.Data
 
     public class CreditMemo : SalesTransaction
     {
-        public ReferenceType ShipMethodRef { get; set; }
         public ReferenceType InvoiceRef { get; set; }
-        public EmailAddress BillEmail { get; set; }
         public LinkedTxn[] LinkedTxn { get; set; }
     }
 
@@ -249,10 +270,6 @@ namespace Intuit.Ipp.Data
 
     public class Estimate : SalesTransaction
     {
-        public ReferenceType ShipMethodRef { get; set; }
-        public EmailAddress BillEmail { get; set; }
-        public DateTime DueDate { get; set; }
-        public bool DueDateSpecified { get; set; }
         public string TxnStatus { get; set; }
         public LinkedTxn[] LinkedTxn { get; set; }
     }
@@ -266,30 +283,19 @@ namespace Intuit.Ipp.Data
 
     public class Invoice : SalesTransaction
     {
-        public ReferenceType ProjectRef { get; set; }
-        public ReferenceType ShipMethodRef { get; set; }
-        public EmailAddress BillEmail { get; set; }
-        public DateTime DueDate { get; set; }
-        public bool DueDateSpecified { get; set; }
-        public string PONumber { get; set; }
         public string FOB { get; set; }
-        public string TrackingNum { get; set; }
-        public CustomField[] CustomField { get; set; }
-        public GlobalTaxCalculationEnum GlobalTaxCalculation { get; set; }
-        public bool GlobalTaxCalculationSpecified { get; set; }
+        public string invoiceStatus { get; set; }
+        public EmailAddress BillEmailCc { get; set; }
+        public EmailAddress BillEmailBcc { get; set; }
+        public bool AllowIPNPayment { get; set; }
+        public bool AllowIPNPaymentSpecified { get; set; }
+        public bool AllowOnlinePayment { get; set; }
+        public bool AllowOnlinePaymentSpecified { get; set; }
         public bool AllowOnlineACHPayment { get; set; }
         public bool AllowOnlineACHPaymentSpecified { get; set; }
         public bool AllowOnlineCreditCardPayment { get; set; }
         public bool AllowOnlineCreditCardPaymentSpecified { get; set; }
         public LinkedTxn[] LinkedTxn { get; set; }
-        public ReferenceType ARAccountRef { get; set; }
-        public ReferenceType CurrencyRef { get; set; }
-        public ReferenceType PaymentMethodRef { get; set; }
-        public EmailAddress BillEmailCc { get; set; }
-        public EmailAddress BillEmailBcc { get; set; }
-        public PrintStatusEnum PrintStatus { get; set; }
-        public bool PrintStatusSpecified { get; set; }
-        public string invoiceStatus { get; set; }
     }
 
     public class Item : IntuitEntity
@@ -411,37 +417,18 @@ namespace Intuit.Ipp.Data
 
     public class RefundReceipt : SalesTransaction
     {
-        public ReferenceType DepositToAccountRef { get; set; }
-        public ReferenceType PaymentMethodRef { get; set; }
-        public DateTime DueDate { get; set; }
-        public bool DueDateSpecified { get; set; }
-        public GlobalTaxCalculationEnum GlobalTaxCalculation { get; set; }
-        public bool GlobalTaxCalculationSpecified { get; set; }
     }
 
-    public class SalesOrder : Transaction
+    public class SalesOrder : SalesTransaction
     {
-        public ReferenceType CustomerRef { get; set; }
-        public TxnTaxDetail TxnTaxDetail { get; set; }
     }
 
     public class SalesReceipt : SalesTransaction
     {
-        public ReferenceType ShipMethodRef { get; set; }
-        public ReferenceType PaymentMethodRef { get; set; }
-        public EmailAddress BillEmail { get; set; }
-        public DateTime DueDate { get; set; }
-        public bool DueDateSpecified { get; set; }
-        public string PONumber { get; set; }
         public string FOB { get; set; }
-        public string TrackingNum { get; set; }
-        public GlobalTaxCalculationEnum GlobalTaxCalculation { get; set; }
-        public bool GlobalTaxCalculationSpecified { get; set; }
-        public ReferenceType CurrencyRef { get; set; }
         public EmailAddress BillEmailCc { get; set; }
         public EmailAddress BillEmailBcc { get; set; }
-        public PrintStatusEnum PrintStatus { get; set; }
-        public bool PrintStatusSpecified { get; set; }
+        public string PaymentRefNum { get; set; }
     }
 
     public class SalesRep : IntuitEntity

@@ -4,6 +4,7 @@ namespace Intuit.Ipp.Data
 {
     public enum AccountClassificationEnum { Asset, Equity, Expense, Liability, Revenue }
 
+    // The callers take 1 for AccountsReceivable and 5 for AccountsPayable.
     public enum AccountTypeEnum
     {
         Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard,
@@ -19,18 +20,22 @@ namespace Intuit.Ipp.Data
 
     public enum EntityStatusEnum { Pending, Synchronized, Deleted, Voided }
 
-    public enum EmailStatusEnum { NotSet, NeedToSend, EmailSent }
+    public enum EmailStatusEnum { NotSet, NeedToSend }
 
     public enum EntityTypeEnum { Customer, Vendor, Employee }
 
     public enum GlobalTaxCalculationEnum { TaxExcluded, TaxInclusive, NotApplicable }
 
+    // The callers name some types by number: Assembly 0, Category 1, FixedAsset 2, Group 3,
+    // Inventory 4, NonInventory 5, OtherCharge 6, Payment 7, Service 8, Subtotal 9, Discount 10,
+    // Tax 11, TaxGroup 12.
     public enum ItemTypeEnum
     {
-        Inventory, _Inventory, NonInventory, Service, Assembly, Group, Category, Discount, FixedAsset, Keyword,
-        Other, OtherCharge, Payment, SalesTax, SalesTaxGroup, Subtotal, Tax, TaxGroup
+        Assembly, Category, FixedAsset, Group, Inventory, NonInventory, OtherCharge, Payment, Service, Subtotal,
+        Discount, Tax, TaxGroup, Keyword, Other, SalesTax, SalesTaxGroup, _Inventory
     }
 
+    // ItemBasedExpenseLineDetail is 7 for the callers.
     public enum LineDetailTypeEnum
     {
         SalesItemLineDetail, GroupLineDetail, DescriptionOnly, DiscountLineDetail, SubTotalLineDetail,
@@ -42,6 +47,7 @@ namespace Intuit.Ipp.Data
 
     public enum PostingTypeEnum { Debit, Credit }
 
+    // The callers set 0 for not set and 2 for print complete.
     public enum PrintStatusEnum { NotSet, NeedToPrint, PrintComplete }
 
     public enum PurchaseOrderStatusEnum { Open, Closed }
@@ -57,7 +63,8 @@ namespace Intuit.Ipp.Data
         APCreditCard, Bill, BillPaymentCheck, EFTRefund, InventoryTransfer, PriorPayment, SalesReceipt
     }
 
-    public enum ItemChoiceType { UnitPrice, RatePercent }
+    // The callers set 1 for a rate percent and 2 for a unit price.
+    public enum ItemChoiceType { RatePercent = 1, UnitPrice = 2 }
 
     public enum ItemsChoiceType { DueDays, DayOfMonthDue, DueNextMonthDays, DiscountDays, DiscountDayOfMonth }
 }
