@@ -12,19 +12,19 @@ namespace Intuit.Ipp.Data
         OtherExpense, NonPosting
     }
 
-    public enum BillPaymentTypeEnum { Check, CreditCard }
+    public enum BillPaymentTypeEnum { Check }
 
     public enum BillableStatusEnum { Billable, NotBillable, HasBeenBilled }
 
     public enum CustomFieldTypeEnum { StringType, BooleanType, DateType }
 
-    public enum EntityStatusEnum { Pending, Synchronized, Deleted, Voided }
+    public enum EntityStatusEnum { Synchronized, Deleted }
 
     public enum EmailStatusEnum { NotSet, NeedToSend }
 
-    public enum EntityTypeEnum { Customer, Vendor, Employee }
+    public enum EntityTypeEnum { Customer, Vendor }
 
-    public enum GlobalTaxCalculationEnum { TaxExcluded, TaxInclusive, NotApplicable }
+    public enum GlobalTaxCalculationEnum { TaxExcluded, NotApplicable }
 
     // The callers name some types by number: Assembly 0, Category 1, FixedAsset 2, Group 3,
     // Inventory 4, NonInventory 5, OtherCharge 6, Payment 7, Service 8, Subtotal 9, Discount 10,
@@ -50,7 +50,7 @@ namespace Intuit.Ipp.Data
     // The callers set 0 for not set and 2 for print complete.
     public enum PrintStatusEnum { NotSet, NeedToPrint, PrintComplete }
 
-    public enum PurchaseOrderStatusEnum { Open, Closed }
+    public enum PurchaseOrderStatusEnum { Open }
 
     public enum SalesTermTypeEnum { STANDARD, DATE_DRIVEN }
 

@@ -25,7 +25,6 @@ namespace Intuit.Ipp.Data
     public class EntityTypeRef
     {
         public EntityTypeEnum Type { get; set; }
-        public bool TypeSpecified { get; set; }
         public ReferenceType EntityRef { get; set; }
     }
 
@@ -73,7 +72,6 @@ namespace Intuit.Ipp.Data
 
     public class Line
     {
-        public string Id { get; set; }
         public string Description { get; set; }
         public decimal Amount { get; set; }
         public bool AmountSpecified { get; set; }
