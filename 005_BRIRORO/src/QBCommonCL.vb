@@ -75,7 +75,7 @@ Partial Public Class QBCommonCL
     ''' context, data service and profiles.
     ''' </summary>
     Public TheDataService As DataService
-    Public TheRestProfile As RestProfile
+    Public TheRestProfile As IppRealmOAuthProfile
     Public _IppRealmOAuthProfile As IppRealmOAuthProfile
     ''' <summary>
     ''' No As clause, so under Option Strict Off this is Object and every member call on it is late
@@ -304,9 +304,9 @@ Partial Public Class QBCommonCL
     Public RepPaymentStatusAR() As String
     Public RepPaymentStatusNdx As Integer
 
-    Public CurrencyQuery As Currency
-    Public CurrencyRet As Currency
-    Public CurrencyRetList As List(Of Currency)
+    Public CurrencyQuery As Intuit.Ipp.Data.Currency
+    Public CurrencyRet As Intuit.Ipp.Data.Currency
+    Public CurrencyRetList As List(Of Intuit.Ipp.Data.Currency)
 
     Public ORJournalLineList As JournalEntryLineDetail
 
