@@ -67,4 +67,7 @@ namespace Intuit.Ipp.Data
     public enum ItemChoiceType { RatePercent = 1, UnitPrice = 2 }
 
     public enum ItemsChoiceType { DueDays, DayOfMonthDue, DueNextMonthDays, DiscountDays, DiscountDayOfMonth }
+
+    // Only declared by the callers (a field of this type that nothing reads).
+    public enum PaySalesTaxEnum { }
 }
