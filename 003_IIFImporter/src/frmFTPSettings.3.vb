@@ -393,11 +393,18 @@ ErrorHandler:
         Dim pOutReason As String = Nothing
         Dim pInLclPathFileName As String = Nothing
         SetCtls(False)
+        ' The file named in the remote file box is sent from the data folder.
+        pInLclPathFileName = OSCommon.DataPath & Trim(txtFTPRemoteFFn.Text)
+        FTP = New FTPClass
+        FTP.URLBase = txtFTPURL.Text
+        FTP.UserName = txtFTPUser.Text
+        FTP.Password = DecodePSWD(txtFTPPw.Text, "")
         Dim ret As Boolean = FTP.Upload(pOutReason, pInLclPathFileName)
         If ret = True Then
             x = x
         Else
             x = x
+            lblMsg.Text = pOutReason
         End If
         SetCtls(True)
     End Sub
@@ -417,7 +424,7 @@ ErrorHandler:
         FTP.URLBase = txtFTPURL.Text
         FTP.UserName = txtFTPUser.Text
         FTP.Password = DecodePSWD(txtFTPPw.Text, "")
-        If FTP.Delete(FileToDelete, False, Nothing) Then
+        If FTP.Delete(FileToDelete, False, OutReason) Then
             lblMsg.Text = "Deleted " & FileToDelete
         Else
             lblMsg.Text = OutReason & " trying to delete " & FileToDelete

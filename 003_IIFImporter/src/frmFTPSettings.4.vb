@@ -168,6 +168,7 @@ Err_Renamed:
         FTP.URLBase = FTPURLFull
         FTP.UserName = txtFTPUser.Text
         FTP.Password = DecodePSWD(txtFTPPw.Text, "")
+        FTP.DoingWindowsNot = chkFTPWindowsNot.Checked
 
         If FTP.GetFiles(fls, Nothing, pOutReason, True, False, Nothing) = True Then
             i = 0
@@ -198,6 +199,10 @@ Exit_Renamed:
         Call SetCtls(True)
         Return Rslt
     End Function  'DoCmdGetFilesInFolderListFTPClass
+
+    Private Sub cmdGetFiles_Click(sender As Object, e As EventArgs) Handles cmdGetFiles.Click
+        Call DoCmdGetFilesInFolderListFTPClass()
+    End Sub    'cmdGetFiles_Click
 
     Private Sub cmdGetFilesInFolderByPattern_Click(sender As Object, e As EventArgs) Handles cmdGetFilesInFolderByPattern.Click
         Call DoCmdGetFilesInFolderByPattern()

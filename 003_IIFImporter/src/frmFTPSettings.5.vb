@@ -44,6 +44,8 @@ Partial Public Class frmFTPSettings
 
         ' The password box holds the encoded form, so it is decoded before connecting.
         myFTPClient = New FTPClient(Trim(txtFTPURL.Text), Trim(txtFTPUser.Text), DecodePSWD(Trim(txtFTPPw.Text)), True)
+        ' The files were listed in the remote folder, so they are downloaded and deleted there.
+        If Trim(txtFTPRemotePath.Text) <> vbNullString Then myFTPClient.CurrentDirectory = Trim(txtFTPRemotePath.Text)
 
         For I = 0 To UBound(myFilesAR) - 1
             ' Each name gets a leading slash so it is a root-based server path. These same rooted
@@ -94,7 +96,7 @@ Partial Public Class frmFTPSettings
 
             ' Renames and moves go through this second connection, while deletes use myFTPClient.
             FTP = New FTPClass
-            FTP.URLBase = txtFTPURL.Text
+            FTP.URLBase = slashAddBack(txtFTPURL.Text, "/") & Trim(txtFTPRemotePath.Text).TrimStart("/"c)
             FTP.UserName = txtFTPUser.Text
             FTP.Password = DecodePSWD(txtFTPPw.Text.Trim)
 
