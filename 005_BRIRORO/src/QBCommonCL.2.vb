@@ -127,13 +127,14 @@ Partial Public Class QBCommonCL ' where QBO interfacing code is to move to
                                             Addr1,
                                             Country,
                                             Region,
-                                            _theContext,
-                                            _TheDataService,
+                                            theContext,
+                                            TheDataService,
                                             Not ThisIsAWebApp,
-                                            Nothing,
+                                            _IppRealmOAuthProfile,
                                             pOutReason) Then
                 Exit Function
             End If
+            QBOpen = True
 
             fnDebug("QuickBooks Open Entered Country=" & QBAPIV3Cl.QBCountry & ", opened=" & QBOpened & "//" & pQuick & "//" & pClear, 5, False, True, True, False, False)
 
