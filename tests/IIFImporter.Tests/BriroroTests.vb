@@ -2,9 +2,9 @@ Imports BRIRORO
 Imports Intuit.Ipp.Data
 
 ''' <summary>
-''' A company of the SDK stand-in in a temp folder (IPP_STANDIN_STORE), signed in the way the
-''' program does it: the profile saved to disk by QBAPIV3Cl and read back by QBCommonCL.QBOpen.
-''' Each test gets its own realm, so the tests do not see each other's names.
+''' A company of the SDK stand-in in a temp folder (IPP_STANDIN_STORE), opened the way the program
+''' does it: the sign-in profile saved to disk by QBAPIV3Cl and read back by QBCommonCL.QBOpen.
+''' Each test gets its own realm and folder.
 ''' </summary>
 Public Class BriroroTests
     Implements IDisposable
@@ -14,21 +14,20 @@ Public Class BriroroTests
 
     Public Sub New()
         Directory.CreateDirectory(Store)
-        CommonStubNew.ProdPathGlobal = Store & Path.DirectorySeparatorChar
         Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", Store)
-        QBAPIV3Cl.theContext = Nothing
-        QBAPIV3Cl.TheRestProfile = Nothing
+        CommonStubNew.ProdPathGlobal = Store & Path.DirectorySeparatorChar
         QBAPIV3Cl.TheCyberKey = "test key"
         QBAPIV3Cl._ippRealmOAuthProfile = New IppRealmOAuthProfile With {.realmId = Guid.NewGuid().ToString("N"), .accessToken = "token", .accessSecret = "secret"}
         Dim Reason As String = ""
         Assert.True(QBAPIV3Cl.saveProfileToDisk(Path.Combine(Store, "profile.dat"), False, "", Reason), Reason)
-        Com.ProdPath = Store & Path.DirectorySeparatorChar
+        Com.ProdPath = CommonStubNew.ProdPathGlobal
+        Assert.True(Com.QBOpen("", True, False, "", False, True, "XML", Reason), Reason)
     End Sub
 
+    ' QBClose also drops the lists QBAPIV3Cl keeps for the whole process.
     Public Sub Dispose() Implements IDisposable.Dispose
-        QBAPIV3Cl.theContext = Nothing
-        QBAPIV3Cl.OAuthProfileFFn = ""
-        If Environment.GetEnvironmentVariable("KEEPSTORE") = "" Then Directory.Delete(Store, True)
+        Com.QBClose(True)
+        Directory.Delete(Store, True)
     End Sub
 
     <Fact>
