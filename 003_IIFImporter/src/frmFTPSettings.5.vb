@@ -47,10 +47,10 @@ Partial Public Class frmFTPSettings
         ' The files were listed in the remote folder, so they are downloaded and deleted there.
         If Trim(txtFTPRemotePath.Text) <> vbNullString Then myFTPClient.CurrentDirectory = Trim(txtFTPRemotePath.Text)
 
-        For I = 0 To UBound(myFilesAR) - 1
+        For I = 0 To UBound(myFilesAR)
             ' Each name gets a leading slash so it is a root-based server path. These same rooted
             ' names are matched against the main list and used as rename sources below.
-            If Not myFilesAR(I).StartsWith("/") Then
+            If myFilesAR(I) <> vbNullString AndAlso Not myFilesAR(I).StartsWith("/") Then
                 myFilesAR(I) = "/" & myFilesAR(I)
             End If
         Next I
