@@ -75,7 +75,8 @@ ErrorHandler:
             SetPVEnables(Me, ToolTip1, "for testing", True, False, False, "internal use")
             ' In testing, every tab stays visible.
             If MyTesting Then GoTo NormalExit
-            For Each TabPage In SSTab1.TabPages
+            ' Over a copy: Mono's tab collection moves on past the tab after one removed.
+            For Each TabPage In New ArrayList(SSTab1.TabPages)
                 sTabPgTxt = TabPage.Text
                 ' Tabs whose caption starts with these prefixes are removed from view.
                 If Strings.Left(sTabPgTxt, 4) = "Tab " _
