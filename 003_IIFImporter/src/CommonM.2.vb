@@ -41,9 +41,9 @@ Partial Module CommonM
     If aQB IsNot Nothing Then newID2 &= " Comp=" & QBAPIV3Cl.QBCompanyName
     D2 = ""
     If Not staticStarted Then
-      ' Until ProdPath is known, lines are only buffered. The first call after that opens the file
+      ' Until ProdPath is known and made, lines are only buffered. The first call after that opens the file
       ' and flushes them.
-      If ProdPath = "" Then FnDebug_Msg2Do &= newID2 & NL : GoTo DoExit   'no paths yet
+      If ProdPath = "" OrElse Not IO.Directory.Exists(ProdPath) Then FnDebug_Msg2Do &= newID2 & NL : GoTo DoExit   'no paths yet, or the folder not made yet
       If MyTesting Then D2 = "" Else D2 = "_" & GetDateTimeString(Nothing, Nothing, "", Nothing)
       TheDebugFN = "Debug" & D2 & ".Log"
       TheDebugFFN = ProdPath & TheDebugFN

@@ -237,6 +237,8 @@ Module OSCommon
       EnvironVarsAR(EnvironVarsNdx) = "ALLUSERSPROFILE" + "=" + AllUsersProfile
       EnvironVarsNdx += 1
 
+      ' Without ALLUSERSPROFILE (Mono) the user's home folder stands in for it.
+      If AllUsersProfile = "" Then AllUsersProfile = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
       If AllUsersProfile <> "" Then
         AllUsersProfile = SlashAdd(AllUsersProfile)
       End If

@@ -1179,6 +1179,9 @@ CapD_Err:
                     fnDebug("Get New Path - profile user public path not found (" & NewPath & ") setting to " & PublicPath, 5, False, True, True, False, "")
                     NewPath = SlashAdd(PublicPath)
                 End If
+            Else
+                ' No USERPROFILE (Mono): the public path, as when the profile's Public folder is missing.
+                NewPath = SlashAdd(PublicPath)
             End If
         Catch ex As Exception
             Ern = Err.Number
