@@ -1,0 +1,27 @@
+Imports System.Windows.Forms
+Imports IIFImporter
+
+''' <summary>
+''' The start on a clean machine: frmMain_Load (through MainMod's globals) runs the trial set-up,
+''' offers the connect dialog, and with it cancelled leaves frmMain loaded in trial mode.
+''' </summary>
+Public Class StartTests
+    Implements IClassFixture(Of ProgramFixture)
+
+    <Fact>
+    Public Sub FirstRunLoadsFrmMainAsTrialWithTheConnectDialogAndNoError()
+        FormMain.Show()
+        Application.DoEvents()
+        Assert.True(FormMain.Visible)
+        Assert.Equal("Double Click to explore Working Folder=" & ProdPath, FormMain.lblWorkingFolder.Text)
+        Assert.True(pvTrial)
+        Assert.True(thisPV > 0, "thisPV=" & thisPV)
+        Assert.NotEmpty(Directory.GetFiles(ProgramFixture.Dir, "*.sys"))
+        Assert.True(FormMain.SSTab1.TabPages.Count > 0)
+        Dim D As String = String.Join(vbLf, ProgramFixture.Dialogs)
+        Assert.Contains("Trial", D)
+        Assert.Contains("frmQBConnectDist", D)
+        Assert.DoesNotContain("Err", D)
+        Assert.False(QBOpened)
+    End Sub
+End Class
