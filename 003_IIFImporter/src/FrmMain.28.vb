@@ -61,6 +61,7 @@ Partial Friend Class frmMain
             If TimerIdleLogoff <= 0 Then
                 fnDebug("tmr Logoff Timed - doing countdown", 5, False, True, True, False, "")
                 Dim LoggedOnOK As Boolean
+                frmTimerLogoff.Logical_Form_Load()
                 frmTimerLogoff.ShowDialog()
                 fnDebug("tmr Logoff Timed - return " & TimerIdleLogoff, 5, False, True, True, False, "")
                 ' The countdown dialog can reset TimerIdleLogoff. Logoff goes ahead only if it is

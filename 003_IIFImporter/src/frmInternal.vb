@@ -13,6 +13,11 @@ Friend Class frmInternal
         For Each CHK In chkBPAutoLUAlpha
             AddHandler CHK.CheckStateChanged, AddressOf chkBPAutoLUAlpha_CheckStateChanged
         Next CHK
+        ' These buttons' handlers stand in the main form.
+        AddHandler cmdBillBuild.Click, AddressOf My.Forms.frmMain.cmdBillBuild_Click
+        AddHandler cmdBillLoadFile.Click, AddressOf My.Forms.frmMain.cmdBillLoadFile_Click
+        AddHandler cmdVendorCreditBuild.Click, AddressOf My.Forms.frmMain.cmdVendorCreditBuild_Click
+        AddHandler cmdVendorCreditLoadFile.Click, AddressOf My.Forms.frmMain.cmdVendorCreditLoadFile_Click
     End Sub
     Private Sub PopulateListOFs()
         If Me.Width > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width Then
@@ -28,7 +33,7 @@ Friend Class frmInternal
     End Sub
 
 
-    Private Sub cmdClose_Click()
+    Private Sub cmdClose_Click() Handles cmdEnd.Click
         ' in case called if not primary form.
         ' so form function are executed separately when close form
         iniChanged = True

@@ -174,6 +174,29 @@ GetOut:
         SetCtls(True)
     End Sub
 
+    Private Sub HTTPDownloadAndImportToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HTTPDownloadAndImportToolStripMenuItem.Click
+        ' PreDoIt imports FileToImport, here the downloaded file, when nothing is selected in filIIF.
+        If DoHTTPDownloadONly() Then
+            filIIF.ClearSelected()
+            FileToImport = TheFFN
+            PreDoIt(lblMsg.Text)
+        End If
+        SetCtls(True)
+    End Sub
+
+    Private Sub HTTPDownloadONLYToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HTTPDownloadONLYToolStripMenuItem.Click
+        DoHTTPDownloadONly()
+        SetCtls(True)
+    End Sub
+
+    Private Function DoHTTPDownloadONly() As Boolean
+        With frmHTTPSettings
+            If .Logical_Form_Load(0, "") Then
+                DoHTTPDownloadONly = .HTTPDoDownload(.txtBaseURL.Text, .txtHTTPOutPath.Text, .txtHTTPOutFn.Text, .txtHTTPUser.Text, .txtHTTPPw.Text, lblMsg.Text)
+            End If
+        End With
+    End Function
+
     Private Sub chkFoldersAreRemote_CheckedChanged(sender As Object, e As EventArgs) Handles chkFoldersAreRemote.CheckedChanged
         grpRemoteFolders.Visible = chkFoldersAreRemote.Checked
     End Sub
@@ -202,6 +225,12 @@ TheEnd:
     Private Sub FTPSettingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FTPSettingToolStripMenuItem.Click
         If frmFTPSettings.Logical_Form_Load() Then
             frmFTPSettings.ShowDialog()
+        End If
+    End Sub
+
+    Private Sub HTTPSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HTTPSettingsToolStripMenuItem.Click
+        If frmHTTPSettings.Logical_Form_Load(0, "") Then
+            frmHTTPSettings.ShowDialog()
         End If
     End Sub
 
@@ -586,11 +615,10 @@ GetOut:
 
     End Sub
 
-    ' The partner instructions menu item ("ConsignPro Instructions") opens the partner's page.
+    ' The partner instructions menu item ("ConsignPro Instructions") shows the partners' instructions,
+    ' whose button opens the partner's page.
     Private Sub mnuFenbeTix_Click(sender As Object, e As EventArgs) Handles mnuConsignPro.Click
-        Dim Scratch As String = "https://partner.example/qbinfo.php#QBO"
-
-        retB = ShellExecute(0, vbNullString, Scratch, vbNullString, LorveTorPath, SW_NORMAL)
+        frmPartnerInstructions.Show()
     End Sub
 
     Private Sub BuyMeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BuyMeToolStripMenuItem.Click

@@ -98,11 +98,11 @@ ErrorHandler:
 		Exit Sub
 	End Sub
 
-	Private Sub cmdBillBuild_Click()
+	Friend Sub cmdBillBuild_Click()
 
 	End Sub
 
-	Private Sub cmdBillLoadFile_Click()
+	Friend Sub cmdBillLoadFile_Click()
 
 
 	End Sub
@@ -193,13 +193,13 @@ ErrorHandler:
 
 	End Function
 
-	Private Sub cmdVendorCreditBuild_Click()
+	Friend Sub cmdVendorCreditBuild_Click()
 
 	End Sub
 	''' <summary>
 	''' The cache is first sized to 4001 slots and grows by 400 when full.
 	''' </summary>
-	Private Sub cmdVendorCreditLoadFile_Click()
+	Friend Sub cmdVendorCreditLoadFile_Click()
 		VendorCreditCachePtr = 0
 		ReDim VendorCreditCacheRefNoAR(VendorCreditCachePtr + 4000)
 		ReDim VendorCreditCacheDateAR(VendorCreditCachePtr + 4000)

@@ -218,7 +218,7 @@ ErrHand:
     ''' The per-company batch state is cleared before and after the run, so a batch company does not
     ''' carry over into later single-file work.
     ''' </summary>
-    Private Sub cmdProcessFoldersFile_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdProcessFoldersFile.Click
+    Private Sub cmdProcessFoldersFile_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdProcessFoldersFile.Click, ProcessCompaniesToolStripMenuItem.Click
 
         DoingCompanies = False
         BatchCompaniesFileBol = False

@@ -653,7 +653,7 @@ nxtTypeDelete:
     ''' The entity choices are read only when Transaction Type is set to None. Dynamic in either
     ''' group selects no action here.
     ''' </summary>
-    Private Sub cmdGOFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdGOFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGoFile.Click
         ' 2/1/2010 change to new file format else skip, all done in cmd go
 
         Dim TheTxns As String = ""

@@ -34,6 +34,9 @@ Partial Friend Class frmQBFiles
         For Each lblCtl In lblQBCompanyName
             AddHandler lblCtl.DoubleClick, AddressOf Me.lblQBCompanyName_DoubleClick
         Next
+        For Each txtCtl In txtQBCode
+            AddHandler txtCtl.TextChanged, AddressOf Me.txtQBCode_TextChanged
+        Next
     End Sub
     Private Sub PopulateListOFs()
 

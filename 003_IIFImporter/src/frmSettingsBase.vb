@@ -116,7 +116,7 @@ Friend Class frmSettingsBase
         fraPerformanceLists.Visible = True
     End Sub
 
-    Private Sub txtWordingPriceDecimals_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub txtWordingPriceDecimals_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtWordingPriceDecimals.Validating
         Dim ErrMsg As String = ""
         txtWordingPriceDecimals.Text = Trim(txtWordingPriceDecimals.Text)
         ' A blank box falls back to 5 and returns before QBPriceDecs and FormatPrice are
