@@ -187,7 +187,7 @@ vbErrorHandler:
         ' from the split's fields.
         If qbCommon.Item = "" Then
             WhereAT = "BLASIIF, Expenses "
-            qbCommon.ExpenseLineAdd = pObj.ExpenseLineAddList.Append
+            qbCommon.ExpenseLineAdd = qbCommon.IPPLineAR.Last : qbCommon.ItemLineAdd = qbCommon.ExpenseLineAdd
 
             With qbCommon.ExpenseLineAdd
                 pAmount = .PrivateNote
@@ -203,7 +203,7 @@ vbErrorHandler:
 
             WhereAT = "BLASIIF, Items "
 
-            qbCommon.ORItemLineAdd = pObj
+            qbCommon.ORItemLineAdd = qbCommon.IPPLineAR.Last
             qbCommon.ItemLineAdd = qbCommon.ORItemLineAdd
             With qbCommon.ItemLineAdd
                 .itemref = New ReferenceType

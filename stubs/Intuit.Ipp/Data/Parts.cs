@@ -84,9 +84,9 @@ namespace Intuit.Ipp.Data
         public bool ReceivedSpecified { get; set; }
         // read and written by the importer's purchase-line code as on an item line
         public ReferenceType ItemRef { get; set; }
-        public ReferenceType AccountRef { get; set; }
-        public ReferenceType ClassRef { get; set; }
-        public ReferenceType CustomerRef { get; set; }
+        public ReferenceType AccountRef { get; set; } = new ReferenceType();
+        public ReferenceType ClassRef { get; set; } = new ReferenceType();
+        public ReferenceType CustomerRef { get; set; } = new ReferenceType();
         public decimal Qty { get; set; }
         public decimal Cost { get; set; }
         public decimal TotalAmt { get; set; }
@@ -129,9 +129,9 @@ namespace Intuit.Ipp.Data
 
     public class AccountBasedExpenseLineDetail
     {
-        public ReferenceType AccountRef { get; set; }
-        public ReferenceType ClassRef { get; set; }
-        public ReferenceType CustomerRef { get; set; }
+        public ReferenceType AccountRef { get; set; } = new ReferenceType();
+        public ReferenceType ClassRef { get; set; } = new ReferenceType();
+        public ReferenceType CustomerRef { get; set; } = new ReferenceType();
         public ReferenceType TaxCodeRef { get; set; }
         public BillableStatusEnum BillableStatus { get; set; }
         public bool BillableStatusSpecified { get; set; }
