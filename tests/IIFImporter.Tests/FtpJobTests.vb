@@ -8,14 +8,16 @@ Imports IIFImporter
 ''' remote disposition (here: move to a folder) follows.
 ''' </summary>
 Public Class FtpJobTests
-    Implements IClassFixture(Of FtpServerFixture), IDisposable
+    Implements IClassFixture(Of ProgramFixture), IClassFixture(Of FtpServerFixture), IDisposable
 
     Private ReadOnly Srv As FtpServerFixture
     Private ReadOnly Lcl As String = Path.Combine(Path.GetTempPath(), "ftpjob" & Guid.NewGuid().ToString("N")) & "/"
     Private ReadOnly Settings As frmFTPSettings
+    Private ReadOnly SavedPaths() As String = {OSCommon.DataPath, OSCommon.CTLPath}
 
     Public Sub New(ByVal pSrv As FtpServerFixture)
         Srv = pSrv
+        ' The started program, with its data folder (the one downloads go to) in a folder of the test.
         Directory.CreateDirectory(Lcl)
         OSCommon.DataPath = Lcl
         OSCommon.CTLPath = Lcl
@@ -29,6 +31,8 @@ Public Class FtpJobTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        OSCommon.DataPath = SavedPaths(0)
+        OSCommon.CTLPath = SavedPaths(1)
         Directory.Delete(Lcl, True)
     End Sub
 
