@@ -86,6 +86,8 @@ Partial Friend Class frmMain
 
             'make sure downloaded files are selected
             I = I
+            ' The files came down into the data folder, which PreDoIt then reads them from.
+            filIIF.Path = DataPath
             filIIF.Items.Clear()
             Dim LimitOuter As Integer
             LimitOuter = .lstFTPFileIn.Items.Count - 1
