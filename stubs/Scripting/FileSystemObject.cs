@@ -48,11 +48,12 @@ namespace Scripting
             return "";
         }
 
-        /// <summary>A new text file open for writing, in Unicode or else in the system's ANSI code page.</summary>
+        /// <summary>A new text file open for writing, in Unicode or else in the system's code page with no byte-order
+        /// mark, as an ANSI file has none (Mono's default encoding, UTF-8, would write one).</summary>
         public TextStream CreateTextFile(string FileName, bool Overwrite, bool Unicode)
         {
             FileStream stream = new FileStream(FileName, Overwrite ? FileMode.Create : FileMode.CreateNew, FileAccess.Write);
-            return new TextStream(new StreamWriter(stream, Unicode ? Encoding.Unicode : Encoding.Default));
+            return new TextStream(new StreamWriter(stream, Unicode ? Encoding.Unicode : new UTF8Encoding(false)));
         }
     }
 
