@@ -704,10 +704,9 @@ Xit2:
                                             DoErrorsNoReturn(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                                             GoTo NxtRec
                                         End If
+                                        ' Value alone: the Text set that followed only parsed the same value
+                                        ' again, which Mono's picker refuses in any but its display format.
                                         DT1.Value = dt
-                                        ' Text is set after Value so the display uses
-                                        ' FormatDateTimeYYYY.
-                                        DT1.Text = DT1.Value.ToString(FormatDateTimeYYYY)
                                         GoTo NxtRec
                                     End If
                                 Else
