@@ -241,6 +241,8 @@ Partial Module aIIFImporterM
 
             Dim ErrAt As String = ""
             CommonHousekeeper(ErrAt)
+            ' The registration and update host kept in the working folder, as frmMainDelExp.Main reads it: a URL replaces AaaTeXSSLURL.
+            If File.Exists(ProdPath & "HostName.txt") AndAlso File.ReadAllText(ProdPath & "HostName.txt").Contains("/") Then AaaTeXSSLURL = File.ReadAllText(ProdPath & "HostName.txt").Trim
 
 
             BpVcPtr = 0  'index 

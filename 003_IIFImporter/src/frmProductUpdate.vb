@@ -21,7 +21,12 @@ Imports System.IO
 Partial Friend Class frmProductUpdate
 	Inherits System.Windows.Forms.Form
 	
-    Dim GetVerCtlURL As String = aaaUnique.AaaTeXSSLURL & "LorveTorGetVerCtl5.php?fn=IIFImporter"
+    ' Read when used: the form is made before MainMod sets AaaTeXSSLURL.
+    ReadOnly Property GetVerCtlURL As String
+        Get
+            Return aaaUnique.AaaTeXSSLURL & "LorveTorGetVerCtl5.php?fn=IIFImporter"
+        End Get
+    End Property
     Sub mnuCheckForUpdate_Click() 'Does the whole thing
         Dim Pos As Short
 		Dim pVer As String = ""
@@ -247,7 +252,8 @@ goExit:
                 i1 = CInt(DateAndTime.Timer)
                 TimerA = i1 - i2
                 lblMsg.Text = "Nav Loop - Timer=" & CStr(TimerA) & " " & CStr(i1) & ", Status = " & CStr(WB.ReadyState)
-                If TimerA > 120 Then
+                ' A browser that has not begun to load after the first wait (no engine, as under Mono) times out at once.
+                If TimerA > 120 OrElse WB.ReadyState = WebBrowserReadyState.Uninitialized Then
                     Msg = "Time out attempting to get version info "
                     pOutReason = Msg
                     fnDebug(Msg, 5, False, True, True, False, "")

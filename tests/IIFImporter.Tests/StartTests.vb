@@ -24,4 +24,14 @@ Public Class StartTests
         Assert.DoesNotContain("Err", D)
         Assert.False(QBOpened)
     End Sub
+
+    ' The version query of a connected start goes through a WebBrowser, which has no engine under Mono:
+    ' the check ends at once with no update instead of waiting out its two minutes.
+    <Fact>
+    Public Sub UpdateCheckEndsAtOnceWhenTheQueryCannotLoad()
+        Dim Watch = Diagnostics.Stopwatch.StartNew()
+        Assert.True(FormProductUpdate.ProductUpdateRequestVer("", False, ""))
+        Assert.False(FormProductUpdate.ProductUpdateCheckIfThereIsUpdate(""))
+        Assert.True(Watch.Elapsed.TotalSeconds < 30, Watch.Elapsed.ToString())
+    End Sub
 End Class
