@@ -751,6 +751,8 @@ Partial Module CommonM
     "Control Panel\International\", _
     "sCountry", _
     True, Nothing)
+        ' No regional settings in the registry (Mono): the region of the user's locale, e.g. United States for en_US.
+        If RegCountry = "" Then RegCountry = Globalization.RegionInfo.CurrentRegion.EnglishName
 
         ' Saves the user's short date pattern from the same regional settings.
         SecurityIncludeM.WindowsRegistryDateFormat = RegistryStuff.regQuery_A_Key( _
