@@ -4,7 +4,7 @@ Imports IIFImporter
 
 ''' <summary>
 ''' The program set up inside the test process by its own start code, once for the process (its
-''' state lives in VB modules): a temp folder stands in for the all-users profile (ALLUSERSPROFILE),
+''' state lives in VB modules): a temp folder stands in for the all-users and public profiles (ALLUSERSPROFILE, Public),
 ''' so the working folder ProdPath is {Dir}/Documents/LorveTor/IIFImporter/ and the trial file lands
 ''' in {Dir}; the SDK stand-in keeps its companies in {Dir}/store (IPP_STANDIN_STORE); MainMod, the
 ''' start frmMain_Load runs, fills the module globals. Every dialog the code shows from then on is
@@ -21,6 +21,7 @@ Public Class ProgramFixture
         Started = True
         Directory.CreateDirectory(Dir)
         Environment.SetEnvironmentVariable("ALLUSERSPROFILE", Dir)
+        Environment.SetEnvironmentVariable("Public", Dir)
         Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", Path.Combine(Dir, "store"))
         Dim Answerer As New Thread(AddressOf AnswerDialogs)
         Answerer.IsBackground = True

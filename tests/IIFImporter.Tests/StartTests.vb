@@ -16,7 +16,7 @@ Public Class StartTests
         Assert.Equal("Double Click to explore Working Folder=" & ProdPath, FormMain.lblWorkingFolder.Text)
         Assert.True(pvTrial)
         Assert.True(thisPV > 0, "thisPV=" & thisPV)
-        Assert.NotEmpty(Directory.GetFiles(ProgramFixture.Dir, "*.sys"))
+        Assert.NotEmpty(Directory.GetFiles(PublicPath, "*.sys"))
         Assert.True(FormMain.SSTab1.TabPages.Count > 0)
         Dim D As String = String.Join(vbLf, ProgramFixture.Dialogs)
         Assert.Contains("Trial", D)
