@@ -62,7 +62,7 @@ Friend Class frmSplash
                 "")
     End Sub
 
-    Private Sub Frame1_Click()
+    Private Sub Frame1_Click() Handles Frame1.Click
         retB = ShellExecute(0, vbNullString, "http://www.lorvetor.com/QuickBooks_Products.htm", vbNullString,
                             "", 1)
     End Sub
