@@ -80,7 +80,8 @@ Err_Renamed:
         Dim cnt As Int16 = 0
 1:      On Error GoTo Err_Renamed
 138:    If MyTesting Then Exit Sub
-2:      For Each TabPage In pTabControl.TabPages
+        ' Over a copy: Mono's tab collection moves on past the tab after one removed.
+2:      For Each TabPage In New ArrayList(pTabControl.TabPages)
 3:          If TabPage.Text.StartsWith("Tab ") Then pTabControl.TabPages.Remove(TabPage) : Continue For 'flag message test.
 5:          If TabPage.Text.StartsWith("Internal") Then pTabControl.TabPages.Remove(TabPage) : Continue For 'flag message test.
 6:          If TabPage.Text.StartsWith("TabPage") Then pTabControl.TabPages.Remove(TabPage) : Continue For 'flag message test.

@@ -339,12 +339,13 @@ Err_Renamed:
         If pvTrial And MyTesting = False Then MsgBox(iTrialDaysLeft & " days left in trial. Please purchase a subscription from the Help, Buy/Subscribe me menu.")
         iniChanged = True
         Call SaveSettings(Nothing, False, "", "", True, True, "")
-        ' Hide keeps the form instance, so its field values remain for the next time it is shown.
-        Hide()
+        ' Closing the dialog only hides it: the form instance, and so its field values, remain for
+        ' the next time it is shown.
+        Close()
     End Sub    'cmdClose_Click
     Private Sub cmdQuit_Click(sender As Object, e As EventArgs) Handles cmdReturn.Click
-        ' Hides without saving; unsaved edits stay in the controls.
-        Hide()
+        ' Closes without saving; unsaved edits stay in the controls.
+        Close()
     End Sub    'cmdReturn 
     Private Sub txtFTPURL_TextChanged(sender As Object, e As EventArgs) Handles txtFTPURL.TextChanged
         ' These handlers only enable the main-form buttons; clearing a field does not disable them

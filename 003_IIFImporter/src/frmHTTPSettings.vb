@@ -12,8 +12,9 @@ Public Class frmHTTPSettings
         Call SetPVEnables(Me, ToolTip1, "for testing", True, False, False, "internal use")
         If Not MyTesting Then
             ' Outside testing, tabs whose caption starts with "Tab ", "Internal", "TabPage" or
-            ' "Not Used" are removed, so later tab indexes count only the tabs that remain.
-            For Each TabPage In Me.ssTab1.TabPages
+            ' "Not Used" are removed, so later tab indexes count only the tabs that remain. Over a
+            ' copy: Mono's tab collection moves on past the tab after one removed.
+            For Each TabPage In New ArrayList(Me.ssTab1.TabPages)
                 s = TabPage.Text
                 If Microsoft.VisualBasic.Left(s, 4) = "Tab " Or Microsoft.VisualBasic.Left(s, 8) = "Internal" Or Microsoft.VisualBasic.Left(s, 7) = "TabPage" Or _
                      Microsoft.VisualBasic.Left(s, 8) = "Not Used" Then
@@ -193,8 +194,9 @@ HDD_Err:
 
         If pvTrial Then Call fnDebug("cmd return Trial ends in " & iTrialDaysLeft & " days", 5, False, True, True, False, "") : MsgBox("Trial ends in " & iTrialDaysLeft & " days")
 
-        ' Hides without saving. The same instance and its unsaved values stay in memory.
-        Me.Hide()
+        ' Closes the dialog without saving. A closed dialog is only hidden: the same instance and
+        ' its unsaved values stay in memory.
+        Me.Close()
 
     End Sub
 
@@ -202,9 +204,9 @@ HDD_Err:
 
         If pvTrial Then Call fnDebug("cmd Close Trial ends in " & iTrialDaysLeft & " days", 5, False, True, True, False, "") : MsgBox("Trial ends in " & iTrialDaysLeft & " days")
 
-        ' Saves, then hides; the form stays loaded for reuse.
+        ' Saves, then closes the dialog; the form stays loaded for reuse.
         iniChanged = True : SaveSettings(Nothing, False, "", "", True, True, "")
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub frmSettings_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -215,9 +217,10 @@ HDD_Err:
     Private Sub frmSettings_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim Cancel As Boolean = eventArgs.Cancel
         Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
-        ' Every close is cancelled and the form is only hidden, so its instance and values survive
-        ' for the next call.
-        eventArgs.Cancel = True
+        ' The form is only hidden, so its instance and values survive for the next call. A close
+        ' while shown as a dialog goes on (a dialog is hidden, not disposed, and the forms it
+        ' disabled are enabled again); any other close is cancelled.
+        eventArgs.Cancel = Not Modal
         Me.Hide()
     End Sub
 

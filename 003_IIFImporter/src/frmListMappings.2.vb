@@ -57,10 +57,10 @@ Partial Friend Class frmListMappings
 		' Flagged as changed so SaveSettings writes the mappings out.
 		iniChanged = True
 		SaveSettings(Nothing, False, "", "", True, True, "")
-		Me.Hide()
+		Me.Close()
 	End Sub
 	Private Sub cmdQuit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdQuit.Click
-		Me.Hide()
+		Me.Close()
 	End Sub
 	Private Sub cmdSaveSettings_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveSettings.Click
 		iniChanged = True

@@ -92,7 +92,7 @@ Partial Friend Class frmQBFiles
         iniChanged = True
         SaveSettings(Nothing, False, "", "", True, True, "")
 
-        Me.Hide()
+        Me.Close()
 
     End Sub
     Private Sub cmdQuit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdQuit.Click
@@ -104,7 +104,7 @@ Partial Friend Class frmQBFiles
     End Sub
 
     Private Sub cmdReturn_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdReturn.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub cmdSaveSettings_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveSettings.Click

@@ -206,14 +206,15 @@ Err_Renamed:
         ' The flag is set before saving so the save treats the settings as changed.
         iniChanged = True
         SaveSettings(Nothing, False, "", "", True, True, "")
-        ' Hide keeps this instance and its control values for the next time it is shown.
-        Me.Hide()
+        ' Closing the dialog only hides it: this instance and its control values stay for the next
+        ' time it is shown.
+        Me.Close()
     End Sub
 
     Private Sub cmdQuit_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdQuit.Click
-        ' Hides without saving. Edits stay in the controls and can still be saved later from this
+        ' Closes without saving. Edits stay in the controls and can still be saved later from this
         ' same instance.
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub cmdSaveSettings_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdSaveSettings.Click
