@@ -67,6 +67,9 @@ Partial Module CommonM
                 If aIIFImporterM.FileToImport <> "" AndAlso aIIFImporterM.FileToImport.StartsWith("""") Then
                     aIIFImporterM.FileToImport = Mid(aIIFImporterM.FileToImport, 2).TrimEnd(""""c)
                 End If
+                ' A relative path is made full from the current folder: under Mono a relative path
+                ' written with "\" is found by no FileExists, though the file opens.
+                If aIIFImporterM.FileToImport <> "" Then aIIFImporterM.FileToImport = IO.Path.GetFullPath(aIIFImporterM.FileToImport)
                 ' With chkCommandLineNoMessages checked, command-line runs select the stop-on-none
                 ' option.
                 If aIIFImporterM.FormMain.chkCommandLineNoMessages.Checked Then
