@@ -350,9 +350,9 @@ cont0:
                 For I = 0 To TrnsHdrAR.Length - 1
                     UpHdrAR(I) = UCase(TrnsHdrAR(I))
                 Next
-                For I = 0 To CustFld4CustAR.Length - 1  ' search thru all TrnsHdrAR
-                    If CustFld4CustAR(I) <> "" Then
-                        HdrNdx = Array.IndexOf(UpHdrAR, CustFld4CustAR(I).ToUpper)
+                For I = 0 To QBAPIV3Cl.CustFld4CustAR.Length - 1  ' search thru all TrnsHdrAR
+                    If QBAPIV3Cl.CustFld4CustAR(I) <> "" Then
+                        HdrNdx = Array.IndexOf(UpHdrAR, QBAPIV3Cl.CustFld4CustAR(I).ToUpper)
                         If HdrNdx >= 0 Then
                             s = TrnsHdrAR(HdrNdx)
                             qbCommon.CFTrnsAR(I) = s & vbTab & Flds(HdrNdx) & vbTab

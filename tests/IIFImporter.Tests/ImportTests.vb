@@ -17,6 +17,7 @@ Public Class ImportSession
 
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(Dir, "Documents", "LorveTor", "IIFImporter"))
+        Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", Path.Combine(Dir, "store"))
         Environment.SetEnvironmentVariable("Public", Dir)
         Environment.SetEnvironmentVariable("ALLUSERSPROFILE", Dir)
         Dim Port As Integer
@@ -31,7 +32,12 @@ Public Class ImportSession
         ' What frmMain_Load sets up before an import: the settings forms and the control lists.
         FormSettingsBase.Logical_Form_Load()
         FormSettings.Logical_Form_Load()
+        FormInternal.Logical_Form_Load()
+        FormListMappings.Logical_Form_Load()
         FormMain.PopulateListOFs()
+        ' The edition a purchase would give (receive payments need it); the run stays a trial,
+        ' so the trial's row limit is in force.
+        thisPV = pvGold
         OAuth2URL = "http://127.0.0.1:" & Port & "/"
         Oauth2user = "t@example.com"
         FormMain.optStopOnNone.Checked = True
@@ -46,13 +52,9 @@ Public Class ImportTests
     Implements IClassFixture(Of ImportSession), IDisposable
 
     Private ReadOnly S As ImportSession
-    Private ReadOnly Store As String
 
     Public Sub New(pS As ImportSession)
         S = pS
-        Store = Path.Combine(S.Dir, "store" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Store)
-        Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", Store)
         Dim Reason As String = ""
         Assert.True(QBOpenIt(False, False, True, False, Reason), Reason)
     End Sub
@@ -72,8 +74,8 @@ Public Class ImportTests
     End Function
 
     ' What the company holds of one kind, asked through the service as the program asks it.
-    Private Function Query(Of T)(pKind As String) As List(Of T)
-        Return New Intuit.Ipp.QueryFilter.QueryService(Of T)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From " & pKind).ToList()
+    Private Function Query(Of T)(pKind As String, pDocNumber As String) As T
+        Return New Intuit.Ipp.QueryFilter.QueryService(Of T)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From " & pKind & " Where DocNumber = '" & pDocNumber & "'").Single()
     End Function
 
     ' The run's log so far (the program keeps it open).
@@ -84,38 +86,59 @@ Public Class ImportTests
         End Using
     End Function
 
+    Private Const T As String = vbTab
+    ' The accounts, a customer, a vendor and an item, then the transaction headers.
+    Private Shared ReadOnly Lists() As String = {
+        "!ACCNT" & T & "NAME" & T & "ACCNTTYPE",
+        "ACCNT" & T & "Accounts Receivable" & T & "AR",
+        "ACCNT" & T & "Accounts Payable" & T & "AP",
+        "ACCNT" & T & "Sales" & T & "INC",
+        "ACCNT" & T & "Supplies" & T & "EXP",
+        "ACCNT" & T & "Checking" & T & "BANK",
+        "!CUST" & T & "NAME" & T & "BADDR1",
+        "CUST" & T & "Acme Stores" & T & "1 Main St",
+        "!VEND" & T & "NAME",
+        "VEND" & T & "Paper Mill",
+        "!INVITEM" & T & "NAME" & T & "INVITEMTYPE" & T & "ACCNT" & T & "PRICE",
+        "INVITEM" & T & "Widget" & T & "SERV" & T & "Sales" & T & "25",
+        "!TRNS" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO",
+        "!SPL" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO" & T & "INVITEM" & T & "QNTY" & T & "PRICE",
+        "!ENDTRNS"}
+    Private Shared ReadOnly Headers() As String = Lists.Skip(12).ToArray()
+
+    Private Shared Function Invoice(pNo As String, pItem As String) As String()
+        Return {"TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "50" & T & pNo & T & "",
+                "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-50" & T & pNo & T & "" & T & pItem & T & "-2" & T & "25",
+                "ENDTRNS"}
+    End Function
+
     <Fact>
     Public Sub IifListsAndTransactionsReachTheCompany()
-        Dim T As String = vbTab
-        Dim R As String = Import("iif",
-            "!ACCNT" & T & "NAME" & T & "ACCNTTYPE",
-            "ACCNT" & T & "Accounts Receivable" & T & "AR",
-            "ACCNT" & T & "Accounts Payable" & T & "AP",
-            "ACCNT" & T & "Sales" & T & "INC",
-            "ACCNT" & T & "Supplies" & T & "EXP",
-            "ACCNT" & T & "Checking" & T & "BANK",
-            "!CUST" & T & "NAME" & T & "BADDR1",
-            "CUST" & T & "Acme Stores" & T & "1 Main St",
-            "!VEND" & T & "NAME",
-            "VEND" & T & "Paper Mill",
-            "!INVITEM" & T & "NAME" & T & "INVITEMTYPE" & T & "ACCNT" & T & "PRICE",
-            "INVITEM" & T & "Widget" & T & "SERV" & T & "Sales" & T & "25",
-            "!TRNS" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO",
-            "!SPL" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO" & T & "INVITEM" & T & "QNTY" & T & "PRICE",
-            "!ENDTRNS",
-            "TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "50" & T & "1001" & T & "",
-            "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-50" & T & "1001" & T & "" & T & "Widget" & T & "-2" & T & "25",
-            "ENDTRNS",
+        Dim R As String = Import("iif", Lists.Concat(Invoice("1001", "Widget")).Concat({
             "TRNS" & T & "BILL" & T & "03/02/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "-40" & T & "B-1" & T & "",
             "SPL" & T & "BILL" & T & "03/02/2024" & T & "Supplies" & T & "" & T & "40" & T & "B-1" & T & "",
             "ENDTRNS",
             "TRNS" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Checking" & T & "" & T & "100" & T & "JE-1" & T & "",
             "SPL" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Sales" & T & "" & T & "-100" & T & "JE-1" & T & "",
-            "ENDTRNS")
+            "ENDTRNS"}).ToArray())
         Dim Log As String = LogText()
         Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
-        Assert.Equal(50D, Query(Of Invoice)("Invoice").Single().TotalAmt)
-        Assert.Equal("Paper Mill", Query(Of Bill)("Bill").Single().VendorRef.name)
-        Assert.Equal(2, Query(Of JournalEntry)("JournalEntry").Single().Line.Length)
+        Assert.Equal(50D, Query(Of Invoice)("Invoice", "1001").TotalAmt)
+        Assert.Equal("Paper Mill", Query(Of Bill)("Bill", "B-1").VendorRef.name)
+        Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-1").Line.Length)
+    End Sub
+
+    ' A payment file of a later run is applied to the invoice an earlier run imported.
+    <Fact>
+    Public Sub ReceivedPaymentIsAppliedToAnImportedInvoice()
+        Import("iif", Lists.Concat(Invoice("2001", "Widget")).ToArray())
+        Dim R As String = Import("iif", Headers.Concat({
+            "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Checking" & T & "Acme Stores" & T & "50" & T & "P-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "-50" & T & "2001" & T & "",
+            "ENDTRNS"}).ToArray())
+        Dim Log As String = LogText()
+        Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
+        Assert.Equal(50D, Query(Of Payment)("Payment", "P-1").TotalAmt)
+        Assert.Equal(0D, Query(Of Invoice)("Invoice", "2001").Balance)
     End Sub
 End Class

@@ -135,7 +135,30 @@ namespace Intuit.Ipp.Core
             Entity.Set(company, "Country", "US");
             Insert(company);
             Type preferences = EntityType("Preferences");
-            if (preferences != null) Insert(Activator.CreateInstance(preferences));
+            if (preferences == null) return;
+            // with each group of preferences present (accounting, currency, sales forms, tax, purchases)
+            object prefs = Activator.CreateInstance(preferences);
+            foreach (PropertyInfo group in preferences.GetProperties(BindingFlags.Public | BindingFlags.Instance | BindingFlags.DeclaredOnly))
+                if (group.CanWrite && group.PropertyType.IsClass && !group.PropertyType.IsArray && group.PropertyType != typeof(string))
+                {
+                    object made = Activator.CreateInstance(group.PropertyType);
+                    group.SetValue(prefs, made);
+                    // custom fields come as two sets (in use, names), here with no field defined yet
+                    foreach (PropertyInfo sets in group.PropertyType.GetProperties())
+                    {
+                        Type set = sets.PropertyType.GetElementType();
+                        PropertyInfo fields = set == null ? null : set.GetProperty("CustomField");
+                        if (fields == null || !sets.CanWrite) continue;
+                        Array both = Array.CreateInstance(set, 2);
+                        for (int i = 0; i < 2; i++)
+                        {
+                            both.SetValue(Activator.CreateInstance(set), i);
+                            fields.SetValue(both.GetValue(i), Array.CreateInstance(fields.PropertyType.GetElementType(), 0));
+                        }
+                        sets.SetValue(made, both);
+                    }
+                }
+            Insert(prefs);
         }
 
         private static readonly Dictionary<string, Dictionary<string, Type>> Kinds = new Dictionary<string, Dictionary<string, Type>>();
