@@ -59,7 +59,7 @@ Partial Module aIIFImporterM
                                            False, False, False, "", "", "", True, "", Nothing, Nothing, Nothing, Nothing, pOutReason)
       ' The log entry is written only when the request succeeds.
       If ItemModSubIIF Then
-        CommonM.DoWriteLog("", "", "", "", "TRNS", "", qbCommon.Response.Detail, "Changed", "", "")
+        CommonM.DoWriteLog("", "", "", "", "TRNS", "", pObj, "Changed", "", "")
       End If
     End If
 Fini:

@@ -205,6 +205,7 @@ Partial Friend Class frmMain
                 WriteLog("INFO" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & "Item exists and is not changed", False)
                 DoInvItem = True
             Else
+                If pObj Is Nothing AndAlso Not aQBCom.ItemQuerySub(pName, pOutObj:=pObj, pOutReason:=pOutReason) Then pObj = Nothing
                 DoInvItem = ItemModSubIIF(pObj, sNdxAR, Flds, QBAPIV3Cl.ItemXIDAR(Ndx), QBAPIV3Cl.ItemXSyncTokenAR(Ndx), 1, pOutReason)
                 If DoInvItem Then
                     TheCountsAR(17) += 1
