@@ -29,7 +29,7 @@ Partial Friend Class frmListMappings
 		
 		CommonM.MakeCtlArray(_txtRepListAccntType_0, txtRepListAccntType, 12, Me)
 		
-		CommonM.MakeCtlArray(_txtRepListAccntType_0, txtRepListVendor, 20, Me)
+		CommonM.MakeCtlArray(_txtRepListVendor_0, txtRepListVendor, 20, Me)
 		Call AddHandlers()
 	End Sub
 	''' <summary>
@@ -178,7 +178,6 @@ Partial Friend Class frmListMappings
 					End If
 				Next 
 			End If
-		End If
 		ISt = -4
 		strFind = UCase(pFind)
 		For IOldVendor = 0 To UBound(ListRepVendorHeadersUniqueAR)
@@ -189,6 +188,7 @@ Partial Friend Class frmListMappings
 				Exit For
 			End If
 		Next 
+		End If
 		
 		pOutRep = ""
 		

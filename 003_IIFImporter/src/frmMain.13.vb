@@ -269,7 +269,7 @@ Partial Friend Class frmMain
                 WhereAT = "PIT-6556"
                 ' add missing 1st char ! (prob should name fields)
                 If cboInputType.Text <> "IIF" AndAlso cboInputType.Text <> "" Then
-                    sAR = VB6CopyArray(Flds)
+                    sAR = VB6CopyArray(SaveFlds)
                     ReDim Flds(UBound(Flds) + 1)
                     sBuf = ""
                     If InCnt = 1 Then sBuf = "!"

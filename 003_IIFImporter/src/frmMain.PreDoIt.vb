@@ -7,8 +7,8 @@ Partial Friend Class frmMain
     ''' The import driver every import path calls. It takes the files selected in filIIF (or
     ''' FileToImport when none is selected), checks the connection and the settings once, then for
     ''' each file reads its records (a PDF first goes through PDFMod.PDFCovertToIIF into IIF lines)
-    ''' and hands each one to ProcessIt. Records before the resume row (txtRowStart) are passed over,
-    ''' except the "!" header lines. A transaction left open at the end of a file gets its ENDTRNS.
+    ''' and hands each one to ProcessIt. Row 1 is the header (of a CSV file too); the records after it
+    ''' and before the data row (txtRowStart) are passed over, except the "!" header lines. A transaction left open at the end of a file gets its ENDTRNS.
     ''' Each file that was not cancelled gets its disposition, and the results window is shown at
     ''' the end. Returns False on a cancel, a stop or a file that could not be read, with pOutReason.
     ''' </summary>
@@ -176,7 +176,7 @@ ExitFunction:
                 OrigRec = TrnsRecsAR(i)
                 i += 1
                 If Trim(OrigRec) = "" Then Continue Do
-                If InCnt < RowStart AndAlso Not OrigRec.TrimStart(""""c).StartsWith("!") Then Continue Do
+                If InCnt > 1 AndAlso InCnt < RowStart AndAlso Not OrigRec.TrimStart(""""c).StartsWith("!") Then Continue Do
                 InGoodRecCnt += 1
                 If Not ProcessIt(OrigRec, Reason) Then
                     If retB = ERRCANCEL OrElse bStop Then

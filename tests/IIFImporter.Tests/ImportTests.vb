@@ -141,4 +141,23 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Payment)("Payment", "P-1").TotalAmt)
         Assert.Equal(0D, Query(Of Invoice)("Invoice", "2001").Balance)
     End Sub
+    ' Accounts from a CSV file whose column names frmListMappings maps to the IIF names.
+    <Fact>
+    Public Sub CsvAccountsAreImportedThroughTheColumnMappings()
+        FormMain.cboInputType.Text = "Accounts"
+        FormListMappings.chkRepActiveAccnt.Checked = True
+        FormListMappings.txtRepListAccnt(0).Text = "Account Name" : FormListMappings.cboRepAccnt(0).Text = "NAME"
+        FormListMappings.txtRepListAccnt(1).Text = "Kind" : FormListMappings.cboRepAccnt(1).Text = "ACCNTTYPE"
+        Dim R As String
+        Try
+            R = Import("csv", "Account Name,Kind", "Travel,EXP", """Meals, Staff"",EXP")
+        Finally
+            FormMain.cboInputType.Text = "IIF"
+        End Try
+        Dim Log As String = LogText()
+        Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
+        Dim Found = New Intuit.Ipp.QueryFilter.QueryService(Of Account)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Account").Where(Function(a) a.AccountType = AccountTypeEnum.Expense).Select(Function(a) a.Name).ToList()
+        Assert.Contains("Travel", Found)
+        Assert.Contains("Meals, Staff", Found)
+    End Sub
 End Class
