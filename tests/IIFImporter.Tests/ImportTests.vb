@@ -160,4 +160,29 @@ Public Class ImportTests
         Assert.Contains("Travel", Found)
         Assert.Contains("Meals, Staff", Found)
     End Sub
+    ' Rows the code refuses are reported and left out while the rest of the file goes in: an
+    ' unknown account (accounts not added when missing), a document number already in the
+    ' company (option: error), a record of no known type.
+    <Fact>
+    Public Sub RefusedRowsAreReportedAndTheRestIsImported()
+        FormMain.optDupReceivablesErr.Checked = True
+        FormMain.chkQBIIFSimulation.Checked = False
+        Dim R As String = Import("iif", Lists.Concat({
+            "TRNS" & T & "BILL" & T & "03/02/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "-40" & T & "B-9" & T & "",
+            "SPL" & T & "BILL" & T & "03/02/2024" & T & "Nowhere" & T & "" & T & "40" & T & "B-9" & T & "",
+            "ENDTRNS"}).Concat(Invoice("4001", "Widget")).Concat(Invoice("4001", "Widget")).Concat({
+            "BOGUS" & T & "x",
+            "TRNS" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Checking" & T & "" & T & "100" & T & "JE-9" & T & "",
+            "SPL" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Sales" & T & "" & T & "-100" & T & "JE-9" & T & "",
+            "ENDTRNS"}).ToArray())
+        FormMain.chkQBIIFSimulation.Checked = True
+        Dim Log As String = LogText()
+        Dim Errs As String() = Log.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.Contains(vbTab & "ERROR" & vbTab)).ToArray()
+        Assert.True(Errs.Any(Function(l) l.Contains("Nowhere")), Log)
+        Assert.True(Errs.Any(Function(l) l.Contains("Duplicate") AndAlso l.Contains("4001")), Log)
+        Assert.Contains("Unknown Line Type BOGUS", Log)
+        Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of Bill)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Bill Where DocNumber = 'B-9'"))
+        Assert.Equal(50D, Query(Of Invoice)("Invoice", "4001").TotalAmt)
+        Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-9").Line.Length)
+    End Sub
 End Class
