@@ -4,42 +4,33 @@ Imports IIFImporter
 Imports Intuit.Ipp.Data
 
 ''' <summary>
-''' The sign-in service stand-in (stubs/SignInService) on a free port with one user and one company
-''' of the SDK stand-in in a temp folder (IPP_STANDIN_STORE), and the program started as MainMod
-''' starts it; each test connects the way the program does after a sign-in (QBOpenIt).
+''' The program as ProgramFixture starts it, with what frmMain_Load sets up before an import (the
+''' settings forms and control lists), and the sign-in service stand-in (stubs/SignInService) on a
+''' free port with one user and one company of the SDK stand-in (its own store folder). Each test
+''' connects the way the program does after a sign-in (QBOpenIt).
 ''' </summary>
 Public Class ImportSession
+    Inherits ProgramFixture
     Implements IDisposable
 
-    Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "import" & Guid.NewGuid().ToString("N"))
-    Public ReadOnly Realm As String = CStr(DateTime.Now.Ticks)
+    Public ReadOnly Store As String = Path.Combine(Dir, "importstore")
     Private ReadOnly Server As Process
 
     Public Sub New()
-        Directory.CreateDirectory(Path.Combine(Dir, "Documents", "LorveTor", "IIFImporter"))
-        Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", Path.Combine(Dir, "store"))
-        Environment.SetEnvironmentVariable("Public", Dir)
-        Environment.SetEnvironmentVariable("ALLUSERSPROFILE", Dir)
         Dim Port As Integer
         Dim L As New Sockets.TcpListener(IPAddress.Loopback, 0)
         L.Start() : Port = CType(L.LocalEndpoint, IPEndPoint).Port : L.Stop()
-        File.WriteAllText(Path.Combine(Dir, "users.json"), "{""Users"":[{""Email"":""t@example.com"",""Password"":""t"",""Companies"":[{""Name"":""Test Co"",""RealmId"":""" & Realm & """,""AccessToken"":""tok"",""AccessSecret"":""sec""}]}]}")
+        File.WriteAllText(Path.Combine(Dir, "users.json"), "{""Users"":[{""Email"":""t@example.com"",""Password"":""t"",""Companies"":[{""Name"":""Test Co"",""RealmId"":""4620816365"",""AccessToken"":""tok"",""AccessSecret"":""sec""}]}]}")
         Dim Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "SignInService", "bin", "Release", "SignInService.exe"))
         Server = Process.Start(New ProcessStartInfo("mono", """" & Exe & """ " & Port & " """ & Path.Combine(Dir, "users.json") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Server.StandardOutput.ReadLine()
-        MainMod()
-        MyCommand = ""
-        ' What frmMain_Load sets up before an import: the settings forms and the control lists.
+        OAuth2URL = "http://127.0.0.1:" & Port & "/"
+        Oauth2user = "t@example.com"
         FormSettingsBase.Logical_Form_Load()
         FormSettings.Logical_Form_Load()
         FormInternal.Logical_Form_Load()
         FormListMappings.Logical_Form_Load()
         FormMain.PopulateListOFs()
-        ' The edition a purchase would give (receive payments need it); the run stays a trial,
-        ' so the trial's row limit is in force.
-        thisPV = pvGold
-        OAuth2URL = "http://127.0.0.1:" & Port & "/"
-        Oauth2user = "t@example.com"
         FormMain.optStopOnNone.Checked = True
     End Sub
 
@@ -52,20 +43,26 @@ Public Class ImportTests
     Implements IClassFixture(Of ImportSession), IDisposable
 
     Private ReadOnly S As ImportSession
+    Private ReadOnly Edition As Short
 
     Public Sub New(pS As ImportSession)
         S = pS
+        Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", S.Store)
+        ' The edition a purchase would give (receive payments need it); the run stays a trial,
+        ' so the trial's row limit is in force.
+        Edition = thisPV : thisPV = pvGold
         Dim Reason As String = ""
         Assert.True(QBOpenIt(False, False, True, False, Reason), Reason)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         QBClose(False, "", "")
+        thisPV = Edition
     End Sub
 
     ' Imports the lines as a file of the given extension through PreDoIt; returns the log.
     Private Function Import(pExt As String, ParamArray pLines() As String) As String
-        Dim FFn As String = Path.Combine(S.Dir, "in" & Guid.NewGuid().ToString("N") & "." & pExt)
+        Dim FFn As String = Path.Combine(ProgramFixture.Dir, "in" & Guid.NewGuid().ToString("N") & "." & pExt)
         File.WriteAllLines(FFn, pLines)
         FileToImport = FFn
         Dim Reason As String = ""
