@@ -305,7 +305,7 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Function DoBillPMT(Optional ByRef pOutReason As String = "") As Boolean
         Dim Vendor As String = "", Bank As String = "", TxnDate As String = "", DocNum As String = "", Memo As String = ""
-        Dim TrnsAmt As String = "", SplAmt As String = "", BillRef As String = ""
+        Dim TrnsAmt As String = "", SplAmt As String = "", BillRef As String = "", APAccnt As String = ""
         Dim Bills As List(Of Intuit.Ipp.Data.Bill)
         Dim Paid As Intuit.Ipp.Data.Bill = Nothing
         Dim Amt As Decimal
@@ -314,6 +314,7 @@ Partial Friend Class frmMain
             GetIfThere(Vendor, tNdxAR, pgmfNAME, TrnsFlds, False)
             GetFldSNdxIfThere(SplAmt, pgmfAMOUNT)
             GetFldSNdxIfThere(BillRef, pgmfDOCNUM)
+            GetFldSNdxIfThere(APAccnt, pgmfACCNT)
             TheName = Vendor
 
             If IPPLineAR Is Nothing Then IPPLineAR = New List(Of Line)
@@ -326,7 +327,7 @@ Partial Friend Class frmMain
                 GetIfThere(TrnsAmt, tNdxAR, pgmfAMOUNT, TrnsFlds, False)
                 BillPaymentAdd = New BillPayment
                 If Not QBAPIV3Cl.QBAPIBillPaymentAddSub(BillPaymentAdd, BillPaymentTypeEnum.Check, Format(Math.Abs(FixVal(TrnsAmt, False, True)), "0.00"),
-                                                      Vendor, Nothing, Bank, Nothing, Nothing, Nothing, Nothing, Nothing, TxnDate, DocNum, False, Memo,
+                                                      Vendor, Nothing, Bank, Nothing, APAccnt, Nothing, Nothing, Nothing, TxnDate, DocNum, False, Memo,
                                                       pOutReason:=pOutReason) Then
                     pOutReason = "Bill payment to " & Vendor & " could not be started " & pOutReason
                     GoTo Failed

@@ -125,18 +125,25 @@ Public Class ImportTests
         Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-1").Line.Length)
     End Sub
 
-    ' A payment file of a later run is applied to the invoice an earlier run imported.
+    ' A payment file of a later run is applied to the invoice and the bill an earlier run imported.
     <Fact>
-    Public Sub ReceivedPaymentIsAppliedToAnImportedInvoice()
-        Import("iif", Lists.Concat(Invoice("2001", "Widget")).ToArray())
+    Public Sub PaymentsAreAppliedToAnImportedInvoiceAndBill()
+        Import("iif", Lists.Concat(Invoice("2001", "Widget")).Concat({
+            "TRNS" & T & "BILL" & T & "03/02/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "-40" & T & "B-7" & T & "",
+            "SPL" & T & "BILL" & T & "03/02/2024" & T & "Supplies" & T & "" & T & "40" & T & "B-7" & T & "",
+            "ENDTRNS"}).ToArray())
         Dim R As String = Import("iif", Headers.Concat({
             "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Checking" & T & "Acme Stores" & T & "50" & T & "P-1" & T & "",
             "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "-50" & T & "2001" & T & "",
+            "ENDTRNS",
+            "TRNS" & T & "BILLPMT" & T & "03/06/2024" & T & "Checking" & T & "Paper Mill" & T & "-40" & T & "777" & T & "",
+            "SPL" & T & "BILLPMT" & T & "03/06/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "40" & T & "B-7" & T & "",
             "ENDTRNS"}).ToArray())
         Dim Log As String = LogText()
         Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
         Assert.Equal(50D, Query(Of Payment)("Payment", "P-1").TotalAmt)
         Assert.Equal(0D, Query(Of Invoice)("Invoice", "2001").Balance)
+        Assert.Equal(0D, Query(Of Bill)("Bill", "B-7").Balance)
     End Sub
     ' Accounts from a CSV file whose column names frmListMappings maps to the IIF names.
     <Fact>
