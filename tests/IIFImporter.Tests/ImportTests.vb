@@ -123,6 +123,16 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Invoice)("Invoice", "1001").TotalAmt)
         Assert.Equal("Paper Mill", Query(Of Bill)("Bill", "B-1").VendorRef.name)
         Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-1").Line.Length)
+        ' The results window shows each added row on its tab.
+        Dim Shown = Function(L As Windows.Forms.ListView) L.Items.Cast(Of Windows.Forms.ListViewItem)().Select(Function(I) I.SubItems(7).Text).ToList()
+        With IIFImporter.My.MyProject.Forms.frmImportResults
+            Assert.True(.Visible)
+            Assert.Contains(Shown(.lvwTrans), Function(M) M.Contains("RefNo=JE-1"))
+            Assert.Contains(Shown(.lvwTrans), Function(M) M.Contains("RefNo=B-1"))
+            Assert.Contains(Shown(.lvwCustomers), Function(M) M.Contains("Name=Acme Stores"))
+            Assert.Contains(Shown(.lvwVendors), Function(M) M.Contains("Name=Paper Mill"))
+            Assert.Contains(Shown(.lvwAccounts), Function(M) M.Contains("Name=Checking"))
+        End With
     End Sub
 
     ' A payment file of a later run is applied to the invoice and the bill an earlier run imported.
