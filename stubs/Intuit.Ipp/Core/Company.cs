@@ -133,6 +133,8 @@ namespace Intuit.Ipp.Core
             object company = Activator.CreateInstance(info);
             Entity.Set(company, "CompanyName", "Company " + context.RealmId);
             Entity.Set(company, "Country", "US");
+            PropertyInfo values = info.GetProperty("NameValue");
+            if (values != null) values.SetValue(company, Array.CreateInstance(values.PropertyType.GetElementType(), 0));
             Insert(company);
             Type preferences = EntityType("Preferences");
             if (preferences == null) return;
