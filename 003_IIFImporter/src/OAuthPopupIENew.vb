@@ -106,7 +106,9 @@ Public Class OAuthPopupIENew
             GoTo ExitSub
         End Try
 
-        ' Invoke runs this on the thread that owns the form, where DialogResult and Close are set.
+        ' Invoke runs this on the thread that owns the form, where DialogResult and Close are set;
+        ' a fast sign-in can end before ShowDialog has made the form's window.
+        Do Until IsHandleCreated : Threading.Thread.Sleep(50) : Loop
         Me.Invoke(Sub()
                       Dim lOutReason As String = ""
                       UpdateMainForm(lOutReason)

@@ -185,6 +185,8 @@ Partial Module aIIFImporterM
             End If
 
             WhereAT = " Main Mod 479"
+            ' doQBReopen starts the program again with "restarting", which is no file to import.
+            If InStr(MyCommand, "restarting") Then MyCommand = Trim(Replace(MyCommand, "restarting", ""))
             pvTrial = True   'until its general released do not enforce purchase kicks  -- eval state otherwise even with cc of -3
             If Not MyTesting Then thisPV = -8    'test in access in vb  always leave as trial version during development, only change once final build is made.
 
@@ -278,6 +280,8 @@ Partial Module aIIFImporterM
                 End
             End If
             HouseKeeper()
+            ' The sign-in host kept in the product folder (CallService stores Redirect/HostURL.txt there).
+            If File.Exists(ProdPath & "OAuth2log.txt") AndAlso File.ReadAllText(ProdPath & "OAuth2log.txt").Trim <> "" Then OAuth2URL = File.ReadAllText(ProdPath & "OAuth2log.txt").Trim
 
             Invoice = "INVOICE"
 

@@ -286,7 +286,7 @@ Friend Class frmQBCompanyWhich
 		If retB = MsgBoxResult.Yes Then
 			Timer1.Enabled = False
 
-			If CallService(False, "Delete", pOutReason) = False Then
+			If DisconnectService(Oauth2user, "*", pWhichCo, pOutReason) = False Then
 				pOutReason = "Removal Failed " & pOutReason
 				LabelUpdate(lblMsg, pOutReason, True, False, 5, True)
 				If retB = MsgBoxResult.Cancel Then

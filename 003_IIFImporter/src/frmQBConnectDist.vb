@@ -45,6 +45,8 @@ Friend Class frmQBConnectDist
 	''' </summary>
 	Private Function DoDisconnect(ByVal pCompanyName As String, Optional ByRef pOutReason As String = "") As Boolean
 		If pCompanyName = "" Then pCompanyName = QBCompanyName
+		' With no company connected there is nothing to revoke.
+		If _ippRealmOAuthProfile Is Nothing Then lblMsg.Text = "Not connected to " & AccntAP : Return True
 		lblMsg.Text = "Disconnecting " & pCompanyName & " from " & AccntAP
 		If Not DisconnectService("", "", pCompanyName, pOutReason) Then
 			lblMsg.Text = "Disconnect from " & AccntAP & " failed " & pOutReason

@@ -71,10 +71,10 @@ ExitFunction:
     End Function
 
     ''' <summary>
-    ''' Removes a connected company from the user's list: the sign-in service lets go of its tokens
-    ''' (DisconnectService for pEmail and the company's realm, "*" meaning the realm of
-    ''' pCompanyName), and its profile and saved profile file go too. pOutCnt counts the profiles
-    ''' removed. pAppNo is the program's number at the service.
+    ''' Removes a company, once the sign-in service has let go of it (DisconnectService, called first
+    ''' by frmQBCompanyWhich's Remove), from the user's list: its profile (the realm pRealmID, "*"
+    ''' meaning the realm of pCompanyName), saved profile file and entry in cboCompanyCurr. pOutCnt
+    ''' counts the profiles removed. pAppNo is the program's number at the service.
     ''' </summary>
     Public Function MemberShipDeleteTokens(ByVal pEmail As String, ByVal pRealmID As String, ByVal pCompanyName As String,
                                            Optional ByVal pAppNo As Short = 1, Optional ByRef pOutCnt As Integer = 0,
@@ -90,10 +90,6 @@ ExitFunction:
                         If UCase(pf.CompanyName) = UCase(pCompanyName) Then pRealmID = pf.Realmid : Exit For
                     Next
                 End If
-            End If
-            If Not DisconnectService(pEmail, pRealmID, pCompanyName, pOutReason) Then
-                pOutReason = "Service did not remove " & pCompanyName & " " & pOutReason
-                GoTo ExitFunction
             End If
             If Oauth2Profiles IsNot Nothing Then
                 pOutCnt = Oauth2Profiles.RemoveAll(Function(pf) UCase(pf.CompanyName) = UCase(pCompanyName) OrElse (pRealmID <> "" AndAlso pf.Realmid = pRealmID))

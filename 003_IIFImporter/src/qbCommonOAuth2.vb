@@ -395,7 +395,7 @@ SkipTools:
                 If response.Content = "" OrElse (Left(response.Content, 50).ToUpper.Contains("DOCTYPE") AndAlso tryAgain < 2) Then
                     strError = "Call service error - trying .net " & response.Content
                     fnDebug(strError, 5, False, True, True, False, "")
-                    If GetWebFile("https://lorvetor.net/oauth2login/Redirect/HostURL.txt", ProdPath & "OAuth2log.txt", "", "", False, False, True, pR, pOutReason) Then
+                    If GetWebFile(useUrl & "Redirect/HostURL.txt", ProdPath & "OAuth2log.txt", "", "", False, False, True, pR, pOutReason) Then
                         If pR <> "" Then
                             OAuth2URL = pR
                             useUrl = OAuth2URL
