@@ -253,12 +253,12 @@ Partial Friend Class frmMain
                 CloseSS()
                 QBClose(False, "", "")
                 Filename = AppPath
-                If VB.Right(Filename, 1) <> "\" Then Filename = Filename & "\"
-                ' EXEPath is cleared, so the command is folder plus assembly name plus "
-                ' restarting". For example "C:\App\" with "Importer" gives "C:\App\Importer
-                ' restarting".
+                If VB.Right(Filename, 1) <> "\" Then Filename = Filename & IO.Path.DirectorySeparatorChar
+                ' EXEPath is cleared, so the command is folder plus the exe plus " restarting". For
+                ' example "C:\App\" with "Importer" gives "C:\App\Importer.exe restarting" (Shell
+                ' under Mono adds no ".exe").
                 EXEPath = ""
-                ShellCmd = Filename & EXEPath & My.Application.Info.AssemblyName & " restarting" & EXEPath
+                ShellCmd = Filename & EXEPath & My.Application.Info.AssemblyName & ".exe restarting" & EXEPath
                 fnDebug("cmd Manage Connection Click, Shelling " & ShellCmd, 5, False, True, True, False, "")
                 ' Shell does not wait (False, -1), so this instance goes on to close straight
                 ' away.

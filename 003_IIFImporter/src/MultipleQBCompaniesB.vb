@@ -90,7 +90,7 @@ Module MultipleQBCompaniesB
                     Args.Add(Trim(a))
                 Next
                 Args.Add("Company=""" & Target & """")
-                Dim ExeFFn As String = SlashAdd(My.Application.Info.DirectoryPath) & My.Application.Info.AssemblyName & ".exe"
+                Dim ExeFFn As String = IO.Path.Combine(My.Application.Info.DirectoryPath, My.Application.Info.AssemblyName & ".exe")
                 Dim ShellCmd As String = """" & ExeFFn & """ /" & Join(Args.ToArray, " /")
                 fnDebug("Do Change Company restarting " & ShellCmd, 5, False, True, True, False, "")
                 QBClose(False, "", "")
