@@ -128,7 +128,8 @@ ExitSub:
             fnDebug("Update Main Form Entered ")
 
             If email = "" Then
-                pOutReason = "Blank email"
+                ' A cancelled or refused sign-in names no user, so an earlier one is not taken for it.
+                pOutReason = "Blank email" : Oauth2user = ""
             Else
                 ' The email field holds the encrypted value; an empty decrypt result leads to
                 ' Cancel below.
