@@ -6,9 +6,9 @@ Partial Module qbCommon
     ''' Opens the online company chosen for this run: the profile choice (manageProfile) picks the
     ''' company among the connected ones, fresh tokens are taken for it (RefreshTokens, which also
     ''' builds the service context for this module, QBAPIV3Cl and aQBCom), and the company is marked
-    ''' open. pNewCompany takes the company just signed in through the browser; pAskCompany lets
-    ''' the user pick when several are connected; pForce opens again when one is open already;
-    ''' pReport shows a failure to the user. Returns True when the company is open.
+    ''' open. pNewCompany takes the company the connect screen has just chosen, else the one signed
+    ''' in through the browser; pAskCompany (without it) lets the user pick when several are
+    ''' connected; pForce opens again when one is open already; pReport shows a failure to the user. Returns True when the company is open.
     ''' </summary>
     Public Function QBOpenIt(Optional ByVal pNewCompany As Boolean = False, Optional ByVal pAskCompany As Boolean = False,
                              Optional ByVal pForce As Boolean = False, Optional ByVal pReport As Boolean = False,
@@ -23,9 +23,10 @@ Partial Module qbCommon
             End If
             If QBOpened Then QBClose(False, "", "")
 
-            If pNewCompany AndAlso BrowserCompanyName <> "" Then
+            ' A new company is the one the connect screen has just chosen, else the browser's.
+            If pNewCompany AndAlso QBCompanySelectedFromForm = "" AndAlso BrowserCompanyName <> "" Then
                 QBCompanySelectedFromForm = BrowserCompanyName
-            ElseIf pAskCompany Then
+            ElseIf pAskCompany AndAlso Not pNewCompany Then
                 QBCompanySelectedFromForm = ""
             End If
 
