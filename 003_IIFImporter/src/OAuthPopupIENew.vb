@@ -106,7 +106,9 @@ Public Class OAuthPopupIENew
             GoTo ExitSub
         End Try
 
-        ' Invoke runs this on the thread that owns the form, where DialogResult and Close are set.
+        ' Invoke runs this on the thread that owns the form, where DialogResult and Close are set;
+        ' a fast sign-in can end before ShowDialog has made the form's window.
+        Do Until IsHandleCreated : Threading.Thread.Sleep(50) : Loop
         Me.Invoke(Sub()
                       Dim lOutReason As String = ""
                       UpdateMainForm(lOutReason)
@@ -126,7 +128,8 @@ ExitSub:
             fnDebug("Update Main Form Entered ")
 
             If email = "" Then
-                pOutReason = "Blank email"
+                ' A cancelled or refused sign-in names no user, so an earlier one is not taken for it.
+                pOutReason = "Blank email" : Oauth2user = ""
             Else
                 ' The email field holds the encrypted value; an empty decrypt result leads to
                 ' Cancel below.

@@ -6,9 +6,9 @@ Partial Module qbCommon
     ''' Opens the online company chosen for this run: the profile choice (manageProfile) picks the
     ''' company among the connected ones, fresh tokens are taken for it (RefreshTokens, which also
     ''' builds the service context for this module, QBAPIV3Cl and aQBCom), and the company is marked
-    ''' open. pNewCompany takes the company just signed in through the browser; pAskCompany lets
-    ''' the user pick when several are connected; pForce opens again when one is open already;
-    ''' pReport shows a failure to the user. Returns True when the company is open.
+    ''' open. pNewCompany takes the company the connect screen has just chosen, else the one signed
+    ''' in through the browser; pAskCompany (without it) lets the user pick when several are
+    ''' connected; pForce opens again when one is open already; pReport shows a failure to the user. Returns True when the company is open.
     ''' </summary>
     Public Function QBOpenIt(Optional ByVal pNewCompany As Boolean = False, Optional ByVal pAskCompany As Boolean = False,
                              Optional ByVal pForce As Boolean = False, Optional ByVal pReport As Boolean = False,
@@ -23,9 +23,10 @@ Partial Module qbCommon
             End If
             If QBOpened Then QBClose(False, "", "")
 
-            If pNewCompany AndAlso BrowserCompanyName <> "" Then
+            ' A new company is the one the connect screen has just chosen, else the browser's.
+            If pNewCompany AndAlso QBCompanySelectedFromForm = "" AndAlso BrowserCompanyName <> "" Then
                 QBCompanySelectedFromForm = BrowserCompanyName
-            ElseIf pAskCompany Then
+            ElseIf pAskCompany AndAlso Not pNewCompany Then
                 QBCompanySelectedFromForm = ""
             End If
 
@@ -71,10 +72,10 @@ ExitFunction:
     End Function
 
     ''' <summary>
-    ''' Removes a connected company from the user's list: the sign-in service lets go of its tokens
-    ''' (DisconnectService for pEmail and the company's realm, "*" meaning the realm of
-    ''' pCompanyName), and its profile and saved profile file go too. pOutCnt counts the profiles
-    ''' removed. pAppNo is the program's number at the service.
+    ''' Removes a company, once the sign-in service has let go of it (DisconnectService, called first
+    ''' by frmQBCompanyWhich's Remove), from the user's list: its profile (the realm pRealmID, "*"
+    ''' meaning the realm of pCompanyName), saved profile file and entry in cboCompanyCurr. pOutCnt
+    ''' counts the profiles removed. pAppNo is the program's number at the service.
     ''' </summary>
     Public Function MemberShipDeleteTokens(ByVal pEmail As String, ByVal pRealmID As String, ByVal pCompanyName As String,
                                            Optional ByVal pAppNo As Short = 1, Optional ByRef pOutCnt As Integer = 0,
@@ -90,10 +91,6 @@ ExitFunction:
                         If UCase(pf.CompanyName) = UCase(pCompanyName) Then pRealmID = pf.Realmid : Exit For
                     Next
                 End If
-            End If
-            If Not DisconnectService(pEmail, pRealmID, pCompanyName, pOutReason) Then
-                pOutReason = "Service did not remove " & pCompanyName & " " & pOutReason
-                GoTo ExitFunction
             End If
             If Oauth2Profiles IsNot Nothing Then
                 pOutCnt = Oauth2Profiles.RemoveAll(Function(pf) UCase(pf.CompanyName) = UCase(pCompanyName) OrElse (pRealmID <> "" AndAlso pf.Realmid = pRealmID))

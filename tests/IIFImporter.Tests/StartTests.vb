@@ -16,12 +16,22 @@ Public Class StartTests
         Assert.Equal("Double Click to explore Working Folder=" & ProdPath, FormMain.lblWorkingFolder.Text)
         Assert.True(pvTrial)
         Assert.True(thisPV > 0, "thisPV=" & thisPV)
-        Assert.NotEmpty(Directory.GetFiles(ProgramFixture.Dir, "*.sys"))
+        Assert.NotEmpty(Directory.GetFiles(PublicPath, "*.sys"))
         Assert.True(FormMain.SSTab1.TabPages.Count > 0)
         Dim D As String = String.Join(vbLf, ProgramFixture.Dialogs)
         Assert.Contains("Trial", D)
         Assert.Contains("frmQBConnectDist", D)
         Assert.DoesNotContain("Err", D)
         Assert.False(QBOpened)
+    End Sub
+
+    ' The version query of a connected start goes through a WebBrowser, which has no engine under Mono:
+    ' the check ends at once with no update instead of waiting out its two minutes.
+    <Fact>
+    Public Sub UpdateCheckEndsAtOnceWhenTheQueryCannotLoad()
+        Dim Watch = Diagnostics.Stopwatch.StartNew()
+        Assert.True(FormProductUpdate.ProductUpdateRequestVer("", False, ""))
+        Assert.False(FormProductUpdate.ProductUpdateCheckIfThereIsUpdate(""))
+        Assert.True(Watch.Elapsed.TotalSeconds < 30, Watch.Elapsed.ToString())
     End Sub
 End Class
