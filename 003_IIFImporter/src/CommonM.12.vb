@@ -322,9 +322,10 @@ Partial Module CommonM
                 fnDebug("cmdCD_Click showopen returned OK " & selFn, 5, False, True, True, False, "")
                 ' FileNames carries every selection when Multiselect is on, while pOutFn holds
                 ' only the first.
-                pOutFnsAR = aIIFImporterM.FormMain.CDOpen.FileNames
+                ' The names come back in the program's own "\" form (Mono's dialog gives "/").
+                pOutFnsAR = aIIFImporterM.FormMain.CDOpen.FileNames.Select(Function(f) f.Replace("/", "\")).ToArray()
                 aIIFImporterM.FormMain.filIIF.Refresh()
-                pOutFn = aIIFImporterM.FormMain.CDOpen.FileName
+                pOutFn = aIIFImporterM.FormMain.CDOpen.FileName.Replace("/", "\")
                 ' OK is True only when the chosen file differs from pPath.
                 OK = aIIFImporterM.FormMain.CDOpen.FileName <> pPath
             Catch ex As Exception

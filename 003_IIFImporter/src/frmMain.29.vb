@@ -21,6 +21,8 @@ Partial Friend Class frmMain
             e.Effect = DragDropEffects.Copy
             WhereAT = "FDD A1A1"
             fileNamesAR = e.Data.GetData(DataFormats.FileDrop)
+            ' Dropped names in the program's own "\" form (Mono gives "/").
+            If fileNamesAR IsNot Nothing Then fileNamesAR = fileNamesAR.Select(Function(f) f.Replace("/", "\")).ToArray()
             WhereAT = "FDD A1A1 111 "
             Msg = ""
             WhereAT = "FDD, 22222 FFFFF GGGG "
