@@ -20,17 +20,13 @@ namespace Intuit.Ipp.Core
 
         public ServiceContext(string appToken, string realmId, IntuitServicesType serviceType, OAuth2RequestValidator requestValidator)
         {
-            AppToken = appToken;
             RealmId = realmId;
-            ServiceType = serviceType;
             RequestValidator = requestValidator;
             IppConfiguration = new IppConfiguration();
             Include = new List<string>();
         }
 
-        public string AppToken { get; set; }
         public string RealmId { get; set; }
-        public IntuitServicesType ServiceType { get; set; }
         public OAuth2RequestValidator RequestValidator { get; set; }
         public IppConfiguration IppConfiguration { get; set; }
         public List<string> Include { get; set; }
