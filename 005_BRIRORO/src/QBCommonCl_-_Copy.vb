@@ -307,8 +307,6 @@ ErrorHandler:
         mcContains = 1
         mcEndsWith = 2
         mcNone = -1
-        None = mcNone
-        StartMatch = mcStartsWith
         StartsWith = mcStartsWith
     End Enum
     Public Structure PrintStatusEn
@@ -354,17 +352,12 @@ ErrorHandler:
         psAll = 0
         psPaidOnly = 1
         psNotPaidOnly = 2
-        None = psAll
         All = psAll
         NA = psAll
         qboDontCare = psAll
-        PaidStatusNotset = psAll
-        cTSAll = psAll
         Paid = psPaidOnly
-        PaidOnly = psPaidOnly
         Closed = psPaidOnly
         Unpaid = psNotPaidOnly
-        UnpaidOnly = psNotPaidOnly
         Open = psNotPaidOnly
     End Enum
     Structure CheckStruct

@@ -51,7 +51,6 @@ Partial Public Class QBAPIV3Cl
         mcNone = -1
         None = mcNone
         StartMatch = mcStartsWith
-        StartsWith = mcStartsWith
     End Enum
     Public Enum enPaidStatus
         psAll
@@ -59,16 +58,12 @@ Partial Public Class QBAPIV3Cl
         psNotPaidOnly
         None = psAll
         All = psAll
-        NA = psAll
-        qboDontCare = psAll
         PaidStatusNotset = psAll
         cTSAll = psAll
         Paid = psPaidOnly
         PaidOnly = psPaidOnly
-        Closed = psPaidOnly
         Unpaid = psNotPaidOnly
         UnpaidOnly = psNotPaidOnly
-        Open = psNotPaidOnly
     End Enum
 
 
