@@ -110,8 +110,6 @@ Partial Public Class QBCommonCL ' where QBO interfacing code is to move to
                 _IppRealmOAuthProfile = readProfileFromDisk("", "")
                 If _IppRealmOAuthProfile Is Nothing Then Call setManageConnectionToConnect()
             End If
-            Dim _TheDataService As DataService = Nothing
-            Dim _theContext As ServiceContext = Nothing
 
             Dim EntityType As String = ""
             Dim Region As String = ""

@@ -8,13 +8,6 @@ Partial Public Class QBCommonCL
 
 
 
-    ''' <summary>
-    ''' CostStr and CostDbl are shared across calls and rewritten by doItemInventoryCommon.
-    ''' </summary>
-    ''' <summary>
-    ''' SalesTaxCodeQuerySub treats this error number as a quiet failure and skips the continue/stop
-    ''' prompt.
-    ''' </summary>
     Public RequestMsgSetI As Object
     Public ResponseMsgSetI As Object
 
