@@ -327,24 +327,10 @@ ErrorHandler:
                                       Optional pDepartment As String = "", Optional pDepartmentId As String = "",
                                       Optional ByRef pOutReason As String = "") As Boolean
         Dim QBv3Stat As Boolean = False
-        Dim TaxCodeNdx As Integer
         Dim LogIt As String = pDocType & " Line Add Sub entered " & pName & "," & pDate & "," & pItem & " LineClass=" & pLineClass & "///" & pLineClassListID
         fnDebug(LogIt, 5, False, True, True, False, False)
         Try
-            ' A taxable flag such as "Yes", "True" or "1" with no tax code or Id takes the default
-            ' tax code; with an Id, that Id's code name is used.
-            If pTaxableStr <> "" AndAlso (pTaxableStr.ToUpper.StartsWith("Y") OrElse pTaxableStr.ToUpper.StartsWith("T") OrElse pTaxableStr.ToUpper.StartsWith("1")) Then
-                If pTaxCode = "" AndAlso pOutInTaxCodeId = "" Then
-                    pTaxCode = TaxCodeTaxDefault
-                ElseIf pOutInTaxCodeId <> "" Then
-                    TaxCodeNdx = GetTaxCodeNdx("", False, pOutInTaxCodeId, "")
-                    If TaxCodeNdx < 0 Then
-                        pOutReason = "Tax Code Id not found " & pOutInTaxCodeId & " " & pName
-                        GoTo Done
-                    End If
-                    pTaxCode = TaxCodeAR(TaxCodeNdx)
-                End If
-            End If
+            If Not TaxableTaxCode(pTaxableStr, pTaxCode, pOutInTaxCodeId, pName, pOutReason) Then GoTo Done
             ' "L" means the header already exists and only a line is wanted.
             If Doing <> "L" Then
                 If pDocType = "Estimate" Then

@@ -96,6 +96,28 @@ Partial Public Class QBCommonCL
     End Function
 
     ''' <summary>
+    ''' The tax code of a sales line whose taxable flag is "Yes", "True" or "1": with no tax code or Id,
+    ''' the default tax code; with an Id, that Id's code name. Any other flag leaves pTaxCode as passed.
+    ''' False, with the cause in pOutReason, when the Id is not in the tax code list.
+    ''' </summary>
+    Private Function TaxableTaxCode(ByVal pTaxableStr As String, ByRef pTaxCode As String, ByVal pTaxCodeId As String,
+                                    ByVal pName As String, ByRef pOutReason As String) As Boolean
+        Dim TaxCodeNdx As Integer
+        If pTaxableStr = "" OrElse Not (pTaxableStr.ToUpper.StartsWith("Y") OrElse pTaxableStr.ToUpper.StartsWith("T") OrElse pTaxableStr.ToUpper.StartsWith("1")) Then Return True
+        If pTaxCode = "" AndAlso pTaxCodeId = "" Then
+            pTaxCode = TaxCodeTaxDefault
+        ElseIf pTaxCodeId <> "" Then
+            TaxCodeNdx = GetTaxCodeNdx("", False, pTaxCodeId, "")
+            If TaxCodeNdx < 0 Then
+                pOutReason = "Tax Code Id not found " & pTaxCodeId & " " & pName
+                Return False
+            End If
+            pTaxCode = TaxCodeAR(TaxCodeNdx)
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Adds one product or service line to pLineAR. Unless the class field Doing is "L", the
     ''' receipt header is created first through SalesReceiptAddSub. Returns False on any failure,
     ''' with the reason in pOutReason.
@@ -132,7 +154,6 @@ Partial Public Class QBCommonCL
                        Optional pAmtIncludesTax As Boolean = False,
                        Optional ByRef pOutReason As String = "") As Boolean
         Dim QBv3Stat As Boolean
-        Dim TaxCodeNdx As Integer = 0
         ' These Integers start from False, which converts to 0.
         Dim B As Integer = False
         Dim CF As Integer = False
@@ -148,19 +169,7 @@ Partial Public Class QBCommonCL
         On Error GoTo CSRLAS
         Dim LogIt As String = "Sales Recipt Line Add Sub entered," & pName & "," & pDate & " TaxIncl=" & pAmtIncludesTax
         fnDebug(LogIt, 5)
-        ' A taxable flag such as "Yes", "True" or "1" with no tax code or Id falls back to the
-        ' default tax code. Any other flag leaves pTaxCode as passed.
-        If (pTaxCode = "") And (pOutInTaxCodeId = "") And (pTaxableStr <> "") AndAlso (pTaxableStr.ToUpper.StartsWith("Y") Or pTaxableStr.ToUpper.StartsWith("T") Or pTaxableStr.ToUpper.StartsWith("1")) Then
-            pTaxCode = TaxCodeTaxDefault
-        ElseIf (pOutInTaxCodeId <> "") AndAlso (pTaxableStr <> "") AndAlso (pTaxableStr.ToUpper.StartsWith("Y") Or pTaxableStr.ToUpper.StartsWith("T") Or pTaxableStr.ToUpper.StartsWith("1")) Then
-            TaxCodeNdx = GetTaxCodeNdx("", False, pOutInTaxCodeId, LocalReason)
-            ' A negative index means the Id is not in the tax code list, so the line is not added.
-            If TaxCodeNdx < 0 Then
-                pOutReason = "Tax Code Id not found " & pOutInTaxCodeId & " " & pName
-                GoTo Done
-            End If
-            pTaxCode = TaxCodeAR(TaxCodeNdx)
-        End If
+        If Not TaxableTaxCode(pTaxableStr, pTaxCode, pOutInTaxCodeId, pName, pOutReason) Then GoTo Done
         ' "L" means the receipt header already exists and only a line is wanted.
         If Doing <> "L" Then
             If SalesReceiptAddSub(pName, pDate, "", Nothing, Nothing, pPending,
