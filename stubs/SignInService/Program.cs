@@ -14,6 +14,7 @@ using System.Linq;
 using System.Net;
 using System.Text;
 using System.Web;
+using BRIRORO;
 using Newtonsoft.Json;
 
 namespace SignInService
