@@ -129,14 +129,9 @@ namespace SignInService
         // JSON list of Oauth2Profile.
         private static void Importer(HttpListenerContext ctx)
         {
-            string why;
             SignInData data = SignInData.Load(dataFile);
-            SignInUser user = ApiUser(ctx, data, out why);
-            if (user == null)
-            {
-                Error(ctx, why);
-                return;
-            }
+            SignInUser user = ApiUser(ctx, data);
+            if (user == null) return;
             string realm = ctx.Request.QueryString["realmID"];
             var profiles = user.Companies.Where(c => string.IsNullOrEmpty(realm) || c.RealmId == realm)
                 .Select(c => new { Realmid = c.RealmId, CompanyName = c.Name, sData = SData(c) }).ToList();
@@ -150,14 +145,9 @@ namespace SignInService
         // user's list.
         private static void Disconnect(HttpListenerContext ctx)
         {
-            string why;
             SignInData data = SignInData.Load(dataFile);
-            SignInUser user = ApiUser(ctx, data, out why);
-            if (user == null)
-            {
-                Error(ctx, why);
-                return;
-            }
+            SignInUser user = ApiUser(ctx, data);
+            if (user == null) return;
             string realm = ctx.Request.QueryString["realmID"], name = ctx.Request.QueryString["company_name"];
             int removed = user.Companies.RemoveAll(c => !string.IsNullOrEmpty(realm) ? c.RealmId == realm
                 : !string.IsNullOrEmpty(name) && string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase));
@@ -170,9 +160,9 @@ namespace SignInService
             Answer(ctx, 200, "application/json", "true");
         }
 
-        private static SignInUser ApiUser(HttpListenerContext ctx, SignInData data, out string why)
+        // The user the request's Email= names; with none, the error is answered and the result is null.
+        private static SignInUser ApiUser(HttpListenerContext ctx, SignInData data)
         {
-            why = "";
             string email;
             try
             {
@@ -181,11 +171,11 @@ namespace SignInService
             }
             catch (Exception ex)
             {
-                why = ex.Message;
+                Error(ctx, ex.Message);
                 return null;
             }
             SignInUser user = data.Find(email);
-            if (user == null) why = "Unknown user " + email;
+            if (user == null) Error(ctx, "Unknown user " + email);
             return user;
         }
 
