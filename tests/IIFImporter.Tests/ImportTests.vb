@@ -4,36 +4,33 @@ Imports IIFImporter
 Imports Intuit.Ipp.Data
 
 ''' <summary>
-''' The sign-in service stand-in (stubs/SignInService) on a free port with one user and one company
-''' of the SDK stand-in in a temp folder (IPP_STANDIN_STORE), and the program started as MainMod
-''' starts it; each test connects the way the program does after a sign-in (QBOpenIt).
+''' The program as ProgramFixture starts it, with what frmMain_Load sets up before an import (the
+''' settings forms and control lists), and the sign-in service stand-in (stubs/SignInService) on a
+''' free port with one user and one company of the SDK stand-in (its own store folder). Each test
+''' connects the way the program does after a sign-in (QBOpenIt).
 ''' </summary>
 Public Class ImportSession
+    Inherits ProgramFixture
     Implements IDisposable
 
-    Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "import" & Guid.NewGuid().ToString("N"))
-    Public ReadOnly Realm As String = CStr(DateTime.Now.Ticks)
+    Public ReadOnly Store As String = Path.Combine(Dir, "importstore")
     Private ReadOnly Server As Process
 
     Public Sub New()
-        Directory.CreateDirectory(Path.Combine(Dir, "Documents", "LorveTor", "IIFImporter"))
-        Environment.SetEnvironmentVariable("Public", Dir)
-        Environment.SetEnvironmentVariable("ALLUSERSPROFILE", Dir)
         Dim Port As Integer
         Dim L As New Sockets.TcpListener(IPAddress.Loopback, 0)
         L.Start() : Port = CType(L.LocalEndpoint, IPEndPoint).Port : L.Stop()
-        File.WriteAllText(Path.Combine(Dir, "users.json"), "{""Users"":[{""Email"":""t@example.com"",""Password"":""t"",""Companies"":[{""Name"":""Test Co"",""RealmId"":""" & Realm & """,""AccessToken"":""tok"",""AccessSecret"":""sec""}]}]}")
+        File.WriteAllText(Path.Combine(Dir, "users.json"), "{""Users"":[{""Email"":""t@example.com"",""Password"":""t"",""Companies"":[{""Name"":""Test Co"",""RealmId"":""4620816365"",""AccessToken"":""tok"",""AccessSecret"":""sec""}]}]}")
         Dim Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "SignInService", "bin", "Release", "SignInService.exe"))
         Server = Process.Start(New ProcessStartInfo("mono", """" & Exe & """ " & Port & " """ & Path.Combine(Dir, "users.json") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Server.StandardOutput.ReadLine()
-        MainMod()
-        MyCommand = ""
-        ' What frmMain_Load sets up before an import: the settings forms and the control lists.
-        FormSettingsBase.Logical_Form_Load()
-        FormSettings.Logical_Form_Load()
-        FormMain.PopulateListOFs()
         OAuth2URL = "http://127.0.0.1:" & Port & "/"
         Oauth2user = "t@example.com"
+        FormSettingsBase.Logical_Form_Load()
+        FormSettings.Logical_Form_Load()
+        FormInternal.Logical_Form_Load()
+        FormListMappings.Logical_Form_Load()
+        FormMain.PopulateListOFs()
         FormMain.optStopOnNone.Checked = True
     End Sub
 
@@ -46,24 +43,26 @@ Public Class ImportTests
     Implements IClassFixture(Of ImportSession), IDisposable
 
     Private ReadOnly S As ImportSession
-    Private ReadOnly Store As String
+    Private ReadOnly Edition As Short
 
     Public Sub New(pS As ImportSession)
         S = pS
-        Store = Path.Combine(S.Dir, "store" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Store)
-        Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", Store)
+        Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", S.Store)
+        ' The edition a purchase would give (receive payments need it); the run stays a trial,
+        ' so the trial's row limit is in force.
+        Edition = thisPV : thisPV = pvGold
         Dim Reason As String = ""
         Assert.True(QBOpenIt(False, False, True, False, Reason), Reason)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         QBClose(False, "", "")
+        thisPV = Edition
     End Sub
 
     ' Imports the lines as a file of the given extension through PreDoIt; returns the log.
     Private Function Import(pExt As String, ParamArray pLines() As String) As String
-        Dim FFn As String = Path.Combine(S.Dir, "in" & Guid.NewGuid().ToString("N") & "." & pExt)
+        Dim FFn As String = Path.Combine(ProgramFixture.Dir, "in" & Guid.NewGuid().ToString("N") & "." & pExt)
         File.WriteAllLines(FFn, pLines)
         FileToImport = FFn
         Dim Reason As String = ""
@@ -72,8 +71,8 @@ Public Class ImportTests
     End Function
 
     ' What the company holds of one kind, asked through the service as the program asks it.
-    Private Function Query(Of T)(pKind As String) As List(Of T)
-        Return New Intuit.Ipp.QueryFilter.QueryService(Of T)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From " & pKind).ToList()
+    Private Function Query(Of T)(pKind As String, pDocNumber As String) As T
+        Return New Intuit.Ipp.QueryFilter.QueryService(Of T)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From " & pKind & " Where DocNumber = '" & pDocNumber & "'").Single()
     End Function
 
     ' The run's log so far (the program keeps it open).
@@ -84,38 +83,120 @@ Public Class ImportTests
         End Using
     End Function
 
+    Private Const T As String = vbTab
+    ' The accounts, a customer, a vendor and an item, then the transaction headers.
+    Private Shared ReadOnly Lists() As String = {
+        "!ACCNT" & T & "NAME" & T & "ACCNTTYPE",
+        "ACCNT" & T & "Accounts Receivable" & T & "AR",
+        "ACCNT" & T & "Accounts Payable" & T & "AP",
+        "ACCNT" & T & "Sales" & T & "INC",
+        "ACCNT" & T & "Supplies" & T & "EXP",
+        "ACCNT" & T & "Checking" & T & "BANK",
+        "!CUST" & T & "NAME" & T & "BADDR1",
+        "CUST" & T & "Acme Stores" & T & "1 Main St",
+        "!VEND" & T & "NAME",
+        "VEND" & T & "Paper Mill",
+        "!INVITEM" & T & "NAME" & T & "INVITEMTYPE" & T & "ACCNT" & T & "PRICE",
+        "INVITEM" & T & "Widget" & T & "SERV" & T & "Sales" & T & "25",
+        "!TRNS" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO",
+        "!SPL" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO" & T & "INVITEM" & T & "QNTY" & T & "PRICE",
+        "!ENDTRNS"}
+    Private Shared ReadOnly Headers() As String = Lists.Skip(12).ToArray()
+
+    Private Shared Function Invoice(pNo As String, pItem As String) As String()
+        Return {"TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "50" & T & pNo & T & "",
+                "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-50" & T & pNo & T & "" & T & pItem & T & "-2" & T & "25",
+                "ENDTRNS"}
+    End Function
+
     <Fact>
     Public Sub IifListsAndTransactionsReachTheCompany()
-        Dim T As String = vbTab
-        Dim R As String = Import("iif",
-            "!ACCNT" & T & "NAME" & T & "ACCNTTYPE",
-            "ACCNT" & T & "Accounts Receivable" & T & "AR",
-            "ACCNT" & T & "Accounts Payable" & T & "AP",
-            "ACCNT" & T & "Sales" & T & "INC",
-            "ACCNT" & T & "Supplies" & T & "EXP",
-            "ACCNT" & T & "Checking" & T & "BANK",
-            "!CUST" & T & "NAME" & T & "BADDR1",
-            "CUST" & T & "Acme Stores" & T & "1 Main St",
-            "!VEND" & T & "NAME",
-            "VEND" & T & "Paper Mill",
-            "!INVITEM" & T & "NAME" & T & "INVITEMTYPE" & T & "ACCNT" & T & "PRICE",
-            "INVITEM" & T & "Widget" & T & "SERV" & T & "Sales" & T & "25",
-            "!TRNS" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO",
-            "!SPL" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "MEMO" & T & "INVITEM" & T & "QNTY" & T & "PRICE",
-            "!ENDTRNS",
-            "TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "50" & T & "1001" & T & "",
-            "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-50" & T & "1001" & T & "" & T & "Widget" & T & "-2" & T & "25",
-            "ENDTRNS",
+        Dim R As String = Import("iif", Lists.Concat(Invoice("1001", "Widget")).Concat({
             "TRNS" & T & "BILL" & T & "03/02/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "-40" & T & "B-1" & T & "",
             "SPL" & T & "BILL" & T & "03/02/2024" & T & "Supplies" & T & "" & T & "40" & T & "B-1" & T & "",
             "ENDTRNS",
             "TRNS" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Checking" & T & "" & T & "100" & T & "JE-1" & T & "",
             "SPL" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Sales" & T & "" & T & "-100" & T & "JE-1" & T & "",
-            "ENDTRNS")
+            "ENDTRNS"}).ToArray())
         Dim Log As String = LogText()
         Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
-        Assert.Equal(50D, Query(Of Invoice)("Invoice").Single().TotalAmt)
-        Assert.Equal("Paper Mill", Query(Of Bill)("Bill").Single().VendorRef.name)
-        Assert.Equal(2, Query(Of JournalEntry)("JournalEntry").Single().Line.Length)
+        Assert.Equal(50D, Query(Of Invoice)("Invoice", "1001").TotalAmt)
+        Assert.Equal("Paper Mill", Query(Of Bill)("Bill", "B-1").VendorRef.name)
+        Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-1").Line.Length)
+        ' The results window shows each added row on its tab.
+        Dim Shown = Function(L As Windows.Forms.ListView) L.Items.Cast(Of Windows.Forms.ListViewItem)().Select(Function(I) I.SubItems(7).Text).ToList()
+        With IIFImporter.My.MyProject.Forms.frmImportResults
+            Assert.True(.Visible)
+            Assert.Contains(Shown(.lvwTrans), Function(M) M.Contains("RefNo=JE-1"))
+            Assert.Contains(Shown(.lvwTrans), Function(M) M.Contains("RefNo=B-1"))
+            Assert.Contains(Shown(.lvwCustomers), Function(M) M.Contains("Name=Acme Stores"))
+            Assert.Contains(Shown(.lvwVendors), Function(M) M.Contains("Name=Paper Mill"))
+            Assert.Contains(Shown(.lvwAccounts), Function(M) M.Contains("Name=Checking"))
+        End With
+    End Sub
+
+    ' A payment file of a later run is applied to the invoice and the bill an earlier run imported.
+    <Fact>
+    Public Sub PaymentsAreAppliedToAnImportedInvoiceAndBill()
+        Import("iif", Lists.Concat(Invoice("2001", "Widget")).Concat({
+            "TRNS" & T & "BILL" & T & "03/02/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "-40" & T & "B-7" & T & "",
+            "SPL" & T & "BILL" & T & "03/02/2024" & T & "Supplies" & T & "" & T & "40" & T & "B-7" & T & "",
+            "ENDTRNS"}).ToArray())
+        Dim R As String = Import("iif", Headers.Concat({
+            "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Checking" & T & "Acme Stores" & T & "50" & T & "P-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "-50" & T & "2001" & T & "",
+            "ENDTRNS",
+            "TRNS" & T & "BILLPMT" & T & "03/06/2024" & T & "Checking" & T & "Paper Mill" & T & "-40" & T & "777" & T & "",
+            "SPL" & T & "BILLPMT" & T & "03/06/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "40" & T & "B-7" & T & "",
+            "ENDTRNS"}).ToArray())
+        Dim Log As String = LogText()
+        Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
+        Assert.Equal(50D, Query(Of Payment)("Payment", "P-1").TotalAmt)
+        Assert.Equal(0D, Query(Of Invoice)("Invoice", "2001").Balance)
+        Assert.Equal(0D, Query(Of Bill)("Bill", "B-7").Balance)
+    End Sub
+    ' Accounts from a CSV file whose column names frmListMappings maps to the IIF names.
+    <Fact>
+    Public Sub CsvAccountsAreImportedThroughTheColumnMappings()
+        FormMain.cboInputType.Text = "Accounts"
+        FormListMappings.chkRepActiveAccnt.Checked = True
+        FormListMappings.txtRepListAccnt(0).Text = "Account Name" : FormListMappings.cboRepAccnt(0).Text = "NAME"
+        FormListMappings.txtRepListAccnt(1).Text = "Kind" : FormListMappings.cboRepAccnt(1).Text = "ACCNTTYPE"
+        Dim R As String
+        Try
+            R = Import("csv", "Account Name,Kind", "Travel,EXP", """Meals, Staff"",EXP")
+        Finally
+            FormMain.cboInputType.Text = "IIF"
+        End Try
+        Dim Log As String = LogText()
+        Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
+        Dim Found = New Intuit.Ipp.QueryFilter.QueryService(Of Account)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Account").Where(Function(a) a.AccountType = AccountTypeEnum.Expense).Select(Function(a) a.Name).ToList()
+        Assert.Contains("Travel", Found)
+        Assert.Contains("Meals, Staff", Found)
+    End Sub
+    ' Rows the code refuses are reported and left out while the rest of the file goes in: an
+    ' unknown account (accounts not added when missing), a document number already in the
+    ' company (option: error), a record of no known type.
+    <Fact>
+    Public Sub RefusedRowsAreReportedAndTheRestIsImported()
+        FormMain.optDupReceivablesErr.Checked = True
+        FormMain.chkQBIIFSimulation.Checked = False
+        Dim R As String = Import("iif", Lists.Concat({
+            "TRNS" & T & "BILL" & T & "03/02/2024" & T & "Accounts Payable" & T & "Paper Mill" & T & "-40" & T & "B-9" & T & "",
+            "SPL" & T & "BILL" & T & "03/02/2024" & T & "Nowhere" & T & "" & T & "40" & T & "B-9" & T & "",
+            "ENDTRNS"}).Concat(Invoice("4001", "Widget")).Concat(Invoice("4001", "Widget")).Concat({
+            "BOGUS" & T & "x",
+            "TRNS" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Checking" & T & "" & T & "100" & T & "JE-9" & T & "",
+            "SPL" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Sales" & T & "" & T & "-100" & T & "JE-9" & T & "",
+            "ENDTRNS"}).ToArray())
+        FormMain.chkQBIIFSimulation.Checked = True
+        Dim Log As String = LogText()
+        Dim Errs As String() = Log.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.Contains(vbTab & "ERROR" & vbTab)).ToArray()
+        Assert.True(Errs.Any(Function(l) l.Contains("Nowhere")), Log)
+        Assert.True(Errs.Any(Function(l) l.Contains("Duplicate") AndAlso l.Contains("4001")), Log)
+        Assert.Contains("Unknown Line Type BOGUS", Log)
+        Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of Bill)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Bill Where DocNumber = 'B-9'"))
+        Assert.Equal(50D, Query(Of Invoice)("Invoice", "4001").TotalAmt)
+        Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-9").Line.Length)
     End Sub
 End Class
