@@ -81,7 +81,7 @@ Partial Friend Class frmMain
             lblMsg.Text = "Import complete, Files=" & Files.Count & ", errs=" & TheCountsAR(0) & ", warnings=" & TheCountsAR(1) &
                 ", Trans Added=" & TheCountsAR(4) & ", Customers Added=" & TheCountsAR(6) & ", Vendors Added=" & TheCountsAR(11) &
                 ", Items Added=" & TheCountsAR(10) & ", Total Amt=" & Format(dTotaAmtThisRun, "$#,##0.00") & If(PreDoIt, "", " " & pOutReason)
-            WriteLog("INFO" & vbTab & vbTab & vbTab & lblMsg.Text, False)
+            WriteErr("INFO" & vbTab & vbTab & vbTab & lblMsg.Text, False)
 
             If Not RunSilent Then LoadImportResults()
 
@@ -150,6 +150,7 @@ ExitFunction:
             ProcessIt_Cnt = 0
             prevIIFType = ""
             TrnsFlds = Nothing
+            splFlds = Nothing
             If sNdxAR IsNot Nothing Then
                 For i = 0 To UBound(sNdxAR) : sNdxAR(i) = -1 : Next
             End If
