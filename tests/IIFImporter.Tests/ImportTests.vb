@@ -155,9 +155,11 @@ Public Class ImportTests
         Assert.Equal(0D, Query(Of Invoice)("Invoice", "2001").Balance)
         Assert.Equal(0D, Query(Of Bill)("Bill", "B-7").Balance)
     End Sub
-    ' Accounts from a CSV file whose column names frmListMappings maps to the IIF names.
+    ' Accounts from a CSV file whose column names frmListMappings maps to the IIF names, after a
+    ' transaction file of the same run.
     <Fact>
     Public Sub CsvAccountsAreImportedThroughTheColumnMappings()
+        Import("iif", Lists.Concat(Invoice("6001", "Widget")).ToArray())
         FormMain.cboInputType.Text = "Accounts"
         FormListMappings.chkRepActiveAccnt.Checked = True
         FormListMappings.txtRepListAccnt(0).Text = "Account Name" : FormListMappings.cboRepAccnt(0).Text = "NAME"
