@@ -14,6 +14,9 @@ Imports IIFImporter
 Public Class ProgramFixture
     Public Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "iifprog" & Guid.NewGuid().ToString("N"))
     Public Shared ReadOnly Dialogs As New List(Of String)
+    ' What the start showed, and whether it ended connected: frmMain is shown once, as the program does.
+    Public Shared StartDialogs As String
+    Public Shared StartConnected As Boolean
     Private Shared Started As Boolean
 
     Public Sub New()
@@ -27,6 +30,10 @@ Public Class ProgramFixture
         Answerer.IsBackground = True
         Answerer.Start()
         MainMod()
+        FormMain.Show()
+        Application.DoEvents()
+        StartDialogs = String.Join(vbLf, Dialogs)
+        StartConnected = QBOpened
     End Sub
 
     ' Answers each modal form the code shows, on the form's own thread.

@@ -10,19 +10,17 @@ Public Class StartTests
 
     <Fact>
     Public Sub FirstRunLoadsFrmMainAsTrialWithTheConnectDialogAndNoError()
-        FormMain.Show()
-        Application.DoEvents()
         Assert.True(FormMain.Visible)
         Assert.Equal("Double Click to explore Working Folder=" & ProdPath, FormMain.lblWorkingFolder.Text)
         Assert.True(pvTrial)
         Assert.True(thisPV > 0, "thisPV=" & thisPV)
         Assert.NotEmpty(Directory.GetFiles(PublicPath, "*.sys"))
         Assert.True(FormMain.SSTab1.TabPages.Count > 0)
-        Dim D As String = String.Join(vbLf, ProgramFixture.Dialogs)
+        Dim D As String = ProgramFixture.StartDialogs
         Assert.Contains("Trial", D)
         Assert.Contains("frmQBConnectDist", D)
         Assert.DoesNotContain("Err", D)
-        Assert.False(QBOpened)
+        Assert.False(ProgramFixture.StartConnected)
     End Sub
 
     ' The version query of a connected start goes through a WebBrowser, which has no engine under Mono:
