@@ -23,7 +23,11 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
             Sorted = true;
         }
 
-        /// <summary>The folder listed, without a closing separator. Setting a missing folder throws.</summary>
+        /// <summary>
+        /// The folder listed, without a closing separator. Setting a missing folder throws; setting
+        /// the folder already listed keeps the list and its selection (VB writes a property passed
+        /// ByRef back, e.g. SlashAdd(filIIF.Path)).
+        /// </summary>
         public string Path
         {
             get { return path; }
@@ -32,6 +36,7 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
                 string p = TrimSeparator(value);
                 if (!Directory.Exists(p))
                     throw new DirectoryNotFoundException("Path not found: " + value);
+                if (p == path) return;
                 path = p;
                 ReadFiles();
             }
