@@ -71,8 +71,19 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
         /// <summary>Reads the folder again, then repaints.</summary>
         public override void Refresh()
         {
-            ReadFiles();
+            if (!repaintOnly) ReadFiles();
             base.Refresh();
+        }
+
+        // Mono's Control.OnEnabledChanged calls Refresh to repaint; that must not re-read the folder
+        // and drop the selection (SetCtls disables the list while Go runs).
+        private bool repaintOnly;
+
+        protected override void OnEnabledChanged(EventArgs e)
+        {
+            repaintOnly = true;
+            try { base.OnEnabledChanged(e); }
+            finally { repaintOnly = false; }
         }
 
         private void ReadFiles()
