@@ -99,8 +99,8 @@ Partial Module CommonM
                     KeyVal = ""
                     If eqPos > 0 Then
                         ' The keyword and value are uppercased for matching. rawVal keeps the
-                        ' original case, so a company name is stored as typed, while FILE and
-                        ' FOLDER values are stored uppercased.
+                        ' original case, so a company name and the FILE and FOLDER paths are
+                        ' stored as typed (file names are case-sensitive on Linux).
                         KeyWord = UCase(Trim(Left(ArgAR(i), eqPos - 1)))
                         rawVal = Trim(Mid(ArgAR(i), eqPos + 1))
                         KeyVal = UCase(Trim(Mid(ArgAR(i), eqPos + 1)))
@@ -121,16 +121,16 @@ Partial Module CommonM
                         End If
                         Select Case KeyWord
                             Case "FILE"
-                                aIIFImporterM.FileToImport = KeyVal
+                                aIIFImporterM.FileToImport = rawVal
                             Case "FOLDER"
-                                If Not My.Computer.FileSystem.DirectoryExists(KeyVal) Then
+                                If Not My.Computer.FileSystem.DirectoryExists(rawVal) Then
                                     ' Reasons accumulate in pOutReason. A missing folder leaves
                                     ' the file list and DoThisIIFFolder untouched.
                                     pOutReason = pOutReason & "Folder not found " & KeyVal & " "
                                 Else
-                                    MultipleQBCompanies.DoThisIIFFolder = KeyVal
-                                    aIIFImporterM.FormMain.filIIF.Text = KeyVal
-                                    aIIFImporterM.FormMain.filIIF.Path = KeyVal
+                                    MultipleQBCompanies.DoThisIIFFolder = rawVal
+                                    aIIFImporterM.FormMain.filIIF.Text = rawVal
+                                    aIIFImporterM.FormMain.filIIF.Path = rawVal
                                 End If
                         End Select
                     ElseIf UCase(ArgAR(i)) = "CLOSE" Then
