@@ -77,8 +77,9 @@ Partial Module CommonM
                 End If
                 If My.Computer.FileSystem.FileExists(aIIFImporterM.FileToImport) Then
                     ' Blanking the last segment makes Join return the folder with a trailing "\".
-                    ' For example "C:\in\a.iif" gives Path "C:\in\" and Pattern "a.iif".
-                    sAR = Split(aIIFImporterM.FileToImport, "\")
+                    ' For example "C:\in\a.iif" gives Path "C:\in\" and Pattern "a.iif". The full
+                    ' path made above is split at "/" too, as Mono writes it (e.g. "/tmp/in/a.iif").
+                    sAR = Split(aIIFImporterM.FileToImport.Replace("/", "\"), "\")
                     If sAR.Length > 0 Then
                         fileName = sAR(sAR.Length - 1)
                         sAR(sAR.Length - 1) = ""
