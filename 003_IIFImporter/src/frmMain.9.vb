@@ -804,8 +804,8 @@ LoadOthrForms:
                 If thisPV > 0 Then
                     vRC = InStr(MyCommand, "/")
                     ' A command with no "/" and a FileToImport imports that file and closes the
-                    ' program.
-                    If vRC = 0 AndAlso FileToImport <> "" Then
+                    ' program; an "Import=<folder\pattern>" command is done below.
+                    If vRC = 0 AndAlso FileToImport <> "" AndAlso UCase(Microsoft.VisualBasic.Left(MyCommand, Len("Import="))) <> UCase("Import=") Then
                         DoTheFile("")
                         fnDebug("Auto Close (FLFG)" & MyCommand, 5, False, True, True, False, "")
                         CloseEnd("")
