@@ -298,8 +298,7 @@ TheEnd:
             GoTo GetOut
         End If
         My.Computer.FileSystem.CopyFile(TheErrFFN, OurPath, True)
-        Cmd = "Notepad """ & OurPath & """"
-        Shell(Cmd, AppWinStyle.NormalFocus)
+        retB = ShellExecute(0, vbNullString, OurPath, vbNullString, AaaTeXEXEPath, SW_SHOWNORMAL)
         DoEvents()
         ' A one-second pause before the log is reopened.
         Sleep(1000)

@@ -1,0 +1,32 @@
+Imports IIFImporter
+
+''' <summary>
+''' The command line as DoCommandArgs reads it, split at "/" into ArgAR as MainMod does; a path is
+''' written with "\" (MONO_IOMAP), the case of its names kept.
+''' </summary>
+Public Class CommandLineTests
+    Implements IClassFixture(Of ProgramFixture)
+
+    Private Shared Function Args(pCommand As String) As Boolean
+        MyCommand = pCommand : ArgAR = Split(pCommand, "/") : ArgCnt = UBound(ArgAR)
+        Dim Reason As String = ""
+        Args = DoCommandArgs(False, False, Reason)
+        Assert.True(Args, Reason)
+    End Function
+
+    <Fact>
+    Public Sub FileSwitchAndBarePathNameTheMixedCaseFile()
+        Dim FFn As String = Path.Combine(ProgramFixture.Dir, "MixedCase.iif")
+        File.WriteAllText(FFn, "")
+        Try
+            Args("/FILE=" & FFn.Replace("/", "\"))
+            Assert.True(File.Exists(FileToImport), FileToImport)
+            ' A bare path: the file list moves to the file's folder, showing that file alone.
+            FileToImport = ""
+            Args(FFn.Replace("/", "\"))
+            Assert.Equal({"MixedCase.iif"}, FormMain.filIIF.Items.Cast(Of Object).Select(Function(I) I.ToString()))
+        Finally
+            MyCommand = "" : FileToImport = "" : File.Delete(FFn)
+        End Try
+    End Sub
+End Class
