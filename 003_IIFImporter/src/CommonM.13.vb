@@ -87,6 +87,8 @@ Err_Renamed:
 6:          If TabPage.Text.StartsWith("TabPage") Then pTabControl.TabPages.Remove(TabPage) : Continue For 'flag message test.
 16:         cnt = cnt + 1
 17:     Next
+        ' Mono shows no page once the selected tab is removed (and may keep an index past the last tab): select it again.
+        cnt = Math.Max(0, Math.Min(pTabControl.SelectedIndex, pTabControl.TabCount - 1)) : pTabControl.SelectedIndex = -1 : If pTabControl.TabCount > 0 Then pTabControl.SelectedIndex = cnt
 18:     Exit Sub
 Err_Renamed:
 48:     Ern = Err.Number : Erd = Err.Description : Msg = "Remove Tab Pages Err=" & Ern & " " & Erd

@@ -248,6 +248,10 @@ DoErrorMsg:
     ' Minutes to milliseconds: 15 becomes 900000.
     TimerIdleLogoff = Val(aIIFImporterM.FormSettingsBase.nupQBLogoff.Value) * 60000        'change minutes to milliseconds
     iniChanged = True                                     'we updated and probably changed something
+    ' The forms saved below are loaded (their ini sections read) as LoadOtherForms does, also when the start ended before it.
+    frmInternal.Logical_Form_Load() : frmSettings.Logical_Form_Load()
+    If thisPV >= 8 AndAlso Not frmFTPSettings.iniRead Then frmFTPSettings.Logical_Form_Load()
+    If thisPV >= 8 Then frmHTTPSettings.Logical_Form_Load(-1, "")
     SaveSettingsDoIt(FormMain, True, False, pJustDump, pFFn, "")                             'MDI parent first .Else we get an error. This open main
     SaveSettingsDoIt(frmInternal, False, False, pJustDump, pFFn, "")
     If MyTesting Then SaveSettingsDoIt(FormMailDelExp, False, False, pJustDump, pFFn, "")

@@ -321,6 +321,8 @@ Partial Friend Class frmMain
                 ' retB is cleared just before QBOpen, so a 2 here was set during the open attempt
                 ' and ends the load.
                 If retB = 2 Then
+                    ' Read all of this form's settings, as the missing-file exit above does, so a save keeps them.
+                    blnok = ReadIni(Me, False, True, Nothing, False, "")
                     GoTo LabEnd
                 End If
 
@@ -364,6 +366,8 @@ Partial Friend Class frmMain
                 WhereAT = "Load 4208 " & MyDate
                 ' Without a connection the connect screen is shown, and if it fails the load ends.
                 If Not BringUpConnectScreen(x) Then
+                    ' Read all of this form's settings, as the missing-file exit above does, so a save keeps them.
+                    blnok = ReadIni(Me, False, True, Nothing, False, "")
                     GoTo LabEnd
                 End If
             End If

@@ -1350,8 +1350,6 @@ Partial Class frmSettings
         Me.SSTab1.SelectedIndex = 3
         Me.SSTab1.Size = New System.Drawing.Size(799, 481)
         Me.SSTab1.TabIndex = 0
-        Me.ToolTip1.SetToolTip(Me.SSTab1, "Use if the IIF is has incorrect revserce amount sign i.e TRANS for INVOICE is + b" &
-        "ut - is used for CREDIT MEMO (For Testing Only)")
         '
         '_SSTab1_TabPage1
         '

@@ -104,6 +104,8 @@ Partial Friend Class frmSettings
         cboTaxVendorBlank.Items.Clear()
         cboTaxVendorBlank.Items.Add("")
         '================================================================
+        ' The account list exists only once a company's lists were read (GetLists); unconnected the dropdowns keep the blank entry.
+        If QBAPIV3Cl.AccountCollection Is Nothing Then GoTo ExitHere
         For Each qbCommon.AccountRet In QBAPIV3Cl.AccountCollection
             am = qbCommon.AccountRet.FullyQualifiedName
             For Each CBO In cboAccntIfBlank  '   adds accounts to the account dropdowns
