@@ -390,7 +390,7 @@ Partial Friend Class frmMain
             ' A blank value is accepted. Otherwise the value must be numeric and between 0 and
             ' 99999.
             If txtRoundingErrAccept.Text <> "" Then
-                If CheckNumerics(txtRoundingErrAccept.Text, 0, 99999, True, True, True, ErrMsg) = False Then
+                If CheckNumerics(txtRoundingErrAccept.Text, 0, 99999, True, True, True, -5, False, ErrMsg) = False Then
                     MsgBox("Invalid Numeric " & ErrMsg)
                     ' Cancel keeps the focus in the field until the value is valid.
                     eventArgs.Cancel = True
