@@ -458,15 +458,15 @@ Failed:
             GetIfThere(Accnt, tNdxAR, pgmfACCNT, TrnsFlds, True)
             Select Case Tr
                 Case "INVOICE", "TAXINVOICE"
-                    Found = HasAny(QBAPIV3Cl.QBAPIInvoiceQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
+                    Found = Not aIsNothingOrEmpty(QBAPIV3Cl.QBAPIInvoiceQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
                 Case "CASHSALE", "SALESRECEIPT"
-                    Found = HasAny(QBAPIV3Cl.QBAPISalesReceiptQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
+                    Found = Not aIsNothingOrEmpty(QBAPIV3Cl.QBAPISalesReceiptQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
                 Case "CREDITMEMO"
-                    Found = HasAny(QBAPIV3Cl.QBAPICreditMemoQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
+                    Found = Not aIsNothingOrEmpty(QBAPIV3Cl.QBAPICreditMemoQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
                 Case "ESTIMATE"
-                    Found = HasAny(QBAPIV3Cl.QBAPIEstimateQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
+                    Found = Not aIsNothingOrEmpty(QBAPIV3Cl.QBAPIEstimateQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
                 Case "PAYMENT"
-                    Found = HasAny(QBAPIV3Cl.QBAPIPaymentQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
+                    Found = Not aIsNothingOrEmpty(QBAPIV3Cl.QBAPIPaymentQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
                 Case "CHECK", "CHEQUE", "CREDITCARD"
                     For Each p As Purchase In If(QBAPIV3Cl.QBAPIPurchaseQuerySub(pDocNum:=pDocNum, pOutReason:=Reason), New List(Of Purchase))
                         If Not SameOnly OrElse (p.AccountRef IsNot Nothing AndAlso UCase(p.AccountRef.name) = Accnt) Then Found = True : Exit For
@@ -480,7 +480,7 @@ Failed:
                         If Not SameOnly OrElse (v.VendorRef IsNot Nothing AndAlso UCase(v.VendorRef.name) = Name) Then Found = True : Exit For
                     Next
                 Case "PURCHORD", "PURCHASEORDER"
-                    Found = HasAny(QBAPIV3Cl.QBAPIPurchaseOrderQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
+                    Found = Not aIsNothingOrEmpty(QBAPIV3Cl.QBAPIPurchaseOrderQuerySub(pDocNum:=pDocNum, pOutReason:=Reason))
             End Select
             If Not Found Then Return False
 
@@ -501,10 +501,6 @@ Failed:
             DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
             Return False
         End Try
-    End Function
-
-    Private Shared Function HasAny(Of T)(pList As List(Of T)) As Boolean
-        Return pList IsNot Nothing AndAlso pList.Count > 0
     End Function
 
     ''' <summary>
