@@ -31,6 +31,8 @@ Public Class ConnectSession
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Server.HasExited Then Server.Kill()
+        Server.WaitForExit()
+        Directory.Delete(Dir, True)
     End Sub
 End Class
 
