@@ -237,10 +237,6 @@ TheEnd:
     End Sub
 
     Public Sub mnuHelpSeeLog_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuHelpSeeLog.Click
-        Dim Cmd As String
-
-        Cmd = ""
-
         On Error GoTo ErrHand
         Dim ErrLogIsOpen As Boolean
         Dim OurPath As String
