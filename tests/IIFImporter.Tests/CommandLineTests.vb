@@ -17,6 +17,10 @@ Public Class CommandLineTests
     <Fact>
     Public Sub FileSwitchAndBarePathNameTheMixedCaseFile()
         Dim FFn As String = Path.Combine(ProgramFixture.Dir, "MixedCase.iif")
+        ' What the command line changes, put back at the end: the file list is shared with every test.
+        Dim WasCommand As String = MyCommand, WasArgs() As String = ArgAR, WasCnt As Integer = ArgCnt, WasFile As String = FileToImport
+        Dim WasPath As String = FormMain.filIIF.Path, WasPattern As String = FormMain.filIIF.Pattern
+        Dim WasSelected() As Integer = FormMain.filIIF.SelectedIndices.Cast(Of Integer).ToArray()
         File.WriteAllText(FFn, "")
         Try
             Args("/FILE=" & FFn.Replace("/", "\"))
@@ -26,7 +30,10 @@ Public Class CommandLineTests
             Args(FFn.Replace("/", "\"))
             Assert.Equal({"MixedCase.iif"}, FormMain.filIIF.Items.Cast(Of Object).Select(Function(I) I.ToString()))
         Finally
-            MyCommand = "" : FileToImport = "" : File.Delete(FFn)
+            File.Delete(FFn)
+            MyCommand = WasCommand : ArgAR = WasArgs : ArgCnt = WasCnt : FileToImport = WasFile
+            FormMain.filIIF.Path = WasPath : FormMain.filIIF.Pattern = WasPattern
+            For Each I As Integer In WasSelected : FormMain.filIIF.SetSelected(I, True) : Next
         End Try
     End Sub
 End Class

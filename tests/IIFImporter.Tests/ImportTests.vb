@@ -64,6 +64,8 @@ Public Class ImportTests
     Private Function Import(pExt As String, ParamArray pLines() As String) As String
         Dim FFn As String = Path.Combine(ProgramFixture.Dir, "in" & Guid.NewGuid().ToString("N") & "." & pExt)
         File.WriteAllLines(FFn, pLines)
+        ' PreDoIt takes the files selected in the file list before FileToImport.
+        FormMain.filIIF.ClearSelected()
         FileToImport = FFn
         Dim Reason As String = ""
         FormMain.PreDoIt(Reason)
