@@ -261,7 +261,7 @@ Exit_Renamed:
         If i > -1 Or txtFTPRemotePath.Text <> vbNullString Then
             'orig came with path of company directory
             If txtFTPRemotePath.Text <> vbNullString Then
-                FTPURLFull = txtFTPURL.Text + txtFTPRemotePath.Text
+                FTPURLFull = slashAddBack(txtFTPURL.Text, "/") + Trim(txtFTPRemotePath.Text).TrimStart("/"c)
             Else
                 FTPURLFull = lstFTPFolders.SelectedItem
                 FTPURLFull = txtFTPURL.Text + FTPURLFull + "/"   'wind servers are case insensitive so caps and lower 

@@ -159,15 +159,7 @@ LFL_Err:
         ' cboHTTPDateFormat is not applied here.
         pURL = Replace(Replace(pURL, KWFromDate, Me.txtFromDate.Text), KWToDate, Me.txtToDate.Text)
 
-        If GetWebFile(pURL, TheFFN, user, pwd, chkHTTPAsync.Checked, True, False, "", pOutReason) Then
-            i = i
-        Else
-            i = i
-        End If
-
-        ' True means a download was attempted. GetWebFile's result does not change it; only
-        ' pOutReason carries its failure text.
-        HTTPDoDownload = True
+        HTTPDoDownload = GetWebFile(pURL, TheFFN, user, pwd, chkHTTPAsync.Checked, True, False, "", pOutReason)
 HDD_Exit:
         Call fnDebug("HTTP Do Download All Exit " & HTTPDoDownload & " " & pOutReason)
         Exit Function

@@ -196,7 +196,7 @@ LoadOtherFormsErr:
             ' Setting FSW.Path to a folder that does not exist throws, so watcher errors are
             ' ignored and start-up continues. The watcher is left stopped if it was running.
             On Error Resume Next
-            FSW.Path = labIIFFolder.Text
+            FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
             FSW.Filter = txtPattern.Text
             If FSW.EnableRaisingEvents Then
                 FSW.EnableRaisingEvents = False

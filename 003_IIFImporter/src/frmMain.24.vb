@@ -25,13 +25,10 @@ Partial Friend Class frmMain
       Dim fL As Short, Msg As String
       Msg = "Do Folder Monitor Entered Cnt=" & filIIF.Items.Count & " FFn=" & pFFn
       Call fnDebug(Msg, 5, False, True, True, False, "")
-      ' The name is recorded before the import runs, so a file that fails is not picked up again
-      ' while this list lives. An empty pFFn is recorded as one entry too, so a second call with
-      ' no file name is refused as already done.
+      ' The full name of each file a run takes is recorded before the import runs (below), so a
+      ' file already taken, also one that failed, is not taken again while this list lives.
       If chkFolderMonitorPreventDups.Checked Then
         If aIIFImporterM.MonitorFileNamesLO Is Nothing Then aIIFImporterM.MonitorFileNamesLO = New List(Of String)
-        If aIIFImporterM.MonitorFileNamesLO.Contains(pFFn) Then pOutReason = "File Already done " & pFFn : GoTo fx
-        aIIFImporterM.MonitorFileNamesLO.Add(pFFn)
       End If
 
       Call SetCtls(False) : filIIF.Refresh()
@@ -64,13 +61,18 @@ Partial Friend Class frmMain
         For fL = 0 To filIIF.Items.Count - 1
           Select Case True
             ' An empty pFFn selects every listed file. Otherwise only the entry whose full path
-            ' equals pFFn, ignoring case, is selected, and the loop stops at the first match.
+            ' equals pFFn, ignoring case, is selected, and the loop stops at the first match. With
+            ' Prevent Dups on, a file already taken is not selected.
             Case pFFn = "" OrElse UCase(pFFn) = UCase(filIIF.Path & "\" & filIIF.Items(fL))
+              If chkFolderMonitorPreventDups.Checked Then
+                If aIIFImporterM.MonitorFileNamesLO.Contains(filIIF.Path & "\" & filIIF.Items(fL)) Then pOutReason &= "File Already done " & filIIF.Items(fL) & " " : Continue For
+                aIIFImporterM.MonitorFileNamesLO.Add(filIIF.Path & "\" & filIIF.Items(fL))
+              End If
               filIIF.SetSelected(fL, True) : If pFFn <> "" Then Exit For
           End Select
         Next
         Call fnDebug("Do Folder Monitor Recheck Cnt=" & filIIF.SelectedItems.Count, 5, False, True, True, False, "")
-        Msg = "" : Call PreDoIt(Msg)
+        If filIIF.SelectedItems.Count > 0 Then Msg = "" : Call PreDoIt(Msg)
       End If
       ' This is reached only when no exception occurred, so an error during the import leaves the
       ' monitoring stop option selected.
@@ -89,8 +91,8 @@ Partial Friend Class frmMain
       Call ErrLogHandling.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
     End Try
 
-' The duplicate skip, the normal path and the Catch all end here. Controls are re-enabled and the
-' run flag is cleared on every exit, and the result stays False for a skip or an error.
+' The normal path and the Catch both end here. Controls are re-enabled and the run flag is
+' cleared on every exit, and the result stays False for an error.
 fx:
     Call fnDebug("Do Folder Monitor Exit " & DoFolderMonitor & " " & pOutReason, 5, False, True, True, False, "")
     Call SetCtls(True)
@@ -377,7 +379,7 @@ L1:
           ' Path, Filter and NotifyFilter change and are turned back on after.
           If FSW.EnableRaisingEvents Then
             FSW.EnableRaisingEvents = False
-            FSW.Path = labIIFFolder.Text
+            FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
             FSW.Filter = txtPattern.Text
             lblMsg.Text = "Instant Montoring folder set to " & FSW.Path
             FSW.NotifyFilter = NotifyFilters.FileName Or NotifyFilters.DirectoryName Or NotifyFilters.LastAccess
@@ -405,7 +407,7 @@ L1:
           ' filIIF.
           If FSW.EnableRaisingEvents Then
             FSW.EnableRaisingEvents = False
-            FSW.Path = labIIFFolder.Text
+            FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
             FSW.Filter = txtPattern.Text
             lblMsg.Text = "Instant Montoring folder set to " & FSW.Path
             FSW.NotifyFilter = NotifyFilters.FileName Or NotifyFilters.DirectoryName Or NotifyFilters.LastAccess

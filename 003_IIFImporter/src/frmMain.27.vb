@@ -177,11 +177,13 @@ GetOut:
     End Sub
 
     Private Sub HTTPDownloadAndImportToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HTTPDownloadAndImportToolStripMenuItem.Click
+        Dim pReason As String
+        pReason = ""
         ' PreDoIt imports FileToImport, here the downloaded file, when nothing is selected in filIIF.
         If DoHTTPDownloadONly() Then
             filIIF.ClearSelected()
             FileToImport = TheFFN
-            PreDoIt(lblMsg.Text)
+            PreDoIt(pReason)
         End If
         SetCtls(True)
     End Sub
@@ -361,11 +363,12 @@ ErrHand:
         dbgMsg = "FWS CREATED Pre SyncLock Fn=" & e.Name & " thread=" & System.AppDomain.GetCurrentThreadId & " Running=" & RunningFileNowBol & " " & Now.ToString("HH:mm:ss.fff")
         fnDebug(dbgMsg, 5, False, True, True, False, "")
         DoingMonitorRun = True
-        ' With duplicate prevention on, a full path already in MonitorFileNamesLO skips the import
-        ' and goes straight to the exit log. When the list is Nothing, nothing is skipped.
+        ' With duplicate prevention on, a file whose full name DoFolderMonitor already recorded
+        ' skips the import and goes straight to the exit log. When the list is Nothing, nothing is
+        ' skipped.
         If chkFolderMonitorPreventDups.Checked Then
             If Not MonitorFileNamesLO Is Nothing Then
-                If MonitorFileNamesLO.Contains(e.FullPath) Then
+                If MonitorFileNamesLO.Contains(filIIF.Path & "\" & e.Name) Then
                     GoTo TheEnd
                 End If
             End If
@@ -425,7 +428,7 @@ TheEnd:
                 ' above zero, so it reports an invalid value and leaves the watcher as it was.
                 If txtFolderMonitoringSecs.Text = "0" Then
                     FSW.Filter = txtPattern.Text
-                    FSW.Path = filIIF.Path
+                    FSW.Path = filIIF.Path.Replace("\", IO.Path.DirectorySeparatorChar)
                     FSW.NotifyFilter = (NotifyFilters.FileName Or
                     NotifyFilters.DirectoryName Or
                     NotifyFilters.LastAccess)
@@ -441,7 +444,7 @@ TheEnd:
                 pReason = lblMsg.Text
             ElseIf txtFolderMonitoringSecs.Text = "" Then
                 FSW.Filter = txtPattern.Text
-                FSW.Path = filIIF.Path
+                FSW.Path = filIIF.Path.Replace("\", IO.Path.DirectorySeparatorChar)
                 FSW.NotifyFilter = (NotifyFilters.FileName Or
                     NotifyFilters.DirectoryName Or
                     NotifyFilters.LastAccess)
@@ -451,7 +454,7 @@ TheEnd:
             Else
 
                 FSW.Filter = txtPattern.Text
-                FSW.Path = filIIF.Path
+                FSW.Path = filIIF.Path.Replace("\", IO.Path.DirectorySeparatorChar)
                 FSW.NotifyFilter = (NotifyFilters.FileName Or
                     NotifyFilters.DirectoryName Or
                     NotifyFilters.LastAccess)

@@ -243,7 +243,7 @@ Partial Friend Class frmMain
 
 
             ElseIf txtFolderMonitoringSecs.Text = "0" Then
-                FSW.Path = filIIF.Path
+                FSW.Path = filIIF.Path.Replace("\", IO.Path.DirectorySeparatorChar)
                 If (txtPattern.Text <> "") Then
                     FSW.Filter = txtPattern.Text
                 Else

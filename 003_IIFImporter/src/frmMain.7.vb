@@ -392,7 +392,7 @@ ErrorHandler:
 			' filter comes from txtPattern, not from the extension of the chosen file.
 			If FSW.EnableRaisingEvents Then
 				FSW.EnableRaisingEvents = False
-				FSW.Path = labIIFFolder.Text
+				FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
 				FSW.Filter = txtPattern.Text
 				FSW.NotifyFilter = (IO.NotifyFilters.LastAccess Or IO.NotifyFilters.DirectoryName Or IO.NotifyFilters.FileName)
 				FSW.EnableRaisingEvents = True

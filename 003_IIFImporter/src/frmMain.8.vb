@@ -27,7 +27,7 @@ Partial Friend Class frmMain
                     FSW.EnableRaisingEvents = False
                     ' If the folder does not exist, the watcher is left with events switched off.
                     If My.Computer.FileSystem.DirectoryExists(labIIFFolder.Text) Then
-                        FSW.Path = labIIFFolder.Text
+                        FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
                         lblMsg.Text = "Instant Montoring folder Set To " & FSW.Path
                         FSW.NotifyFilter = IO.NotifyFilters.LastAccess Or IO.NotifyFilters.FileName Or IO.NotifyFilters.DirectoryName
                         FSW.EnableRaisingEvents = True
@@ -317,7 +317,7 @@ ErrHand:
                                         If My.Computer.FileSystem.DirectoryExists(aPath) Then
                                             If FSW.EnableRaisingEvents Then
                                                 FSW.EnableRaisingEvents = False
-                                                FSW.Path = labIIFFolder.Text
+                                                FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
                                                 ' At this point the watcher still gets the old
                                                 ' pattern; the block below re-applies it after the
                                                 ' pattern is replaced.
@@ -351,7 +351,7 @@ ErrHand:
                                                 labIIFFolder.Text = aPath
                                                 If FSW.EnableRaisingEvents Then
                                                     FSW.EnableRaisingEvents = False
-                                                    FSW.Path = labIIFFolder.Text
+                                                    FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
                                                     FSW.Filter = txtPattern.Text
                                                     lblMsg.Text = "Instant Montoring folder set to " & FSW.Path
                                                     FSW.NotifyFilter = IO.NotifyFilters.LastAccess Or IO.NotifyFilters.FileName Or IO.NotifyFilters.DirectoryName

@@ -605,13 +605,13 @@ LoadOthrForms:
             fnDebug("main load labiifolder=" & labIIFFolder.Text, 5, False, True, True, False, "")
 
             If My.Computer.FileSystem.DirectoryExists(labIIFFolder.Text) Then
-                FSW.Path = labIIFFolder.Text
+                FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
                 ' The watcher is reconfigured only if it was already raising events. Events are
                 ' switched off while the path and filter change, then switched back on.
                 If FSW.EnableRaisingEvents Then
 
                     FSW.EnableRaisingEvents = False
-                    FSW.Path = labIIFFolder.Text
+                    FSW.Path = labIIFFolder.Text.Replace("\", IO.Path.DirectorySeparatorChar)
                     FSW.Filter = txtPattern.Text
                     FSW.NotifyFilter = NotifyFilters.FileName Or NotifyFilters.DirectoryName Or NotifyFilters.LastAccess
                     FSW.EnableRaisingEvents = True

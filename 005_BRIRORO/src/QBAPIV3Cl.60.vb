@@ -146,6 +146,7 @@ Partial Public Class QBAPIV3Cl
 
         CheckAccountBounds(True, -1, 20, -33, False, True, "")
         AccountCollection = Nothing
+        AccountsListOf = Nothing
         ClearAllAccountCollections()
 
         CheckClassBounds(True, -1, 20, -33, False, True)
@@ -179,6 +180,9 @@ Partial Public Class QBAPIV3Cl
         BuildAssemblyCollection = Nothing
         ComponentItemLineCollection = Nothing
         ClearAllItemCollections()
+
+        CheckPaymentMethodBounds(True, -1, 10, -33, False, True, "")
+        PaymentMethodCollection = Nothing
 
         ' The tax code defaults go back to "TAX" and "NON", and every tax index returns to 0.
         TaxCodeCollection = Nothing
@@ -216,6 +220,9 @@ Partial Public Class QBAPIV3Cl
 
         CheckTaxRateBounds(True, -1, 20, -33, False, True, "")
         TaxRateCollection = Nothing
+
+        CheckTermBounds(True, -1, 1000, -33, False, True, "")
+        TermCollection = Nothing
 
         CheckVendorBounds(True, -1, 1000, -33, False, True, "")
         VendorNdx = 0

@@ -17,6 +17,11 @@ Public Class BriroroTests
         Environment.SetEnvironmentVariable("IPP_STANDIN_STORE", Store)
         CommonStubNew.ProdPathGlobal = Store & Path.DirectorySeparatorChar
         QBAPIV3Cl.TheCyberKey = "test key"
+        OpenNewRealm()
+    End Sub
+
+    ' A new realm's profile saved to disk and opened.
+    Private Sub OpenNewRealm()
         QBAPIV3Cl._ippRealmOAuthProfile = New IppRealmOAuthProfile With {.realmId = Guid.NewGuid().ToString("N"), .accessToken = "token", .accessSecret = "secret"}
         Dim Reason As String = ""
         Assert.True(QBAPIV3Cl.saveProfileToDisk(Path.Combine(Store, "profile.dat"), False, "", Reason), Reason)
@@ -50,6 +55,22 @@ Public Class BriroroTests
         Assert.True(Com.ItemServiceAddSub("Hourly Work", "Work by the hour", "25", "Consulting Income", pOutItemRet:=Itm, pOutId:=Id, pOutReason:=Reason), Reason)
         Assert.True(Com.ItemQuerySub("Hourly Work", pOutObj:=Itm, pOutReason:=Reason), Reason)
         Assert.Equal(Id, Itm.Id)
+    End Sub
+
+    ' After a switch to another company (QBClose, then QBOpen of another realm) the accounts,
+    ' terms and payment methods of the first are not found by name in the second.
+    <Fact>
+    Public Sub ListsOfOneCompanyAreNotFoundInTheNext()
+        Dim Reason As String = ""
+        Assert.True(Com.AccountAddSub("Sales", AccountTypeEnum.Income, pOutReason:=Reason), Reason)
+        Assert.True(Com.StandardTermsAddSub("Net 30", "30", pOutReason:=Reason), Reason)
+        Assert.True(Com.PaymentMethodAddSub("Cash", pOutReason:=Reason), Reason)
+        Assert.True(QBAPIV3Cl.GetAccountNdx("Sales") >= 0 AndAlso QBAPIV3Cl.GetTermNdx("Net 30") >= 0 AndAlso QBAPIV3Cl.GetPaymentMethodNdx("Cash") >= 0)
+        Com.QBClose(True)
+        OpenNewRealm()
+        Assert.True(QBAPIV3Cl.GetAccountNdx("Sales") < 0)
+        Assert.True(QBAPIV3Cl.GetTermNdx("Net 30") < 0)
+        Assert.True(QBAPIV3Cl.GetPaymentMethodNdx("Cash") < 0)
     End Sub
 
     ' An item, an income account and a customer to sell to.

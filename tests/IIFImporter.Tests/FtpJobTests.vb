@@ -75,4 +75,23 @@ Public Class FtpJobTests
         Assert.True(File.Exists(Path.Combine(Srv.Root, "j2", "in", "b.iif")))
         Assert.False(Directory.Exists(Path.Combine(Srv.Root, "j2", "in", "done")))
     End Sub
+
+    ' frmFTPSettings' "Get Files ... by Pattern" on the (not Windows) server: the URL, with no
+    ' closing "/", and the remote folder make one address; the files there whose names end in the
+    ' extension (txt) are listed.
+    <Fact>
+    Public Sub GetFilesByPattern_ListsTheMatchingFilesOfTheRemoteFolder()
+        Srv.PutFile("j3/in/a.txt", "a")
+        Srv.PutFile("j3/in/c.iif", "c")
+        Settings.txtFTPURL.Text = Srv.URL & "/j3"
+        Dim WindowsNot As Boolean = Settings.chkFTPWindowsNot.Checked
+        Settings.chkFTPWindowsNot.Checked = True
+        Try
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic) _
+                .Invoke(Settings.cmdGetFilesInFolderByPattern, {EventArgs.Empty})
+        Finally
+            Settings.chkFTPWindowsNot.Checked = WindowsNot
+        End Try
+        Assert.Equal({"a.txt"}, Settings.lstFTPFileIn.Items.Cast(Of String)())
+    End Sub
 End Class

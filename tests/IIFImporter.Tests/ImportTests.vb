@@ -201,4 +201,48 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Invoice)("Invoice", "4001").TotalAmt)
         Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-9").Line.Length)
     End Sub
+
+    ' HTTP download and import (File menu, frmHTTPSettings' address) against a local HTTP server,
+    ' with the edition the HTTP jobs need: a file the server lacks is reported as a failure; one it
+    ' has is imported, with the summary on the status line.
+    <Fact>
+    Public Sub HttpDownloadAndImportReportsAMissingFileAndImportsAPresentOne()
+        Dim Web As String = Path.Combine(ProgramFixture.Dir, "web" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(Web, "out"))
+        File.WriteAllLines(Path.Combine(Web, "je.iif"), Lists.Take(6).Concat(Headers).Concat({
+            "TRNS" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Checking" & T & "" & T & "100" & T & "JE-W" & T & "",
+            "SPL" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Sales" & T & "" & T & "-100" & T & "JE-W" & T & "",
+            "ENDTRNS"}).ToArray())
+        Dim L As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        L.Start() : Dim Port As Integer = CType(L.LocalEndpoint, IPEndPoint).Port : L.Stop()
+        Dim Server As Process = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m http.server " & Port & " --bind 127.0.0.1 --directory """ & Web & """") With {.UseShellExecute = False, .RedirectStandardError = True})
+        Server.BeginErrorReadLine()
+        Dim H As frmHTTPSettings = IIFImporter.My.MyProject.Forms.frmHTTPSettings
+        H.Logical_Form_Load(0, "")
+        Dim Saved() As String = {H.txtBaseURL.Text, H.txtHTTPOutPath.Text, H.txtHTTPOutFn.Text, FileToImport}
+        Try
+            thisPV = pvPlatinum
+            H.txtHTTPOutPath.Text = Path.Combine(Web, "out")
+            H.txtHTTPOutFn.Text = ""
+            For i As Integer = 1 To 50
+                Try
+                    Using C As New Sockets.TcpClient("127.0.0.1", Port)
+                    End Using
+                    Exit For
+                Catch ex As Sockets.SocketException
+                    Threading.Thread.Sleep(100)
+                End Try
+            Next
+            H.txtBaseURL.Text = "http://127.0.0.1:" & Port & "/missing.iif"
+            FormMain.HTTPDownloadAndImportToolStripMenuItem.PerformClick()
+            Assert.Contains("(404)", FormMain.lblMsg.Text)
+            H.txtBaseURL.Text = "http://127.0.0.1:" & Port & "/je.iif"
+            FormMain.HTTPDownloadAndImportToolStripMenuItem.PerformClick()
+            Assert.StartsWith("Import complete, Files=1, errs=0", FormMain.lblMsg.Text)
+            Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-W").Line.Length)
+        Finally
+            Server.Kill()
+            H.txtBaseURL.Text = Saved(0) : H.txtHTTPOutPath.Text = Saved(1) : H.txtHTTPOutFn.Text = Saved(2) : FileToImport = Saved(3)
+        End Try
+    End Sub
 End Class
