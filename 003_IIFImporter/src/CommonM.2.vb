@@ -249,7 +249,8 @@ DoErrorMsg:
     TimerIdleLogoff = Val(aIIFImporterM.FormSettingsBase.nupQBLogoff.Value) * 60000        'change minutes to milliseconds
     iniChanged = True                                     'we updated and probably changed something
     ' The forms saved below are loaded (their ini sections read) as LoadOtherForms does, also when the start ended before it.
-    frmInternal.Logical_Form_Load() : frmSettings.Logical_Form_Load()
+    frmInternal.Logical_Form_Load() : frmSettings.Logical_Form_Load() : frmListMappings.Logical_Form_Load()
+    If Not frmQBFiles.iniRead Then frmQBFiles.Logical_load()
     If thisPV >= 8 AndAlso Not frmFTPSettings.iniRead Then frmFTPSettings.Logical_Form_Load()
     If thisPV >= 8 Then frmHTTPSettings.Logical_Form_Load(-1, "")
     SaveSettingsDoIt(FormMain, True, False, pJustDump, pFFn, "")                             'MDI parent first .Else we get an error. This open main
@@ -260,6 +261,8 @@ DoErrorMsg:
       SaveSettingsDoIt(frmFTPSettings, False, False, pJustDump, pFFn, "")                            'v4.19 REALLY need to do this now that save qbo keys
       SaveSettingsDoIt(frmHTTPSettings, False, False, pJustDump, pFFn, "")                            'v4.19 REALLY need to do this now that save qbo keys
     End If
+    SaveSettingsDoIt(frmListMappings, False, False, pJustDump, pFFn, "")
+    SaveSettingsDoIt(frmQBFiles, False, False, pJustDump, pFFn, "")
     SaveSettingsDoIt(aIIFImporterM.FormSettingsBase, False, False, pJustDump, pFFn, "")
     SaveSettingsDoIt(frmSettings, False, True, pJustDump, pFFn, "")
     FileClose(9)                                                 'in case never got updated - normally not generated so...

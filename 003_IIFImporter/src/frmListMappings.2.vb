@@ -69,8 +69,6 @@ Partial Friend Class frmListMappings
 	End Sub
 	Private Sub frmListMappings_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		
-		CreateCtlCollection(Me, -3)
-		
 		' 35 vendor field names, so sarCnt is 34 and each vendor drop-down holds 36 items once the
 		' blank is added.
 		sAR = Split("NAME,PRINTAS,ADDR1,ADDR2,ADDR3,ADDR4,ADDR5,CITY,STATE,POSTALCODE,COUNTRY,VTYPE,CONT1,CONT2,PHONE1,PHONE2,FAXNUM,EMAIL,NOTE,TAXID,LIMIT,TERMS,NOTEPAD,SALUTATION,COMPANYNAME,FIRSTNAME,MIDINIT,LASTNAME,CUSTFLD1,CUSTFLD2,CUSTFLD3,CUSTFLD4,CUSTFLD5,1099,HIDDEN", ",")
@@ -93,6 +91,8 @@ Partial Friend Class frmListMappings
 		' or Logical_Form_Load.
 		If Not iniRead Then
 			
+			CreateCtlCollection(Me, -3)
+			
 			Call PopulateListOFs()
 			
 			ReadIni(Me, True, True, Nothing, False, "")
@@ -111,6 +111,8 @@ Partial Friend Class frmListMappings
 	Public Function Logical_Form_Load() As Boolean
 		
 		If Not iniRead Then
+			
+			CreateCtlCollection(Me, -3)
 			
 			Call PopulateListOFs()
 			

@@ -582,7 +582,7 @@ GetOut:
     End Sub
 
     Private Sub ReturnToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ReturnToolStripMenuItem.Click
-        DoReturn(Me)
+        cmdQuit_Click(sender, e)
     End Sub
 
     Private Sub SaveSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveSettingsToolStripMenuItem.Click

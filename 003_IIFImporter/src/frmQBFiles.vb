@@ -15,7 +15,7 @@ Partial Friend Class frmQBFiles
     Dim OrigForeColor As Object
 
 
-    Dim iniRead As Boolean
+    Public iniRead As Boolean
 	Public txtQBCode As List(Of TextBox) 'this holds the Section (company) abrv name to simplyfy commandline operation
     Public txtQBPatternCode As List(Of TextBox)
     Public lblQBFile As List(Of Label)

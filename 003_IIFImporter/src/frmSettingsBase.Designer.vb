@@ -1751,6 +1751,7 @@ Partial Class frmSettingsBase
         Me.txtWordingPriceDecimals.Name = "txtWordingPriceDecimals"
         Me.txtWordingPriceDecimals.Size = New System.Drawing.Size(33, 20)
         Me.txtWordingPriceDecimals.TabIndex = 394
+        Me.txtWordingPriceDecimals.Tag = "txtWordingPriceDecimals"
         Me.txtWordingPriceDecimals.Text = "5"
         '
         'Label5

@@ -34,8 +34,14 @@ Public Class frmTimerLogoff
 
     End Sub
     ''' <summary>
-    ''' Call before the first tick, one second after the form is created. A count of zero or less
-    ''' closes on the first tick as a timeout.
+    ''' The countdown ticks only while the dialog is shown: closing a dialog only hides it.
+    ''' </summary>
+    Private Sub frmTimerLogoff_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
+        Me.Timer1.Enabled = Me.Visible
+    End Sub
+    ''' <summary>
+    ''' Call before the dialog is shown. A count of zero or less closes on the first tick as a
+    ''' timeout.
     ''' </summary>
     Function Logical_Form_Load(Optional ByVal pCntDown As Integer = 60) As Boolean
 

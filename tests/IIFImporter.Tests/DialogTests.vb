@@ -19,4 +19,19 @@ Public Class DialogTests
         Assert.False(F.Visible)
         Assert.True(FormMain.Enabled)
     End Sub
+
+    ' The idle logoff countdown, shown as frmMain's tmrLogoff shows it, ended by Keep Logged In stops
+    ' ticking, so it can't run out unseen and log off.
+    <Fact>
+    Public Sub IdleLogoffCountdownEndedByKeepLoggedInStopsTicking()
+        Dim F = IIFImporter.My.MyProject.Forms.frmTimerLogoff
+        Dim Idle As Integer = TimerIdleLogoff
+        Dim Ended As EventHandler = Sub() F.BeginInvoke(New Action(Sub() F.cmdKeepLoggedIn.PerformClick()))
+        AddHandler F.Shown, Ended
+        F.Logical_Form_Load()
+        F.ShowDialog()
+        RemoveHandler F.Shown, Ended
+        TimerIdleLogoff = Idle
+        Assert.False(F.Timer1.Enabled)
+    End Sub
 End Class
