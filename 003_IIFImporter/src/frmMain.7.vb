@@ -356,7 +356,8 @@ ErrorHandler:
 
 		If DoOpen(filIIF.FileName, labIIFFolder.Text, ffwImports, ".iif", 1) Then
 			fnDebug("cmd Browse fn was " & Fn & " now changed To " & cdo.FileName, 5, False, True, True, False, "")
-			Fn = cdo.FileName
+			' The name is taken in the program's own "\" form (Mono's dialog gives "/").
+			Fn = cdo.FileName.Replace("/", "\")
 			' The list pattern comes from the text after the last dot. For example, a.b.csv gives
 			' *.csv.
 			sFields = Split(Fn, ".")
