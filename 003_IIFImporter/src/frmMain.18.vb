@@ -38,8 +38,8 @@ Partial Friend Class frmMain
 
         CommonM.GetIfThere(pDateStr, CommonHeaderM.tNdxAR, CommonHeaderM.pgmfDATE, CommonHeaderM.TrnsFlds)
         CommonM.FixDate(pDateStr, pDateStr)
-        Dim IITRWorkingOn As Integer = aIIFImporterM.TrnsRecsAR(CommonM.InCntWorkingOn)
-        Dim IITR As Integer = aIIFImporterM.TrnsRecsAR(CommonM.InCnt)
+        Dim IITRWorkingOn As String = aIIFImporterM.TrnsRecsAR(CommonM.InCntWorkingOn)
+        Dim IITR As String = aIIFImporterM.TrnsRecsAR(CommonM.InCnt)
         CommonM.B4 = aIIFImporterM.IsNextEndTrnsIIF()
 
         DoCreditMemosSPLIIF = DoCreditMemos(QBCommon.custNm, InvNoStr, pDateStr, CommonM.FixVal(CommonM.Flds(CommonHeaderM.sNdxAR(CommonHeaderM.pgmfAMOUNT))),
