@@ -1013,7 +1013,6 @@ Partial Module qbCommon
     Public VendorTypeCollection As Collection
     Public CustType As String
     Public CustomerNdx As Integer
-    Public ThisCustomerNdx As Integer
 
     'v1.2 invoice/credit mem sales tax stuff
     Public DepositRet As Deposit

@@ -201,4 +201,18 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Invoice)("Invoice", "4001").TotalAmt)
         Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-9").Line.Length)
     End Sub
+    ' Two invoices of one file for two customers the file adds: each goes to its own customer.
+    <Fact>
+    Public Sub EachInvoiceOfAFileGoesToItsOwnCustomer()
+        Dim R As String = Import("iif", {"!CUST" & T & "NAME", "CUST" & T & "Alpha Co", "CUST" & T & "Beta LLC"}.Concat(Lists).Concat({
+            "TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Alpha Co" & T & "100" & T & "V3INV1" & T & "",
+            "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-100" & T & "V3INV1" & T & "" & T & "Widget" & T & "-4" & T & "25",
+            "ENDTRNS",
+            "TRNS" & T & "INVOICE" & T & "03/02/2024" & T & "Accounts Receivable" & T & "Beta LLC" & T & "150" & T & "V3INV2" & T & "",
+            "SPL" & T & "INVOICE" & T & "03/02/2024" & T & "Sales" & T & "" & T & "-150" & T & "V3INV2" & T & "" & T & "Widget" & T & "-6" & T & "25",
+            "ENDTRNS"}).ToArray())
+        Assert.True(R = "", R & LogText())
+        Assert.Equal("Alpha Co", Query(Of Invoice)("Invoice", "V3INV1").CustomerRef.name)
+        Assert.Equal("Beta LLC", Query(Of Invoice)("Invoice", "V3INV2").CustomerRef.name)
+    End Sub
 End Class
