@@ -552,12 +552,13 @@ Failed:
     End Function
 
     ''' <summary>
-    ''' After a transaction is posted or passed over: its lines, its bill payment, its customer and
-    ''' its skip state do not carry into the next one.
+    ''' After a transaction is posted or passed over: its lines, its bill payment, its payment, its
+    ''' customer and its skip state do not carry into the next one.
     ''' </summary>
     Public Sub doAFTERDoQBClears()
         If IPPLineAR IsNot Nothing Then IPPLineAR.Clear()
         BillPaymentAdd = Nothing
+        ReceivePaymentAdd = Nothing
         QBAPIV3Cl.ThisCustomerNdx = -3
         TrnsWasReversed = False
         SkipSPLs = False

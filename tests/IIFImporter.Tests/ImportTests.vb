@@ -215,4 +215,20 @@ Public Class ImportTests
         Assert.Equal("Alpha Co", Query(Of Invoice)("Invoice", "V3INV1").CustomerRef.name)
         Assert.Equal("Beta LLC", Query(Of Invoice)("Invoice", "V3INV2").CustomerRef.name)
     End Sub
+    ' Two payments of one file from customers with no open invoice: each is added as its own.
+    <Fact>
+    Public Sub EachPaymentOfAFileIsAddedForItsOwnCustomer()
+        Dim R As String = Import("iif", {"!ACCNT" & T & "NAME" & T & "ACCNTTYPE", "ACCNT" & T & "Undeposited Funds" & T & "OCASSET",
+            "!CUST" & T & "NAME", "CUST" & T & "Gamma Inc", "CUST" & T & "Delta Co"}.Concat(Headers).Concat({
+            "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Undeposited Funds" & T & "Gamma Inc" & T & "30" & T & "PG-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Gamma Inc" & T & "-30" & T & "I-901" & T & "",
+            "ENDTRNS",
+            "TRNS" & T & "PAYMENT" & T & "03/06/2024" & T & "Undeposited Funds" & T & "Delta Co" & T & "45" & T & "PD-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/06/2024" & T & "Accounts Receivable" & T & "Delta Co" & T & "-45" & T & "I-902" & T & "",
+            "ENDTRNS"}).ToArray())
+        Assert.True(R = "", R & LogText())
+        Assert.Equal("Gamma Inc", Query(Of Payment)("Payment", "PG-1").CustomerRef.name)
+        Assert.Equal(45D, Query(Of Payment)("Payment", "PD-1").TotalAmt)
+        Assert.Equal("Delta Co", Query(Of Payment)("Payment", "PD-1").CustomerRef.name)
+    End Sub
 End Class
