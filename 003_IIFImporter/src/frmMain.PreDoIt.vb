@@ -129,7 +129,7 @@ ExitFunction:
                     Return False
                 End If
                 Dim PdfLO As List(Of String) = Nothing
-                If Not PDFMod.PDFCovertToIIF(pFFn, "*%", Nothing, "Payments Received listing", Nothing, "UNDEPOSITED FUNDS", "Accounts Receivable", PdfLO, pOutReason) OrElse PdfLO Is Nothing Then
+                If Not PDFMod.PDFCovertToIIF(pFFn, txtNameWildCards.Text, Nothing, "Payments Received listing", Nothing, "UNDEPOSITED FUNDS", "Accounts Receivable", PdfLO, pOutReason) OrElse PdfLO Is Nothing Then
                     pOutReason = "PDF could not be converted " & pFFn & " " & pOutReason
                     DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                     Return False

@@ -231,4 +231,20 @@ Public Class ImportTests
         Assert.Equal(45D, Query(Of Payment)("Payment", "PD-1").TotalAmt)
         Assert.Equal("Delta Co", Query(Of Payment)("Payment", "PD-1").CustomerRef.name)
     End Sub
+    ' A "Payments Received listing" PDF adds its payment for the customer it names, as it is named.
+    <Fact>
+    Public Sub APdfPaymentGoesToTheCustomerItNames()
+        Import("iif", {"!ACCNT" & T & "NAME" & T & "ACCNTTYPE", "ACCNT" & T & "Undeposited Funds" & T & "OCASSET"}.Concat(Lists).ToArray())
+        Dim Pdf As New UglyToad.PdfPig.Writer.PdfDocumentBuilder()
+        Dim Font = Pdf.AddStandard14Font(UglyToad.PdfPig.Fonts.Standard14Fonts.Standard14Font.Helvetica)
+        Dim Page = Pdf.AddPage(UglyToad.PdfPig.Content.PageSize.Letter)
+        Page.AddText("Payments Received listing", 11, New UglyToad.PdfPig.Core.PdfPoint(50, 750), Font)
+        Page.AddText("03/07/24 P100 PDF-1 30.00 Acme Stores", 11, New UglyToad.PdfPig.Core.PdfPoint(50, 730), Font)
+        FileToImport = Path.Combine(ProgramFixture.Dir, "in" & Guid.NewGuid().ToString("N") & ".pdf")
+        File.WriteAllBytes(FileToImport, Pdf.Build())
+        Dim R As String = ""
+        FormMain.PreDoIt(R)
+        Assert.True(R = "", R & LogText())
+        Assert.Equal("Acme Stores", Query(Of Payment)("Payment", "PDF-1").CustomerRef.name)
+    End Sub
 End Class
