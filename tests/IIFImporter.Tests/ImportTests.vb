@@ -247,4 +247,52 @@ Public Class ImportTests
             H.txtBaseURL.Text = Saved(0) : H.txtHTTPOutPath.Text = Saved(1) : H.txtHTTPOutFn.Text = Saved(2) : FileToImport = Saved(3)
         End Try
     End Sub
+
+    ' Two invoices of one file for two customers the file adds: each goes to its own customer.
+    <Fact>
+    Public Sub EachInvoiceOfAFileGoesToItsOwnCustomer()
+        Dim R As String = Import("iif", {"!CUST" & T & "NAME", "CUST" & T & "Alpha Co", "CUST" & T & "Beta LLC"}.Concat(Lists).Concat({
+            "TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Alpha Co" & T & "100" & T & "V3INV1" & T & "",
+            "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-100" & T & "V3INV1" & T & "" & T & "Widget" & T & "-4" & T & "25",
+            "ENDTRNS",
+            "TRNS" & T & "INVOICE" & T & "03/02/2024" & T & "Accounts Receivable" & T & "Beta LLC" & T & "150" & T & "V3INV2" & T & "",
+            "SPL" & T & "INVOICE" & T & "03/02/2024" & T & "Sales" & T & "" & T & "-150" & T & "V3INV2" & T & "" & T & "Widget" & T & "-6" & T & "25",
+            "ENDTRNS"}).ToArray())
+        Assert.True(R = "", R & LogText())
+        Assert.Equal("Alpha Co", Query(Of Invoice)("Invoice", "V3INV1").CustomerRef.name)
+        Assert.Equal("Beta LLC", Query(Of Invoice)("Invoice", "V3INV2").CustomerRef.name)
+    End Sub
+    ' Two payments of one file from customers with no open invoice: each is added as its own.
+    <Fact>
+    Public Sub EachPaymentOfAFileIsAddedForItsOwnCustomer()
+        Dim R As String = Import("iif", {"!ACCNT" & T & "NAME" & T & "ACCNTTYPE", "ACCNT" & T & "Undeposited Funds" & T & "OCASSET",
+            "!CUST" & T & "NAME", "CUST" & T & "Gamma Inc", "CUST" & T & "Delta Co"}.Concat(Headers).Concat({
+            "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Undeposited Funds" & T & "Gamma Inc" & T & "30" & T & "PG-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Gamma Inc" & T & "-30" & T & "I-901" & T & "",
+            "ENDTRNS",
+            "TRNS" & T & "PAYMENT" & T & "03/06/2024" & T & "Undeposited Funds" & T & "Delta Co" & T & "45" & T & "PD-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/06/2024" & T & "Accounts Receivable" & T & "Delta Co" & T & "-45" & T & "I-902" & T & "",
+            "ENDTRNS"}).ToArray())
+        Assert.True(R = "", R & LogText())
+        Assert.Equal("Gamma Inc", Query(Of Payment)("Payment", "PG-1").CustomerRef.name)
+        Assert.Equal(45D, Query(Of Payment)("Payment", "PD-1").TotalAmt)
+        Assert.Equal("Delta Co", Query(Of Payment)("Payment", "PD-1").CustomerRef.name)
+    End Sub
+    ' A "Payments Received listing" PDF adds its payment for the customer it names, as it is named.
+    <Fact>
+    Public Sub APdfPaymentGoesToTheCustomerItNames()
+        Import("iif", {"!ACCNT" & T & "NAME" & T & "ACCNTTYPE", "ACCNT" & T & "Undeposited Funds" & T & "OCASSET"}.Concat(Lists).ToArray())
+        Dim Pdf As New UglyToad.PdfPig.Writer.PdfDocumentBuilder()
+        Dim Font = Pdf.AddStandard14Font(UglyToad.PdfPig.Fonts.Standard14Fonts.Standard14Font.Helvetica)
+        Dim Page = Pdf.AddPage(UglyToad.PdfPig.Content.PageSize.Letter)
+        Page.AddText("Payments Received listing", 11, New UglyToad.PdfPig.Core.PdfPoint(50, 750), Font)
+        Page.AddText("03/07/24 P100 PDF-1 30.00 Acme Stores", 11, New UglyToad.PdfPig.Core.PdfPoint(50, 730), Font)
+        FileToImport = Path.Combine(ProgramFixture.Dir, "in" & Guid.NewGuid().ToString("N") & ".pdf")
+        File.WriteAllBytes(FileToImport, Pdf.Build())
+        FormMain.filIIF.ClearSelected()
+        Dim R As String = ""
+        FormMain.PreDoIt(R)
+        Assert.True(R = "", R & LogText())
+        Assert.Equal("Acme Stores", Query(Of Payment)("Payment", "PDF-1").CustomerRef.name)
+    End Sub
 End Class
