@@ -145,17 +145,28 @@ namespace Intuit.Ipp.Core
                 {
                     object made = Activator.CreateInstance(group.PropertyType);
                     group.SetValue(prefs, made);
-                    // custom fields come as two sets (in use, names), here with no field defined yet
+                    // custom fields come as two sets of three: in use (booleans) and names (strings),
+                    // here with no field defined yet (not in use, the name its own number)
                     foreach (PropertyInfo sets in group.PropertyType.GetProperties())
                     {
                         Type set = sets.PropertyType.GetElementType();
                         PropertyInfo fields = set == null ? null : set.GetProperty("CustomField");
                         if (fields == null || !sets.CanWrite) continue;
+                        string[] names = sets.Name == "POCustomField" ? new[] { "PurchasePrefs.UsePurchaseCustom", "PurchasePrefs.PurchaseCustomName" } : new[] { "SalesFormsPrefs.UseSalesCustom", "SalesFormsPrefs.SalesCustomName" };
                         Array both = Array.CreateInstance(set, 2);
                         for (int i = 0; i < 2; i++)
                         {
                             both.SetValue(Activator.CreateInstance(set), i);
-                            fields.SetValue(both.GetValue(i), Array.CreateInstance(fields.PropertyType.GetElementType(), 0));
+                            Array three = Array.CreateInstance(fields.PropertyType.GetElementType(), 3);
+                            for (int n = 1; n <= 3; n++)
+                            {
+                                object field = Activator.CreateInstance(three.GetType().GetElementType());
+                                Entity.Set(field, "Name", names[i] + n);
+                                Entity.Set(field, "Type", i == 0 ? "BooleanType" : "StringType");
+                                Entity.Set(field, "AnyIntuitObject", i == 0 ? (object)false : n.ToString(CultureInfo.InvariantCulture));
+                                three.SetValue(field, n - 1);
+                            }
+                            fields.SetValue(both.GetValue(i), three);
                         }
                         sets.SetValue(made, both);
                     }
