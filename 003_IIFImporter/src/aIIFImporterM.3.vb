@@ -55,8 +55,7 @@ Partial Module aIIFImporterM
         End If
       End If
       'write 
-      ItemModSubIIF = qbCommon.qbDoRequest("Item Mod Sub iif", False, qbCommon.RequestMsgSetI, qbCommon.ResponseMsgSetI, Nothing,
-                                           False, False, False, "", "", "", True, "", Nothing, Nothing, Nothing, Nothing, pOutReason)
+      ItemModSubIIF = qbCommon.aQB.QBAPIItemModSub(pObj, Nothing, pName:=pObj.Name, pId:=pListID, pOutInSyncToken:=pEditSequence, pOutReason:=pOutReason)
       ' The log entry is written only when the request succeeds.
       If ItemModSubIIF Then
         CommonM.DoWriteLog("", "", "", "", "TRNS", "", pObj, "Changed", "", "")
