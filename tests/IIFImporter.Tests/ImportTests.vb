@@ -201,4 +201,16 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Invoice)("Invoice", "4001").TotalAmt)
         Assert.Equal(2, Query(Of JournalEntry)("JournalEntry", "JE-9").Line.Length)
     End Sub
+    ' A journal entry whose amount is mistyped (debit 0.00, credit 12.50) does not balance: the
+    ' service refuses it, so the row is logged as an error and nothing is stored.
+    <Fact>
+    Public Sub AnUnbalancedJournalEntryIsLoggedAsAnErrorAndNotStored()
+        Import("iif", Lists.Concat({
+            "TRNS" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Checking" & T & "" & T & "12x.50" & T & "JE-X" & T & "",
+            "SPL" & T & "GENERAL JOURNAL" & T & "03/03/2024" & T & "Sales" & T & "" & T & "-12.50" & T & "JE-X" & T & "",
+            "ENDTRNS"}).ToArray())
+        Dim Log As String = LogText()
+        Assert.True(Log.Split({vbCrLf, vbLf}, StringSplitOptions.None).Any(Function(l) l.Contains(vbTab & "ERROR" & vbTab) AndAlso l.Contains("JE-X")), Log)
+        Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of JournalEntry)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From JournalEntry Where DocNumber = 'JE-X'"))
+    End Sub
 End Class

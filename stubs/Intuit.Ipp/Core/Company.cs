@@ -320,6 +320,9 @@ namespace Intuit.Ipp.Core
             object given = Entity.Get(entity, "ActiveSpecified");
             if (Entity.Has(type, "Active") && !(given is bool && (bool)given) && (before == null || given is bool)) Entity.Set(entity, "Active", true);
             Resolve(entity, type.Name, 0);
+            // An invoice, estimate or credit memo names its customer, a bill its vendor.
+            string needed = type.Name == "Bill" ? "VendorRef" : type.Name == "Invoice" || type.Name == "Estimate" || type.Name == "CreditMemo" ? "CustomerRef" : null;
+            if (needed != null && string.IsNullOrEmpty(Entity.Text(Entity.Get(entity, needed), "Value"))) throw Invalid("Required Param Missing: " + type.Name + " needs a " + needed + ".");
             Name(entity, before);
             Totals(entity, before);
             // Sparse belongs to the request, not to what is kept.
@@ -445,15 +448,16 @@ namespace Intuit.Ipp.Core
         }
 
         // A transaction's total is the sum of its lines (less discounts, without subtotals; a
-        // journal entry's is its debits) and its tax, unless the lines include it. A payment keeps the total it is given and
+        // journal entry's is its debits, which must equal its credits) and its tax, unless the lines include it. A payment keeps the total it is given and
         // leaves unapplied what its linked lines do not take. An invoice or bill owes its total
         // less what payments took from it.
         private void Totals(object entity, object before)
         {
             Type type = entity.GetType();
             IEnumerable lines = Entity.Get(entity, "Line") as IEnumerable;
+            if (type.Name == "JournalEntry" && (lines == null || !lines.Cast<object>().Any())) throw Invalid("Required Param Missing: JournalEntry needs a Line.");
             if (lines == null || !Entity.Has(type, "TotalAmt")) return;
-            decimal total = 0m, applied = 0m;
+            decimal total = 0m, applied = 0m, credits = 0m;
             foreach (object line in lines)
             {
                 if (line == null) continue;
@@ -461,11 +465,13 @@ namespace Intuit.Ipp.Core
                 object detail = Entity.Parts(line).Select(p => p.Value).FirstOrDefault(v => v.GetType().Name.EndsWith("LineDetail", StringComparison.Ordinal));
                 string kind = Entity.Specified(line, "DetailType") ? Entity.Text(line, "DetailType") : detail == null ? "" : detail.GetType().Name;
                 if (kind.Contains("SubTotal")) continue;
-                if (type.Name == "JournalEntry" && Entity.Text(detail, "PostingType") != "Debit") continue;
+                if (type.Name == "JournalEntry" && Entity.Text(detail, "PostingType") != "Debit") { credits += amount; continue; }
                 if (kind.Contains("Discount")) amount = -amount;
                 total += amount;
                 if (Entity.Get(line, "LinkedTxn") is IEnumerable && ((IEnumerable)Entity.Get(line, "LinkedTxn")).Cast<object>().Any()) applied += amount;
             }
+            if (type.Name == "JournalEntry" && total != credits)
+                throw Invalid("Business Validation Error: the JournalEntry's debits (" + total.ToString(CultureInfo.InvariantCulture) + ") and credits (" + credits.ToString(CultureInfo.InvariantCulture) + ") differ; a journal entry must balance.");
             if (IsPayment(type))
             {
                 if (Entity.Specified(entity, "TotalAmt")) total = Entity.Number(entity, "TotalAmt");
