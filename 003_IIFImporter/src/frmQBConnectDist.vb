@@ -147,7 +147,8 @@ Friend Class frmQBConnectDist
 	End Sub
 
 	Private Sub cmdConnect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdConnect.Click
-		ConnectAndClose(Timer1.Enabled)
+		' During the countdown, or once the connect has failed, Connect signs in anew.
+		ConnectAndClose(Timer1.Enabled OrElse retB = 2)
 	End Sub
 
 	Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancel.Click
