@@ -41,14 +41,6 @@ Partial Friend Class frmMain
                 End If
             End If
 
-            ' The company's preferences (custom fields, purchase tracking by customer) that the
-            ' record handlers read, taken once per connection.
-            If QBAPIV3Cl.ThePreferences Is Nothing AndAlso Not aQBCom.GetQBPreferences(Reason) Then
-                pOutReason = "Company preferences not read " & Reason
-                lblMsg.Text = pOutReason
-                GoTo ExitFunction
-            End If
-
             ' The settings are checked once for the run; both ask the user, and only a cancel or a
             ' failed validation stops here.
             If Not CommonValidate(True, pOutReason) Then GoTo ExitFunction

@@ -49,9 +49,10 @@ Partial Module qbCommon
             aQBCom.QBCompanyName = QBCompanyName
 
             ' The connection is made here, so the library is marked open and its QBOpen only takes
-            ' over the context and service.
+            ' over the context and service; the company's preferences, which the jobs read, are
+            ' taken once per connection here.
             aQBCom.QBOpened = True
-            If Not aQBCom.QBOpen("", False, True, "", False, True, "XML", pOutReason) Then
+            If Not aQBCom.QBOpen("", False, True, "", False, True, "XML", pOutReason) OrElse Not aQBCom.GetQBPreferences(pOutReason) Then
                 aQBCom.QBOpened = False
                 GoTo ExitFunction
             End If

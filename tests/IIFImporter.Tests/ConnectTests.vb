@@ -3,6 +3,9 @@ Imports System.Net
 Imports System.Windows.Forms
 Imports BRIRORO
 Imports IIFImporter
+Imports Intuit.Ipp.Data
+Imports Intuit.Ipp.DataService
+Imports Intuit.Ipp.QueryFilter
 
 ''' <summary>
 ''' The sign-in service stand-in (stubs/SignInService) on a free port, and a scripted browser: an
@@ -39,8 +42,9 @@ End Class
 ''' <summary>
 ''' Connecting as the program does it: the sign-in through OAuthPopupIENew and OAuthAppLib's login
 ''' process, the company chosen in frmQBCompanyWhich (QBOpenIt, manageProfile), the switch
-''' (DoChangeCompany) and the disconnect (frmQBConnectDist). Each test starts unconnected, with the
-''' demo user's two companies and a new SDK stand-in store.
+''' (DoChangeCompany), the company's preferences the connect reads, and the disconnect
+''' (frmQBConnectDist). Each test starts unconnected, with the demo user's two companies and a new
+''' SDK stand-in store.
 ''' </summary>
 Public Class ConnectTests
     Implements IClassFixture(Of ProgramFixture), IClassFixture(Of ConnectSession)
@@ -139,5 +143,28 @@ Public Class ConnectTests
         Assert.Null(_ippRealmOAuthProfile)
         Assert.True(CallService(False, "", Reason), Reason)
         Assert.Equal({"Demo Company Two"}, Oauth2Profiles.Select(Function(P) P.CompanyName).ToArray())
+    End Sub
+
+    ' Create Tax Code as the first job after a connect to a company with automated sales tax and a
+    ' tax agency: the connect has read the company's preferences, so the code and its rate are made.
+    <Fact>
+    Public Sub CreateTaxCodeFirstAfterAConnectMakesTheCodeAndItsRate()
+        Assert.Equal(DialogResult.OK, SignIn("demo"))
+        Dim Reason As String = "", Agency As String = ""
+        Assert.True(DoChangeCompany(False, "", True, False, "Demo Company One", "", Reason), Reason)
+        ' Sales tax set up in the company online, then a new connect.
+        Dim Prefs As Preferences = New QueryService(Of Preferences)(QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Preferences").Single()
+        Prefs.TaxPrefs.PartnerTaxEnabled = True
+        Dim Service As New DataService(QBAPIV3Cl.theContext)
+        Service.Update(Prefs)
+        Service.Add(New TaxAgency With {.DisplayName = "State Board"})
+        QBClose(False, "False", "")
+        Assert.True(DoChangeCompany(False, "", True, False, "Demo Company One", "", Reason), Reason)
+        ' The lists (the tax agencies among them), as the start loads them after its connect.
+        FormMain.GetLists(Reason)
+        Assert.True(TaxCodeAddSub("State Tax", "5", Agency, "", "", "", False, False, True, Reason), Reason)
+        Assert.Equal("State Board", Agency)
+        Assert.Equal("State Tax", New QueryService(Of TaxCode)(QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From TaxCode").Single().Name)
+        Assert.Equal(5D, New QueryService(Of TaxRate)(QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From TaxRate Where Name = 'State Tax'").Single().RateValue)
     End Sub
 End Class
