@@ -580,7 +580,8 @@ GetOut:
     End Sub
 
     Private Sub CloseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CloseToolStripMenuItem.Click
-        DoCloseSaveSettings(Me)
+        ' Closes the program after saving, as the Close (Save Setting) button does.
+        cmdEnd_Click(sender, e)
 
     End Sub
 
@@ -608,7 +609,6 @@ GetOut:
     End Sub
 
     Private Sub CloseToolStripMenuItem_Click_1(sender As Object, e As EventArgs) Handles CloseToolStripMenuItem.Click
-        DoCloseSaveSettings(Me)
     End Sub
 
     Private Sub NvigationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NvigationToolStripMenuItem.Click
