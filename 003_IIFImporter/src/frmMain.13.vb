@@ -1196,6 +1196,8 @@ Partial Friend Class frmMain
                             Ndx = Ndx
 
                         ElseIf Flds(0) = "SPL" Then
+                            ' An error in this transaction set SkipSPLs: its split lines are skipped.
+                            If SkipSPLs Then GoTo PITMainExit
                             Call GetDynaNdxAR(Nothing)
 
                             ' An SPL with no TRNS fields before it (fewer than three) is reported.

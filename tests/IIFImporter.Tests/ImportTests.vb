@@ -307,4 +307,12 @@ Public Class ImportTests
         Assert.True(Log.Split({vbCrLf, vbLf}, StringSplitOptions.None).Any(Function(l) l.Contains(vbTab & "ERROR" & vbTab) AndAlso l.Contains("JE-X")), Log)
         Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of JournalEntry)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From JournalEntry Where DocNumber = 'JE-X'"))
     End Sub
+    ' An invoice for no customer after another invoice of the file is logged as an error and not
+    ' stored, also not under the invoice before it.
+    <Fact>
+    Public Sub AnInvoiceForNoCustomerIsNotStoredUnderTheOneBeforeIt()
+        Import("iif", Lists.Concat(Invoice("7001", "Widget")).Concat(Invoice("7002", "Widget").Select(Function(L) L.Replace("Acme Stores", ""))).ToArray())
+        Assert.Contains("Customer name is missing", LogText())
+        Assert.Single(New Intuit.Ipp.QueryFilter.QueryService(Of Invoice)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Invoice Where DocNumber = '7001'"))
+    End Sub
 End Class
