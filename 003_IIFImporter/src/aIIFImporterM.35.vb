@@ -334,8 +334,9 @@ EndOfArrayHit:
     End Function
 
     ''' <summary>
-    ''' Checks the record just before InCntWorkingOn. Index 0 has no previous record and reports
-    ''' "Out of Bounds".
+    ''' Checks the record before the one being worked on (InCntWorkingOn counts the records from 1,
+    ''' so that one is TrnsRecsAR(InCntWorkingOn - 1)). The first record has no previous record and
+    ''' reports "Out of Bounds".
     ''' </summary>
     Public Function IsPrevTrnsIIF(Optional ByRef pOutReason As String = "") As Boolean
         On Error GoTo EndOfArrayHit
@@ -344,8 +345,8 @@ EndOfArrayHit:
             pOutReason = "Is Nothing"
             Return False
         End If
-        If InCntWorkingOn > 0 AndAlso (InCntWorkingOn - 1) <= UBound(TrnsRecsAR) Then
-            IsPrevTrnsIIF = StartsWith(Trim(TrnsRecsAR(InCntWorkingOn - 1)), "TRNS", True) 'look at previous record
+        If InCntWorkingOn > 1 AndAlso (InCntWorkingOn - 2) <= UBound(TrnsRecsAR) Then
+            IsPrevTrnsIIF = StartsWith(Trim(TrnsRecsAR(InCntWorkingOn - 2)), "TRNS", True) 'look at previous record
         Else
             pOutReason = "Out of Bounds"
             IsPrevTrnsIIF = False

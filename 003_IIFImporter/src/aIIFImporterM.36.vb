@@ -146,7 +146,28 @@ DoThisPayment4Line_Error:
                                     Optional pClear As Boolean = True, Optional pDoNow As Boolean = True,
                                     Optional pName As String = "", Optional pRefNo As String = "",
                                     Optional pUseInvoiceMod As Boolean = True, Optional pDoRPDel As Boolean = True, Optional ByRef pOutReason As String = "") As Boolean
-
+        ' The service applies a credit to an invoice by a payment of no money whose lines take
+        ' pCreditAmt off the invoice pTxnID and off the credit pCreditTxnID; the invoice, changed,
+        ' is then read back into InvoiceRet.
+        Dim Pay As Intuit.Ipp.Data.Payment = Nothing
+        Dim Lines As List(Of Intuit.Ipp.Data.Line) = Nothing
+        pOutReason = ""
+        Try
+            QBAPIV3Cl.QBAPIInvoiceQuerySub(pId:=pTxnID, pOutRetObj:=qbCommon.InvoiceRet, pOutReason:=pOutReason)
+            If qbCommon.InvoiceRet IsNot Nothing AndAlso qbCommon.aQBCom.ReceivePaymentAddSub(Pay, qbCommon.InvoiceRet.CustomerRef.name, qbCommon.InvoiceRet.CustomerRef.Value, pRefNo:=pRefNo, pTotalAmt:="0", pOutReason:=pOutReason) _
+                AndAlso QBAPIV3Cl.QBAPIPaymentLineAddSub(Lines, "", Nothing, CStr(pCreditAmt), "", False, False, True, "", pTxnID, "Invoice", pOutReason) _
+                AndAlso QBAPIV3Cl.QBAPIPaymentLineAddSub(Lines, "", Nothing, CStr(pCreditAmt), "", False, False, True, "", pCreditTxnID, "CreditMemo", pOutReason) Then
+                Pay.Line = Lines.ToArray
+                qbCommon.TheDataService.Add(Of Intuit.Ipp.Data.Payment)(Pay)
+                QBAPIV3Cl.QBAPIInvoiceQuerySub(pId:=pTxnID, pOutRetObj:=qbCommon.InvoiceRet, pOutReason:=pOutReason)
+                Return True
+            End If
+        Catch ex As Exception
+            pOutReason = ex.Message
+        End Try
+        pOutReason = "Credit not applied to invoice TxnID=" & pTxnID & " credit TxnID=" & pCreditTxnID & " amt=" & pCreditAmt & " " & pOutReason
+        ErrLogHandling.DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Return False
     End Function
 
     ''' <summary>

@@ -526,8 +526,9 @@ cont0:
 
                 Case "CREDIT MEMO"
                     If chkDoCreditMemos.Checked OrElse chkDoAllTrans.Checked Then
-                        ' The credit memo is created only when "don't apply" is chosen. It is
-                        ' built from TrnsFlds, not Flds.
+                        ' The credit memo is created here only when "don't apply" is chosen (to
+                        ' apply it, DoCreditMemos begins it at its first split). It is built from
+                        ' TrnsFlds, not Flds.
                         If Not optCMApplyDont.Checked Then
                             I = I
                         ElseIf Not CreditMemoAddSubIIF(tNdxAR, TrnsFlds, pCFAR, pOutReason) Then

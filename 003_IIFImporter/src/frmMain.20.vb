@@ -340,10 +340,10 @@ SkipOutDelTermsDisc:
                     GetIfThere(TempStr, tNdxAR, pgmfTRNSTYPE, Flds, True, 0, False, True, True, "")
                     GetIfThere(TheFullApplyFlag, tNdxAR, pgmFPaid, Flds, True, 0, False, True, True, "")
 
-                    ' A credit memo with pending posts takes its Id from the response and skips
-                    ' the paid-invoice handling.
+                    ' A credit memo with pending posts takes its Id from the added credit memo and
+                    ' skips the paid-invoice handling.
                     If TempStr = "CREDIT MEMO" AndAlso CMTrnsToPostNdx > 0 Then
-                        CreditMemoRet = Response.Detail
+                        CreditMemoRet = TrnsObj
                         TheCMTxnID = CreditMemoRet.Id
                         If DoCreditInvoiceModPosts(pOutReason) = False Then
                             If retB = 2 Then

@@ -383,6 +383,14 @@ Failed:
             InvNoStr = pInvNo
             If pDate <> "" Then TheDate = pDate
             TheCMTxnID = ""
+            ' The whole credit, which CMGetInvoicesFromCust applies from the first split on.
+            PaymentAmtDbl = -pTrnsAmt
+            ' A credit memo made as it is applied is begun at its first split, for the customer of
+            ' its transaction line (the split's own lookup leaves no customer).
+            If pDoCMCreate AndAlso IsPrevTrnsIIF() Then
+                If QBAPIV3Cl.ThisCustomerNdx < 0 Then QBAPIV3Cl.ThisCustomerNdx = aQB.GetThisCustomerNdx(pCustName, False, False, "", False, False, False, False, "", -9, 0, "", False, Nothing, pOutReason)
+                If Not CreditMemoAddSubIIF(tNdxAR, TrnsFlds, Nothing, pOutReason) Then Exit Try
+            End If
             DoCreditMemos = CMGetInvoicesFromCust(pSplAmt, pTrnsAmt, pJustForApply, "CM", True, 0, pDoInvoiceLink, pCMTxnID, pDoCMCreate, pReportErr, pOutReason)
             If Not DoCreditMemos AndAlso retB <> ERRCANCEL AndAlso pDoCMCreate AndAlso Not pJustForApply AndAlso TheCMTxnID = "" Then
                 WriteLog("INFO" & vbTab & InCntWorkingOn & vbTab & pCustName & vbTab & "Credit memo added unapplied " & pOutReason, False)

@@ -150,7 +150,7 @@ ErrHand:
 
         On Error GoTo ERRHAND
         Dim I As Integer
-        Dim RefNum As Integer = 0
+        Dim RefNum As String = ""
         Dim TxnID As String = ""
         Dim EditSeq As String = ""
         Dim RollBackErr As Boolean = True
@@ -183,7 +183,6 @@ ErrHand:
                     End If
                 End If
                 If DoneOne Then
-                    InvoiceRet = Response.Detail
                     ' This adds TheNdx, the number of entries before this one, not 1. With three
                     ' pending entries and the option off, only the last is logged and 2 is added.
                     TheCountsAR(16) += TheNdx

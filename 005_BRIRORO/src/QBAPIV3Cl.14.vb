@@ -76,11 +76,11 @@ Partial Public Class QBAPIV3Cl
             tLinkTxn = New List(Of LinkedTxn)
             tLinkT = New LinkedTxn
             tLinkT.TxnId = pPayingId 'And be sure to fill in TxnId property. Txn Ids are not LocalIDs.
-            tLinkT.TxnType = "Invoice"
+            tLinkT.TxnType = pPayingType
             tLinkTxn.Add(tLinkT)
             tLineAR = New List(Of Line)
-            ' The invoice link goes into a one-element LinkedTxn array on the line. TxnType is
-            ' always "Invoice" here.
+            ' The link (an invoice, or a credit memo the payment takes) goes into a one-element
+            ' LinkedTxn array on the line.
             pline.LinkedTxn = New LinkedTxn(0) {}
             pline.LinkedTxn(0) = tLinkT
             tLineAR.Add(pline)

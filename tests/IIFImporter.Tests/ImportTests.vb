@@ -295,4 +295,30 @@ Public Class ImportTests
         Assert.True(R = "", R & LogText())
         Assert.Equal("Acme Stores", Query(Of Payment)("Payment", "PDF-1").CustomerRef.name)
     End Sub
+    ' A credit memo with the Auto apply option, after a payment file of the run, is added and
+    ' applied to the customer's invoice.
+    <Fact>
+    Public Sub AnAutoAppliedCreditMemoIsAppliedToTheInvoice()
+        Import("iif", {"!CUST" & T & "NAME", "CUST" & T & "Kappa Ltd", "CUST" & T & "Lambda Co"}.Concat(Lists).Concat({
+            "TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Kappa Ltd" & T & "200" & T & "CMI-1" & T & "",
+            "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-200" & T & "CMI-1" & T & "" & T & "Widget" & T & "-8" & T & "25",
+            "ENDTRNS",
+            "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Checking" & T & "Lambda Co" & T & "30" & T & "CMP-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Lambda Co" & T & "-30" & T & "X-1" & T & "",
+            "ENDTRNS"}).ToArray())
+        FormMain.optCMApplyAuto.Checked = True
+        Dim R As String
+        Try
+            R = Import("iif", Headers.Concat({
+                "TRNS" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Accounts Receivable" & T & "Kappa Ltd" & T & "-50" & T & "CM-1" & T & "",
+                "SPL" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-1" & T & "" & T & "Widget" & T & "2" & T & "25",
+                "ENDTRNS"}).ToArray())
+        Finally
+            FormMain.optCMApplyDont.Checked = True
+        End Try
+        Dim Log As String = LogText()
+        Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
+        Assert.Equal(0D, Query(Of CreditMemo)("CreditMemo", "CM-1").Balance)
+        Assert.Equal(150D, Query(Of Invoice)("Invoice", "CMI-1").Balance)
+    End Sub
 End Class

@@ -436,7 +436,7 @@ namespace Intuit.Ipp.Core
         // A transaction's total is the sum of its lines (less discounts, without subtotals; a
         // journal entry's is its debits) and its tax, unless the lines include it. A payment keeps the total it is given and
         // leaves unapplied what its linked lines do not take. An invoice or bill owes its total
-        // less what payments took from it.
+        // less what payments took from it; a credit memo has its total left less what payments took.
         private void Totals(object entity, object before)
         {
             Type type = entity.GetType();
@@ -452,6 +452,8 @@ namespace Intuit.Ipp.Core
                 if (kind.Contains("SubTotal")) continue;
                 if (type.Name == "JournalEntry" && Entity.Text(detail, "PostingType") != "Debit") continue;
                 if (kind.Contains("Discount")) amount = -amount;
+                // A payment line that links a credit memo pays with that credit, not with money.
+                if (Entity.Get(line, "LinkedTxn") is IEnumerable && ((IEnumerable)Entity.Get(line, "LinkedTxn")).Cast<object>().Any(l => Entity.Text(l, "TxnType") == "CreditMemo")) amount = -amount;
                 total += amount;
                 if (Entity.Get(line, "LinkedTxn") is IEnumerable && ((IEnumerable)Entity.Get(line, "LinkedTxn")).Cast<object>().Any()) applied += amount;
             }
@@ -466,15 +468,15 @@ namespace Intuit.Ipp.Core
             bool inclusive = Entity.Specified(entity, "GlobalTaxCalculation") && Entity.Text(entity, "GlobalTaxCalculation") == "TaxInclusive";
             if (tax != null && Entity.Specified(tax, "TotalTax") && !inclusive) total += Entity.Number(tax, "TotalTax");
             Entity.Set(entity, "TotalAmt", total);
-            if (type.Name == "Invoice" || type.Name == "Bill")
+            if (type.Name == "Invoice" || type.Name == "Bill" || type.Name == "CreditMemo")
             {
                 decimal paid = before == null ? 0m : Entity.Number(before, "TotalAmt") - Entity.Number(before, "Balance");
                 Entity.Set(entity, "Balance", total - paid);
             }
         }
 
-        // A payment's lines take their amounts off the invoices or bills they link (sign 1), or
-        // give them back when the payment changes or goes (sign -1).
+        // A payment's lines take their amounts off the invoices, bills or credit memos they link
+        // (sign 1), or give them back when the payment changes or goes (sign -1).
         private void Apply(object payment, int sign)
         {
             IEnumerable lines = Entity.Get(payment, "Line") as IEnumerable;
@@ -492,7 +494,7 @@ namespace Intuit.Ipp.Core
                     object target = Find(type.Name, id);
                     if (target == null)
                         throw Invalid("Invalid Reference Id: the linked " + type.Name + " '" + id + "' does not exist in this company.");
-                    if (type.Name != "Invoice" && type.Name != "Bill") continue;
+                    if (type.Name != "Invoice" && type.Name != "Bill" && type.Name != "CreditMemo") continue;
                     Entity.Set(target, "Balance", Entity.Number(target, "Balance") - sign * amount);
                     Touch(target, target);
                 }
