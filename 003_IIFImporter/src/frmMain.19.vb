@@ -147,7 +147,7 @@ Partial Friend Class frmMain
                 & ", amt=" & pSPLAmtDbl _
                 & ", rec#=" & CStr(InCnt)
         ' With no invoices and create-on-error allowed, the split amount goes onto a credit memo
-        ' line and later splits are skipped.
+        ' line (the credit memo, unapplied) and later splits are skipped.
         If chkCMADontCreateIfErr.Checked = False Then
           If pFrom <> "CM" Then
             Msg = "CM for Cust Auto Apply is not supported "
@@ -163,7 +163,7 @@ Partial Friend Class frmMain
           Dim LIT() As String = Nothing
           CreditMemoLineAddSubIIF(LIT, CStr(pSPLAmtDbl), "", False, False, "", "", "", "--Ignore--", "")
           SkipSPLs = True
-          GoTo LookMatC
+          GoTo bypassmulti
         End If
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & pSPLAmtDbl & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation" _
@@ -266,11 +266,12 @@ LookMatC:
           GoTo ExitRoutine
         End If
         Dim LIT() As String = Nothing
-        ' The credit memo line carries the negated running amount.
+        ' The credit memo line carries the negated running amount; the credit memo goes unapplied.
         If CreditMemoLineAddSubIIF(LIT, CStr(-RunningPaymentAmtDbl), "", False, False, "", "", "", "--Ignore--", pOutReason) = False Then
           n = n
         End If
         SkipSPLs = True
+        GoTo bypassmulti
       Else
         WhereAT = "CM GIFC not chk CMAAif Erri  itnn Ndx 0 =" & CStr(itrnNdx)
         If pReportErr = True Then

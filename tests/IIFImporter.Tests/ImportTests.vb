@@ -332,6 +332,9 @@ Public Class ImportTests
             R = Import("iif", Headers.Concat({
                 "TRNS" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Accounts Receivable" & T & "Kappa Ltd" & T & "-50" & T & "CM-1" & T & "",
                 "SPL" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-1" & T & "" & T & "Widget" & T & "2" & T & "25",
+                "ENDTRNS",
+                "TRNS" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Accounts Receivable" & T & "Lambda Co" & T & "-50" & T & "CM-2" & T & "",
+                "SPL" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-2" & T & "" & T & "Widget" & T & "2" & T & "25",
                 "ENDTRNS"}).ToArray())
         Finally
             FormMain.optCMApplyDont.Checked = True
@@ -340,5 +343,7 @@ Public Class ImportTests
         Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
         Assert.Equal(0D, Query(Of CreditMemo)("CreditMemo", "CM-1").Balance)
         Assert.Equal(150D, Query(Of Invoice)("Invoice", "CMI-1").Balance)
+        ' One for a customer with no open invoice is added unapplied, for its own amount.
+        Assert.Equal(50D, Query(Of CreditMemo)("CreditMemo", "CM-2").Balance)
     End Sub
 End Class
