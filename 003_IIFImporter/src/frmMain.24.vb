@@ -64,9 +64,10 @@ Partial Friend Class frmMain
             ' equals pFFn, ignoring case, is selected, and the loop stops at the first match. With
             ' Prevent Dups on, a file already taken is not selected.
             Case pFFn = "" OrElse UCase(pFFn) = UCase(filIIF.Path & "\" & filIIF.Items(fL))
+              Dim Taken As String = filIIF.Path & "\" & filIIF.Items(fL)
               If chkFolderMonitorPreventDups.Checked Then
-                If aIIFImporterM.MonitorFileNamesLO.Contains(filIIF.Path & "\" & filIIF.Items(fL)) Then pOutReason &= "File Already done " & filIIF.Items(fL) & " " : Continue For
-                aIIFImporterM.MonitorFileNamesLO.Add(filIIF.Path & "\" & filIIF.Items(fL))
+                If aIIFImporterM.MonitorFileNamesLO.Contains(Taken) Then pOutReason &= "File Already done " & filIIF.Items(fL) & " " : Continue For
+                aIIFImporterM.MonitorFileNamesLO.Add(Taken)
               End If
               filIIF.SetSelected(fL, True) : If pFFn <> "" Then Exit For
           End Select

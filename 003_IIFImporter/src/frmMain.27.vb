@@ -608,9 +608,6 @@ GetOut:
         DoFormScreenChanged(Me, LastSize)
     End Sub
 
-    Private Sub CloseToolStripMenuItem_Click_1(sender As Object, e As EventArgs) Handles CloseToolStripMenuItem.Click
-    End Sub
-
     Private Sub NvigationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NvigationToolStripMenuItem.Click
 
     End Sub
