@@ -1196,8 +1196,14 @@ Partial Friend Class frmMain
                             Ndx = Ndx
 
                         ElseIf Flds(0) = "SPL" Then
-                            ' An error in this transaction set SkipSPLs: its split lines are skipped.
-                            If SkipSPLs Then GoTo PITMainExit
+                            ' An error in this transaction set SkipSPLs: its split lines are not posted,
+                            ' only kept for the Redo file as SPLAddSub keeps each line.
+                            If SkipSPLs Then
+                                If saveAR Is Nothing OrElse saveNdx > UBound(saveAR) Then ReDim Preserve saveAR(saveNdx)
+                                saveAR(saveNdx) = OrigRec
+                                saveNdx += 1
+                                GoTo PITMainExit
+                            End If
                             Call GetDynaNdxAR(Nothing)
 
                             ' An SPL with no TRNS fields before it (fewer than three) is reported.

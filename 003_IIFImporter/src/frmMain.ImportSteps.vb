@@ -369,7 +369,8 @@ Failed:
     ''' Applies a credit of customer pCustName to the customer's open invoices (CMGetInvoicesFromCust):
     ''' the credit memo of this SPL line (pSplAmt of the transaction's pTrnsAmt), made as it is
     ''' applied when pDoCMCreate, or an existing one (pCMTxnID). pInvNo names the invoice to take
-    ''' first. A new credit memo that found nothing to apply to is still added, unapplied.
+    ''' first. A new credit memo that found nothing to apply to is still added, unapplied, unless
+    ''' "Don't create if Error" (chkCMADontCreateIfErr) is checked.
     ''' </summary>
     Public Function DoCreditMemos(ByVal pCustName As String, ByVal pInvNo As String, ByVal pDate As String,
                                   ByVal pSplAmt As Double, ByVal pTrnsAmt As Double,
@@ -392,7 +393,7 @@ Failed:
                 If Not CreditMemoAddSubIIF(tNdxAR, TrnsFlds, Nothing, pOutReason) Then Exit Try
             End If
             DoCreditMemos = CMGetInvoicesFromCust(pSplAmt, pTrnsAmt, pJustForApply, "CM", True, 0, pDoInvoiceLink, pCMTxnID, pDoCMCreate, pReportErr, pOutReason)
-            If Not DoCreditMemos AndAlso retB <> ERRCANCEL AndAlso pDoCMCreate AndAlso Not pJustForApply AndAlso TheCMTxnID = "" Then
+            If Not DoCreditMemos AndAlso retB <> ERRCANCEL AndAlso pDoCMCreate AndAlso Not pJustForApply AndAlso TheCMTxnID = "" AndAlso Not chkCMADontCreateIfErr.Checked Then
                 WriteLog("INFO" & vbTab & InCntWorkingOn & vbTab & pCustName & vbTab & "Credit memo added unapplied " & pOutReason, False)
                 DoCreditMemos = CreditMemoLineAddSubIIF(Nothing, "", "", False, False, "", "", "", "--Ignore--", pOutReason)
             End If

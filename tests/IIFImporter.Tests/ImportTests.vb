@@ -308,12 +308,18 @@ Public Class ImportTests
         Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of JournalEntry)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From JournalEntry Where DocNumber = 'JE-X'"))
     End Sub
     ' An invoice for no customer after another invoice of the file is logged as an error and not
-    ' stored, also not under the invoice before it.
+    ' stored, also not under the invoice before it; its Redo file keeps all its lines, so once
+    ' mended there it is imported with its line.
     <Fact>
     Public Sub AnInvoiceForNoCustomerIsNotStoredUnderTheOneBeforeIt()
-        Import("iif", Lists.Concat(Invoice("7001", "Widget")).Concat(Invoice("7002", "Widget").Select(Function(L) L.Replace("Acme Stores", ""))).ToArray())
-        Assert.Contains("Customer name is missing", LogText())
+        Dim Refused() As String = Invoice("7002", "Widget").Select(Function(L) L.Replace("Acme Stores", "")).ToArray()
+        Import("iif", Lists.Concat(Invoice("7001", "Widget")).Concat(Refused).ToArray())
         Assert.Single(New Intuit.Ipp.QueryFilter.QueryService(Of Invoice)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Invoice Where DocNumber = '7001'"))
+        Dim Redo() As String = File.ReadAllLines(RedoFFN)
+        Assert.Equal(Refused, Redo.Skip(Redo.Length - 3))
+        Import("iif", Redo.Select(Function(L) L.Replace(Refused(0), Invoice("7002", "Widget")(0))).ToArray())
+        Assert.Equal(50D, Query(Of Invoice)("Invoice", "7002").TotalAmt)
+        Assert.Contains("Customer name is missing", LogText())
     End Sub
     ' A credit memo with the Auto apply option, after a payment file of the run, is added and
     ' applied to the customer's invoice.
@@ -343,7 +349,25 @@ Public Class ImportTests
         Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
         Assert.Equal(0D, Query(Of CreditMemo)("CreditMemo", "CM-1").Balance)
         Assert.Equal(150D, Query(Of Invoice)("Invoice", "CMI-1").Balance)
-        ' One for a customer with no open invoice is added unapplied, for its own amount.
+        ' One for a customer with no open invoice is added unapplied, for its own amount; with
+        ' "Don't create if Error" it is reported and not added, while one that finds its invoice is.
         Assert.Equal(50D, Query(Of CreditMemo)("CreditMemo", "CM-2").Balance)
+        FormMain.optCMApplyAuto.Checked = True
+        FormMain.chkCMADontCreateIfErr.Checked = True
+        Try
+            Import("iif", Headers.Concat({
+                "TRNS" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Accounts Receivable" & T & "Lambda Co" & T & "-50" & T & "CM-3" & T & "",
+                "SPL" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-3" & T & "" & T & "Widget" & T & "2" & T & "25",
+                "ENDTRNS",
+                "TRNS" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Accounts Receivable" & T & "Kappa Ltd" & T & "-50" & T & "CM-4" & T & "",
+                "SPL" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-4" & T & "" & T & "Widget" & T & "2" & T & "25",
+                "ENDTRNS"}).ToArray())
+        Finally
+            FormMain.chkCMADontCreateIfErr.Checked = False
+            FormMain.optCMApplyDont.Checked = True
+        End Try
+        Assert.Contains("No Matching Customer Invoices found for this customer, Cust=Lambda Co", LogText())
+        Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of CreditMemo)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From CreditMemo Where DocNumber = 'CM-3'"))
+        Assert.Equal(100D, Query(Of Invoice)("Invoice", "CMI-1").Balance)
     End Sub
 End Class
