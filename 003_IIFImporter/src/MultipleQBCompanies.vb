@@ -342,13 +342,14 @@ ExitFunction:
         Dim fi As Short
         Dim DoingFileName As String
         Dim TheFolder As String
-        Dim priorWorkingPath As String = ""
+        Dim priorWorkingPath As String = "", priorPattern As String = ""
 
         Const rName As String = "Process Folders File"
 
         Try
             fnDebug(rName & " entered ")
             priorWorkingPath = FormMain.filIIF.Path
+            priorPattern = FormMain.filIIF.Pattern
             ' This runs only for edition level 9 or above.
             If thisPV < 9 Then
                 pOutReason = "This function requires the Diamond Edition of this program "
@@ -551,12 +552,13 @@ NextFolder:
 
 
 ' This is reached on success, on early exit and after the Catch. The company is always closed,
-' filIIF.Path is put back, and the DoThis values are cleared so the next call starts from the
-' default row.
+' filIIF.Path and Pattern are put back, and the DoThis values are cleared so the next call starts
+' from the default row.
 ExitFunction:
         QBClose()
 
         FormMain.filIIF.Path = priorWorkingPath
+        FormMain.filIIF.Pattern = priorPattern
         fnDebug("main process folders file exit(3) FormMain.filIIF.Path=" & FormMain.filIIF.Path)
 
         fnDebug(rName & " Exit " & ProcessFoldersFile & " " & pOutReason & " FormMain.filIIF.Path=" & FormMain.filIIF.Path)

@@ -62,7 +62,7 @@ Friend Class frmQBConnectDist
 	''' Finds the user (the saved one, or a new sign-in through OAuthPopupIENew), then the company
 	''' profile through manageProfile, which asks frmQBCompanyWhich when there are several.
 	''' </summary>
-	Private Function DoConnect(ByVal pNewUser As Boolean, Optional ByRef pOutReason As String = "") As Boolean
+	Private Function DoConnect(ByVal pNewUser As Boolean, Optional ByRef pOutReason As String = "", Optional ByVal pUserRead As Boolean = False) As Boolean
 		Dim holdLbl As Label = lblMsgCurr
 		retB = 0
 		QBCompanySelectedFromForm = ""
@@ -70,7 +70,7 @@ Friend Class frmQBConnectDist
 		' Messages of the sign-in and profile steps go to this screen while it runs.
 		lblMsgCurr = lblMsg
 		Try
-			If pNewUser OrElse Not ReadUser("", pOutReason) OrElse Oauth2user = "" Then
+			If pNewUser OrElse Not (pUserRead OrElse ReadUser("", pOutReason)) OrElse Oauth2user = "" Then
 				lblMsg.Text = "Signing in to " & AccntAP
 				lblMsg.Refresh()
 				Using popup As New OAuthPopupIENew(_ippRealmOAuthProfile)
@@ -109,9 +109,11 @@ Friend Class frmQBConnectDist
 	End Function
 
 	Private Sub ConnectAndClose(ByVal pNewUser As Boolean)
+		' The countdown's end connects the user its start read (and picked).
+		Dim UserRead As Boolean = Timer1.Enabled
 		Timer1.Enabled = False
 		cmdConnect.Enabled = False
-		If DoConnect(pNewUser, "") Then
+		If DoConnect(pNewUser, "", UserRead) Then
 			Me.DialogResult = System.Windows.Forms.DialogResult.OK
 			Me.Close()
 		Else

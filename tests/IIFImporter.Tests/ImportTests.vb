@@ -346,4 +346,24 @@ Public Class ImportTests
         ' One for a customer with no open invoice is added unapplied, for its own amount.
         Assert.Equal(50D, Query(Of CreditMemo)("CreditMemo", "CM-2").Balance)
     End Sub
+
+    ' File > Process Companies (Diamond edition) twice in one session, with a companies file of one
+    ' folder for the company, whose imported file is then taken away: each run imports the folder's
+    ' new file, and the Import tab's file list keeps its pattern.
+    <Fact>
+    Public Sub ProcessCompaniesImportsTheNewFilesOfASecondRun()
+        Dim Folder As String = Path.Combine(ProgramFixture.Dir, "co" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        File.WriteAllText(ProdPath & FormMain.txtFileMappingFFn.Text, Folder & T & "Test Co" & T & "4620816365" & vbCrLf)
+        FormMain.txtPattern.Text = "*.iif"
+        thisPV = pvDiamond
+        For Each Name As String In {"Run One Co", "Run Two Co"}
+            Dim FFn As String = Path.Combine(Folder, Name & ".iif")
+            File.WriteAllLines(FFn, {"!CUST" & T & "NAME", "CUST" & T & Name})
+            FormMain.ProcessCompaniesToolStripMenuItem.PerformClick()
+            Assert.Contains(Name, File.ReadAllText(Path.Combine(S.Store, "4620816365", "Customer.json")))
+            File.Delete(FFn)
+        Next
+        Assert.Equal("*.iif", FormMain.filIIF.Pattern)
+    End Sub
 End Class
