@@ -688,15 +688,17 @@ Xit2:
                                         DoErrorsNoReturn(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                                         GoTo NxtRec
                                     Else
-                                        ' An AM suffix is dropped as is. A PM suffix is dropped
-                                        ' and 12 hours added, e.g. "3:00 PM" becomes 15:00 before
-                                        ' the value is parsed again.
+                                        ' An AM suffix is dropped, 12 AM becoming hour 0. A PM suffix
+                                        ' is dropped and 12 hours added but to 12 PM, e.g. "3:00 PM"
+                                        ' becomes 15:00 before the value is parsed again.
                                         If KeyVal.EndsWith("AM") Then
                                             KeyVal = Trim(Left(KeyVal, KeyVal.Length - 2))
+                                            dt = CDate(KeyVal)
+                                            If dt.Hour = 12 Then KeyVal = DateAdd(DateInterval.Hour, -12, dt).ToString(FormatDateTimeYYYY)
                                         ElseIf KeyVal.EndsWith("PM") Then
                                             KeyVal = Trim(Left(KeyVal, KeyVal.Length - 2))
                                             dt = CDate(KeyVal)
-                                            dt = DateAdd(DateInterval.Hour, 12, dt)
+                                            If dt.Hour < 12 Then dt = DateAdd(DateInterval.Hour, 12, dt)
                                             KeyVal = dt.ToString(FormatDateTimeYYYY)
                                         End If
                                         If Not DateTime.TryParse(KeyVal, dt) Then

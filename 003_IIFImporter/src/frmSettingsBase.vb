@@ -52,6 +52,7 @@ Friend Class frmSettingsBase
             cboFileNameDoneDays.Text = "90"
             Call ReadIni(Me, True, True, Nothing, False, "")
             FormQBConnectDist.QBConnectTimerVal = Val(Me.cboQBConnectScreenSecs.Text) * 1000
+            Call txtWordingPriceDecimals_Validating(Nothing, New System.ComponentModel.CancelEventArgs)
             iniRead = True
         End If
         Call DesignerExtension()
@@ -75,6 +76,7 @@ Friend Class frmSettingsBase
             Call ReadIni(Me, True, True, Nothing, False, "")
             iniRead = True
             FormQBConnectDist.QBConnectTimerVal = Val(Me.cboQBConnectScreenSecs.Text) * 1000
+            Call txtWordingPriceDecimals_Validating(Nothing, New System.ComponentModel.CancelEventArgs)
         End If
 
         ' A blank or zero days-back value leaves the 1990 start date, so the cache covers

@@ -1,9 +1,12 @@
+Imports System.Reflection
 Imports IIFImporter
 
 ''' <summary>
 ''' The settings job: the save Close (Save Settings) runs (SaveSettings) after a start whose connect
 ''' dialog was cancelled, so frmMain_Load ended before LoadOtherForms; the ini is written and read back,
-''' with the column mappings (frmListMappings), the company files (frmQBFiles) and the price decimals.
+''' with the column mappings (frmListMappings), the company files (frmQBFiles), the price decimals, which
+''' the settings form's read at a start (Logical_Form_Load, after MainMod set 5) applies, and date-times
+''' in the 12 o'clock hours.
 ''' </summary>
 Public Class SettingsTests
     Implements IClassFixture(Of ProgramFixture)
@@ -17,6 +20,10 @@ Public Class SettingsTests
         FormQBFiles._txtQBCode_0.Text = "DC1"
         Dim Decs As String = FormSettingsBase.txtWordingPriceDecimals.Text
         FormSettingsBase.txtWordingPriceDecimals.Text = "4"
+        Dim WasDecs As Integer = QBPriceDecs, WasFormat As String = FormatPrice, WasCulture = Globalization.CultureInfo.CurrentCulture
+        ' Date-times are saved in the regional format, as on a US machine "12/15/2026 12:07:49 AM".
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        FormMain.dtpInventoryStart.Value = #12/15/2026 12:07:49 AM# : FormSettingsBase.dtpCacheLastQDateNew.Value = #12/15/2026 12:07:49 PM#
         SaveSettings()
         Assert.True(My.Computer.FileSystem.FileExists(iniFFn), iniFFn)
         Assert.False(My.Computer.FileSystem.FileExists(iniFFn & "~"))
@@ -24,20 +31,27 @@ Public Class SettingsTests
         FormMain.txtPattern.Text = ""
         FormListMappings._txtRepListVendor_0.Text = "" : FormListMappings._cboRepVendor_0.SelectedIndex = -1
         FormQBFiles._txtQBCode_0.Text = ""
-        FormSettingsBase.txtWordingPriceDecimals.Text = ""
+        FormSettingsBase.txtWordingPriceDecimals.Text = "" : QBPriceDecs = 5
+        FormMain.dtpInventoryStart.Value = Today : FormSettingsBase.dtpCacheLastQDateNew.Value = Today
         Assert.True(ReadIni(FormSettings, False, False, Nothing, True, ""))
         Assert.True(ReadIni(FormMain, False, False, Nothing, True, ""))
         Assert.True(ReadIni(FormListMappings, False, False, Nothing, True, ""))
         Assert.True(ReadIni(FormQBFiles, False, False, Nothing, True, ""))
-        Assert.True(ReadIni(FormSettingsBase, False, False, Nothing, True, ""))
+        ' The settings form reads the ini as at a start (frmMain's load), its once-a-run flag cleared.
+        GetType(frmSettingsBase).GetField("iniRead", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(FormSettingsBase, False)
+        FormSettingsBase.Logical_Form_Load()
         Assert.Equal("Forced Bank", FormSettings.txtBankForced.Text)
         Assert.Equal("*.csv", FormMain.txtPattern.Text)
         Assert.Equal("Vendor Name", FormListMappings._txtRepListVendor_0.Text)
         Assert.Equal("NAME", FormListMappings._cboRepVendor_0.Text)
         Assert.Equal("DC1", FormQBFiles._txtQBCode_0.Text)
         Assert.Equal("4", FormSettingsBase.txtWordingPriceDecimals.Text)
+        Assert.Equal(4S, QBPriceDecs) : Assert.Equal("0.00##", FormatPrice)
+        Assert.Equal(#12/15/2026 12:07:49 AM#, FormMain.dtpInventoryStart.Value)
+        Assert.Equal(#12/15/2026 12:07:49 PM#, FormSettingsBase.dtpCacheLastQDateNew.Value)
         FormListMappings._txtRepListVendor_0.Text = "" : FormListMappings._cboRepVendor_0.SelectedIndex = -1
         FormQBFiles._txtQBCode_0.Text = ""
-        FormSettingsBase.txtWordingPriceDecimals.Text = Decs
+        FormSettingsBase.txtWordingPriceDecimals.Text = Decs : QBPriceDecs = WasDecs : FormatPrice = WasFormat
+        Threading.Thread.CurrentThread.CurrentCulture = WasCulture
     End Sub
 End Class
