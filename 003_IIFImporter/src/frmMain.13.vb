@@ -1199,9 +1199,7 @@ Partial Friend Class frmMain
                             ' An error in this transaction set SkipSPLs: its split lines are not posted,
                             ' only kept for the Redo file as SPLAddSub keeps each line.
                             If SkipSPLs Then
-                                If saveAR Is Nothing OrElse saveNdx > UBound(saveAR) Then ReDim Preserve saveAR(saveNdx)
-                                saveAR(saveNdx) = OrigRec
-                                saveNdx += 1
+                                SaveSPLForRedo()
                                 GoTo PITMainExit
                             End If
                             Call GetDynaNdxAR(Nothing)

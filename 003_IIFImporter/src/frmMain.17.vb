@@ -25,6 +25,20 @@ Partial Friend Class frmMain
 #Region "Methods"
 
     ''' <summary>
+    ''' Keeps the SPL record OrigRec in saveAR, the transaction's lines for the Redo file.
+    ''' </summary>
+    Private Sub SaveSPLForRedo()
+        If saveAR Is Nothing Then ReDim saveAR(40)
+        ' saveAR starts with 41 slots (0 to 40), then grows by one when full. At saveNdx 40 it
+        ' becomes 42 slots and the record goes into slot 40.
+        If saveNdx >= UBound(saveAR) Then
+            ReDim Preserve saveAR(saveNdx + 1)
+        End If
+        saveAR(saveNdx) = OrigRec
+        saveNdx += 1
+    End Sub
+
+    ''' <summary>
     ''' Handles one SPL (split) line of the current IIF transaction. It returns True when the line
     ''' was passed to its handler, was skipped on purpose (blank row, AUTOSTAX under automated sales
     ''' tax) or has a transaction type that is not enabled. It returns False on failure or cancel.
@@ -54,16 +68,9 @@ Partial Friend Class frmMain
         Try
             ThisItemTaxYN = "---NOT SET---"
             ReDim CFLIneAR(2)
-            If saveAR Is Nothing Then ReDim saveAR(40)
-            ' saveAR starts with 41 slots (0 to 40), then grows by one when full. At saveNdx 40 it
-            ' becomes 42 slots and the record goes into slot 40.
-            If saveNdx >= UBound(saveAR) Then
-                ReDim Preserve saveAR(saveNdx + 1)
-            End If
             ' The record is stored before any validation, so skipped and failed lines are kept
             ' too.
-            saveAR(saveNdx) = OrigRec
-            saveNdx += 1
+            SaveSPLForRedo()
             ' tAmt holds a transaction type, not an amount. It is read from the TRNS record
             ' through tNdxAR and is what the dispatch further down switches on.
             GetIfThere(tAmt, tNdxAR, pgmfTRNSTYPE, TrnsFlds, Not chkDONTTrnsTypeCaps.Checked, 0, B4, True, True, "")
