@@ -111,6 +111,13 @@ Public Class ImportTests
                 "ENDTRNS"}
     End Function
 
+    ' A credit memo of 50.00 for two Widgets.
+    Private Shared Function CreditMemo(pNo As String, pCust As String, pDate As String) As String()
+        Return {"TRNS" & T & "CREDIT MEMO" & T & pDate & T & "Accounts Receivable" & T & pCust & T & "-50" & T & pNo & T & "",
+                "SPL" & T & "CREDIT MEMO" & T & pDate & T & "Sales" & T & "" & T & "50" & T & pNo & T & "" & T & "Widget" & T & "2" & T & "25",
+                "ENDTRNS"}
+    End Function
+
     <Fact>
     Public Sub IifListsAndTransactionsReachTheCompany()
         Dim R As String = Import("iif", Lists.Concat(Invoice("1001", "Widget")).Concat({
@@ -335,13 +342,7 @@ Public Class ImportTests
         FormMain.optCMApplyAuto.Checked = True
         Dim R As String
         Try
-            R = Import("iif", Headers.Concat({
-                "TRNS" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Accounts Receivable" & T & "Kappa Ltd" & T & "-50" & T & "CM-1" & T & "",
-                "SPL" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-1" & T & "" & T & "Widget" & T & "2" & T & "25",
-                "ENDTRNS",
-                "TRNS" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Accounts Receivable" & T & "Lambda Co" & T & "-50" & T & "CM-2" & T & "",
-                "SPL" & T & "CREDIT MEMO" & T & "03/06/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-2" & T & "" & T & "Widget" & T & "2" & T & "25",
-                "ENDTRNS"}).ToArray())
+            R = Import("iif", Headers.Concat(CreditMemo("CM-1", "Kappa Ltd", "03/06/2024")).Concat(CreditMemo("CM-2", "Lambda Co", "03/06/2024")).ToArray())
         Finally
             FormMain.optCMApplyDont.Checked = True
         End Try
@@ -355,13 +356,7 @@ Public Class ImportTests
         FormMain.optCMApplyAuto.Checked = True
         FormMain.chkCMADontCreateIfErr.Checked = True
         Try
-            Import("iif", Headers.Concat({
-                "TRNS" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Accounts Receivable" & T & "Lambda Co" & T & "-50" & T & "CM-3" & T & "",
-                "SPL" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-3" & T & "" & T & "Widget" & T & "2" & T & "25",
-                "ENDTRNS",
-                "TRNS" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Accounts Receivable" & T & "Kappa Ltd" & T & "-50" & T & "CM-4" & T & "",
-                "SPL" & T & "CREDIT MEMO" & T & "03/07/2024" & T & "Sales" & T & "" & T & "50" & T & "CM-4" & T & "" & T & "Widget" & T & "2" & T & "25",
-                "ENDTRNS"}).ToArray())
+            Import("iif", Headers.Concat(CreditMemo("CM-3", "Lambda Co", "03/07/2024")).Concat(CreditMemo("CM-4", "Kappa Ltd", "03/07/2024")).ToArray())
         Finally
             FormMain.chkCMADontCreateIfErr.Checked = False
             FormMain.optCMApplyDont.Checked = True
