@@ -136,6 +136,15 @@ DoErrorMsg:
   End Function
 
   '===================================================================================
+  ''' <summary>
+  ''' Tells the user why the program must stop, logs it, then closes through CloseEnd.
+  ''' </summary>
+  Public Sub CloseWmsg(pMsg As String)
+    fnDebug("Close With Msg " & pMsg, 1, flgIsError:=True)
+    MyMsgBox(pMsg, MsgBoxStyle.Critical)
+    CloseEnd("")
+  End Sub
+
   Public Sub CloseEnd(Optional ByRef pOutReason As String = "")
     ' Each close step may fail. Shutdown goes on regardless.
     On Error Resume Next                                  'if loaded all don't worry

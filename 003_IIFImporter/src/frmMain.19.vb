@@ -166,8 +166,6 @@ Partial Friend Class frmMain
           GoTo bypassmulti
         End If
 
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & pSPLAmtDbl & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation" _
-                , vbYesNoCancel, 7, False, False, True, True)
         If pReportErr = True Then
           DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & pSPLAmtDbl & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation" _
                 , vbYesNoCancel, 7, False, False, True, True)

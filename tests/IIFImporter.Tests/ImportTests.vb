@@ -361,7 +361,8 @@ Public Class ImportTests
             FormMain.chkCMADontCreateIfErr.Checked = False
             FormMain.optCMApplyDont.Checked = True
         End Try
-        Assert.Contains("No Matching Customer Invoices found for this customer, Cust=Lambda Co", LogText())
+        ' Reported once.
+        Assert.Equal(2, Split(LogText(), "No Matching Customer Invoices found for this customer, Cust=Lambda Co").Length)
         Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of CreditMemo)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From CreditMemo Where DocNumber = 'CM-3'"))
         Assert.Equal(100D, Query(Of Invoice)("Invoice", "CMI-1").Balance)
     End Sub

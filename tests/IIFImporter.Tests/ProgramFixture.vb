@@ -30,6 +30,8 @@ Public Class ProgramFixture
         Answerer.IsBackground = True
         Answerer.Start()
         MainMod()
+        ' The runner's own arguments, which MainMod took as the command line, are none of the program's.
+        MyCommand = "" : ArgAR = {""} : ArgCnt = 0
         FormMain.Show()
         Application.DoEvents()
         StartDialogs = String.Join(vbLf, Dialogs)
