@@ -2,7 +2,7 @@ Partial Module CommonM
 
     Public Sub RestartMe()
         Dim ipath As String
-        ipath = My.Application.Info.DirectoryPath & "\" & My.Application.Info.AssemblyName & ".exe"
+        ipath = My.Application.Info.DirectoryPath & IO.Path.DirectorySeparatorChar & My.Application.Info.AssemblyName & ".exe"
         fnDebug("Restart Me " & ipath, 5, False, True, True, False, "")
         If Right(LCase(ipath), 4) <> ".exe" Then
             ipath = ipath & ".exe"

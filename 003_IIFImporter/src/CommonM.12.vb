@@ -193,8 +193,8 @@ Partial Module CommonM
                 Next
             End If
             ' This is reached in both modes: a non-empty FileToImport that does not exist closes
-            ' with a message.
-            If aIIFImporterM.FileToImport <> "" AndAlso Not My.Computer.FileSystem.FileExists(aIIFImporterM.FileToImport) Then
+            ' with a message. An "Import=<folder\pattern>" command is no file: the load imports it.
+            If aIIFImporterM.FileToImport <> "" AndAlso Not My.Computer.FileSystem.FileExists(aIIFImporterM.FileToImport) AndAlso UCase(Left(MyCommand, Len("Import="))) <> UCase("Import=") Then
                 Msg = "File was not Found " & aIIFImporterM.FileToImport
                 CloseWmsg(Msg)
             End If

@@ -82,14 +82,15 @@ Module MultipleQBCompaniesB
 
             If pRestart Then
                 ' The new copy gets this run's command line without its own company or realm,
-                ' and the target company.
+                ' and the target company, unquoted: Mono's Command() gives a quoted argument back
+                ' wrapped whole in quotes, which no longer reads as a switch.
                 Dim Args As New List(Of String)
                 For Each a As String In Split(Trim(Command()), "/")
                     Dim au As String = UCase(Trim(a))
                     If au = "" OrElse au.StartsWith("COMPANY=") OrElse au.StartsWith("REALMID=") Then Continue For
                     Args.Add(Trim(a))
                 Next
-                Args.Add("Company=""" & Target & """")
+                Args.Add("Company=" & Target)
                 Dim ExeFFn As String = IO.Path.Combine(My.Application.Info.DirectoryPath, My.Application.Info.AssemblyName & ".exe")
                 Dim ShellCmd As String = """" & ExeFFn & """ /" & Join(Args.ToArray, " /")
                 fnDebug("Do Change Company restarting " & ShellCmd, 5, False, True, True, False, "")

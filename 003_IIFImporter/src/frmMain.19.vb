@@ -139,7 +139,7 @@ Partial Friend Class frmMain
       If qbCommon.aQBCom.InvoiceQuerySub(qbCommon.custNm, "", True, "", "" _
           , True, SortDte, EndDte, "", "", "", "", "" _
           , Nothing, True, 500, Nothing, "", True, True, qbCommon.InvoiceCollection _
-          , False, PaidNdx, Nothing, "", "", Nothing, Nothing, "" _
+          , True, PaidNdx, Nothing, "", "", Nothing, Nothing, "" _
           , False, "", False, "") = False Then
         Msg = "No Matching Customer Invoices found for this customer, " _
             & "Cust=" & qbCommon.custNm _

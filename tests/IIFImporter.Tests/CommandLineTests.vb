@@ -29,6 +29,8 @@ Public Class CommandLineTests
             FileToImport = ""
             Args(FFn.Replace("/", "\"))
             Assert.Equal({"MixedCase.iif"}, FormMain.filIIF.Items.Cast(Of Object).Select(Function(I) I.ToString()))
+            ' A folder and pattern is no file to find: the load imports it.
+            Args("Import=" & Path.Combine(ProgramFixture.Dir, "*.iif").Replace("/", "\"))
         Finally
             File.Delete(FFn)
             MyCommand = WasCommand : ArgAR = WasArgs : ArgCnt = WasCnt : FileToImport = WasFile

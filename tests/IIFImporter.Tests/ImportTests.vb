@@ -328,13 +328,16 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Invoice)("Invoice", "7002").TotalAmt)
         Assert.Contains("Customer name is missing", LogText())
     End Sub
-    ' A credit memo with the Auto apply option, after a payment file of the run, is added and
-    ' applied to the customer's invoice.
+    ' Credit memos with the Auto apply option, after a payment file of the run, are added and
+    ' each applied to its own customer's invoice.
     <Fact>
     Public Sub AnAutoAppliedCreditMemoIsAppliedToTheInvoice()
-        Import("iif", {"!CUST" & T & "NAME", "CUST" & T & "Kappa Ltd", "CUST" & T & "Lambda Co"}.Concat(Lists).Concat({
+        Import("iif", {"!CUST" & T & "NAME", "CUST" & T & "Kappa Ltd", "CUST" & T & "Lambda Co", "CUST" & T & "Mu Inc"}.Concat(Lists).Concat({
             "TRNS" & T & "INVOICE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Kappa Ltd" & T & "200" & T & "CMI-1" & T & "",
             "SPL" & T & "INVOICE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-200" & T & "CMI-1" & T & "" & T & "Widget" & T & "-8" & T & "25",
+            "ENDTRNS",
+            "TRNS" & T & "INVOICE" & T & "03/02/2024" & T & "Accounts Receivable" & T & "Mu Inc" & T & "100" & T & "CMI-2" & T & "",
+            "SPL" & T & "INVOICE" & T & "03/02/2024" & T & "Sales" & T & "" & T & "-100" & T & "CMI-2" & T & "" & T & "Widget" & T & "-4" & T & "25",
             "ENDTRNS",
             "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Checking" & T & "Lambda Co" & T & "30" & T & "CMP-1" & T & "",
             "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Lambda Co" & T & "-30" & T & "X-1" & T & "",
@@ -342,7 +345,7 @@ Public Class ImportTests
         FormMain.optCMApplyAuto.Checked = True
         Dim R As String
         Try
-            R = Import("iif", Headers.Concat(CreditMemo("CM-1", "Kappa Ltd", "03/06/2024")).Concat(CreditMemo("CM-2", "Lambda Co", "03/06/2024")).ToArray())
+            R = Import("iif", Headers.Concat(CreditMemo("CM-1", "Kappa Ltd", "03/06/2024")).Concat(CreditMemo("CM-5", "Mu Inc", "03/06/2024")).Concat(CreditMemo("CM-2", "Lambda Co", "03/06/2024")).ToArray())
         Finally
             FormMain.optCMApplyDont.Checked = True
         End Try
@@ -350,6 +353,8 @@ Public Class ImportTests
         Assert.True(R = "" AndAlso Not Log.Contains("ERROR") AndAlso Not Log.Contains("CRITICAL"), R & Log)
         Assert.Equal(0D, Query(Of CreditMemo)("CreditMemo", "CM-1").Balance)
         Assert.Equal(150D, Query(Of Invoice)("Invoice", "CMI-1").Balance)
+        ' A memo for a second customer reduces that customer's own invoice.
+        Assert.Equal(50D, Query(Of Invoice)("Invoice", "CMI-2").Balance)
         ' One for a customer with no open invoice is added unapplied, for its own amount; with
         ' "Don't create if Error" it is reported and not added, while one that finds its invoice is.
         Assert.Equal(50D, Query(Of CreditMemo)("CreditMemo", "CM-2").Balance)
