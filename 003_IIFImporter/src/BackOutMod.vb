@@ -281,7 +281,7 @@ Module BackOutMod
                     Case TxnTypeEnum.Bill, TxnTypeEnum.BillPaymentCheck, TxnTypeEnum.APCreditCard
                         pStr(1) = pTrnsObj.VendorRef.name  ' vendor name
                     Case Else
-                        If pID = 8 Then
+                        If pTxnTypeEnum = 8 Then
                             pStr(1) = pTrnsObj.EntityRef.name  ' name
                             pStr(2) = pTrnsObj.EntityRef.id  ' entity name
                         Else
@@ -328,6 +328,7 @@ Module BackOutMod
         Dim wOb2ID As String = ""
         Dim wOb2Sync As String = ""
         Dim wOb2Name As String = ""
+        Dim wInact As Boolean = False
 
         ' With no filter, wpp is a single element holding Nothing.
         ReDim Preserve wpp(0)
@@ -359,6 +360,7 @@ Module BackOutMod
                 ' is unchanged and a second call visits the same entries again.
                 For Each wOb In BackOutListStk  'BackOutListStk
                     wOb2Name = ""
+                    wInact = False
                     wStr = wOb.Split(CChar("_"))
                     If wStr.Length >= 3 Then
                         wType = wStr.First.ToUpper
@@ -368,11 +370,11 @@ Module BackOutMod
                             wOb2Name = wStr(3)
                         End If
 
-                        If wpp.Length < 0 OrElse Array.IndexOf(wpp, wType) <> 0 Then
+                        If wpp(0) Is Nothing OrElse Array.IndexOf(wpp, wType) >= 0 Then
                             If wType.StartsWith("ACC") Then
                                 If AccountModSubIIF(wOb2ID, wOb2Sync, Nothing, "", "", "", "", "", -9, False, "") = False Then
                                     wYY(0) += 1
-                                    pOutReason &= "Unable to inactivate account id/Name (" & wOb2ID & "/" & wOb2Name & ") " & pOutReason & " "
+                                    pOutReason &= "Unable to inactivate account id/Name (" & wOb2ID & "/" & wOb2Name & ") "
                                     ' When retB still holds Cancel from an earlier prompt, the
                                     ' loop stops; any other value logs this entry at Done1 and
                                     ' moves on to the next.
@@ -383,6 +385,7 @@ Module BackOutMod
                                     End If
                                 Else
                                     wYY(0) += 1
+                                    wInact = True
                                 End If
                             ElseIf wType.StartsWith("CLASS") Then
                                 pOutReason &= " Class delete not yet supported"
@@ -395,7 +398,7 @@ Module BackOutMod
                                                          "", "", "", "", "", "", "", "", "", Nothing,
                                                          "", pOutReason) = False Then
                                     wYY(2) += 1
-                                    pOutReason &= "Unable to inactivate account id (" & wOb2ID & "/" & wOb2Name & ") " & pOutReason & " "
+                                    pOutReason &= "Unable to inactivate account id (" & wOb2ID & "/" & wOb2Name & ") "
                                     If retB <> MsgBoxResult.Cancel Then
                                         GoTo Done1
                                     Else
@@ -403,6 +406,7 @@ Module BackOutMod
                                     End If
                                 Else
                                     wXX(2) += 1
+                                    wInact = True
                                 End If
                             ElseIf wType.StartsWith("DEP") Then
                                 ' LO(0) throws when the query returns nothing, and the outer Catch
@@ -410,7 +414,7 @@ Module BackOutMod
                                 Dim LO As List(Of Department) = QBAPIDepartmentQuerySub(wOb2Name, wOb2ID, wOb2ID, wOb2Sync, Nothing, pOutReason)
                                 pOutReason &= " Department/Location delete not yet supported"
                                 If QBAPIDepartmentModSub(LO(0), wOb2ID, wOb2Sync, False, Nothing, "", "", pOutReason) = False Then
-                                    pOutReason &= "Unable to inactivate account id (" & wOb2ID & ") " & pOutReason & " "
+                                    pOutReason &= "Unable to inactivate account id (" & wOb2ID & ") "
                                     If retB <> MsgBoxResult.Cancel Then
                                         GoTo Done1
                                     Else
@@ -418,6 +422,7 @@ Module BackOutMod
                                     End If
                                 Else
                                     wXX(3) += 1
+                                    wInact = True
                                 End If
                             ElseIf wType.StartsWith("EMP") Then
                                 wXX(4) += 1
@@ -438,7 +443,7 @@ Module BackOutMod
                                                          Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing, True,
                                                          Nothing, "", "", pOutReason) = False Then
                                         wYY(5) += 1
-                                        pOutReason &= "Unable to inactivate Item id (" & wOb2ID & "/" & wOb2Name & ") " & pOutReason & " "
+                                        pOutReason &= "Unable to inactivate Item id (" & wOb2ID & "/" & wOb2Name & ") "
                                         If retB <> MsgBoxResult.Cancel Then
                                             GoTo Done1
                                         Else
@@ -446,6 +451,7 @@ Module BackOutMod
                                         End If
                                     Else
                                         wXX(5) += 1
+                                        wInact = True
                                     End If
                                 End If  'LO
                             ElseIf wType.StartsWith("PAYMENTM") Then
@@ -460,7 +466,7 @@ Module BackOutMod
                                     If QBAPITermsModSub(wOb2ID, wOb2Sync, "", "STANDARD", 1, "", "", "", Nothing, "",
                                                         "False", "", "", "", "", "", True, pOutReason) = False Then
                                         wYY(5) += 1
-                                        pOutReason &= "Unable to inactivate Terms id (" & wOb2Name & "/" & wOb2ID & ") " & pOutReason & " "
+                                        pOutReason &= "Unable to inactivate Terms id (" & wOb2Name & "/" & wOb2ID & ") "
                                         If retB <> MsgBoxResult.Cancel Then
                                             GoTo Done1
                                         Else
@@ -469,6 +475,7 @@ Module BackOutMod
                                     Else
                                         iNop = iNop
                                         wXX(5) += 1
+                                        wInact = True
                                     End If
                                 End If
                             ElseIf wType.StartsWith("VEND") Then
@@ -478,7 +485,7 @@ Module BackOutMod
                                                        Nothing, Nothing, Nothing, Nothing, "", Date.MinValue, "", "", "", Nothing,
                                                        "", "", Nothing, "", "", "", Nothing, False, pOutReason) = False Then
                                     wYY(9) += 1
-                                    pOutReason &= "Unable to inactivate account id (" & wOb2ID & "/" & wOb2Name & ") " & pOutReason & " "
+                                    pOutReason &= "Unable to inactivate account id (" & wOb2ID & "/" & wOb2Name & ") "
                                     If retB <> MsgBoxResult.Cancel Then
                                         GoTo Done1
                                     Else
@@ -486,6 +493,7 @@ Module BackOutMod
                                     End If
                                 Else
                                     wXX(9) += 1
+                                    wInact = True
                                 End If
                             Else
                                 If MyTesting Then
@@ -500,8 +508,10 @@ Module BackOutMod
 
 Done1:
                     ' Every visited entry reaches this line, whichever branch ran and whether or
-                    ' not the filter matched.
-                    DoWriteLog(wOb2Name, "", "", "", wType, wOb, Nothing, "Inactivated", "", "")
+                    ' not the filter matched; only entries actually inactivated are logged.
+                    If wInact Then
+                        DoWriteLog(wOb2Name, "", "", "", wType, wOb, Nothing, "Inactivated", "", "")
+                    End If
 
                 Next  'for each wob
 
@@ -629,7 +639,7 @@ Done1:
                         ' The key must have the form Add2BackOutTrans built: upper-case type name,
                         ' "_", id, as in "BILL_123". Dictionary.Remove simply returns False when
                         ' the key is absent.
-                        TxnID = TxnDoneObjectListOf(jj).ToString.ToUpper.Split(CChar(".")).Last & "_" & TxnIDDoneAR(jj)
+                        TxnID = TxnTypeDoneAR(jj).ToString.ToUpper.Replace(" ", "") & "_" & TxnIDDoneAR(jj)
                         ' Marking instead of clearing keeps every slot at its index, and a search
                         ' for the plain id no longer finds it.
                         TxnIDDoneAR(jj) = "---" & TxnIDDoneAR(jj)  'remove
