@@ -228,6 +228,8 @@ Partial Module CommonM
                                     DepositRet = chkRetObj
                                     LUID = DepositRet.Id
                                     aQBCom.QBGetValFN(DepositRet.DepositToAccountRef, LN)
+                                Case "CREDITCARD", "CASH"
+                                    aQBCom.QBGetVal(chkRetObj.TotalAmt, LA)
                                 ' Other record types log an amount only if they expose an Amount
                                 ' member; a missing member throws and is ignored, leaving it
                                 ' blank.

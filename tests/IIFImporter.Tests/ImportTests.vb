@@ -372,6 +372,17 @@ Public Class ImportTests
         Assert.Equal(100D, Query(Of Invoice)("Invoice", "CMI-1").Balance)
     End Sub
 
+    ' A credit card charge is reported in the log with its amount, as the other transactions are.
+    <Fact>
+    Public Sub ACreditCardChargeIsLoggedWithItsAmount()
+        Import("iif", {"!ACCNT" & T & "NAME" & T & "ACCNTTYPE", "ACCNT" & T & "Visa" & T & "CCARD"}.Concat(Lists).Concat({
+            "TRNS" & T & "CREDIT CARD" & T & "03/04/2024" & T & "Visa" & T & "Paper Mill" & T & "-40" & T & "CC-1" & T & "",
+            "SPL" & T & "CREDIT CARD" & T & "03/04/2024" & T & "Supplies" & T & "" & T & "40" & T & "CC-1" & T & "",
+            "ENDTRNS"}).ToArray())
+        Dim Log As String = LogText()
+        Assert.True(Log.Split({vbCrLf, vbLf}, StringSplitOptions.None).Any(Function(l) l.Contains("RefNo=CC-1") AndAlso l.Contains("Amt=40")), Log)
+    End Sub
+
     ' File > Process Companies (Diamond edition) twice in one session, with a companies file of one
     ' folder for the company, whose imported file is then taken away: each run imports the folder's
     ' new file, and the Import tab's file list keeps its pattern.
