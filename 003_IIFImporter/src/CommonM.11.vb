@@ -24,7 +24,7 @@ Partial Module CommonM
     ''' <param name="pOutIFlds">(Optional) value only matters if OkToRedim = False, how many flds were found if Array not large enough</param>
     ''' <returns>True - Was able to parse into Array </returns>
     ''' <remarks></remarks> Extremely Fast and Efficient No Bells or Whistles
-    Public Function ParseItPrev(pS As String, pFlds() As String, pDLM As String, Optional pStartNo As Integer = 0, Optional pOkToRedim As Boolean = True, Optional ByRef pOutIFlds As Short = 0) As Boolean
+    Public Function ParseItPrev(pS As String, ByRef pFlds() As String, pDLM As String, Optional pStartNo As Integer = 0, Optional pOkToRedim As Boolean = True, Optional ByRef pOutIFlds As Short = 0) As Boolean
         ParseItPrev = False
         Dim ix As Integer
         Dim ixl As Integer
