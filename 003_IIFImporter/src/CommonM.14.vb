@@ -279,7 +279,7 @@ Err_Handler:
             F = Split(AR(j - 1), "\")
             xi = F.Last
             If True Then
-                IX = xi.Length - cmpr.Length
+                IX = Math.Max(0, xi.Length - cmpr.Length)
                 pOutFNAR(j - 1) = Trim(Left(xi, IX))
             End If
 Skip_Renamed:
@@ -361,7 +361,7 @@ Err_Handler:
             ' count. "AA" in "AAA" counts 2.
             i = InStr(i, S, SFind, CompareMethod.Binary)
             If i > 0 Then
-                If Not IsNil(pWhere) Then pWhere = pWhere & i & ","
+                pWhere = pWhere & i & ","
                 iRet = iRet + 1
                 i = i + 1
             End If
