@@ -35,7 +35,7 @@ Partial Module CommonM
                 For vI As Int32 = 0 To vAR.Length - 1
                     ' This walks backwards so that removing a character does not shift positions
                     ' not yet checked.
-                    For i As Int32 = pS.Length - 1 To 1 Step -1
+                    For i As Int32 = pS.Length To 1 Step -1
                         ' A code that is not numeric raises an error, which is handled below.
                         If Asc(Mid(pS, i, 1)) = vAR(vI) Then
                             pS = Mid(pS, 1, i - 1) & Mid(pS, i + 1)
@@ -46,7 +46,7 @@ Partial Module CommonM
 
             Dim iX As Int32 = 0
             iX = pS.IndexOf("Â")
-            If iX > 0 Then
+            If iX >= 0 Then
                 pS = pS.Replace("Â", "")
                 iX = iX
             End If
