@@ -65,7 +65,7 @@ Partial Module CommonM
       D3 = ""
       If RetryCnt > 0 Then D3 &= " ---DebugRetryCnt=" & RetryCnt
       If pReset Then D3 &= "---DEBUGRESET---"
-      PrintLine(111, {newID2})
+      PrintLine(111, {newID2 & D3})
     End If
     ' With pClose False, handle 111 stays open. The next call's Append open then fails and that
     ' error is ignored.
@@ -237,7 +237,7 @@ DoErrorMsg:
         For Test1 = Test1 To Len(pS)
           If Mid(pS, Test1, 1) <> " " Then Exit For
         Next
-        Trim(Mid(pS, Test1))
+        pOutAfter = Trim(Mid(pS, Test1))
       End If
     End If
 DoExit:
