@@ -232,10 +232,9 @@ ILP:
                             ElseIf TypeOf CTL Is System.Windows.Forms.CheckBox Then
                                 CHK = CTL : CHK.Checked = False
                             End If
-                            ' Exit For leaves the whole control loop, so once a desktop-only
-                            ' control is switched off while working online, the controls after it
-                            ' in the collection are not visited at all.
-                            Exit For
+                            ' Continue For moves on to the next control once a desktop-only
+                            ' control is switched off while working online.
+                            Continue For
                         End If
                     End If
                 End If
@@ -252,7 +251,7 @@ ILP:
                     If Not MyMenu.ToolTipText Is Nothing Then
                         rsStr = LCase(MyMenu.ToolTipText)
 
-                        If InStr(rsStr, LCase(pTesting)) > 0 OrElse InStr(rsStr, LCase(pInternal)) > 0 Then
+                        If (Len(pTesting) > 0 AndAlso InStr(rsStr, LCase(pTesting)) > 0) OrElse (Len(pInternal) > 0 AndAlso InStr(rsStr, LCase(pInternal)) > 0) Then
                             MyMenu.Visible = MyTesting : End If
                     End If
 
@@ -261,11 +260,13 @@ ILP:
                         For Each drpitem In MyMenu.DropDownItems
                             ToolT = drpitem.Name
                             rsStr = LCase(drpitem.ToolTipText)
-                            If InStr(rsStr, LCase(pTesting)) > 0 OrElse InStr(rsStr, LCase(pInternal)) > 0 Then
+                            If (Len(pTesting) > 0 AndAlso InStr(rsStr, LCase(pTesting)) > 0) OrElse (Len(pInternal) > 0 AndAlso InStr(rsStr, LCase(pInternal)) > 0) Then
                                 drpitem.Visible = MyTesting : End If
                             If Not drpitem.ToolTipText Is Nothing Then
                                 n = n
                                 y = drpitem.ToolTipText.ToString
+                                VerEd = ""
+                                NowLevel = -2
 
                                 n = InStr(y, "(") : If n > 0 Then 'edition is identified inside ( )
                                     i = InStr(n + 1, y, " ")
