@@ -72,6 +72,7 @@ ExitFunction:
                         Optional pUCase As Boolean = False, Optional pOffset As Int16 = 0, Optional ByRef pOutIsDefined As Boolean = False,
                         Optional ByRef pOutReason As String = "") As Boolean
         Dim L As Integer
+        Dim pErrHere As Boolean = False
         pOutReason = ""
         Try
             pTo = ""
@@ -89,12 +90,12 @@ ExitFunction:
                     End If
                 Catch ex As Exception
                     Ern = Err.Number : Erd = ex.Message
+                    pErrHere = True
                 End Try
             End If
 
-            ' Ern is module-wide and nothing in this module resets it, so an error recorded
-            ' earlier by any routine makes this return True with pTo empty.
-            If Ern <> Nothing Then GoTo ExitGoodReturn
+            ' An error caught just above makes this return True with pTo empty.
+            If pErrHere Then GoTo ExitGoodReturn
 
             If pNdxAR(pNdx) + pOffset > UBound(pFlds) Then Return False
             If pUCase = True Then pTo = UCase(Trim(pFlds(pOffset + pNdxAR(pNdx)))) Else pTo = Trim(pFlds(pOffset + pNdxAR(pNdx)))
@@ -146,6 +147,7 @@ ExitGoodReturn:
             ' just after midnight, and with pDays 7 a file written on day D goes from D+7.
             pAge = Microsoft.VisualBasic.DateAndTime.DateDiff(Microsoft.VisualBasic.DateInterval.Day, pFI.LastWriteTime.Date, Microsoft.VisualBasic.DateAndTime.Today)
             If pAge >= pDays Then
+                pOutFiles2BDeleted += 1
                 fnDebug("Deleting Old file " & pFI.FullName & " Age in days=" & pAge & " date=" & pFI.LastWriteTime.ToString(FormatDateTimeYYYY), 5, False, True, True, False, "")
                 Try
                     pFI.Delete()
@@ -210,13 +212,13 @@ ErrorHandler:
         retB = 0
         pOutReason = ""
 
-        ' The name comes from qbCommon.CustomerDeltaRet. The pCustomerDeltaRet argument is only
-        ' tested for Nothing.
-        If pCustomerDeltaRet IsNot Nothing Then qbCommon.aQBCom.QBGetVal(qbCommon.CustomerDeltaRet.FullyQualifiedName, CustomerNameAR(pNdx), False, False, False)       '20190208
-
         WhereAT = "AD2ARFR, Entry " & pNdx
         ' This runs before the first write into the customer arrays at pNdx.
         CheckCustomerBounds(False, 500, 100, -33, False, False, "")
+
+        ' The name comes from qbCommon.CustomerDeltaRet. The pCustomerDeltaRet argument is only
+        ' tested for Nothing.
+        If pCustomerDeltaRet IsNot Nothing Then qbCommon.aQBCom.QBGetVal(qbCommon.CustomerDeltaRet.FullyQualifiedName, CustomerNameAR(pNdx), False, False, False)       '20190208
         QBGetValFN(pRet, CustomerFNAR(pNdx), False, False)
         QBGetVal(pRet.FullyQualifiedName, CustomerNameAR(pNdx), False, False, False)
         QBGetValFN(pRet.CustomerTypeRef, CustomerTypeAR(pNdx), False, False)
