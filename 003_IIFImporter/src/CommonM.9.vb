@@ -93,7 +93,7 @@ FoundIt:
             For Each FRM In FormsAR
                 If Not FRM Is Nothing Then
                     If pCtl.Name = FRM.Name Then
-                        tIndex = x
+                        tIndex = Array.IndexOf(FormsAR, FRM)
                         Exit For
                     Else
                         x += 1
@@ -218,7 +218,7 @@ ErrorHandler:
     Public Function AaaCopyArray(pAR As Array) As Array
         'collection.duplicate have ar collects
         'Array.ConvertALL  this might be right but I don't know how to set it up
-        Return CType(Microsoft.VisualBasic.Compatibility.VB6.Support.CopyArray(pAR), Object())
+        Return Microsoft.VisualBasic.Compatibility.VB6.Support.CopyArray(pAR)
     End Function
 
     Public Function SlashAdd(ByRef pS As String) As String
