@@ -56,7 +56,7 @@ Partial Module CommonM
                 ' run regardless, so the copy error is saved first.
                 On Error Resume Next
                 'Do not copy a folder onto itself
-                If UCase(ProSharedFN) <> UCase(ProdPath) Then
+                If ProSharedFN <> "" AndAlso UCase(ProSharedFN) <> UCase(ProdPath) Then
                     My.Computer.FileSystem.CopyDirectory(ProSharedFN, ProdPath)
                     Ern = Err.Number : Erd = Err.Description
                     ' Removes program binaries and scripts from the copied folder, leaving only
@@ -189,9 +189,9 @@ Err:    '
         Else
             V = Nothing
         End If
-        V = pContain.Container
+        V = pContain.Parent
         Dim BaseName As String
-        Dim BaseContainer As Object = pContain.Container
+        Dim BaseContainer As Object = pContain.Parent
         BaseName = V.Name
         If TypeOf V Is Form OrElse TypeOf V Is TabControl OrElse TypeOf V Is ToolStripMenuItem Then
             GetBaseContainer = Nothing : Exit Function
@@ -282,6 +282,7 @@ Err:    '
             Do While c <> 0 AndAlso c < Len(TheWholeString)
                 m = m + 1
                 If m > 50000 Then Msg = "Parse PHP Array max loop -500" : fnDebug(Msg, 5) : k = -500 : Return False
+                If p + 5 >= UBound(pOutSimpleAR) Then ReDim Preserve pOutSimpleAR(p + 20)
                 DTarrParsed = Mid(TheWholeString, c, 1)
                 Select Case DTarrParsed
                     Case "a"
@@ -326,7 +327,7 @@ Err:    '
                         DTo = Mid(TheWholeString, c, e - c)
                         ZarCount = Val(DTo)
                         c = e + 1
-                        e = InStr(c, TheWholeString, ";", CompareMethod.Binary)
+                        If Mid(TheWholeString, c + ZarCount + 2, 1) = ";" Then e = c + ZarCount + 2 Else e = InStr(c, TheWholeString, ";", CompareMethod.Binary)
                         Key = Mid(TheWholeString, c, e - c)
 
                         If Right(Key, 1) = """" AndAlso Left(Key, 1) = """" Then
@@ -351,7 +352,7 @@ Err:    '
                         c = e + 1
                         LDarrParsed = 1
                     Case Else
-                        e = e
+                        e = InStr(c, TheWholeString, ";", CompareMethod.Binary) : c = If(e = 0, 0, e + 1)
                         If MyTesting Then GoTo Err1 Else Continue Do
                 End Select 'DTarrParsed
             Loop
