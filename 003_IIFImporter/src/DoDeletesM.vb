@@ -93,7 +93,7 @@ Module DoDeletesM
 
                         Try
                             If Not pIsList Then
-                                V = TheDataService.Delete(MyEntity)
+                                V = TheDataService.Delete(CType(mylistitem, IEntity))
                                 ' This is reached only if Delete did not throw.
                                 success = True
                             Else
@@ -112,13 +112,15 @@ Module DoDeletesM
                             pOutReason = "Delete Sub Err=" & ex.Message & " doing " & pType
                             If ex.InnerException IsNot Nothing Then pOutReason &= " " & ex.InnerException.Message
                             If MyTesting AndAlso Not pOutReason.ToLower.Contains("sub class") Then Stop
+                            success = False
                             NotDeletecCnt += 1
+                            DeleteNotCntsByTypeAR(ThisEntityNdx) += 1
                         End Try
 
                         ' The label is redrawn every 10 handled records (10, 20, 30 ...). Refresh
                         ' repaints it at once, since this loop holds the UI thread.
                         If ((DeleteCnt + NotDeletecCnt) Mod 10 = 0) Then
-                            FromDeleteDT.FormMailDelExp.lblMsg.Text = pType & "Complete Total=" & pCol.Count & " deleted=" & DeleteCnt & " not deleted=" & NotDeletecCnt & " combined=" & DeleteCnt + NotDeletecCnt & " togo=" & pCol.Count - (DeleteCnt + NotDeletecCnt)
+                            FromDeleteDT.FormMailDelExp.lblMsg.Text = pType & "Complete Total=" & MyListObj.Count & " deleted=" & DeleteCnt & " not deleted=" & NotDeletecCnt & " combined=" & DeleteCnt + NotDeletecCnt & " togo=" & MyListObj.Count - (DeleteCnt + NotDeletecCnt)
                             FromDeleteDT.FormMailDelExp.lblMsg.Refresh()
                         End If
                     End If
