@@ -536,17 +536,19 @@ Partial Module DoExportsM
                 ' row, so an invoice with an empty Line list adds no row at all. If Line is
                 ' Nothing, For Each throws and the Catch ends the whole export.
                 If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then   'just header
+                    ' Each line starts again from the invoice's header values, so a field this
+                    ' line leaves unset does not repeat the previous line's value.
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each oneLine As Line In InvoiceRet.Line
                         LineCnt += 1
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
                         ' FldValue is cleared per line so a line whose fields are all unspecified
                         ' does not carry the previous line's last value in FldValue.
                         FldValue = ""
 
                         '----------------------------------------------------------------------------------------- LINE-LINE
                         i = "Line.Description"
-                        ' Description is written only when DetailTypeSpecified is set. If
-                        ' Description itself is Nothing, Nothing is passed on as the value.
-                        If Not oneLine.DetailTypeSpecified Then
+                        If oneLine.Description Is Nothing Then
                             Copy2Fld("", i, -3, Nothing, "", True, False, False, "")
                         Else
                             FldValue = oneLine.Description
