@@ -40,7 +40,7 @@ Partial Module DoExportsM
                 ' Records are joined with CRLF and the file has no trailing line break.
                 File.WriteAllText(TheFFN, Join(pRecsLO.ToArray, vbCrLf))
             Else
-                File.WriteAllText(TheFFN, Join(HdrFlds, pDlm) & Join(pRecsLO.ToArray, vbCrLf))
+                File.WriteAllText(TheFFN, Join(HdrFlds, pDlm) & vbCrLf & Join(pRecsLO.ToArray, vbCrLf))
             End If
 
             LabelUpdate(DoingTrns & " Export Complete", Nothing, True, False, 5)
