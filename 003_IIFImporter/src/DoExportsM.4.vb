@@ -24,7 +24,7 @@ Optional pDoExport As Boolean = True,
 Optional ByRef pOutReason As String = "") As Object 'Export List of Vendors
         Dim FldTitle As String
         Dim FromDateTime As String = Nothing
-        Dim ToDateTime As String
+        Dim ToDateTime As String = ""
         Dim ModFromDateTime As String = Nothing
         Dim ModToDateTime As String
         Dim bContinue As Boolean
@@ -58,18 +58,18 @@ Optional ByRef pOutReason As String = "") As Object 'Export List of Vendors
             If pFromModDate <> Nothing Then
                 ModFromDateTime = pFromModDate.ToString("yyyy-MM-dd HH:mm:ss")
             End If
-            ' When both to-values are given, the modified-to value assigned next replaces the
-            ' created-to value.
+            ' The created-to and modified-to values are kept in separate filter
+            ' strings.
             If pToCreateDateTime <> Nothing Then
                 ToDateTime = pToCreateDateTime.ToString("yyyy-MM-dd HH:mm:ss")
             End If
             If pToModDate <> Nothing Then
-                ToDateTime = pToModDate.ToString("yyyy-MM-dd HH:mm:ss")
+                ModToDateTime = pToModDate.ToString("yyyy-MM-dd HH:mm:ss")
             End If
 
             ' The create-from filter goes to the query as a formatted string and the modified-from
             ' filter as the DateTime itself. pOutReason is handed to the query along with them.
-            VendorRetList = QBAPIV3Cl.QBAPIVendorQuerySub("", Nothing, FromDateTime, "", pFromModDate, ModToDateTime, , , , pOutReason)
+            VendorRetList = QBAPIV3Cl.QBAPIVendorQuerySub("", Nothing, FromDateTime, ToDateTime, pFromModDate, ModToDateTime, , , , pOutReason)
 
             ' Nothing and an empty list are both treated as no data. The reason is prefixed and
             ' the export ends without writing a file.
