@@ -146,7 +146,7 @@ DoneExit:
         Dim fldout As String
 
         Try
-            DoingTrns = "PaymentNethod"
+            DoingTrns = "PaymentMethod"
 
 
             HdrUserFldNamesAR = Nothing
