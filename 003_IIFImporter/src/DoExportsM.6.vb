@@ -175,16 +175,19 @@ Partial Module DoExportsM
                 End If
 
                 ' When option item 0 is unchecked, one record is built per payment line, and the
-                ' header fields repeat on each record. Each line overwrites the same Line.*
-                ' fields. A payment with no lines then yields no record.
+                ' header fields repeat on each record. Each line starts again from those header
+                ' fields, so a Line.* field it leaves unset stays empty. A payment with no lines
+                ' then yields no record.
                 If FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
                     NumLines = 0
-                    For Each Line1 As Intuit.Ipp.Data.Line In ReceivePaymentRet.Line
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
+                    For Each Line1 As Intuit.Ipp.Data.Line In If(ReceivePaymentRet.Line, New Intuit.Ipp.Data.Line() {})
                         NumLines += 1
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
                         FldValue = ""
 
                         FldName = "Line.Description"
-                        If Line1.DetailTypeSpecified = False Then
+                        If Line1.Description Is Nothing Then
                             FieldCopying.Copy2Fld("", FldName, , , "", True, False, False)
                         Else
                             FldValue = Line1.Description
