@@ -354,13 +354,16 @@ Partial Module DoExportsM
                 If FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
                     LineCount = 0
                     ' LineCount is reset per bill and counted here, but no output in this method
-                    ' uses it.
+                    ' uses it. Each line starts again from the bill's header values, so a field this
+                    ' line leaves unset does not repeat the previous line's value.
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each qbLine As Line In qbCommon.BillRet.Line
                         LineCount += 1
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
 
                         pValue = ""
                         pField = "Line.Description"
-                        If qbLine.DetailTypeSpecified = False Then
+                        If qbLine.Description Is Nothing Then
                             Copy2Fld("", pField, -3, Nothing, "", 1, 0, 0, "")
                         Else
                             pValue = qbLine.Description

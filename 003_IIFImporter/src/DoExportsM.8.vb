@@ -202,11 +202,15 @@ Partial Module DoExportsM
 
                     ' Header fields were set before this loop, so they repeat on every line row of
                     ' the deposit. A deposit with an empty Line list adds no row in this mode.
+                    ' Each line starts again from those header values, so a field this line
+                    ' leaves unset does not repeat the previous line's value.
+                    Dim wHdrVals As Array = CType(Flds.Clone, Array)
                     For Each wLine In DepositRet.Line
                         wLineCnt += 1
+                        Array.Copy(wHdrVals, Flds, wHdrVals.Length)
                         wSparseName = ""
                         wID = "Line.Description"
-                        If wLine.DetailTypeSpecified = False Then
+                        If wLine.Description Is Nothing Then
                             Copy2Fld("", wID, -3,,, True)
                         Else
                             wSparseName = wLine.Description

@@ -546,13 +546,16 @@ Partial Module DoExportsM
                     i = 0
                     ' A For Each over a Nothing Line collection throws, and the Catch handles it
                     ' like any other error. While lines are switched on, a receipt with an empty
-                    ' Line list adds no row at all.
+                    ' Line list adds no row at all. Each line starts again from the receipt's header
+                    ' values, so a field this line leaves unset does not repeat the previous line's.
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each SalesReceiptLine In SalesReceiptRet.Line
 
                         i = i + 1
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
 
                         FldV = "" : Fld = "Line.Description"
-                        If SalesReceiptLine.DetailTypeSpecified = False Then
+                        If SalesReceiptLine.Description Is Nothing Then
                             Copy2Fld("", Fld, -3, Nothing, "", True, False, False, "")
                         Else
                             FldV = SalesReceiptLine.Description

@@ -210,13 +210,15 @@ Partial Module DoQueriesM
                 ' lines gives no row at all.
                 If FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
                     Dim ln As Integer = 0
+                    ' Each line starts again from the deposit's header values, so a field this line
+                    ' leaves unset does not repeat the previous line's value.
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each depLine As Line In DepositRet.Line
                         ln += 1
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
                         s = ""
                         nm = "Line.Description"
-                        ' Description is written only when the line has a detail type. A line
-                        ' without one gets an empty description even if it has text.
-                        If depLine.DetailTypeSpecified = False Then        'description parent situation, no description
+                        If depLine.Description Is Nothing Then
                             Copy2Fld("", nm, -3, Nothing, "", True, False, False)
                         Else
                             s = depLine.Description
