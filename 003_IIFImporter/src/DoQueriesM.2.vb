@@ -106,9 +106,9 @@ Partial Module DoQueriesM
                 pOutReason &= sOutFld & pReasonDlm
 
                 sFld = "UnitPrice"
-                ' The implicit number-to-string conversion follows the current culture. For
-                ' example, 12.5 may come out as "12,5", which splits in two when pDLM is a comma.
-                fldValue = vQBRec.UnitPrice
+                ' Converted with the invariant culture, so 12.5 is always written as "12.5"
+                ' whatever the machine's decimal separator.
+                fldValue = vQBRec.UnitPrice.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 Copy2Fld(fldValue, sFld, -3, Nothing, "", True, False, False, sOutFld)
                 pOutReason &= sOutFld & pReasonDlm
 
