@@ -118,7 +118,7 @@ GetOut:
 		Dim outs As New List(Of String)
 
 		Try
-			DoingTrns = "PaymentNethod"
+			DoingTrns = "PaymentMethod"
 			HdrUserFldNamesAR = Nothing
 			FldPtr = 0
 			ReDim HdrFlds(500)
