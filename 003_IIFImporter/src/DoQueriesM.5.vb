@@ -134,12 +134,12 @@ Partial Module DoQueriesM
                 ' gives a single row per payment with header fields only.
                 If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then
                     rowline = 0
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each row As Intuit.Ipp.Data.Line In ReceivePaymentRet.Line : rowline += 1 'rowline>1 means has rest of the "Lines"
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
                         InValue = ""
                         InFld = "Line.Description"
-                        ' The description is written only when the line's detail type is set.
-                        ' Otherwise the field is empty.
-                        If Not row.DetailTypeSpecified Then
+                        If row.Description Is Nothing Then
                             Copy2Fld("", InFld, QBCFT.Heading)
                         Else
                             InValue = row.Description
