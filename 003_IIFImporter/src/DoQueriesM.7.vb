@@ -108,14 +108,17 @@ Partial Module DoQueriesM
 
                 ' ******************************************************************************************
                 vFldIdentifier = "CustomerRef.Name"
-                ' CustomerRef is read without a null check, unlike the optional refs below. Every
-                ' receipt must carry one, or the NullReferenceException ends the export through
-                ' the Catch.
-                vFldVal = SalesReceiptRet.CustomerRef.name
+                ' CustomerRef is optional on receipts, so a missing one is written as an empty
+                ' field like the optional refs below.
+                If SalesReceiptRet.CustomerRef Is Nothing Then
+                    Call Copy2Fld("", vFldIdentifier, -3, Nothing, , True, , ,)
+                Else
+                    vFldVal = SalesReceiptRet.CustomerRef.name
 
-                vFldIdentifier = "CustomerRef.Name"
-                Call Copy2Fld(vFldVal, vFldIdentifier, -3, Nothing, , True, , , vResult)
-                pOutReason &= vResult & pReasonDlm
+                    vFldIdentifier = "CustomerRef.Name"
+                    Call Copy2Fld(vFldVal, vFldIdentifier, -3, Nothing, , True, , , vResult)
+                    pOutReason &= vResult & pReasonDlm
+                End If
 
                 ' ******************************************************************************************
                 vFldIdentifier = "TxnDate"
@@ -585,16 +588,17 @@ Partial Module DoQueriesM
                     Dim r As Integer = 0
                     ' SalesReceiptRet.Line is walked without a null check. For Each over Nothing
                     ' throws NullReferenceException, which lands in the Catch and abandons the
-                    ' whole export.
+                    ' whole export. Each line starts again from the receipt's header values, so a
+                    ' field this line leaves unset does not repeat the previous line's value.
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each vLine As Line In SalesReceiptRet.Line
                         r += 1
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
 
                         ' description 
                         vFldVal = ""
                         vFldIdentifier = "Line.Description"
-                        ' Description is taken only when DetailTypeSpecified is set; otherwise an
-                        ' empty field is passed.
-                        If vLine.DetailTypeSpecified = False Then
+                        If vLine.Description Is Nothing Then
                             Call Copy2Fld("", vFldIdentifier, -3, Nothing, , True, , ,)
                         Else
                             vFldVal = vLine.Description
