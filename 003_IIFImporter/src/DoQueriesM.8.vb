@@ -553,15 +553,17 @@ Partial Module DoQueriesM
                 Dim LineCount As Int32 = 0
                 If Not FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then
                     ' The Line collection is read without a Nothing check; a missing collection
-                    ' raises an exception into the Catch.
+                    ' raises an exception into the Catch. Each line starts again from the invoice's
+                    ' header values, so a field this line leaves unset does not repeat the
+                    ' previous line's value.
+                    Dim HdrVals As Array = CType(CommonM.Flds.Clone, Array)
                     For Each sLine As Intuit.Ipp.Data.Line In qbCommon.InvoiceRet.Line
                         LineCount += 1
+                        Array.Copy(HdrVals, CommonM.Flds, HdrVals.Length)
                         ValStr = ""
 
                         FldName = "Line.Description"
-                        ' The description is taken only when the line's detail type is specified.
-                        ' Otherwise an empty value is copied even if Description has text.
-                        If sLine.DetailTypeSpecified = False Then
+                        If sLine.Description Is Nothing Then
                             FieldCopying.Copy2Fld("", FldName, -3, Nothing, "", True, False, False, "")
                         Else
                             ValStr = sLine.Description
