@@ -235,16 +235,16 @@ Partial Module DoQueriesM
                 'these repeat 
                 If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(lstOptExportOptionsEn.ExcludeLines) Then
                     Dim LineNum As Integer = 0
+                    Dim HdrVals As Array = CType(Flds.Clone, Array)
                     ' A bill whose Line list is empty adds no row at all unless header-only output
                     ' is chosen. A Line that is Nothing raises an exception here, which ends the
                     ' whole export in the Catch.
                     For Each LineD As Intuit.Ipp.Data.Line In BillRet.Line
                         LineNum += 1
+                        Array.Clear(Flds, 0, Flds.Length) : Array.Copy(HdrVals, Flds, HdrVals.Length)
                         FldVal = ""
                         Fld = "Line.Description"
-                        ' Description is written only when the line's DetailType is specified,
-                        ' whatever Description itself holds.
-                        If Not LineD.DetailTypeSpecified Then
+                        If LineD.Description Is Nothing Then
                             Copy2Fld("", Fld, -3, Nothing)
                         Else
                             FldVal = LineD.Description
@@ -346,9 +346,9 @@ Partial Module DoQueriesM
                                 LinesExamined += 0
                             End If
                         End If
-                        ' Each expense line gives one row joined with pDLM. Nothing in this
-                        ' function clears Flds between lines or between bills, so columns not
-                        ' written for this line keep whatever value Flds already held.
+                        ' Each expense line gives one row joined with pDLM. Flds is cleared at
+                        ' the start of each bill and reset to the bill's header values for each
+                        ' line, so columns not written for this line stay empty.
                         Reasons.Add(Join(Flds, pDLM))
                     Next
 
