@@ -147,7 +147,7 @@ Partial Module DoQueriesM
                 End If
 
             Next
-            xReturn = DoExportsM.WriteFile(xOutList, ",", False, pOutReason)
+            xReturn = DoExportsM.WriteFile(xOutList, pDLM, False, pOutReason)
         Catch ex As Exception
             Ern = Err.Number : Erd = ex.Message
             pOutReason = "Do Query Payment Method Err=" & Err.Number & " " & ex.Message
