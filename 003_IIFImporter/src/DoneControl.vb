@@ -368,6 +368,7 @@ ERH:
                             ' Needs name, date, status and message. The company is an optional
                             ' fifth field.
                             If DoneFields.Length > 3 Then 'DONE MEANS MAKE SURE WE HAVE ALL 4 FIELDS
+                                CheckDoneBounds()
                                 FileNameDoneFFnAR(FileNameDoneNdx) = DoneFields(0)
                                 FileNameDoneFFnucAR(FileNameDoneNdx) = DoneFields(0).ToUpper
 
