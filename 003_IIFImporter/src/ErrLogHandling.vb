@@ -101,7 +101,7 @@ ErrHandler:
         ' An APPEND on a log that is already named keeps TheErrFFN. Any other case, or no name
         ' yet, rebuilds it from LogFilePath and ErrorLogDtTimeStr.
         If TheErrFn = "" OrElse (UCase(Mode) <> "APPEND" AndAlso Not ErrLogOpened) Then
-            TheErrFn = "Err" & ErrorLogDtTimeStr & ".Log"
+            TheErrFn = ErrLogPrefix & "Err" & ErrorLogDtTimeStr & ErrLogPostfix & ".Log"
             TheErrFFN = LogFilePath & TheErrFn
         End If
 
@@ -184,11 +184,11 @@ OpenErrLog_Error:
                          Optional ByRef pSetSkip As Boolean = True) As Boolean
         Dim Msg2File As String
         ' add name and put refn in msg command
-        Msg &= vbCrLf & "Rec#=" & InCntWorkingOn & ", Name=" & TheName & " "
+        pMsg &= vbCrLf & "Rec#=" & InCntWorkingOn & ", Name=" & TheName & " "
         Msg2File = pErrCode & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & pMsg
         ' DoErrors reads the severity from the first tab-separated field, so pErrCode must come
         ' first.
-        Return DoErrorsNoReturnStd(pMsg, Msg2File, pMsgYesNo, pVbYesNo, pTermOn, pForce, pUseMyBox, True, 1, pSetSkip, "")
+        Return DoErrorsNoReturn(pMsg, Msg2File, pMsgYesNo, pVbYesNo, pTermOn, pForce, pUseMyBox, True, pSetSkip)
 
     End Function
     Public Function DoErrorsNoReturnStd(ByRef pMsg As String, ByRef pErrCode As String,
@@ -257,15 +257,17 @@ Startover:
         ' CRLFs in the file text become tabs, so one message stays one log row.
         DoErrorsNoReturn = DoErrors(pMsg1 & vbCrLf & pMsgYesNo, pVbYesNo, Replace(pMsg2, vbCrLf, vbTab), pForce, pUseMyBox, pDoDontAsk, True, True, pSetSkip)
         ' The answer is read from the global retB set by DoErrors, not from the return value.
+AskAgain:
         If retB <> pTermOn Then Exit Function
         retB = MsgBox("Are you sure you want to terminate?", MsgBoxStyle.YesNo)
         If retB = MsgBoxResult.Yes Then
             Dim NoRAFiles As String = ""
             CloseEnd(NoRAFiles)
         End If
-        ' Declining termination shows the same prompt again. Each pass goes through DoErrors
-        ' again, so the row is logged and counted again.
-        GoTo Startover
+        ' Declining termination shows the same prompt again. It is shown directly, so the row
+        ' is not logged or counted again.
+        retB = MsgBox(pMsg1 & vbCrLf & pMsgYesNo, pVbYesNo, "IIFImporter")
+        GoTo AskAgain
     End Function
     Public Function WriteLogFormated(ByRef pName As String, ByRef pRefNo As String, ByRef pRow As Integer, ByRef pMsg As String, ByRef pType As String, Optional ByRef pErrCode As String = "INFO",
                                 Optional ByRef pListID As String = "", Optional ByRef pTxnID As String = "", Optional ByRef pEditSequence As String = "",
@@ -417,7 +419,7 @@ Startover:
                             Case 3
                                 Msg2 = .SSTab1.TabPages.Item(SkipId).Text
                                 If UBound(TNameAr) > 3 Then Msg2 = TNameAr(4) 'use sub name if there is one
-                                If Not .DoViewAddOther(TNameAr(0), IIFName, IIFRefNo, TheAmt, TheDateStrOurFormat, pDoingTrns, New String(ControlChars.Tab, 5) & pMsg) Then
+                                If Not .DoViewAddOther(TNameAr(0), IIFName, IIFRefNo, TheAmt, TheDateStrOurFormat, Msg2, New String(ControlChars.Tab, 5) & pMsg) Then
                                     I = I
                                 End If
 
@@ -468,7 +470,7 @@ Startover:
         On Error GoTo err_
         fnDebug("Write Err Entered " & pMsg, 5, False, True, True, False, "")
 
-        Replace(pMsg, vbCrLf, vbTab)
+        pMsg = Replace(pMsg, vbCrLf, vbTab)
         ' The log opens on the first write. If that open was cancelled, the PrintLine below is
         ' skipped without notice.
         If Not ErrLogOpened Then OpenErrLog("OUTPUT", True, True, "", "")
