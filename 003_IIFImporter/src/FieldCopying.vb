@@ -153,9 +153,9 @@ csvexit:
         Copy2Fld = False
 
         Dim ndx As Integer = -10
-        ' With the box unchecked, an EXPORTTYPE value in any case is dropped and FldPtr is not
+        ' With the box checked, an EXPORTTYPE value in any case is dropped and FldPtr is not
         ' moved.
-        If FormMailDelExp.chkDontWriteEntityType.Checked = False AndAlso UCase(pData) = "EXPORTTYPE" Then Exit Function
+        If FormMailDelExp.chkDontWriteEntityType.Checked = True AndAlso UCase(pData) = "EXPORTTYPE" Then Exit Function
         ' The default -3 means the next free slot, FldPtr.
         If pNdx < 0 Then pNdx = FldPtr
         ' A header already in HdrFlds chooses the column, and then the pointer does not advance.
