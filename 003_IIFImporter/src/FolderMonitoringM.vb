@@ -10,7 +10,7 @@ Module FolderMonitoringM
         ' result is still logged.
         DoMonitorMultiCompanies = False
         Dim Fn As String = pFn
-        Dim FnUC = Fn.ToUpper()
+        Dim FnUC = UCase(Fn)
 
         Dim ndx As Integer
         Try
