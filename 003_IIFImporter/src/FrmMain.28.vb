@@ -134,17 +134,19 @@ Partial Friend Class frmMain
             retB = MsgBox(Msg, MsgBoxStyle.YesNoCancel)
             ' Yes and No both continue. Only Cancel stops the back out.
             If retB <> MsgBoxResult.Cancel Then
-                lblMsg.Text = "Backing out Transactions"
-                lblMsg.Refresh()
-                If DoBackOutTrns(SetTPID) = True Then
-                    iNop = iNop
-                Else
-                    iNop = iNop
+                If retB = MsgBoxResult.Yes Then
+                    lblMsg.Text = "Backing out Transactions"
+                    lblMsg.Refresh()
+                    If DoBackOutTrns(SetTPID) = True Then
+                        iNop = iNop
+                    Else
+                        iNop = iNop
+                    End If
                 End If
                 ' The list prompt is shown whatever the transaction back out returned.
                 Msg = "Backing out. Do you want to back out list items i.e. Customers, Items, etc.? "
                 retB = MsgBox(Msg, MsgBoxStyle.YesNoCancel)
-                If retB <> MsgBoxResult.Cancel Then
+                If retB = MsgBoxResult.Yes Then
                     lblMsg.Text = "Backing (Inactivating) out Lists items"
                     lblMsg.Refresh()
                     If BackOutList("", SetTPID) = True Then
@@ -210,7 +212,7 @@ Partial Friend Class frmMain
             Else
                 Dim temp As String
                 If QBAPIV3Cl.ThisCustomerNdx >= 0 Then temp = QBAPIV3Cl.CustomerIDAR(QBAPIV3Cl.ThisCustomerNdx)
-                lblMsg.Text += " Customer (" & Msg & ")  found Ndx=" & NewId & _
+                lblMsg.Text += " Customer (" & Msg & ")  found Ndx=" & QBAPIV3Cl.ThisCustomerNdx & _
                     " Id=" & NewId
                 fnDebug(lblMsg.Text, 5, False, True, True, False, "")
                 MsgBox(lblMsg.Text)
