@@ -85,8 +85,8 @@ Module FromDeleteDT
             GetFld = Flds(pIdx)
         Else
             pIdx = Array.IndexOf(hdrFldsUC, pCBOText.ToUpper)
-            ' Index 0 is treated like not found, so the first header never matches.
-            If pIdx > 0 Then
+            ' A negative index means not found; index 0 is the first header.
+            If pIdx >= 0 Then
                 GetFld = Flds(pIdx)
             End If
         End If
