@@ -713,14 +713,20 @@ L1:
 
       If My.Computer.FileSystem.FileExists(SysBatFile) Then
         KXX = SysFileObj.GetFile(SysBatFile).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse)
-        SysFile = KXX.ReadAll
-        KXX.Close()
+        Try
+          SysFile = KXX.ReadAll
+        Finally
+          KXX.Close()
+        End Try
       Else
         SysBatFile = ProdPath & "IIFImporter.SYS"
         If My.Computer.FileSystem.FileExists(SysBatFile) Then
           KXX = SysFileObj.GetFile(SysBatFile).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse)
-          SysFile = KXX.ReadAll
-          KXX.Close()
+          Try
+            SysFile = KXX.ReadAll
+          Finally
+            KXX.Close()
+          End Try
         End If
       End If
 
@@ -823,7 +829,7 @@ L1:
       End If
 
       WhereAT = "OSSC, Next Step "
-      If SystemIsServerBol = False Then InStr(UCase(osProductName), "SERVER")
+      If SystemIsServerBol = False Then SystemIsServerBol = InStr(UCase(osProductName), "SERVER") > 0
       If SystemIsServerBol Then
         'IF THIS IS 2008, 2012, 2016 Server, we could be most anywhere for WF
         If My.Computer.FileSystem.DirectoryExists(UserProdPath) = False Then i = 1
@@ -1049,9 +1055,9 @@ L0:
         regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION", True) 'was writable=True parameters
 
       End If
-      fnDebug("Set IE Key for Web Browser Control Key Openned " & regKey.ToString, 5, False, True, True, False, "")
-
       If regKey Is Nothing Then fnDebug("Set IE Key for Web Browser Control Application Settings Failed - Address Not found", 5, False, True, True, False, "") : Exit Sub
+
+      fnDebug("Set IE Key for Web Browser Control Key Openned " & regKey.ToString, 5, False, True, True, False, "")
 
       value = Convert.ToString(regKey.GetValue(appName))
 
@@ -1067,8 +1073,9 @@ L0:
         regKey.SetValue(appName, CInt(Val(pMSIEVer)), Microsoft.Win32.RegistryValueKind.DWord)
       End If
 
-      ' value still holds the reading from before SetValue. The re-read below is what confirms the
+      ' value is read again after SetValue. The re-read below is what confirms the
       ' write.
+      value = Convert.ToString(regKey.GetValue(appName))
       If value = pMSIEVer Then
         fnDebug("Set IE Key for Web Browser Control Application Settings Applied Successfully", 5, False, True, True, False, "")
       ElseIf value = "" Then
