@@ -23,7 +23,7 @@ Module ProductStuff
     ''' its mapped column is negative; converted to a number that is 0.
     ''' </summary>
     Public Function QBSetValNdx( _
-        pObj As Object, _
+        ByRef pObj As Object, _
         pDat As Integer, _
         Optional pBlanksOK As Boolean = False, _
         Optional pExceedsMaxLenIsErr As Boolean = False, _
@@ -258,7 +258,7 @@ ErrPaths:
     ''' QBSetValCommon does the work.
     ''' </summary>
     Public Function QBSetValS( _
-        ByVal pObj As Object, _
+        ByRef pObj As Object, _
         ByVal pDat As Object, _
         Optional ByVal pBlanksOK As Boolean = False, _
         Optional pExceedsMaxLenIsErr As Boolean = False, _
@@ -282,7 +282,7 @@ ErrPaths:
     End Function
 
     Public Function QBSetValT(
-        ByVal pObj As Object,
+        ByRef pObj As Object,
         ByVal pDat As Object,
         Optional ByVal pBlanksOK As Boolean = False,
         Optional ByVal pExceedsMaxLenIsErr As Boolean = False) As Integer
@@ -299,7 +299,7 @@ ErrPaths:
     ''' not in the file. Returns 0 when nothing was cut, or an error number when ErrPaths ran.
     ''' </summary>
     Public Function QBSetValCommon(
-        ByVal pObj As Object,
+        ByRef pObj As Object,
         ByVal pDat As Short,
         ByVal pAR() As Short,
         ByVal pFlds As Object,
@@ -395,7 +395,7 @@ ErrPaths:
         ' The return becomes the error number itself, so a failure can be told apart from 0
         ' (nothing cut) and from 2147220732 (cut).
         LenAllowed = CInt(Ern)
-        Msg = "QuickBooks SET VAL common err=" & Ern & " " & Erd & ", rec#=" & InCnt & ", data=" & pFlds(pAR(pDat)) ' 158
+        Msg = "QuickBooks SET VAL common err=" & Ern & " " & Erd & ", rec#=" & InCnt & ", data=" & SetValFldText(pAR, pFlds, pDat) ' 158
         If MyTesting Then
             ' Under MyTesting the debugger breaks, and the function then returns the error number
             ' without any report.
@@ -417,6 +417,14 @@ ErrPaths:
             CloseEnd("")
         End If
 
+    End Function
+
+    Private Function SetValFldText(pAR() As Short, pFlds As Object, pDat As Short) As String
+        Try
+            Return CStr(pFlds(pAR(pDat)))
+        Catch ex As Exception
+            Return ""
+        End Try
     End Function
 #End Region
 
@@ -898,13 +906,16 @@ ErrPaths:
 
         QBOpen("", "", True, False, "", False, True, "")
 
-        ' Incremented on entry. It is decremented at ExitRoutine, which is reached only after a
-        ' successful add.
+        ' Incremented on entry. It is decremented at ExitRoutine, which is reached after an add,
+        ' an existing class, or a failed add.
         ClassAddLevel += 1
 
         GetFldSNdxIfThere(i, pgmfNAME, True, False, Nothing)
         ndx = QBAPIV3Cl.GetClassNdx(i, "", True, pOutReason)                       '29
-        If ndx > -1 Then Return True                                               '47
+        If ndx > -1 Then                                                           '47
+            ClassAddSubIIF = True
+            GoTo ExitRoutine
+        End If
 
         ParentTemp = pParent
 
@@ -951,7 +962,7 @@ ErrPaths:
             End If
             If ndx < 0 Then
                 If Not aQBCom.ClassAddSub(ClassName, "", "", Nothing, Nothing, NewClassRet, i, Nothing, Nothing, Nothing, Nothing, pOutReason) Then       ' 31 '+51
-                    Exit Function                                               ' 64
+                    GoTo ExitRoutine                                            ' 64
                 End If
                 WhereAT = "CASI, 55555 sn=" & LastName & " ClassAddLevel=" & ClassAddLevel                      ' 89
                 sn = Trim(PartAR(ClassAddLevel - 1))                            ' 85
@@ -966,7 +977,7 @@ ErrPaths:
         ' one-level name ClassName is empty, so the class is added at top level.
         sn = LastName
         If Not aQBCom.ClassAddSub(sn, ClassName, pActive, Nothing, Nothing, NewClassRet, Nothing, Nothing, Nothing, Nothing, Nothing, pOutReason) Then   '50  '21      ' 31
-            Exit Function
+            GoTo ExitRoutine
         End If
 
         i = "INFO" & vbTab & InCntWorkingOn & vbTab & sn & vbTab & "Class " & sn & " Added via ref=" & TheRefNo & " Rec#=" & InCntWorkingOn
@@ -995,7 +1006,7 @@ ErrPaths:
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
         ' retB 2 matches MsgBoxResult.Cancel; only the status label is changed here.
         If retB = 2 Then FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
-        Exit Function
+        Resume ExitRoutine
     End Function
 
     ''' <summary>

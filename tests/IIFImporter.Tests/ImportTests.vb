@@ -402,4 +402,28 @@ Public Class ImportTests
         Next
         Assert.Equal("*.iif", FormMain.filIIF.Pattern)
     End Sub
+
+    ' Class lines, in a company that tracks classes: classes already there are passed over, and a
+    ' sub-class after them is still added under its new parent.
+    <Fact>
+    Public Sub ASubClassAfterClassesAlreadyThereIsAdded()
+        Dim Service As New Intuit.Ipp.DataService.DataService(BRIRORO.QBAPIV3Cl.theContext)
+        Dim Prefs As Preferences = New Intuit.Ipp.QueryFilter.QueryService(Of Preferences)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Preferences").Single()
+        Prefs.AccountingInfoPrefs.ClassTrackingPerTxn = True : Prefs.AccountingInfoPrefs.ClassTrackingPerTxnSpecified = True
+        Prefs = Service.Update(Prefs)
+        QBClose(False, "", "")
+        Dim Reason As String = ""
+        Assert.True(QBOpenIt(False, False, True, False, Reason), Reason)
+        FormMain.chkDoClass.Checked = True
+        Try
+            Import("iif", "!CLASS" & T & "NAME", "CLASS" & T & "Admin", "CLASS" & T & "Admin", "CLASS" & T & "Admin", "CLASS" & T & "East:Rent")
+        Finally
+            FormMain.chkDoClass.Checked = False
+            Prefs.AccountingInfoPrefs.ClassTrackingPerTxn = False
+            Service.Update(Prefs)
+        End Try
+        Dim Found = New Intuit.Ipp.QueryFilter.QueryService(Of [Class])(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Class").Select(Function(c) c.Name).ToList()
+        Assert.Contains("East", Found)
+        Assert.True(Found.Contains("Rent"), LogText())
+    End Sub
 End Class
