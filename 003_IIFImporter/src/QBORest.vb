@@ -30,6 +30,7 @@ Module QBORest
 
         restRequest.AddHeader("Authorization", String.Format("Bearer {0}", pAccessToken))
         restRequest.AddHeader("Accept", "application/json")
+        restRequest.AddParameter("application/json", wBody, ParameterType.RequestBody)
 
         wURL = wURL.Replace("{realmID}", pRealmID).Replace("{customerId}", pID)
         restClient.BaseUrl = New Uri(wURL)
