@@ -199,7 +199,7 @@ Module ReceivePaymentsMod
                 End If
 
                 If Not ReceivePaymentLineAddSubIIF(Flds(sNdxAR(pgmfAMOUNT)), "", "", True, "", False, False, pOutReason) Then
-                    I = I
+                    GoTo 999
                 End If
                 GoTo 111
 
@@ -659,7 +659,7 @@ T0000:
                     Call ReceivePaymentLineAddSubIIF(Flds(sNdxAR(pgmfAMOUNT)), "", "", True, "", False, False, "")
 
                     SkipSPLs = True
-                    GoTo 333
+                    GoTo 777
                 End If
 
                 Call DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
@@ -930,6 +930,7 @@ T0000:
 
                     Call ReceivePaymentLineAddSubIIF(CStr(-RunningPaymentAmtDbl), "", "", True, "", False, False, "")
                     SkipSPLs = True
+                    GoTo 111
 
                 Else
                     Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
@@ -1077,7 +1078,7 @@ T0000:
 22:
             ' Nothing was applied. Auto-apply on error passes the remainder on a line with no
             ' invoice ID. Otherwise the user is asked, and unless partial payments are on, the
-            ' running total is set as unapplied.
+            ' remaining amount is set as unapplied.
             If Not WasPaymentApplied Then
 
                 Msg = "No Matching Unpaid Invoices were found for cust=" & Flds(sNdxAR(pgmfNAME)) &
@@ -1100,7 +1101,12 @@ T0000:
                         GoTo 999
                     Else
                         If Not FormMain.chkDoPartialPayments.Checked Then
-                            qbCommon.ReceivePaymentAdd.UnappliedAmt = RPTotalSoFarDbl
+                            If qbCommon.ReceivePaymentAdd Is Nothing Then
+                                If Not ReceivePaymentAddSubIIF(tNdxAR, Flds, False, TrnsFlds(tNdxAR(pgmfAMOUNT)), False, "", Nothing, pOutReason) Then
+                                    GoTo 999
+                                End If
+                            End If
+                            qbCommon.ReceivePaymentAdd.UnappliedAmt = CDec(RunningPaymentAmtDbl)
                             qbCommon.ReceivePaymentAdd.UnappliedAmtSpecified = True
                             RetJMode = True
                         End If
@@ -1113,7 +1119,7 @@ T0000:
                 ' The payment total comes from the header amount rounded to cents, so "1234.567"
                 ' becomes 1234.57.
                 qbCommon.ReceivePaymentAdd.TotalAmt =
-                        CDbl(Format(Val(TrnsFlds(tNdxAR(pgmfAMOUNT))), "0.00"))
+                        CDbl(Format(Val(Replace(TrnsFlds(tNdxAR(pgmfAMOUNT)), ",", "")), "0.00"))
                 ' More than a cent is left after all invoices. With multi-invoice on,
                 ' ReceivePaymentAddSubIIF gets the leftover. Otherwise, or if that call fails, the
                 ' user is warned and can cancel.
@@ -1165,7 +1171,7 @@ T0000:
             GoTo 999
         End Try
 
-        GoTo 333
+        GoTo 999
 
 999:
         DebugLocal = "RP Get Invoices From Cust Exit " & CStr(RetJMode) & " " & pOutReason & " SkipSPLs=" & SkipSPLs
