@@ -8,14 +8,14 @@ Public Class RegistryClass
 
     'Windows API functions
 
-    Friend Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueEx" (ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As StringBuilder, ByRef lpcbData As Integer) As Integer
+    Friend Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As StringBuilder, ByRef lpcbData As Integer) As Integer
 
     ''' <summary>
     ''' For string values, lpcbData counts the terminating null.
     ''' </summary>
-    Friend Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueEx" (ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal lpReserved As Integer, ByVal lpType As Integer, ByVal lpData As String, ByVal lpcbData As Integer) As Integer
+    Friend Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal lpReserved As Integer, ByVal lpType As Integer, ByVal lpData As String, ByVal lpcbData As Integer) As Integer
 
-    Friend Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyEx" (ByVal hKey As IntPtr, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As IntPtr) As Integer
+    Friend Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As IntPtr, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As IntPtr) As Integer
     ''' <summary>
     ''' Close each handle RegOpenKeyEx returns exactly once.
     ''' </summary>
