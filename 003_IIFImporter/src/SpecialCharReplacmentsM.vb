@@ -25,7 +25,7 @@ Module SpecialCharReplacmentsM
 
         I = 0
         SpecCharRepAR(I) = "&copy;"
-        SpecCharRepAR(I + 1) = "© " '*** use the actual character and not the numeric value because it displays more clearly in the IE error source message
+        SpecCharRepAR(I + 1) = "©" '*** use the actual character and not the numeric value because it displays more clearly in the IE error source message
         I = I + 2
         SpecCharRepAR(I) = "&reg;"
         '*** use the actual character and not the numeric value because it displays more clearly in the IE error source message
@@ -88,10 +88,13 @@ Module SpecialCharReplacmentsM
                 S = ReplaceSpecChars(S, False, "!")
             End If
 
-            ' Entities are decoded in table order, so "&amp;" is handled after "&copy;" and
-            ' "&reg;". "&amp;reg;" therefore becomes "&reg;", not ®.
+            ' Entities are decoded in table order, with "&amp;" decoded last. "&amp;reg;" therefore
+            ' becomes "&reg;", not ®.
             For I = 0 To SpecCharNdx Step 2
-                S = Replace(S, SpecCharRepAR(I), SpecCharRepAR(I + 1))
+                If SpecCharRepAR(I) <> "&amp;" Then S = Replace(S, SpecCharRepAR(I), SpecCharRepAR(I + 1))
+            Next I
+            For I = 0 To SpecCharNdx Step 2
+                If SpecCharRepAR(I) = "&amp;" Then S = Replace(S, SpecCharRepAR(I), SpecCharRepAR(I + 1))
             Next I
 
             ' Every "?" is replaced, including real question marks. Pass "" to keep them.
@@ -111,7 +114,10 @@ Module SpecialCharReplacmentsM
 
 		ElseIf pConverTo = "X" Then
 			For I = 0 To SpecCharNdx Step 2
-				S = Replace(S, SpecCharRepAR(I + 1), SpecCharRepAR(I))
+				If SpecCharRepAR(I) = "&amp;" Then S = Replace(S, SpecCharRepAR(I + 1), SpecCharRepAR(I))
+			Next I
+			For I = 0 To SpecCharNdx Step 2
+				If SpecCharRepAR(I) <> "&amp;" Then S = Replace(S, SpecCharRepAR(I + 1), SpecCharRepAR(I))
 			Next I
 		End If
 
@@ -213,6 +219,7 @@ ErrHand:
             LtrOffset = Len("&#")
             Term = 0 'used to calc offset of dec part moving rt to lft
             IsHex = False
+            MaxLen = 4
             I = InStr(S, "&#")
             If I > 0 Then
                 I = I + Len("&#")
@@ -251,15 +258,16 @@ ErrHand:
                                 End If
                                 I = I
                             Next Len2
-                            ' A code above 256 ends the whole scan, leaving this and any later
+                            ' A code above 255 ends the whole scan, leaving this and any later
                             ' references as they are.
-                            If KAdd > 256 Then
+                            If KAdd > 255 Then
                                 Exit Do
                             End If
                             NewChr = Chr(KAdd)
                             I = I
                         Else
-                            NewChr = Chr(CInt(S1))
+                            If Not Integer.TryParse(S1, KAdd) Then Exit Do
+                            NewChr = Chr(KAdd)
                         End If
                         S1 = Left(S, I - LtrOffset - 1) & NewChr & Mid(S, J)
                         S = S1
@@ -307,7 +315,7 @@ ErrHand:
             S = Replace(S, Chr(190), " 3/4 ") '"¾"  
             S = Replace(S, Chr(193), "A") '"Á"
             S = Replace(S, Chr(209), "N") '"Ñ"
-            S = Replace(S, Chr(211), "o") '"Ó"
+            S = Replace(S, Chr(211), "O") '"Ó"
             S = Replace(S, Chr(223), " ") '"ß"
             S = Replace(S, Chr(228), "a") '"ä"
             S = Replace(S, Chr(229), "a") '"å"
