@@ -65,7 +65,8 @@ Module Taxes
                 GoTo ITrtn
             End If
 
-            For i = 0 To aIIFImporterM.AllRecsAR.Length - 1
+            i = 0
+            Do While i <= aIIFImporterM.AllRecsAR.Length - 1
                 If DLM = "" Then
                     DLM = GetDLM(aIIFImporterM.AllRecsAR(i))
                 End If
@@ -105,13 +106,15 @@ Module Taxes
                             myFlds(ExtraColNum) = "EXTRA"
                             CommonHeaderM.sNdxAR(CommonHeaderM.pgmfEXTRA) = ExtraColNum
                             DidIt = True
+                        Else
+                            ExtraColNum = Array.IndexOf(myFlds, "EXTRA")
                         End If  'if EXTRA not there
 
                         'in both situations need to put in the record so it gets all the 'slots in the AR
                         aIIFImporterM.AllRecsAR(i) = Join(myFlds, DLM)
                     ElseIf myFlds(0) = "SPL" Then
 
-                        ItIsThere = myFlds.Contains("AUTOSTAX")
+                        ItIsThere = ItIsThere OrElse myFlds.Contains("AUTOSTAX")
                         If Not ItIsThere Then
                             ' SavedAR is only filled in the CA branch of the !SPL header, so a tax
                             ' split is only inserted for CA files and only after that header has
@@ -169,6 +172,7 @@ Module Taxes
                                 ' as an ordinary SPL line.
                                 i = i + 1
                                 DidIt = True
+                                ItIsThere = True
                             End If 'if no savedAR or the savedAR is not fully populated/fully normal
                         End If 'if AUTOSTAX not there
 
@@ -181,7 +185,8 @@ Module Taxes
                     End If 'if endtrns
                 End If 'if non empty string, and is in the allRecs
 
-            Next 'for each record remaining in file
+                i = i + 1
+            Loop 'for each record remaining in file
 
 
 ITrtn:
