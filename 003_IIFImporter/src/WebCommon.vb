@@ -19,6 +19,7 @@ Module WebCommon
         Dim uriOutResult As Uri
         Dim errCnt As Integer
         Dim backupFFn As String
+        Dim client As WebClient = Nothing
         errCnt = 0
         backupFFn = ""
         pOutDownloadedData = ""
@@ -45,7 +46,7 @@ Module WebCommon
             End If
 
 
-            Dim client As New WebClient
+            client = New WebClient
             client.Credentials = New NetworkCredential(pUser, pPW)
 
             ' Any earlier copy is moved to pFFn & ".BAK". The old backup is deleted first because
@@ -142,6 +143,9 @@ Module WebCommon
         ' Reached only when no GoTo ExitHere ran, so every failure path leaves the result False.
         GetWebFile = True
 ExitHere:
+        If client IsNot Nothing AndAlso (Not pAsync OrElse Not GetWebFile) Then
+            client.Dispose()
+        End If
         fnDebug("Get Web File Exit " & GetWebFile & " " & pOutReason & " Report Err=" & pReportErr)
     End Function
 
@@ -226,9 +230,11 @@ ErrHandler:
         FormMain.lblMsg.Text = "Downloading Progress " & Format(e.ProgressPercentage / 100, "00.00%")
         FormMain.lblMsg.Refresh()
         With frmHTTPSettings
-            .ToolTip1.SetToolTip(.PB, Format(e.ProgressPercentage, "00.00% complete url=") & HTTPURLRinUse)
-            .PB.Maximum = e.TotalBytesToReceive
-            .PB.Value = e.BytesReceived
+            .ToolTip1.SetToolTip(.PB, Format(e.ProgressPercentage / 100, "00.00%") & " complete url=" & HTTPURLRinUse)
+            If e.TotalBytesToReceive > 0 Then
+                .PB.Maximum = e.TotalBytesToReceive
+                .PB.Value = e.BytesReceived
+            End If
             .PB.Refresh()
         End With
     End Sub
@@ -254,6 +260,9 @@ ErrHandler:
             End If
         End If
         L = L
+        If TypeOf eventSender Is IDisposable Then
+            DirectCast(eventSender, IDisposable).Dispose()
+        End If
         If Not GoodFileDownload(FileBegingDownloaded, , True, outReason) Then
             Exit Sub
         End If
