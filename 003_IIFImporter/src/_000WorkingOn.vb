@@ -104,7 +104,7 @@ Module _000WorkingOn
                                     pRefNo = Mid$(t, pPos + 7, 20)
                                     Dim l3 As Integer = pRefNo.IndexOf(" ")
                                     Dim l5 As Integer = pRefNo.IndexOf(",")
-                                    If l5 < l3 Then l3 = l5
+                                    If l5 >= 0 AndAlso (l3 < 0 OrElse l5 < l3) Then l3 = l5
                                     If l3 <= 0 Then Exit For
                                     pRefNo = Left(pRefNo, l3)
                                     Exit For
@@ -228,13 +228,14 @@ DoneDeleteFromLog:
                 Dim pList As List(Of Deposit) = aQB.QBAPIDepositQuerySub("", pID, "", "", "", CType(-3, PaymentTypeEnum), "", "", "", "", "", "", Nothing, "", "", Nothing, "", "", False, False, Nothing, BRIRORO.QBAPIV3Cl.ENMatchCriterion.None, "1000", pOutReason)
                 If pList IsNot Nothing AndAlso pList.Count > 0 Then pQBO.Add(pList(0))
             Else
-                pOutReason = "Unsupported type " & sAR(n)
+                pOutReason = "Unsupported type " & pType
                 Exit Try
             End If
 
+            If pQBO.Count = 0 Then Exit Try
             Dim pCName As String = ""
             Dim pRefNoF As String = ""
-            If pType.StartsWith("CUS") Then
+            If pType.StartsWith("INV") OrElse pType.StartsWith("SALESR") OrElse pType.StartsWith("EST") Then
                 pCName = pQBO(0).CustomerRef.name
             ElseIf pType.StartsWith("BILL") Then
                 pCName = pQBO(0).VendorRef.name
@@ -317,7 +318,7 @@ DoneDeleteT:
                     GoTo DoneDeleteL
                 End If
             Else
-                iNop = iNop
+                DoDeleteOnListType = True
             End If
             Dim s = "{""SyncToken"":""" & pST & """,""Id"": """ & pID & """}"
         Catch ex As Exception
