@@ -152,7 +152,7 @@ Partial Module aIIFImporterM
             End If
             ' The lookup fills ListID, EditSequence and CustomerRet. A negative index means the
             ' customer was not found and is added.
-            QBAPIV3Cl.ThisCustomerNdx = QBAPIV3Cl.GetCustomerNdx(mRecName, True, True, "", True, ListID, EditSequence, CustomerRet, "", "", False, "", pOutIsProject, pOutReason)
+            QBAPIV3Cl.ThisCustomerNdx = QBAPIV3Cl.GetCustomerNdx(pName, True, True, "", True, ListID, EditSequence, CustomerRet, "", "", False, "", pOutIsProject, pOutReason)
             ' Projects are logged as INFO and the function returns False without changing
             ' anything.
             If pOutIsProject = True Then
@@ -212,7 +212,7 @@ Partial Module aIIFImporterM
 
                 i = i 'dummy statement for breakpoint above
                 ' The add path makes one attempt and does not retry.
-                If Not aQBCom.CustomerAddSub(mRecName, mLName, mFName, mMName, mSalut, mSuffix, mCompany, Nothing, Nothing, mPhone2, mPhone, mAltPhone, mFax, BAddrAR, SAddrAR, mEmail, mWebSite, Nothing, mContact, mCont2, mTaxCODE, Nothing, mTaxItem, mNotePAD, AddrSame, UpdatedAddr, mPayMeth, Nothing, mTermsName, Nothing, mDelMeth, mResaleNum, mnote, "", "", mJobTYPE, mJobStart, "", "", CustomerRet, jID, mJobEnd, "", "", mbal, msubL, mPriceLVLName, mExpAcct, mResType, mJobDesc, mJobStatus, Nothing, False, False, True, mTaxable, "", "", "", -49, "", pOutReason) Then
+                If Not aQBCom.CustomerAddSub(pName, mLName, mFName, mMName, mSalut, mSuffix, mCompany, Nothing, Nothing, mPhone2, mPhone, mAltPhone, mFax, BAddrAR, SAddrAR, mEmail, mWebSite, Nothing, mContact, mCont2, mTaxCODE, Nothing, mTaxItem, mNotePAD, AddrSame, UpdatedAddr, mPayMeth, Nothing, mTermsName, Nothing, mDelMeth, mResaleNum, mnote, "", "", mJobTYPE, mJobStart, "", "", CustomerRet, jID, mJobEnd, "", "", mbal, msubL, mPriceLVLName, mExpAcct, mResType, mJobDesc, mJobStatus, Nothing, False, False, True, mTaxable, "", "", "", -49, "", pOutReason) Then
                     retrycnt += 1
                     pOutReason = "Failed to add customer (" & mRecName & ") " & pOutReason & " Internal 4224"
                     Exit Try
@@ -238,7 +238,7 @@ Partial Module aIIFImporterM
                 ' retry is wanted.
                 Do 'just to set it up to do a continue
                     If FormMain.chkDONTModListIfThere.Checked Then
-                        pOutReason = "Customer exists but not settings is not to modify " & mName
+                        pOutReason = "Customer exists but not settings is not to modify " & pName
                         Exit Try
                     End If
 
@@ -247,7 +247,7 @@ Partial Module aIIFImporterM
                         GoTo done1  'the OK case 
                     End If
                     retrycnt += 1
-                    pOutReason = "Failed to modify customer (" & mName & ") " & pOutReason
+                    pOutReason = "Failed to modify customer (" & pName & ") " & pOutReason
                     ' A concurrent-edit failure is retried automatically after 2 seconds as if Yes
                     ' were chosen. Any other failure asks the user.
                     If Not pOutReason.Contains("were working on this at the same time") Then
