@@ -214,7 +214,7 @@ L0:
         For n = 0 To iFlds
             CTempAr(n) = Trim(CTempAr(n))
         Next
-        If iFlds < 0 Then
+        If iFlds < 0 OrElse (iFlds = 0 AndAlso Len(CTempAr(0)) = 0) Then
             Msg = "Blank row # " & InCnt
             pOutReason = Msg
             DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
