@@ -181,7 +181,7 @@ Partial Module aIIFImporterM
                                             nPhone, nPhone2, nMobile, nOtherPhone, Fax, BAddrAR,
                                             Email, WebSite, Nothing, Contact1, Contact2, Nothing, Nothing,
                                             Notepad, False, Nothing, Nothing, TermsIn, AcctNum, Nothing,
-                                            TaxId, Note, "", Date.MinValue, "", "", "",
+                                            TaxId, Note, "", Date.MinValue, b1099, "", "",
                                             qbCommon.VendorRet, "", FailReason, Nothing,
                                             "", "", "", Nothing, False, pOutReason)
             End If
@@ -223,7 +223,7 @@ Partial Module aIIFImporterM
                         End If
                         ' Stores the refreshed sync token in the cached token array so later
                         ' lookups see the new value.
-                        QBAPIV3Cl.VendorSyncTokenAR(QBAPIV3Cl.ThisCustomerNdx) = qbCommon.EditSequence
+                        QBAPIV3Cl.VendorSyncTokenAR(QBAPIV3Cl.ThisVendorNdx) = qbCommon.EditSequence
                     Else
                         Exit Do
                     End If
@@ -334,7 +334,7 @@ ErrHand:
         RetBo = True
 ErrExit:
         fnDebug("Do Vendor Add Mod Common IIF Exit " & RetBo & " " & pOutReason, 5, False, True, True, False, "")
-        Return True
+        Return RetBo
 ErrHand:
         Ern = Err.Number 'already inside of an error 
         Erd = Err.Description

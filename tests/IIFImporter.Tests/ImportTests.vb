@@ -426,4 +426,13 @@ Public Class ImportTests
         Assert.Contains("East", Found)
         Assert.True(Found.Contains("Rent"), LogText())
     End Sub
+
+    ' A vendor of a later list file with 1099 set is changed to a 1099 vendor.
+    <Fact>
+    Public Sub AChangedVendorTakesThe1099OfTheFile()
+        Import("iif", "!VEND" & T & "NAME" & T & "1099", "VEND" & T & "Kilo Supply" & T & "N")
+        Dim R As String = Import("iif", "!VEND" & T & "NAME" & T & "1099", "VEND" & T & "Kilo Supply" & T & "Y")
+        Assert.True(R = "", R & LogText())
+        Assert.True(New Intuit.Ipp.QueryFilter.QueryService(Of Vendor)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Vendor Where DisplayName = 'Kilo Supply'").Single().Vendor1099)
+    End Sub
 End Class
