@@ -17,8 +17,8 @@ Partial Module aIIFImporterM
         If Len(sAddress) = 0 Then pOutReason = "Blank" : GoTo GetExit
 
 
-        ' From here on, runtime errors go to the caller instead of GetErr.
-        On Error GoTo 0
+        ' From here on, runtime errors still go to GetErr.
+        On Error GoTo GetErr
         i = InStr(sAddress, ",")
         If i > 0 Then
             i = i + 1
@@ -202,7 +202,7 @@ EH_OldDoLineTax:
                 Call GetFldSNdxIfThere(wTax, pgmfTAXABLE, True, False, Nothing)
                 If Flds(sNdxAR(pgmfTAXABLE)) = "Y" Then
                     ' The item's own tax code is used before the default taxable code.
-                    If xTaxable = "" Then xTaxable = QBAPIV3Cl.ItemXTaxCodeAR(QBAPIV3Cl.ThisItemNdx)
+                    If xTaxable = "" AndAlso QBAPIV3Cl.ThisItemNdx > -1 Then xTaxable = QBAPIV3Cl.ItemXTaxCodeAR(QBAPIV3Cl.ThisItemNdx)
                     If xTaxable = "" Then xTaxable = DefaultTaxableSalesTaxCode
                     ' The running taxable total is reduced by each line marked "Y".
                     TaxableTrnsAmtDbl = TaxableTrnsAmtDbl - FixVal(Flds(sNdxAR(pgmfAMOUNT)))
