@@ -156,7 +156,9 @@ Partial Module aIIFImporterM
 
             ' The sales tax item comes from the AutoSTAX record, not from the transaction
             ' line.
-            GetFldIfThere(MySTax, pgmfInvItem, AutoSTAXFlds, AutoSTAXNdxAR, False, 0, B3, 1, " ", True, False, pOutReason)
+            If PaySalesTax >= 0 Then
+                GetFldIfThere(MySTax, pgmfInvItem, AutoSTAXFlds, AutoSTAXNdxAR, False, 0, B3, 1, " ", True, False, pOutReason)
+            End If
             n = n
 
             tTrackingNum = ""
