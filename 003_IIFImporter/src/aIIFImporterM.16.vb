@@ -29,7 +29,7 @@ Partial Module aIIFImporterM
         Dim Class1 As String = ""
         Do
             OrderCommonIIF = qbCommon.aQBCom.OrderAddSub(pObj, CustName, TheDate, Date.MinValue, qbCommon.Memo, CommonM.BAddrAR, CommonM.SAddrAR, SA, pOutInListID, "", "", RefNumber, "", "", _
-                                     Other1, Other2, Class1, "", NewName, B, False, "", C, "", "", 0D, CBool(aboxcheck), CBool(achecked), shipping, _
+                                     Other1, Other2, Class1, "", NewName, B, False, "", C, "", "", 0D, LCase(aboxcheck) = "true", LCase(achecked) = "true", shipping, _
                                      ShipMethod, "", D, Customer, RetStr, "", "", "", "", "", "", "", "", False, Nothing, True, _
                                      "", Nothing, "", "", Date.MinValue, pOutReason)
 
@@ -105,7 +105,7 @@ ErrHand:
                     CommonM.GetIfThere(pOutAddrAR(16), CommonHeaderM.tNdxAR, CommonHeaderM.pgmFCountry, pFlds, False, 0, CommonM.B, True, True, "")
                 End If
             Else
-                CommonM.GetIfThere(pOutAddrAR(16), CommonHeaderM.tNdxAR, CommonHeaderM.pgmfSCountry, pFlds, False, 0, CommonM.B, True, True, "")
+                CommonM.GetIfThere(str, CommonHeaderM.tNdxAR, CommonHeaderM.pgmfSCountry, pFlds, False, 0, CommonM.B, True, True, "")
                 If CommonM.B Then pOutAddrAR(16) = str
             End If
         End If
