@@ -231,7 +231,13 @@ Partial Module aIIFImporterM
                 ' and the value is stored as "label<TAB>PO<TAB>".
                 If qbCommon.CFTrnsAR Is Nothing OrElse qbCommon.CFTrnsAR.Length = 0 OrElse qbCommon.CFTrnsAR(0) = "" Then
                     If qbCommon.CustFldPONumAR IsNot Nothing AndAlso qbCommon.CustFldPONumAR.Length > 1 AndAlso qbCommon.CustFldPONumAR(0) <> "" Then
-                        qbCommon.CFTrnsAR(CInt(Val(qbCommon.CustFldPONumAR(1)))) = qbCommon.CustFldPONumAR(0) & vbTab & ThePONum & vbTab
+                        Dim cfNdx As Integer = CInt(Val(qbCommon.CustFldPONumAR(1)))
+                        If qbCommon.CFTrnsAR Is Nothing OrElse qbCommon.CFTrnsAR.Length <= cfNdx Then
+                            Dim newCF(cfNdx) As String
+                            If qbCommon.CFTrnsAR IsNot Nothing Then qbCommon.CFTrnsAR.CopyTo(newCF, 0)
+                            qbCommon.CFTrnsAR = newCF
+                        End If
+                        qbCommon.CFTrnsAR(cfNdx) = qbCommon.CustFldPONumAR(0) & vbTab & ThePONum & vbTab
                     End If
                 End If
             End If
