@@ -148,7 +148,7 @@ Partial Module aIIFImporterM
                     TheSTaxType = "TAX"
                 End If
 
-                TaxStat = TheSTaxType
+                TheSTaxType = TaxStat
                 TheSTaxCode = TaxStat
             End If
 
@@ -226,7 +226,7 @@ Partial Module aIIFImporterM
             Dept = System.String.Empty
             DeptID = System.String.Empty
 
-            CommonHeaderM.GetFldIfThere(Dept, pgmfDepartment, TrnsFlds, tNdxAR, False, 0, CommonM.B, 1, " ", True, False, Email)
+            CommonHeaderM.GetFldIfThere(Dept, pgmfDepartment, TrnsFlds, tNdxAR, False, 0, CommonM.B, 1, " ", True, False, pOutReason)
             If Dept <> System.String.Empty Then
                 ' If the department is found, its stored name and ID replace the file text.
                 ' Otherwise Dept keeps the file value and DeptID stays empty.
@@ -243,6 +243,9 @@ Partial Module aIIFImporterM
             If TheFPO <> System.String.Empty Then
                 If qbCommon.CFTrnsAR Is Nothing OrElse qbCommon.CFTrnsAR.Length = 0 OrElse qbCommon.CFTrnsAR(0) = System.String.Empty Then
                     If qbCommon.CustFldPONumAR IsNot Nothing AndAlso qbCommon.CustFldPONumAR.Length > 1 AndAlso qbCommon.CustFldPONumAR(0) <> System.String.Empty Then
+                        If qbCommon.CFTrnsAR Is Nothing OrElse qbCommon.CFTrnsAR.Length <= CInt(Val(qbCommon.CustFldPONumAR(1))) Then
+                            ReDim Preserve qbCommon.CFTrnsAR(CInt(Val(qbCommon.CustFldPONumAR(1))))
+                        End If
                         qbCommon.CFTrnsAR(CInt(Val(qbCommon.CustFldPONumAR(1)))) = (qbCommon.CustFldPONumAR(0) & vbTab & TheFPO & vbTab)
                     End If
                 End If
@@ -383,7 +386,7 @@ L0:
             CustomerListID = QBAPIV3Cl.CustomerIDAR(QBAPIV3Cl.ThisCustomerNdx)
         Else
             ' With no current customer index, the name comes from TheName, or from the NAME field
-            ' when TheName is empty. CustomerListID stays Nothing on this path.
+            ' when TheName is empty. CustomerListID is set only when that name is found.
             If ARLName = System.String.Empty Then
                 DidIt = CommonM.GetFldTrnsNdxIfThere(ARLName, pgmfNAME, False)
             Else
@@ -391,7 +394,10 @@ L0:
             End If
 
             If ARLName <> System.String.Empty Then
-                QBAPIV3Cl.ThisCurrencyNdx = QBAPIV3Cl.GetCustomerNdx(ARLName, False, False, "", True, "", "", Nothing, "", "", False, "", False, pOutReason)
+                QBAPIV3Cl.ThisCustomerNdx = QBAPIV3Cl.GetCustomerNdx(ARLName, False, False, "", True, "", "", Nothing, "", "", False, "", False, pOutReason)
+                If QBAPIV3Cl.ThisCustomerNdx > -1 Then
+                    CustomerListID = QBAPIV3Cl.CustomerIDAR(QBAPIV3Cl.ThisCustomerNdx)
+                End If
             End If
         End If
 
@@ -413,7 +419,7 @@ L0:
                                                     "",
                                                      pPaymentMethod,
                                                      Memo,
-                                                    AcctName, QBAPIV3Cl.AccountIDAR(QBAPIV3Cl.ThisAccntNdx), "BYTXNID", "", "", "", "",
+                                                    AcctName, If(QBAPIV3Cl.ThisAccntNdx > -1, QBAPIV3Cl.AccountIDAR(QBAPIV3Cl.ThisAccntNdx), ""), "BYTXNID", "", "", "", "",
                                                     qbCommon.ReceivePaymentAdd, "", "", False, "", False, True, True, True, False, False,
                                                     "", "", Date.MinValue, False, "", False, pOutReason)
         If Not DidIt Then
