@@ -93,22 +93,6 @@ Partial Module aIIFImporterM
 
             End If
 
-            If Not DoSalesTrnsLineCommon(Nothing, pCFAR, CreditMemoAdd, "", "", "", "", "", "", "", pOutReason) Then
-                If retB = 2 Then
-                    GoTo L3457
-                Else
-                    pOutReason = "Unable to add credit memo line " & pOutReason & " from record#=" & InCntWorkingOn & " item=" & qbCommon.Item & " Cust=" & TheName
-
-                    ' If the user continues here, the function still returns True below.
-                    ErrLogHandling.DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 2 Then
-                        GoTo L3457
-                    End If
-                End If
-            End If
-
-            CreditMemoLineAddSubIIF = True
-            GoTo L3457
             qbErrorNumber = -777
             ' The trailing % is stripped so Val reads the percentage figure.
             If Right(ItemAmt, 1) = "%" Then
@@ -140,6 +124,14 @@ L2874:
             If Not DoSalesTrnsLineCommon(Nothing, pCFAR, CreditMemoAdd, "", "", "", "", "", "", "", pOutReason) Then
                 If retB = 2 Then
                     GoTo L3457
+                Else
+                    pOutReason = "Unable to add credit memo line " & pOutReason & " from record#=" & InCntWorkingOn & " item=" & qbCommon.Item & " Cust=" & TheName
+
+                    ' If the user continues here, the function still returns True below.
+                    ErrLogHandling.DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    If retB = 2 Then
+                        GoTo L3457
+                    End If
                 End If
             End If
             CreditMemoLineAddSubIIF = True

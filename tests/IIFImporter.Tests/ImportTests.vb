@@ -435,4 +435,16 @@ Public Class ImportTests
         Assert.True(R = "", R & LogText())
         Assert.True(New Intuit.Ipp.QueryFilter.QueryService(Of Vendor)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Vendor Where DisplayName = 'Kilo Supply'").Single().Vendor1099)
     End Sub
+    ' A credit memo line with no item and a price takes the item set for blank items.
+    <Fact>
+    Public Sub ACreditMemoLineWithNoItemTakesTheItemForBlankItems()
+        Import("iif", Lists)
+        FormSettings.cboItemBlank.Text = "Widget"
+        Try
+            Import("iif", Headers.Concat(CreditMemo("CM-B", "Acme Stores", "03/06/2024").Select(Function(L) L.Replace(T & "Widget" & T, T & T))).ToArray())
+        Finally
+            FormSettings.cboItemBlank.Text = ""
+        End Try
+        Assert.Equal("Widget", CType(Query(Of CreditMemo)("CreditMemo", "CM-B").Line(0).AnyIntuitObject, SalesItemLineDetail).ItemRef?.name)
+    End Sub
 End Class
