@@ -225,7 +225,7 @@ Partial Module aIIFImporterM
                         dPrc = CDec(FixVal(pOutPrice, False, True))
                     End If
                     If pOutQty = "" Then
-                        pOutQty = CStr(dQty)
+                        dQty = 0
                     Else
                         dQty = CDec(FixVal(pOutQty, False, True))
                     End If
@@ -501,11 +501,11 @@ Partial Module aIIFImporterM
                             If qbCountry = "US" Then
                                 hSTCode = "TAX"
                             Else
-                                pOutTaxCode = FormMain.cboTaxCodeNotZero.Text
+                                hSTCode = FormMain.cboTaxCodeNotZero.Text
                             End If
                         Else
                             If QBAPIV3Cl.ThisItemNdx > -1 Then
-                                pOutTaxable = QBAPIV3Cl.ItemXTaxableAR(QBAPIV3Cl.ThisItemNdx)
+                                hTaxable = QBAPIV3Cl.ItemXTaxableAR(QBAPIV3Cl.ThisItemNdx)
                             End If
                         End If
                     End If
@@ -596,7 +596,7 @@ Partial Module aIIFImporterM
                                                                                         , "", ClassID, qbCommon.Memo, "", "", pOutTaxCode, "" _
                                                                                             , Nothing, Nothing, False, False, False, Nothing, "", pOutReason)
 
-            ElseIf Ernm = "RefundReceipt" OrElse Ernm = "Refund Receipt" OrElse Ernm = "CREDITCARDCREDIT" OrElse Ernm = "CCARD REFUND" OrElse Ernm = "CCARD CREDIT" Then
+            ElseIf Ernm = "REFUNDRECEIPT" OrElse Ernm = "REFUND RECEIPT" OrElse Ernm = "CREDITCARDCREDIT" OrElse Ernm = "CCARD REFUND" OrElse Ernm = "CCARD CREDIT" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.RefundReceiptLineAddSub(qbCommon.IPPLineAR _
                                                             , TheName, TheDate, "", qbCommon.Item, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True, pOutTaxable, "", "", "", "", "", "", CLAmt, ClassID, False, "" _
                                                                 , qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "", "", "", False, "", Nothing, "", pOutReason)
