@@ -56,10 +56,10 @@ Partial Module aIIFImporterM
 
             If Len(Addr) > 0 Then
                 Dim tAddr As String = Replace(Addr, Space(3), Space(1))
-                tAddr = Replace(Addr, Space(2), Space(1))
+                tAddr = Replace(tAddr, Space(2), Space(1))
                 ' The whole line is compared uppercased, so "usa" matches "USA" but "USA 12345"
                 ' does not.
-                tAddr = UCase(Addr)
+                tAddr = UCase(tAddr)
                 'just to see if the last line is a country
                 If Len(tAddr) > 0 Then
 
@@ -85,7 +85,7 @@ Partial Module aIIFImporterM
 EndA:
 
 
-        ' Non-empty lines are packed toward slot 0 in their order, e.g. "", "1 Main St", "",
+        ' Non-empty lines are packed toward slot 0 in their order, into mapped slots only, e.g. "", "1 Main St", "",
         ' "Springfield IL", "USA" becomes "1 Main St", "Springfield IL", "", "", "".
         j = 0
         ar = CopyArray(AddrAR)
@@ -94,6 +94,9 @@ EndA:
         For i = 0 To 4
             If Len(ar(i)) > 0 Then
 
+                Do While j < 4 AndAlso pNdxAR(pStart - 4 + j) < 0
+                    j += 1
+                Loop
                 AddrAR(j) = ar(i)
                 j += 1
             End If
