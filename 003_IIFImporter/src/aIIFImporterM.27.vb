@@ -127,6 +127,8 @@ Partial Module aIIFImporterM
                             ' Returns False here without adding the line.
                             Return TransactComplete
                         End If
+                    Else
+                        LineEntityListId = TheNameListId
                     End If
                 End If
             End If
