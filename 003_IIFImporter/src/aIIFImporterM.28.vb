@@ -60,8 +60,8 @@ Partial Module aIIFImporterM
                 End If
                 GoTo LocalExit
             Else
-                ' May overwrite TheNameSPL with a default customer or vendor name, but TheName was
-                ' copied earlier and keeps the value read from the record.
+                ' May overwrite TheNameSPL with a default customer or vendor name, which is then
+                ' copied into TheName.
                 If Not CheckAccountForName(TheNameSPL, TheAccount) Then '
                     pOutReason = "Failed to Create Journal Record#=" & InCntWorkingOn & " " & pOutReason
                     Call DoErrorsNoReturnStdFix(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
@@ -72,6 +72,7 @@ Partial Module aIIFImporterM
                         SkipSPLs = True 'global don't add more to this transaciton
                     End If
                 End If
+                TheName = TheNameSPL
 
                 ' Retry loop: the cached account index is tried first, then a service query, then
                 ' an add when simulation or dynamic account adding is checked. ThisTry starts at
@@ -112,6 +113,7 @@ Partial Module aIIFImporterM
                                     JournalEntryLineAddSubIIF = True 'true continues
                                     GoTo LocalExit
                                 End If
+                                Exit Do
                                 pOutReason = "Account not found " & TheAccount & " row=" & InCnt
                                 Call DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
                                 GoTo LocalExit
@@ -215,6 +217,7 @@ LocalExit:
                     If pAccnt = UCase(AccountARsAR(i)) Then
                         pName = FormSettings.txtCustomerIfNeeded.Text
                         pOutReason = "JE AR name missing using " & pAccnt
+                        CheckAccountForName = True
                         Call DoErrorsNoReturn(pOutReason, "INFO" & vbTab & InCnt & vbTab & pOutReason & vbCrLf & Join(Flds, vbTab), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                         GoTo SkipThis
                     End If
@@ -224,14 +227,15 @@ LocalExit:
                     If pAccnt = UCase(AccountAPsAR(i)) Then
                         pName = FormSettings.txtVendorIfNeeded.Text
                         pOutReason = "JE AP name missing using " & pAccnt
+                        CheckAccountForName = True
                         Call DoErrorsNoReturn(pOutReason, "INFO" & vbTab & InCnt & vbTab & pOutReason & vbCrLf & Join(Flds, vbTab), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                         GoTo SkipThis
                     End If
                 Next
             End If
         End If
-        ' Reached only when no default name was substituted, so a substitution leaves the result
-        ' False and the caller shows its error prompt.
+        ' Reached only when no default name was substituted; a substitution sets the result
+        ' True before jumping past this line.
         CheckAccountForName = True
 
 SkipThis:
