@@ -41,9 +41,9 @@ Partial Module aIIFImporterM
             End If
             LineOfText = LineInput(7)
             iRowCnt = iRowCnt + 1
-            ' A line holding no carriage return is split on line feeds. The user is asked whether
-            ' to continue, and the routine stops reading the file.
-            If InStr(LineOfText, vbCr) = 0 Then
+            ' A line still holding line feeds had no carriage return and is split on line feeds. The
+            ' user is asked whether to continue, and the routine stops reading the file.
+            If InStr(LineOfText, vbLf) <> 0 Then
                 sRecordHasNoCR = True
                 sRecordAR = Split(LineOfText, vbLf)
                 iRecMax = UBound(sRecordAR)
@@ -54,6 +54,7 @@ Partial Module aIIFImporterM
                 iRecNdx = iRecNdx + 1
                 CommonM.Msg = "There is no cr (chr(13)) in the record"
                 ErrLogHandling.DoErrorsNoReturnStd(CommonM.Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, "")
+                FileClose(7)
                 Exit Sub
             End If
             ' IIF rows are tab separated. Column 0 holds the row type.
