@@ -126,9 +126,9 @@ ErrorHandler:
       ' When the item is passed through, only the description is set. Otherwise the purchase
       ' description is also set if it is present.
       If mm = "Y" Then
-        qbCommon.itemServiceModMod.Description = Flds(sNdxAR(pgmFDesc))
+        qbCommon.ItemServiceMod.Description = Flds(sNdxAR(pgmFDesc))
       Else
-        qbCommon.itemServiceModMod.Description = Flds(sNdxAR(pgmFDesc))
+        qbCommon.ItemServiceMod.Description = Flds(sNdxAR(pgmFDesc))
         If Len(Flds(sNdxAR(pgmFPURCHASEDESC))) > 0 Then
           qbCommon.ItemServiceMod.PurchaseDesc = Flds(sNdxAR(pgmFPURCHASEDESC))
         End If
