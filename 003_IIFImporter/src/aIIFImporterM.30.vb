@@ -63,8 +63,9 @@ Partial Module aIIFImporterM
                     DueDateStr = ""
                     SkipSPLs = False
                 Else
-                    ' No marks the split lines to be skipped. The header is still sent below.
+                    ' No marks the split lines to be skipped and the header is not sent.
                     SkipSPLs = True
+                    GoTo Exit_
                 End If
             End If
         End If
@@ -85,6 +86,7 @@ Partial Module aIIFImporterM
                     SkipSPLs = False
                 Else
                     SkipSPLs = True
+                    GoTo Exit_
                 End If
             End If
         End If
@@ -94,7 +96,7 @@ Partial Module aIIFImporterM
         If Trim(Join(SAddrAR, "")) = "" Then SAddrAR = Nothing
 
         opF = QBAPIV3Cl.QBAPIPurchaseOrderAddSub(PurchaseOrderAdd, ListID, TheName, TheDate, TheRefNo, False, Memo, MemoStr, BAddrAR, SAddrAR, ClassFN,
-                                               DueDateStr, ShipMethod, SDateStr, ToPrintStr, TaxCodeXID, ApAcctFN, "", False, EmailStr, True, DeptFN, DeptXID,
+                                               DueDateStr, ShipMeth, SDateStr, ToPrintStr, TaxCodeXID, ApAcctFN, "", False, EmailStr, True, DeptFN, DeptXID,
                                                TermsName, TermsXID, Nothing, Nothing, 0D, True, Nothing, Nothing, Nothing, VendXID, EmpXID, False,
                                                PurchaseOrderStatusEnum.Open, pOutReason)
         If opF = False Then
