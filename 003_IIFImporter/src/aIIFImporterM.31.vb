@@ -137,10 +137,10 @@ Partial Friend Module aIIFImporterM
                                     GoTo HaveCust1
                                 End If
                             End If
-                            ' Reached after the customer add succeeds, but DoAutoStax is still
-                            ' False here, so no tax is accumulated for this record.
+                            ' Reached after the customer add succeeds, so the tax is still
+                            ' accumulated for this record.
                             WhereAT = "DAS, ASTAX 4444 "
-                            GoTo EXIT_DAS
+                            GoTo HaveCust1
                         End If
                         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel)
                         If retB = vbCancel Then
