@@ -223,6 +223,7 @@ L_ERR:
         Dim Obj2 As Object
         Dim ObjOut As Object
         Dim ItemOrir As ItemTypeEnum
+        Dim SlotNdx As Integer
 
 
         On Error GoTo L_ERR
@@ -235,6 +236,7 @@ L_ERR:
         ' A non-negative pNdx overwrites that slot. The shared counter is then left at pNdx and is
         ' not advanced.
         If pNdx > -1 Then ItemXndx = pNdx
+        SlotNdx = ItemXndx
 
         Dim frm As frmMain = FormMain
 
@@ -320,9 +322,12 @@ L_ERR:
                 DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
 
                 ' A retB of 2 is read as Cancel from the Yes/No/Cancel prompt.
-                If retB = 2 Then frm.lblMsg.Text = "Operation canceled (AITC 120)"
-
-                pOutReason = frm.lblMsg.Text
+                If retB = 2 Then
+                    frm.lblMsg.Text = "Operation canceled (AITC 120)"
+                    pOutReason = frm.lblMsg.Text
+                Else
+                    pOutReason = Msg
+                End If
 
                 GoTo L_Out
 
@@ -336,26 +341,26 @@ L_ERR:
 
             ' This tests the fifth character of the stored type string, the first letter after
             ' "Item". For example, "ItemServiceRet" gives "S" and "ItemNonInventoryRet" gives "N".
-            Select Case Mid(ItemXTypeStrAR(ItemXndx), 5, 1)
+            Select Case Mid(ItemXTypeStrAR(SlotNdx), 5, 1)
                 Case "I", "A", "N", "S"
 
-                    qbCommon.aQBCom.QBGetValFN(Obj1.PrefVendorRef, ItemXPrefVendorAR(ItemXndx), False, False)
+                    qbCommon.aQBCom.QBGetValFN(Obj1.PrefVendorRef, ItemXPrefVendorAR(SlotNdx), False, False)
 
-                    If Left(ItemXTypeStrAR(ItemXndx), 1) <> "S" Then
-                        qbCommon.aQBCom.QBGetVal(Obj1.ManPartNum, ItemXMPNAR(ItemXndx), False, False, False)
+                    If Mid(ItemXTypeStrAR(SlotNdx), 5, 1) <> "S" Then
+                        qbCommon.aQBCom.QBGetVal(Obj1.ManPartNum, ItemXMPNAR(SlotNdx), False, False, False)
                     End If
             End Select
             WhereAT = "After Items 222113"
 
-            ItemXDescAR(ItemXndx) = qbCommon.Desc
+            ItemXDescAR(SlotNdx) = qbCommon.Desc
             WhereAT = "After Items 222114"
         End If
 
-        If ThisItemNdx > -1 Then
+        If SlotNdx > -1 Then
             WhereAT = "after items 222555"
             ' bIsItemGroup is shared module state. It is only ever set to True here and is not
             ' cleared by this function.
-            If ItemXTypeAR(ThisItemNdx) = ItemTypeEnum.Group Then
+            If ItemXTypeAR(SlotNdx) = ItemTypeEnum.Group Then
                 WhereAT = "after items 222556"
                 bIsItemGroup = True
             End If
