@@ -160,7 +160,7 @@ NotAnExpCog:
                                 ElseIf Flds(0) = "SPL" AndAlso sNdxAR(pgmfTRNSTYPE) > -1 Then
                                     If Flds(sNdxAR(pgmfTRNSTYPE)) = "INVOICE" OrElse Left(Flds(sNdxAR(pgmfTRNSTYPE)), 6) = "CASH R" Then
                                         AccntReqType = 10
-                                    ElseIf TrnsFlds(tNdxAR(pgmfTRNSTYPE)) = "BILL" Then
+                                    ElseIf Flds(sNdxAR(pgmfTRNSTYPE)) = "BILL" Then
                                         AccntReqType = 10
                                     End If
                                 End If
