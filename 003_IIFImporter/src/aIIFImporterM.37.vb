@@ -79,6 +79,8 @@ Partial Module aIIFImporterM
                                         tSArray(ThisFld) = "EXTRA"
 
                                         CommonHeaderM.sNdxAR(pgmfEXTRA) = CType(ThisFld, Short)
+                                    Else
+                                        ThisFld = Array.IndexOf(tSArray, "EXTRA")
                                     End If
                                     ' The widened header is written back so the second pass parses
                                     ' the added columns.
@@ -144,15 +146,15 @@ Partial Module aIIFImporterM
                             If pOutFlds(0).Contains("SPL") Then
 
 
-                                If FormMain.chkTaxMakeTax.Checked AndAlso thisPV >= 2 Then
+                                If FormMain.chkTaxMakeTax.Checked AndAlso thisPV >= 2 AndAlso pOutFlds(0) <> "!SPL" Then
                                     ' THdrNdx is only above 0 when TAXCODE was appended during
                                     ' this call. With "all lines taxed except" checked, lines get
                                     ' the zero tax code; otherwise they get the non-zero one.
                                     If FormMain.chkAllTransLinesAreTaxExcept.Checked AndAlso THdrNdx > 0 Then
-                                        ReDim Preserve pOutFlds(THdrNdx)
+                                        If pOutFlds.Length <= THdrNdx Then ReDim Preserve pOutFlds(THdrNdx)
                                         pOutFlds(THdrNdx) = FormMain.cboTaxCodeZero.Text
                                     ElseIf THdrNdx > 0 Then
-                                        ReDim Preserve pOutFlds(THdrNdx)
+                                        If pOutFlds.Length <= THdrNdx Then ReDim Preserve pOutFlds(THdrNdx)
                                         pOutFlds(THdrNdx) = FormMain.cboTaxCodeNotZero.Text
                                     End If
                                 End If
