@@ -149,6 +149,8 @@ Partial Module aIIFImporterM
             ' not a number.
             Dim RateVal As Decimal = Val(TaxRateStr)
             For Each TaxCodeA As Intuit.Ipp.Data.TaxCode In QBAPIV3Cl.TaxCodeCollection
+                If TaxCodeA.SalesTaxRateList Is Nothing OrElse TaxCodeA.SalesTaxRateList.TaxRateDetail Is Nothing OrElse
+                    TaxCodeA.SalesTaxRateList.TaxRateDetail.Length = 0 Then Continue For
                 ' Only the first rate detail of each tax code is compared. IndexOf is
                 ' case-sensitive, so TaxRateNmAR must hold upper-case names for a match.
                 StoredRateStr = TaxCodeA.SalesTaxRateList.TaxRateDetail(0).TaxRateRef.name.ToUpper
@@ -207,7 +209,7 @@ Partial Module aIIFImporterM
             End If
 
             ' These guards must run before pNdxAR(pPgmNdx) is used to index pFlds.
-            If pFlds Is Nothing OrElse pNdxAR Is Nothing OrElse pNdxAR(pPgmNdx) < 0 OrElse pFlds.Length < pNdxAR(pPgmNdx) Then
+            If pFlds Is Nothing OrElse pNdxAR Is Nothing OrElse pNdxAR(pPgmNdx) < 0 OrElse pFlds.Length <= pNdxAR(pPgmNdx) Then
                 pOutReason = "Flds nothing or no accnt or less than accnt index"
                 Exit Try
             End If
@@ -251,7 +253,10 @@ Partial Module aIIFImporterM
                     End If
                     ' The field is written only when a setting produced a non-empty name that
                     ' differs from the original.
-                    If AccntAdd <> "" AndAlso AccntStr <> AccntAdd Then pFlds(pNdxAR(pPgmNdx)) = AccntAdd
+                    If AccntAdd <> "" AndAlso AccntStr <> AccntAdd Then
+                        pFlds(pNdxAR(pPgmNdx)) = AccntAdd
+                        RtnB = True
+                    End If
                 End If
             End If
 
@@ -400,9 +405,9 @@ Partial Module aIIFImporterM
                 End If
 
             End If
-            ' This runs after every path above, so it can override an invoice chosen from the name
-            ' lookup.
-            If RtnS = qbCommon.Invoice Then
+            ' This applies only to invoices chosen from an AR account, so an invoice chosen from the
+            ' name lookup is kept.
+            If RtnS = qbCommon.Invoice AndAlso qbCommon.ISAR(Accnt2) Then
                 'check for Paid and set as SR instead
                 GetFldTrnsNdxIfThere(Accnt1, pgmFPaid, True)
                 ' Only the first character is tested, and only upper-case Y or T, or 1, count as
