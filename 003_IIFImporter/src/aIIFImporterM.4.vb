@@ -31,6 +31,7 @@ Partial Module aIIFImporterM
         ' the description from MEMO.
         lType = UCase(Left(Flds(0), 1))
 
+        ISASIIFLevel += 1S
         Try
             If (InCnt = 126) Then
                 LA = LA
@@ -140,7 +141,7 @@ Partial Module aIIFImporterM
                     End If
                 End If
 
-                LRet = qbCommon.aQBCom.ItemServiceAddSub(qbCommon.Item, qbCommon.Desc, qbCommon.PriceStr, pAccnt, pAccntId, pAccntCogs, pAccntCogsId, pAccntAsset, "", pParent, pParentId,
+                LRet = qbCommon.aQBCom.ItemServiceAddSub(qbCommon.Item, qbCommon.Desc, qbCommon.PriceStr, pAccnt, pAccntId, pAccntCogs, pAccntCogsId, pAccntAsset, pAccntAssetId, pParent, pParentId,
                                     pDescPurchase, "", qbCommon.CostStr, "", pOutItemRet, LItemCat, "", "",
                                       pQty, LItemXID, LItemXSyncToken, pSKU, Not FormInternal.chkDoneUseNewSubItemAddCode.Checked, pClass, pClassID, pOutReason)
                 If Not LRet AndAlso pOutReason.ToLower.Contains("already exists") AndAlso
