@@ -19,6 +19,7 @@ Partial Module aIIFImporterM
         Dim OneRec As String
         Dim x As Integer
         Dim ResumeHow As Integer
+        Dim LastNdx As Integer = 0
 
         On Error GoTo derr
         pOutRecsAllAR = Nothing
@@ -39,7 +40,7 @@ Partial Module aIIFImporterM
         For x = 0 To pOutRecsAllAR.Length - 1
             OneRec = pOutRecsAllAR(x)
             Flds = Split(OneRec, pOutInFldDLM)
-            Vendorndx = Array.IndexOf(CommonM.sAR, qbCommon.IIFTrnsTypesAR)
+            Vendorndx = Array.IndexOf(qbCommon.IIFTrnsTypesAR, Trim(Flds(0)))
             If OneRec <> "" Then
                 ' The first line is never joined because it has no line before it.
                 If x > 0 Then
@@ -54,11 +55,12 @@ Partial Module aIIFImporterM
                     ElseIf Vendorndx > -1 Then
                     Else
                         'Broken record: join it to the previous one
-                        pOutRecsAllAR(x - 1) &= " " & pOutRecsAllAR(x)
+                        pOutRecsAllAR(LastNdx) &= " " & pOutRecsAllAR(x)
                         pOutRecsAllAR(x) = ""
                         FixFileDLM = True
                     End If
                 End If
+                If pOutRecsAllAR(x) <> "" Then LastNdx = x
             Else
                 'normal blank
             End If
@@ -147,7 +149,7 @@ ExitFunction:
         Return strType
     End Function
 
-    Public Function GetInvItem(pFlds() As String, pNdxAR() As Short, Optional pUCase As Boolean = False, Optional pOutIsDefined As Boolean = False, Optional ByRef pOutReason As String = "") As String
+    Public Function GetInvItem(pFlds() As String, pNdxAR() As Short, Optional pUCase As Boolean = False, Optional ByRef pOutIsDefined As Boolean = False, Optional ByRef pOutReason As String = "") As String
         Dim tItmName As String = ""
         Dim pgmItem As Short = pgmfInvItem
         pOutIsDefined = False
