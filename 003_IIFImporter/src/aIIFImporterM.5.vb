@@ -53,7 +53,7 @@ Partial Module aIIFImporterM
             If pDesc = "" Then
                 GetFldSNdxIfThere(qbCommon.Desc, pgmFDesc, False, False, Nothing)
             Else
-                pDesc = qbCommon.Desc
+                qbCommon.Desc = pDesc
             End If
             If pDescPurchase = "" Then GetFldSNdxIfThere(pDescPurchase, pgmFPURCHASEDESC, False, False, Nothing)
         Else
@@ -61,7 +61,7 @@ Partial Module aIIFImporterM
             If pDesc = "" Then
                 GetFldSNdxIfThere(qbCommon.Desc, pgmfMEMO, False, False, Nothing)
             Else
-                pDesc = qbCommon.Desc
+                qbCommon.Desc = pDesc
             End If
         End If
         ' With a blank name nothing is sent, and the function returns False after the error
