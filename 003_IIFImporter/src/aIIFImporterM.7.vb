@@ -223,9 +223,8 @@ DoItemCommonIIFErr:
         ReDim CountriesAliasAR(250)
 
         CountryNdx = 0
-        ' Countries.txt is tab-separated: name, official code, then aliases. Each line needs at
-        ' least one tab, because a line without one fails on Flds(1) and the error handler ends
-        ' the program.
+        ' Countries.txt is tab-separated: name, official code, then aliases. A line without a
+        ' tab leaves the official code empty.
         If My.Computer.FileSystem.FileExists(fname) Then
             CountryNdx = 0
             alltext = ""
@@ -250,7 +249,7 @@ DoItemCommonIIFErr:
                 alltext &= aLine & vbTab
 
                 CountryAR(CountryNdx) = Flds(0)
-                CountriesOfficialCodesAR(CountryNdx) = Flds(1)
+                If iFlds > 0 Then CountriesOfficialCodesAR(CountryNdx) = Flds(1)
                 ' Aliases fill slots 2 to 10, so more than 11 columns raises an error. Slots 0 and
                 ' 1 stay empty, so aliases A and B join as ",,A,B,,,,,,,".
                 ReDim cntry(10)
