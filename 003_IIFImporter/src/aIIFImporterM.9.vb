@@ -39,14 +39,14 @@ Partial Module aIIFImporterM
             BAddr1 = pBAddr1NotUsed
         End If
         Dim BUseName As Boolean = False
-        ' The first line comes from pBAddr1NotUsed, then pUseBaddr1, then the first and second
-        ' address fields joined, then first plus last name.
+        ' The first line comes from pBAddr1NotUsed, then pUseBaddr1, then the first
+        ' address field, then first plus last name.
         If pBAddr1NotUsed = "" OrElse BAddr1 = "" Then
             BAddr1 = pUseBaddr1
             If BAddr1 = "" Then
                 If BAddr1 = "" Then
                     Call GetFldIfThere(BAddr3, pgmfBADDR1 - pgmfBADDR1 + ppgmFaddr1, pFlds, pNdxAR, False, 0, False, 1, " ", True, False, "")
-                    BAddr1 = Trim(BAddr3 & " " & BAddr2 & " " & BAddr5)
+                    BAddr1 = Trim(BAddr3 & " " & BAddr5)
                     BAddr1 = Replace(Replace(BAddr1, Space(3), " "), Space(2), " ")
                 End If
             End If
@@ -78,7 +78,7 @@ Partial Module aIIFImporterM
 
         Dim BAddrP As String = BAddr1
         Dim BIOfs1 As Short = ppgmFaddr1 + 1
-        Dim BIOfs5 As Short = ppgmFaddr1 + pgmfBADDR5 - pgmfBADDR2
+        Dim BIOfs5 As Short = ppgmFaddr1 + pgmfBADDR5 - pgmfBADDR1
         ' Subtracting BIOfs9 from a bill-side field constant gives the matching field in the
         ' caller's block. For example, if ppgmFaddr1 is pgmfBADDR1 + 10, BIOfs9 is -10, so
         ' pgmfBCity - BIOfs9 reads pgmfBCity + 10.
@@ -108,11 +108,11 @@ Partial Module aIIFImporterM
                 BAddr1 = Replace(Replace(Replace(Replace(Replace(Replace(BAddr1, vbCrLf, vbLf), vbCr, vbLf), NLc, vbLf), LFc, vbLf), CRc, vbLf), vbCr, vbLf)
                 Dim BABrAR() As String = Split(BAddr1, vbLf)
                 For J9 = 0 To UBound(BABrAR)
-                    If J9 < UBound(pOutAddrAR) Then
+                    If pOutNdx < 11 Then
                         ' A QBMaxAddrLines below 1 means no cap. Lines past the cap are dropped
                         ' with a logged warning rather than failing the import.
                         If pOutNdx <= QBMaxAddrLines OrElse QBMaxAddrLines < 1 Then
-                            If Len(BAddr1) > 0 Then
+                            If Len(BABrAR(J9)) > 0 Then
                                 pOutAddrAR(pOutNdx) = BABrAR(J9)
                                 pOutNdx = pOutNdx + 1
                             End If

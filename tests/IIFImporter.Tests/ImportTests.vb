@@ -302,6 +302,20 @@ Public Class ImportTests
         Assert.True(R = "", R & LogText())
         Assert.Equal("Acme Stores", Query(Of Payment)("Payment", "PDF-1").CustomerRef.name)
     End Sub
+    ' A check's payee address (ADDR1 to ADDR5 of its TRNS line) is sent a line for each field:
+    ' the second field once, and the fifth kept.
+    <Fact>
+    Public Sub ACheckSendsEachLineOfThePayeeAddressOnce()
+        Dim R As String = Import("iif", Lists.Take(12).Concat({
+            "!TRNS" & T & "TRNSTYPE" & T & "DATE" & T & "ACCNT" & T & "NAME" & T & "AMOUNT" & T & "DOCNUM" & T & "ADDR1" & T & "ADDR2" & T & "ADDR3" & T & "ADDR4" & T & "ADDR5",
+            Lists(13), Lists(14),
+            "TRNS" & T & "CHECK" & T & "03/04/2024" & T & "Checking" & T & "Paper Mill" & T & "-30" & T & "CK-1" & T & "Paper Mill" & T & "1 Mill Rd" & T & "Suite 5" & T & "" & T & "Springfield",
+            "SPL" & T & "CHECK" & T & "03/04/2024" & T & "Supplies" & T & "" & T & "30" & T & "CK-1" & T & "",
+            "ENDTRNS"}).ToArray())
+        Assert.True(R = "", R & LogText())
+        Dim A As PhysicalAddress = Query(Of Purchase)("Purchase", "CK-1").RemitToAddr
+        Assert.Equal({"Paper Mill", "1 Mill Rd", "Suite 5", "Springfield"}, {A.Line1, A.Line2, A.Line3, A.Line4})
+    End Sub
     ' A journal entry whose amount is mistyped (debit 0.00, credit 12.50) does not balance: the
     ' service refuses it, so the row is logged as an error and nothing is stored.
     <Fact>
