@@ -126,7 +126,7 @@ Partial Module aIIFImporterM
 			For n = 0 To xub
 				If Len(aQB.SupQtyTypesAR(n)) = 0 Then Exit For
 				If ItemXTypeAR(ThisItemNdx) = aQB.SupQtyTypesAR(n) Then
-					Return i + 1
+					Return j + 1
 				End If
 			Next
 		Else
