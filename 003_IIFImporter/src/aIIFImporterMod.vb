@@ -121,7 +121,7 @@ Partial Friend Module aIIFImporterM
                             bStop = True
                             Exit Try
                         End If
-                        If retB = 7 Then ThisTaxable = "TAX" 'sets to correct tax code
+                        If retB = 7 Then ThisTaxable = "TAX" Else AmntDec = 0 'sets to correct tax code
                         SkipSPLs = False
                     Else
                         ThisTaxable = "NON"
@@ -149,6 +149,7 @@ Partial Friend Module aIIFImporterM
             Else
                 TaxCodeStr = ""
                 AutoSTAXAmount = ""
+                AmntDec = 0
             End If
 
             GetFldTrnsNdxIfThere(TmpStr, pgmfTOPRINT)
