@@ -298,13 +298,13 @@ ErrHandler:
                 ' "_", then the date string up to its next "_", then "*". A one part pattern
                 ' "Debug*.log" becomes "Debug_" & date & "*.log". The result is True if any part
                 ' was rewritten.
-                Tester = InStr(s, "_")
-                If Tester = 0 Then Tester = InStr(s, "*")
+                Tester = InStr(sAR2(k), "_")
+                If Tester = 0 Then Tester = InStr(sAR2(k), "*")
                 If Tester > 0 Then
                     s1 = "_" & GetDateTimeString(pDateStr, Nothing, "", Nothing)
                     l = InStr(2, s1, "_")
                     If l > 0 Then s1 = Trim(VB.Left(s1, l - 1))
-                    s = VB.Left(s, Tester - 1)
+                    s = VB.Left(sAR2(k), Tester - 1)
                     sAR(0) = s & s1 & "*"
                     sAR2(k) = Join(sAR, ".")
                     B = True
@@ -388,7 +388,7 @@ Error_Handler:
         '------------------------------------------------------------
         ' Open RegKey Under KeyRoot {HKEY_LOCAL_MACHINE...}
         '------------------------------------------------------------
-        rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_ALL_ACCESS, hKey) ' Open Registry Key
+        rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_QUERYValue, hKey) ' Open Registry Key
 
         If (rc <> ERROR_SUCCESS) Then GoTo GetKeyError          ' Handle Error...
 
