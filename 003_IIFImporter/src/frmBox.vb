@@ -4,6 +4,7 @@ Friend Class frmBox
 
     Dim Mousey
     Dim iniRead As Boolean
+    Dim dontAskHeightAdded As Boolean
     Const CapLenC As Short = 200
     Const LblLenC As Short = 200
     Public lbl As List(Of Label)
@@ -59,11 +60,14 @@ Friend Class frmBox
     Public Function CapLen(ByRef Str_Renamed As Object) As Object
         Dim StrLen As Object
         StrLen = Len(Str_Renamed)
-        CapLen = Imax * 100
+        CapLen = StrLen * 100
     End Function
 
     Public Function Logical_Form_Load() As Boolean
-        PopulateListOFs()
+        If Not iniRead Then
+            iniRead = True
+            PopulateListOFs()
+        End If
         DoIt()
         Logical_Form_Load = True
 
@@ -93,8 +97,9 @@ Friend Class frmBox
         Cursor.Current = Cursors.Default
 
         i = 1 'need to know longest line in box
-        ' Each pass measures from the start of a line to just past its CrLf. For "ab" & vbCrLf &
-        ' "cd", the first pass gives 5 - 1 = 4. Imax starts at 80, so it never drops below that.
+        ' Each pass measures from the start of a line to just past its CrLf, or to the end of the
+        ' text for the last line. For "ab" & vbCrLf & "cd", the first pass gives 5 - 1 = 4. Imax
+        ' starts at 80, so it never drops below that.
         Do While i <> 0
             lineLen = i
             i = InStr(i, gLbl, vbCrLf)
@@ -103,7 +108,11 @@ Friend Class frmBox
                 t = t + 1
             End If
 
-            lineLen = i - lineLen 'length of line
+            If i > 0 Then
+                lineLen = i - lineLen 'length of line
+            Else
+                lineLen = Len(gLbl) + 1 - lineLen 'length of last line
+            End If
 
             If lineLen > Imax Then
                 Imax = lineLen
@@ -117,7 +126,7 @@ Friend Class frmBox
         Me.Left = gLft
         Me.Top = gTp
         UboundBoxAR = 0
-        lbl(0).Width = CapLen(gLbl)
+        lbl(0).Width = Imax * 100
         UboundBoxAR = 0
         caNdx = 0
 
@@ -180,7 +189,10 @@ Friend Class frmBox
             bolDontAskAgain = False
             chkDontAskAgain.Visible = True
             chkDontAskAgain.Checked = False
-            Me.Height = Me.Height + chkDontAskAgain.Height + 700
+            If Not dontAskHeightAdded Then
+                dontAskHeightAdded = True
+                Me.Height = Me.Height + chkDontAskAgain.Height + 700
+            End If
         End If
 
         SetWindowAlwaysOnTop(Me)
