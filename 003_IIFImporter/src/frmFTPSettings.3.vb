@@ -55,6 +55,7 @@ ErrorHandler:
         Erd = Err.Description
         Msg = "Read Ctl Collection Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
+        FileClose(CtlFN2R)
         pOutReason = Msg
         ErrLogHandling.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, True, False, True, True)
     End Function
@@ -191,9 +192,8 @@ ErrorHandler:
                 If sarCnt > 0 Then
                     sFFN = sAR(0)
                 Else
-                    ' A name with no "." is tested using sLngDateTime turned into text, not the
-                    ' name itself.
-                    sFFN = sLngDateTime
+                    ' A name with no "." is tested using the name itself.
+                    sFFN = sAR(0)
                 End If
                 ' A name whose text before the first "." is not a date is always taken, whatever
                 ' the cutoff.
