@@ -381,7 +381,7 @@ Err_Renamed:
         Dim DayOfWeek As Short
 
         ' DayOfWeek numbers run from Sunday = 0 to Saturday = 6. Example: a last file on a Sunday
-        ' gives 3 when pIsDayBefore is True and 2 otherwise; a Thursday gives the reverse.
+        ' gives 3 when pIsDayBefore is True and 2 otherwise; a Friday gives 3 only when it is False.
         DayOfWeek = pLastFileDate.DayOfWeek()
         i = i
         pOutReason = Nothing
@@ -398,11 +398,11 @@ Err_Renamed:
                 MonWedFri = 2
             End If    'DayOfWeek
         Else
-            If DayOfWeek = System.DayOfWeek.Sunday Then
+            If DayOfWeek = System.DayOfWeek.Monday Then
                 MonWedFri = 2
-            ElseIf DayOfWeek = System.DayOfWeek.Thursday Then
+            ElseIf DayOfWeek = System.DayOfWeek.Friday Then
                 MonWedFri = 3
-            ElseIf DayOfWeek = System.DayOfWeek.Tuesday Then
+            ElseIf DayOfWeek = System.DayOfWeek.Wednesday Then
                 MonWedFri = 2
             Else
                 i = i
