@@ -813,6 +813,7 @@ Partial Class frmFTPSettings
         '
         Me.dtpFTPLastFile.CausesValidation = False
         Me.dtpFTPLastFile.CustomFormat = "yyyy-MM-dd HH:mm:ss"
+        Me.dtpFTPLastFile.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpFTPLastFile.Location = New System.Drawing.Point(232, 89)
         Me.dtpFTPLastFile.Name = "dtpFTPLastFile"
         Me.dtpFTPLastFile.Size = New System.Drawing.Size(200, 20)
