@@ -37,7 +37,7 @@ Partial Friend Class frmMain
         Dim RecLen As Integer
 
         Dim Ndx As Integer
-        Dim SPLRecCnt As Integer
+        Static SPLRecCnt As Integer
         Dim sCity, sState, sZip, sAddr As String
         Dim AccntType As String
         Dim Accnt As String
@@ -833,7 +833,7 @@ Partial Friend Class frmMain
                                 End If
 
                                 ' Modify
-                                Call GetFldIfThere(fldAccnt, pgmfACCNUM, Flds, tNdxAR, False, 0, B4, 1, " ", True, False, "")
+                                Call GetFldIfThere(fldAccnt, pgmfACCNUM, Flds, sNdxAR, False, 0, B4, 1, " ", True, False, "")
                                 Call GetFldIfThere(sAccnt, pgmfNAME, Flds, sNdxAR, False, 0, False, 1, " ", True, False, pOutReason)
                                 ' This applies when B4 is False and the lookup found the account.
                                 ' If the match was made through the number (thisAcctFNIsNumFn),
@@ -892,7 +892,7 @@ Partial Friend Class frmMain
                                             If pOutReason.Contains(CommonM.AccntApIssue) OrElse pOutReason.Contains("GatewayTimeout") Then
                                                 ' 12/12/18
                                                 pOutReason = "Cannot continue. Possible connection problem with " & AccntAP & " " & pOutReason
-                                                Call DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                                Call DoErrorsNoReturn(pOutReason, "ERROR", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                                                 retB = ERRCANCEL ' force exit
                                                 GoTo PITExit
                                             End If
@@ -1070,7 +1070,7 @@ Partial Friend Class frmMain
                                 "Class not enabled in " & AccntAP)
                                 GoTo PITMainExit
                             End If
-                        ElseIf Flds(0) = "Department" Then
+                        ElseIf Flds(0) = "DEPARTMENT" Then
                             If QBAPIV3Cl.DepartmentSupported Then
                                 TrnsType = Flds(0)
                                 GoTo PITRecDone
@@ -1162,7 +1162,7 @@ Partial Friend Class frmMain
                             End If
 
                             If chkRemoveComma.Checked Then
-                                Flds(sNdxAR(pgmfNAME)) = Replace(Flds(tNdxAR(pgmfNAME)), ",", "")
+                                Flds(tNdxAR(pgmfNAME)) = Replace(Flds(tNdxAR(pgmfNAME)), ",", "")
                             End If
 
                             ' 45296 5.9.1
@@ -1266,8 +1266,7 @@ Partial Friend Class frmMain
                                                 " Items Changed=" & Format(TheCountsAR(17), FormatLarge)
 
                                         Call lblMsg.Refresh()
-                                        PB.Maximum = Ndx
-                                        PB.Value = InCnt
+                                        If InCnt <= PB.Maximum Then PB.Value = InCnt
                                         If PB.Maximum > 0 Then
                                             D = InCnt / PB.Maximum
                                             ToolTip1.SetToolTip(FormMain.PB, Format(D, "00.00% Complete for file " & FormMain.filIIF.Text))
