@@ -110,7 +110,7 @@ ExitFunctionNow:
                 iHours = CommonM.FixVal(Duration, False, True)
                 iMinutes = CInt(dblDur Mod 60)
                 sDuration(2) = "0"
-                sDuration(3) = NegativeDuration
+                sDuration(3) = CStr(CInt(NegativeDuration))
             End If
 
             CommonM.GetFldSNdxIfThere(TheDate, CommonHeaderM.pgmfDATE, False, False, Nothing)
@@ -164,7 +164,9 @@ ExitFunctionNow:
 
                 If result1 = "N" OrElse result1 = "0" Then
                     billStatus = "N"
-                    If TheName <> "" Then
+                ElseIf result1 = "B" OrElse result1 = "1" Then
+                    billStatus = "Y"
+                    If TheJob <> "" Then
                         GoTo DoIt
                     End If
 
@@ -172,8 +174,6 @@ ExitFunctionNow:
                     DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCnt & vbTab & TheName & vbTab & pOutReason,
                                            "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
                     GoTo ExitFunctionNow
-                ElseIf result1 = "B" OrElse result1 = "1" Then
-                    billStatus = "Y"
                 End If
             End If
 
@@ -351,9 +351,9 @@ ExitFunctionNow:
             CommonM.GetIfThere(EmpOk, CommonHeaderM.sNdxAR, CommonHeaderM.pgmfEMPLOYEE, CommonM.Flds, False, 0, False, True, True, "")
             ' Y flags become type letters joined in C, V, E order, so a field set for customer and
             ' employee gives "CE"; a field with none of them is stored as not in use.
-            If CustOk = "Y" Then CustOk = "C"
-            If VendOK = "Y" Then VendOK = "V"
-            If EmpOk = "Y" Then EmpOk = "E"
+            If CustOk = "Y" Then CustOk = "C" Else If CustOk = "N" Then CustOk = ""
+            If VendOK = "Y" Then VendOK = "V" Else If VendOK = "N" Then VendOK = ""
+            If EmpOk = "Y" Then EmpOk = "E" Else If EmpOk = "N" Then EmpOk = ""
 
             CustOk = Trim(CustOk & VendOK & EmpOk)
             If Len(CustOk) = 0 Then
