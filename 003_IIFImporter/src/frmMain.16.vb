@@ -242,7 +242,7 @@ Partial Friend Class frmMain
                 Call GetIfThere(t, tNdxAR, pgmfNAME, Flds, False, 0, False, True, True, "")
                 s = RemoveExtraWhiteSpaces(t)
                 If s <> t Then
-                    Call PutIfThere(t, tNdxAR, pgmfNAME, Flds, False)
+                    Call PutIfThere(s, tNdxAR, pgmfNAME, Flds, False)
                 End If
             ElseIf chkRemoveExtraWhiteSpacesIfErr.Checked Then
                 Call GetIfThere(x, tNdxAR, pgmfNAME, Flds, False, 0, False, True, True, "")
