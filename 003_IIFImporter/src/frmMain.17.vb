@@ -68,6 +68,7 @@ Partial Friend Class frmMain
         Try
             ThisItemTaxYN = "---NOT SET---"
             ReDim CFLIneAR(2)
+            cfColNdx = 0
             ' The record is stored before any validation, so skipped and failed lines are kept
             ' too.
             SaveSPLForRedo()
@@ -171,10 +172,10 @@ L1:
                 If Not DoCommonTranslate(Flds, pOutReason) Then
                     If retB = 2 Then GoTo Done
                 End If
-                ' Flds needs at least four elements here, since only index 4 is length-checked. A
+                ' Flds needs at least four elements here; index 4 is read only when present. A
                 ' row blank in fields 1 to 4 is skipped as success.
                 If Flds(1) = "" AndAlso Flds(2) = "" AndAlso Flds(3) = "" Then
-                    If Flds.Length < 4 OrElse Flds(4) = "" Then
+                    If Flds.Length < 5 OrElse Flds(4) = "" Then
                         strMsg = "Skipping 'Blank' row=" & InCntWorkingOn & " Rec=" & OrigRec
                         fnDebug(strMsg, 5, False, True, True, False, "")
                         retA = True
@@ -326,7 +327,7 @@ getsub:
                                         If QBAPIV3Cl.ThisTaxCodeNdx > -1 Then
                                             ThisTaxCode = QBAPIV3Cl.TaxCodeAR(QBAPIV3Cl.ThisTaxCodeNdx)
                                             TaxCodeIDSt = QBAPIV3Cl.TaxCodeIDAR(QBAPIV3Cl.ThisTaxCodeNdx)
-                                        ElseIf QBAPIV3Cl.TaxCodeTaxDefaultNdx < 0 Then
+                                        ElseIf QBAPIV3Cl.TaxCodeTaxDefaultNdx > -1 Then
                                             ThisTaxCode = QBAPIV3Cl.TaxCodeTaxDefault
                                             If QBAPIV3Cl.TaxCodeTaxDefaultNdx > -1 Then TaxCodeIDSt = QBAPIV3Cl.TaxCodeIDAR(QBAPIV3Cl.TaxCodeTaxDefaultNdx)
                                         Else
@@ -394,7 +395,7 @@ getsub:
                                             Else
                                                 tli = QBAPIV3Cl.QBAPITaxLineAdd(ThisTaxCode, TaxCodeIDSt, "", [cDbl], False, pOutReason)
                                             End If
-                                            If tli Is Nothing Then
+                                            If tli Is Nothing AndAlso Not chkTaxIsLineItem.Checked Then
                                                 pOutReason = "Failed to create tax detail " & pOutReason & " Name=" & TheName & " Record#=" & InCntWorkingOn
                                                 DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
                                                 ' Only Cancel stops here; other answers go on and
@@ -402,7 +403,7 @@ getsub:
                                                 If retB = 2 Then GoTo Done
                                             End If
                                             If TrnsAddObj IsNot Nothing Then
-                                                TrnsAddObj.TxnTaxDetail = tli
+                                                If Not chkTaxIsLineItem.Checked Then TrnsAddObj.TxnTaxDetail = tli
                                                 retA = True
                                             Else
                                                 pOutReason = "TransAddObj is nothing"
@@ -442,6 +443,7 @@ getsub:
                         SetCtls(True) : GoTo Done
                     ElseIf retB = 6 Then
                         If cnt < 5 Then
+                            QBAPIV3Cl.ThisItemNdx = QBAPIV3Cl.GetThisItemNdx(Item, -4)
                             GoTo getsub
                         End If
                     ElseIf retB = 7 Then
@@ -584,11 +586,12 @@ haveitem:
                             If Qnty2 <> "" Then
                                 If Not IsNumeric(Qnty2) Then
                                     pOutReason = "QNTY is not numeric " & Qnty2 & " RefNo=" & TheRefNo & " name=" & TheName & " Record#=" & InCntWorkingOn
+                                    retA = False
                                     GoTo Done
                                 End If
                             End If
                             DPrice = Math.Round(DPrice, MaxPriceDigits, MidpointRounding.AwayFromZero)
-                            If DPrice < 0 AndAlso DAmt < 0 AndAlso DoingTrns = "Invoice".ToUpper OrElse (DoingTrns = "SalesReceipt".ToUpper OrElse DoingTrns = "Estimate".ToUpper AndAlso DoingTrns = "SalesOrder".ToUpper) Then
+                            If DPrice < 0 AndAlso DAmt < 0 AndAlso (DoingTrns = "Invoice".ToUpper OrElse DoingTrns = "SalesReceipt".ToUpper OrElse DoingTrns = "Estimate".ToUpper OrElse DoingTrns = "SalesOrder".ToUpper) Then
                                 DPrice = -DPrice
                                 PutFldSNdxIfThere(DPrice.ToString(FormatPrice), pgmfPRICE, False)
                             End If
@@ -634,15 +637,16 @@ haveitem:
                                             Else
                                                 Msg &= vbCrLf & "Skip row?" & vbCrLf
                                                 S2 = "ERROR" & vbTab & InCntWorkingOn & vbTab & TheRefNo & vbTab & Msg
-                                                ' Any answer other than Cancel (2) continues at SKPL
-                                                ' with the row kept, and No (7) also blanks the
-                                                ' price first. Cancel ends the line with False.
+                                                ' Yes (6) ends the line and skips the row. Any other
+                                                ' answer but Cancel (2) continues at SKPL with the
+                                                ' row kept, and No (7) also blanks the price first.
+                                                ' Cancel ends the line with False.
                                                 DoErrorsNoReturnCancelStop(Msg, S2, "YES to skip, NO to use the AMOUNT and BLANK out the PRICE, CANCEL to stop Importing", MsgBoxStyle.YesNo, -8, False, False, True, True)
                                                 If retB = 6 Then
                                                     S1 = "INFO" & vbTab & InCntWorkingOn & vbTab & TheRefNo & "Skipping Row=" & InCntWorkingOn
                                                     WriteLog(S1, False, False, "", "", "", "", "", "", "")
                                                     SkipSPLs = False
-                                                    GoTo SKPL
+                                                    GoTo Done
                                                 ElseIf retB = 7 Then
                                                     SkipSPLs = False
                                                     Msg &= " Using the Amount "
@@ -689,7 +693,7 @@ SKPL:
                         Price2 = Strings.Left(S0, S0.Length - 1)
                     End If
                     PriceDblAbs = Val(Price2)
-                    If PriceDblAbs < 0 AndAlso tAmt = Invoice.ToUpper OrElse (tAmt = "CASH SALE".ToUpper OrElse tAmt = "ESTIMATE".ToUpper AndAlso tAmt = "SALES ORDER".Replace(" ", "").ToUpper) Then
+                    If PriceDblAbs < 0 AndAlso (tAmt = Invoice.ToUpper OrElse tAmt = "CASH SALE".ToUpper OrElse tAmt = "ESTIMATE".ToUpper OrElse tAmt = "SALES ORDER".Replace(" ", "").ToUpper) Then
                         PriceDblAbs = -PriceDblAbs
                         S0 = -Val(PriceDblAbs)
                         Price2 = S0
@@ -859,8 +863,8 @@ SKPL:
                 End If
                 WhereAT = "Spl add Select 1 " & tAmt
             End With
-            ' Every GoTo Done skips these two lines. So cfLineNdx advances and cfColNdx returns to
-            ' 0 only for lines that get through the whole With block.
+            ' Every GoTo Done skips these two lines. So cfLineNdx advances only for lines that get
+            ' through the whole With block.
             cfLineNdx += 1
             cfColNdx = 0
 
@@ -870,13 +874,13 @@ SKPL:
                 pOutReason &= " " & ex.InnerException.Message
             End If
             pOutReason &= " Name=" & TheName & " Record#=" & InCntWorkingOn
+            retA = False
             ' MyTesting breaks into the debugger before the prompt.
             If MyTesting Then Stop
             DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, "")
         End Try
-        ' Only falling out of the Try block or the Catch reaches this line; every GoTo Done jumps
-        ' past it. A caught exception therefore also returns True unless bStop is set.
-        retA = True
+        ' Falling out of the Try block keeps the result set above; a caught exception returns
+        ' False.
 ' A pending stop overrides any result: the line returns False, retB is set to Cancel and
 ' bStopIgnore is cleared.
 Done:   If bStop Then bStopIgnore = False : retB = 2 : retA = False
