@@ -131,6 +131,9 @@ Partial Friend Class frmMain
                     ReDim aIIFImporterM.BpVcAmtDblAR(0)  'keep 0 unused
                     ReDim aIIFImporterM.BpVCAPAccntAR(0)
                     ReDim aIIFImporterM.BpVcTxnIDAR(0)
+                    If retB = 2 OrElse retB = 7 Then
+                        GoTo ExitFunction
+                    End If
                 End If
             End If
 
@@ -141,6 +144,7 @@ Partial Friend Class frmMain
                 If aIIFImporterM.bStop Then
                     'must reset
                     aIIFImporterM.bStop = False
+                    retB = 2
                     GoTo ExitFunction
                 End If
 
@@ -190,7 +194,7 @@ Partial Friend Class frmMain
                                         ' leaves 0.01, which is reported. Anything under 0.01
                                         ' passes.
                                         dTrns = dTrns + dSpls
-                                        If qbCommon.qbCountry = "US" AndAlso Abs(dTrns) >= 0.01 AndAlso FormMain.chkTransBalanceDontCheck.Checked = False Then
+                                        If qbCommon.qbCountry = "US" AndAlso Abs(Round(dTrns, 2)) >= 0.01 AndAlso FormMain.chkTransBalanceDontCheck.Checked = False Then
                                             pOutReason = "Trans is out of balance, TRNS amount=" & RetStr & " SPLs amount=" & Format(dSpls, FormatAmt) & " rec#=" & InCntWorkingOn
                                             DoErrorsNoReturnCancelStop(pOutReason, "WARNING" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
                                             If retB = 2 Then
@@ -218,7 +222,7 @@ SkipBalanceCheck:
                             Else
                                 I = I
                                 TempStr = ""
-                                If TrnsFlds IsNot Nothing AndAlso TrnsFlds.Length > tNdxAR(pgmfTRNSTYPE) Then
+                                If TrnsFlds IsNot Nothing AndAlso tNdxAR(pgmfTRNSTYPE) >= 0 AndAlso TrnsFlds.Length > tNdxAR(pgmfTRNSTYPE) Then
                                     TempStr = TrnsFlds(tNdxAR(pgmfTRNSTYPE))
                                 End If
                                 If TempStr = "" Then
@@ -358,7 +362,6 @@ SkipOutDelTermsDisc:
                             GetIfThere(TheTxnID, tNdxAR, pgmfPayMeth, Flds, True, 0, False, True, True, "")
                             TempStr = InvoiceRet.CustomerRef.Value 'customer name w/o invoice
                             GetIfThere(LineStr, tNdxAR, pgmfAMOUNT, TrnsFlds, False, 0, False, True, True, "")
-                            TheCountsAR(2) = TheCountsAR(2) + 1
 
                             If InvoiceRet.ARAccountRef IsNot Nothing Then
                                 TheARAccnt = InvoiceRet.ARAccountRef.name
@@ -448,12 +451,15 @@ CMRecSkip2:
                             ' A journal entry needs at least two lines to post. Entries that are
                             ' skipped are described in Msg6 for the debug log.
                             If qbCommon.JournalEntryAdd IsNot Nothing AndAlso qbCommon.JournalEntryAdd.Line IsNot Nothing AndAlso qbCommon.JournalEntryAdd.Line.Length > 1 Then
+                                qbCommon.DoingTrns = "GENERAL JOURNAL"
                                 AddedRet = qbDoRequest("Sales Item JEs", False, False, True, Nothing, False, False, False, "", LineStr, "", True, "", JEAddedRet, qbCommon.JournalEntryAdd.Line.ToList(), qbCommon.JournalEntryAdd, Nothing, "")
-                                ' These counts and the log record are written whatever AddedRet
-                                ' returned.
-                                TheCountsAR(4) += 1
-                                TheCountsAR(2) += 1
-                                DoWriteLog("", "", "", "", "TRNS", LineStr, JEAddedRet, "Added", "", "")
+                                ' These counts and the log record are written only when the
+                                ' entry was added.
+                                If AddedRet = True Then
+                                    TheCountsAR(4) += 1
+                                    TheCountsAR(2) += 1
+                                    DoWriteLog("", "", "", "", "TRNS", LineStr, JEAddedRet, "Added", "", "")
+                                End If
 
                                 qbCommon.DoingTrns = TempTrnsType
                                 If AddedRet = True Then
@@ -478,6 +484,7 @@ CMRecSkip2:
                                 End If
                             End If
                         Next
+                        qbCommon.DoingTrns = TempTrnsType
 
                         If Msg6 <> "" Then
                             fnDebug("End Trns Add Sub JE Lines Msg=" & Msg6, 5, False, True, True, False, "")
