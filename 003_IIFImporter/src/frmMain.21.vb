@@ -18,9 +18,12 @@ Partial Friend Class frmMain
             Dim c As Short
             i = Flds(sNdxAR(pNdx))
             c = InStr(i, ": ")
-            ' Only the first ": " is changed. Left keeps the colon and Trim also drops trailing
+            ' Every ": " is changed. Left keeps the colon and Trim also drops trailing
             ' spaces, so "Income: Sales " becomes "Income:Sales".
-            If c > 0 Then i = Strings.Left(i, c) & Trim(Mid(i, c + 1))
+            Do While c > 0
+                i = Strings.Left(i, c) & Trim(Mid(i, c + 1))
+                c = InStr(i, ": ")
+            Loop
             Flds(sNdxAR(pNdx)) = i
         End If
     End Sub
