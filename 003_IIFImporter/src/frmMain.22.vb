@@ -146,9 +146,9 @@ Partial Friend Class frmMain
                         aQBCom.QBGetVal(ItemServiceRet.FullyQualifiedName, ItmnameStr)
                         aQBCom.QBGetVal(ItemServiceRet.FullyQualifiedName, ItmFNStr)
                         aQBCom.QBGetVal(ItemServiceRet.Id, ListID)
-                        ' PrefVendorRef.name is read directly, so a Service item must carry
-                        ' PrefVendorRef, or the error goes to ErrHandler.
-                        aQBCom.QBGetVal(ItemServiceRet.PrefVendorRef.name, PrefVendstr)
+                        ' PrefVendorRef.name is read only when PrefVendorRef is set, so a Service
+                        ' item without one keeps the empty vendor string.
+                        If ItemServiceRet.PrefVendorRef IsNot Nothing Then aQBCom.QBGetVal(ItemServiceRet.PrefVendorRef.name, PrefVendstr)
                         ZorD = ZorD
                     ElseIf ORItemType = ItemTypeEnum.Inventory Then
                         ItemInventoryRet = ORItemRet
@@ -159,9 +159,6 @@ Partial Friend Class frmMain
                         PrefVendstr = ""
                         aQBCom.QBGetVal(ItemInventoryRet.FullyQualifiedName, ItmFNStr)
                         aQBCom.QBGetValFN(ItemInventoryRet.PrefVendorRef, PrefVendstr)
-
-                        'i think this is wrong, OR should be a Vendor
-                        aQBCom.QBGetVal(ItemInventoryRet, PrefVendstr)
 
                         aQBCom.QBGetVal(ItemInventoryRet.Id, ListID)
                         ZorD = ZorD
@@ -174,8 +171,6 @@ Partial Friend Class frmMain
 
                         aQBCom.QBGetValFN(ItemInventoryAssemblyRet.PrefVendorRef, PrefVendstr)
 
-                        aQBCom.QBGetVal(ItemInventoryAssemblyRet, PrefVendstr)
-
                         aQBCom.QBGetVal(ItemInventoryAssemblyRet.Id, ListID)
                         ZorD = ZorD
                     ElseIf ORItemType = ItemTypeEnum.NonInventory Then
@@ -185,8 +180,9 @@ Partial Friend Class frmMain
                         aQBCom.QBGetVal(ItemNonInventoryRet.FullyQualifiedName, ItmFNStr)
                         aQBCom.QBGetVal(ItemNonInventoryRet.Id, ListID)
 
-                        aQBCom.QBGetVal(ItemNonInventoryRet, PrefVendstr)
-                        aQBCom.QBGetVal(ItemNonInventoryRet.PrefVendorRef.name, PrefVendstr)
+                        If ItemNonInventoryRet.PrefVendorRef IsNot Nothing Then
+                            aQBCom.QBGetVal(ItemNonInventoryRet.PrefVendorRef.name, PrefVendstr)
+                        End If
                         ZorD = ZorD
                     Else
                         Msg = "Bad ortype"
@@ -197,6 +193,7 @@ Partial Friend Class frmMain
                     CheckItemXBounds(False, 200, 100, -33, False)
                     ' The ItemX arrays are parallel and share ItemXndx, so every one must be
                     ' written before the increment to keep them aligned.
+                    ItemXSyncTokenAR(ItemXndx) = ORItemRet.SyncToken
                     ItemXNameAR(ItemXndx) = ItmnameStr
                     ItemXFNAR(ItemXndx) = ItmFNStr
                     ItemXIDAR(ItemXndx) = ListID
@@ -357,6 +354,7 @@ Partial Friend Class frmMain
         End If
 
         WhereAT = "B4 TaxRates"
+        TechIssueStr = ""
         TaxRates = QBAPITaxRateQuerySub("", , pOutReason)
         If TaxRates IsNot Nothing AndAlso
          TaxRates.Count > 0 Then
@@ -368,6 +366,7 @@ Partial Friend Class frmMain
             Next
         End If
         fnDebug("Tax Rates " & TechIssueStr, 5, , True, True)
+        TechIssueStr = ""
         TaxAgencies = QBAPITaxAgencyQuerySub("", , , , , , pOutReason)
         If TaxAgencies IsNot Nothing AndAlso
          TaxAgencies.Count > 0 Then
@@ -406,12 +405,12 @@ Partial Friend Class frmMain
             If AccountCollection IsNot Nothing Then
                 'collections iteration
                 For Each AccountIncomeFirst In AccountCollection
-                    If AccountIncomeFirst.AccountType = AccountTypeEnum.CreditCard Then Exit For
+                    If AccountIncomeFirst.AccountType = AccountTypeEnum.Income Then Exit For
                 Next
 
                 'collections iteration
                 For Each AccountCOGsFIrst In AccountCollection
-                    If AccountCOGsFIrst.AccountType = AccountTypeEnum.LongTermLiability Then Exit For
+                    If AccountCOGsFIrst.AccountType = AccountTypeEnum.CostofGoodsSold Then Exit For
                 Next
 
                 'collections iteration
