@@ -70,6 +70,9 @@ AfterSHIPVIAMatch:
                         Exit For
                     End If
                 Next
+            Else
+                ThisCurrencyNdx = i
+                BRIRORO.QBAPIV3Cl.ThisCurrencyNdx = i
             End If
         End If
         'tests for paymentmethod
@@ -254,12 +257,11 @@ VerifyAllListsInListsExit:
     End Sub
     Private Sub mnuWriteReview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWriteReview.Click
         Dim tURLs As String = ""
-        Dim SE_ERR_SUCCESS As Short = 42
 
         tURLs = "https://appcenter.intuit.com/IIFImporter?bvdisplaycode=9201-en_us&bvappcode=rr&bvproductid=b7pnw35ewv&bvpage=https%3A%2F%2Fintuitappcenter.ugc.bazaarvoice.com%2F9201-en_us%2Fb7pnw35ewv%2Fsubmitreview.htm%3Fauthsourcetype%3D__AUTHTYPE__%26campaignid%3DBV_REVIEW_DISPLAY%26format%3Dembedded%26innerreturn%3Dhttps%253A%252F%252Fintuitappcenter.ugc.bazaarvoice.com%252F9201-en_us%252Fb7pnw35ewv%252Freviews.djs%253Fformat%253Dembeddedhtml%26return%3Dhttps%253A%252F%252Fappcenter.intuit.com%252Fiifimporter%2523%26sessionparams%3D__BVSESSIONPARAMS__%26user%3D__USERID__&bvcontenttype=REVIEW_SUBMISSION&bvauthenticateuser=false#reviews"
-        ' Any return other than 42 counts as failure. The URL then goes to the clipboard so it can
+        ' A return of 32 or less counts as failure. The URL then goes to the clipboard so it can
         ' be pasted into a browser.
-        If ShellExecute(0, vbNullString, tURLs, vbNullString, AaaTeXEXEPath, SW_SHOWNORMAL) <> SE_ERR_SUCCESS Then
+        If ShellExecute(0, vbNullString, tURLs, vbNullString, AaaTeXEXEPath, SW_SHOWNORMAL) <= 32 Then
             System.Windows.Forms.Clipboard.Clear()
             System.Windows.Forms.Clipboard.SetText(tURLs)
             MsgBox("Failed to pull up QuickBooks Reviews URL. It has been put into the clipboard so please bring up a web browser and just paste into the address line")
