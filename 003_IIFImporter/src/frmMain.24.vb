@@ -115,13 +115,13 @@ fx:
         Cancel = True
       ElseIf Not IsNumeric(txtAutoIncInvoices.Text) Then
         ' This scans from the end for the last non-digit. "INV100" stops at 3 on the "V", leaving
-        ' "100" as the trailing digits. Cancel is set only when the scan runs past the first
-        ' character.
+        ' "100" as the trailing digits. Cancel is set only when the scan stops at the last
+        ' character, so no trailing digits remain.
         aVal = txtAutoIncInvoices.Text : ll = Len(aVal)
         For ll = ll To 0 Step -1
           If Not IsNumeric(Mid(aVal, ll, 1)) Then Exit For
         Next ll
-        If ll = 0 Then
+        If ll = Len(aVal) Then
           Cancel = True
           Msg = "Auto Increment start number is invalid"
           MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter")
@@ -143,7 +143,7 @@ fx:
         For ll = ll To 0 Step -1
           If Not IsNumeric(Mid(aVal, ll, 1)) Then Exit For
         Next ll
-        If ll = 0 Then
+        If ll = Len(aVal) Then
           Cancel = True
           Msg = "Auto Increment start number is invalid"
           MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter")
@@ -165,7 +165,7 @@ fx:
         For ll = ll To 0 Step -1
           If Not IsNumeric(Mid(aVal, ll, 1)) Then Exit For
         Next ll
-        If ll = 0 Then
+        If ll = Len(aVal) Then
           Cancel = True
           Msg = "Auto Increment start number is invalid"
           MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter")
@@ -187,7 +187,7 @@ fx:
         For ll = ll To 0 Step -1
           If Not IsNumeric(Mid(aVal, ll, 1)) Then Exit For
         Next ll
-        If ll = 0 Then
+        If ll = Len(aVal) Then
           Cancel = True
           Msg = "Auto Increment start number is invalid"
           MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter")
@@ -245,7 +245,7 @@ fx:
         dFldr = FolderAddDefault(Replace(txtDispMoveToFolder.Text, "%qbn%", QBCompanyName))
         If Len(dFldr) = 0 OrElse Not My.Computer.FileSystem.DirectoryExists(dFldr) Then
           Msg = "File disposition set to move to folder but folder is blank or does not exists"
-          retB = MsgBox(Msg, MsgBoxStyle.Information, Nothing)
+          If pReportErr Then retB = MsgBox(Msg, MsgBoxStyle.Information, Nothing)
           ' This switches to the second tab so the failing setting is visible.
           SSTab1.SelectedIndex = 1
           If optDispMoveFile.Visible Then optDispMoveFile.Focus()
@@ -323,9 +323,10 @@ L1:
     If Not My.Computer.FileSystem.FileExists(aa) Then CheckFile = True
   End Function
   Private Sub txtDispMoveToFolder_DoubleClick(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtDispMoveToFolder.DoubleClick
-    Dim ipFolder As String, pReason As String
-    ipFolder = "" : pReason = ""
-    Call DoDispFolderBrowse(ipFolder, pReason)
+    Using fbd As New System.Windows.Forms.FolderBrowserDialog
+      fbd.SelectedPath = txtDispMoveToFolder.Text
+      If fbd.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then txtDispMoveToFolder.Text = fbd.SelectedPath.Replace("/", "\")
+    End Using
   End Sub
   Sub DoDispFolderBrowse(Optional ByVal pInitFolder As String = "", Optional ByRef pOutReason As String = "")
 
