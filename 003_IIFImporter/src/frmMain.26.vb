@@ -61,9 +61,11 @@ Partial Friend Class frmMain
                     End If
                 End If
             End If
-            With pObj.PrimaryPhone
-                QBSetValFlds(.FreeFormNumber, sNdxAR(pgmfPHONE1), False, Nothing, False, False, False, "")
-            End With
+            If pObj.PrimaryPhone IsNot Nothing Then
+                With pObj.PrimaryPhone
+                    QBSetValFlds(.FreeFormNumber, sNdxAR(pgmfPHONE1), False, Nothing, False, False, False, "")
+                End With
+            End If
             If pObj.Fax Is Nothing Then
                 If sNdxAR(pgmfFAXNUM) > 0 Then
                     If Flds(sNdxAR(pgmfFAXNUM)) = "" Then
@@ -72,9 +74,11 @@ Partial Friend Class frmMain
                     End If
                 End If
             End If
-            With pObj.Fax
-                QBSetValFlds(.FreeFormNumber, sNdxAR(pgmfFAXNUM), False, Nothing, False, False, False, "")
-            End With
+            If pObj.Fax IsNot Nothing Then
+                With pObj.Fax
+                    QBSetValFlds(.FreeFormNumber, sNdxAR(pgmfFAXNUM), False, Nothing, False, False, False, "")
+                End With
+            End If
             If pObj.Mobile Is Nothing Then
                 If sNdxAR(pgmfPHONE2) > 0 Then
                     If Flds(sNdxAR(pgmfPHONE2)) = "" Then
@@ -83,9 +87,11 @@ Partial Friend Class frmMain
                     End If
                 End If
             End If
-            With pObj.Mobile
-                QBSetValFlds(.FreeFormNumber, sNdxAR(pgmfPHONE2), False, Nothing, False, False, False, "")
-            End With
+            If pObj.Mobile IsNot Nothing Then
+                With pObj.Mobile
+                    QBSetValFlds(.FreeFormNumber, sNdxAR(pgmfPHONE2), False, Nothing, False, False, False, "")
+                End With
+            End If
             If pObj.PrimaryEmailAddr Is Nothing Then
                 If sNdxAR(pgmfEMAIL) > 0 Then
                     If Flds(sNdxAR(pgmfEMAIL)) = "" Then

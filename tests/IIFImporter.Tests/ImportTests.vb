@@ -396,6 +396,13 @@ Public Class ImportTests
         Dim Log As String = LogText()
         Assert.True(Log.Split({vbCrLf, vbLf}, StringSplitOptions.None).Any(Function(l) l.Contains("RefNo=CC-1") AndAlso l.Contains("Amt=40")), Log)
     End Sub
+    ' An employee whose line has no phone, fax or mobile column is added.
+    <Fact>
+    Public Sub AnEmployeeWithNoPhoneIsAdded()
+        Dim R As String = Import("iif", "!EMP" & T & "NAME", "EMP" & T & "Nora Quill")
+        Assert.True(R = "" AndAlso Not LogText().Contains("CRITICAL"), R & LogText())
+        Assert.Equal("Nora", New Intuit.Ipp.QueryFilter.QueryService(Of Employee)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Employee Where DisplayName = 'Nora Quill'").Single().GivenName)
+    End Sub
 
     ' File > Process Companies (Diamond edition) twice in one session, with a companies file of one
     ' folder for the company, whose imported file is then taken away: each run imports the folder's
