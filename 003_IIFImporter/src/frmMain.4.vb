@@ -27,7 +27,9 @@ Partial Friend Class frmMain
         Dim cust As String
 
         cmdTest.Enabled = False
-        Stop
+        If MyTesting Then
+            Stop
+        End If
         dt1 = "01/01/2020"
         dt2 = "12/01/2024"
         Try
@@ -67,9 +69,8 @@ Partial Friend Class frmMain
                 Next
                 GoTo L1
             End If
-            ' Values starting with "SO" are taken by this branch because it is tested before the
-            ' sales order branch.
-            If Doing = "RECEIPT" OrElse Doing.StartsWith("SO") Then
+            ' Values starting with "SO" are left for the sales order branch below.
+            If Doing = "RECEIPT" OrElse Doing.StartsWith("SR") Then
                 Doing = "INVOICE"
                 Dim salesReceipts As List(Of SalesReceipt)
                 salesReceipts = QBAPISalesReceiptQuerySub(Nothing, Nothing, Nothing, Nothing, dt1, dt2, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "", "", Nothing, "", True, True, False, ErrMsgOut)
@@ -106,7 +107,8 @@ Partial Friend Class frmMain
 ' Every branch lands here, so all queued back-outs run in a single DoBackOutTrns call. That call
 ' also runs when no branch matched.
 L1:
-            If Not DoBackOutTrns(ErrMsgOut) Then
+            RetTf = DoBackOutTrns(ErrMsgOut)
+            If Not RetTf Then
                 n = n
             End If
             GoTo ExitHere
@@ -125,6 +127,7 @@ L1:
 ' written.
 ExitHere:
         fnDebug("Delete Trans Exit " & CStr(RetTf) & " " & ErrMsgOut, 5, False, True, True, False, "")
+        cmdTest.Enabled = True
         Return RetTf
     End Function
 
@@ -146,16 +149,18 @@ ExitHere:
         Dim ox As Term = Nothing
         cmdTest.Enabled = False
         Dim DoCheck As String = "0"
-        Stop
+        If MyTesting Then
+            Stop
+        End If
         dt = "01/01/2020"
         dt2s = "12/01/2024"
         Try
             Doing = "CUSTOMER"
             Doing = Doing.ToUpper
-            ' CDate parses with the current culture, so whether "12/01/2024" is read month-first
-            ' or day-first depends on the machine's regional settings.
-            Dt1 = CDate(dt)
-            Dt2 = CDate(dt2s)
+            ' The dates are parsed month-first with the invariant culture, whatever the machine's
+            ' regional settings.
+            Dt1 = Date.ParseExact(dt, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+            Dt2 = Date.ParseExact(dt2s, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Dt3 = Now
             If Doing = "CUSTOMER" OrElse Doing.StartsWith("C") Then
                 Dim qde As String
