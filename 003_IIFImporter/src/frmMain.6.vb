@@ -419,7 +419,7 @@ TryExit:
         Dim bDoListsViaQuery As Object
         Dim drE As DialogResult
 
-        pOutReason = True
+        BringUpConnectScreen = False
         If qbCommon.QBOpened = False Then
             SetCtls(False)
             lblMsg.Text = "Opening " & AccntAP
@@ -435,6 +435,7 @@ TryExit:
             ElseIf drE = DialogResult.Cancel Then
                 pOutReason = "frm QB Connect Dist canceled "
                 BringUpConnectScreen = False
+                SetCtls(True)
                 GoTo TryExit
             End If
             If qbCommon.QBOpen("", "", True, False, "", False, True, pOutReason) Then
@@ -445,6 +446,7 @@ TryExit:
             End If
         Else
             lblMsg.Text = "QuickBooks Already opened " & qbCommon.QBCompanyName
+            BringUpConnectScreen = True
         End If
 
         If qbCommon.QBOpened Then
@@ -486,7 +488,7 @@ TryExit:
 
     Private Sub cboQBCountry_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboQBCountry.TextChanged
         ' This runs only after loading, so values set during start-up do not prompt.
-        If MainComplete Then CheckCountryChange()
+        If MainComplete AndAlso cboQBCountry.Text <> cboQBCountry.GetItemText(cboQBCountry.SelectedItem) Then CheckCountryChange()
     End Sub
 
     Private Sub cboQBCountry_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboQBCountry.SelectedIndexChanged
