@@ -219,10 +219,10 @@ ErrorHandler:
 			End If
 			Dim iPath As Short
 			iPath = FreeFile
-			FileOpen(1, sfn, OpenMode.Input)
+			FileOpen(iPath, sfn, OpenMode.Input)
 			' The first line is read and dropped before the loop starts.
-			sfn = LineInput(1)
-			Do While Not EOF(1)
+			If Not EOF(iPath) Then sfn = LineInput(iPath)
+			Do While Not EOF(iPath)
 				If VendorCreditCachePtr > UBound(VendorCreditCacheRefNoAR) Then
 					ReDim Preserve VendorCreditCacheRefNoAR(VendorCreditCachePtr + 400)
 					ReDim Preserve VendorCreditCacheDateAR(VendorCreditCachePtr + 400)
@@ -231,19 +231,21 @@ ErrorHandler:
 					ReDim Preserve VendorCreditCacheListIDAR(VendorCreditCachePtr + 400)
 					ReDim Preserve VendorCreditCacheAmtAR(VendorCreditCachePtr + 400)
 				End If
-				sfn = LineInput(1)
+				sfn = LineInput(iPath)
 				' Each tab-separated line needs at least six fields, in the order RefNo, Date,
 				' TxnNo, Name, ListID, Amt.
 				Flds = Split(sfn, vbTab)
 				iFlds = UBound(Flds)
-				VendorCreditCacheRefNoAR(VendorCreditCachePtr) = Flds(0)
-				VendorCreditCacheDateAR(VendorCreditCachePtr) = Flds(1)
-				VendorCreditCacheTxnNOAR(VendorCreditCachePtr) = Flds(2)
-				VendorCreditCacheNameAR(VendorCreditCachePtr) = Flds(3)
-				VendorCreditCacheListIDAR(VendorCreditCachePtr) = Flds(4)
-				VendorCreditCacheAmtAR(VendorCreditCachePtr) = Flds(5)
+				If iFlds >= 5 Then
+					VendorCreditCacheRefNoAR(VendorCreditCachePtr) = Flds(0)
+					VendorCreditCacheDateAR(VendorCreditCachePtr) = Flds(1)
+					VendorCreditCacheTxnNOAR(VendorCreditCachePtr) = Flds(2)
+					VendorCreditCacheNameAR(VendorCreditCachePtr) = Flds(3)
+					VendorCreditCacheListIDAR(VendorCreditCachePtr) = Flds(4)
+					VendorCreditCacheAmtAR(VendorCreditCachePtr) = Flds(5)
 
-				VendorCreditCachePtr = VendorCreditCachePtr + 1
+					VendorCreditCachePtr = VendorCreditCachePtr + 1
+				End If
 			Loop
 			FileClose(iPath)
 			' Trimming to the record count leaves one spare slot past the last record.
