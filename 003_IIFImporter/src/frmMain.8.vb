@@ -198,7 +198,7 @@ ErrHand:
         aCustomerList = BRIRORO.QBAPIV3Cl.QBAPICustomerQuerySub(aCriteria, Nothing, aCustomerRet, CustomerQueryQuery, CustomerQueryErrMsg, cpCustomerName, cpCustomerCount, cpModifiedDateFrom, cpModifiedDateTo, cpMaxReturned, cpOmitAddress, Nothing, y7)
 
         qbCommon.CustomerCollection = New Microsoft.VisualBasic.Collection
-        For Each aCustomerRet In aCustomerList
+        For Each aCustomerRet In If(aCustomerList, New List(Of Intuit.Ipp.Data.Customer))
             qbCommon.CustomerRet = aCustomerRet
             qbCommon.CustomerCollection.Add(qbCommon.CustomerRet)
         Next
