@@ -517,7 +517,7 @@ Partial Module aIIFImporterM
                     ' For GB with no AUTOSTAX layout, the file's tax code is used. Failing that, a
                     ' nonzero tax or VAT amount picks the non-zero code, and otherwise the zero
                     ' code applies.
-                    If qbCommon.qbCountry = "GB" AndAlso AutoSTAXFlds Is Nothing Then
+                    If (qbCommon.qbCountry = "GB" OrElse qbCommon.qbCountry = "UK") AndAlso AutoSTAXFlds Is Nothing Then
                         i = i
                         hSTCode = Prc
                         If hSTCode = "" Then
@@ -546,7 +546,7 @@ Partial Module aIIFImporterM
                             Else
                                 hSTCode = "NON"
                             End If
-                        ElseIf qbCountry = "GB" Then
+                        ElseIf qbCountry = "GB" OrElse qbCountry = "UK" Then
                             hSTCode = FormMain.cboTaxCodeZero.Text
                         End If
                     End If

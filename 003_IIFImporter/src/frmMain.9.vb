@@ -115,13 +115,12 @@ Partial Friend Class frmMain
             End If
 
             fnDebug("Load Command =" & MyCommand, 5, False, True, True, False, "")
-            ' CShort on the raw text throws for an empty or non-numeric box, ending the load in
-            ' the outer Catch. The IPP log lines below go through Val, which turns such text into
-            ' 0.
-            vRC = DeleteOldFiles(WorkPath, "Debug*.log", CShort(FormSettingsBase.txtDeleteDaysDebugErr.Text), "", False, 50, 10, 0, 0, 0, 0, "")
-            vRC = DeleteOldFiles(WorkPath, "Err*.log", CShort(FormSettingsBase.txtDeleteDaysErrLog.Text), "", False, 50, 10, 0, 0, 0, 0, "")
-            vRC = DeleteOldFiles(WorkPath, "IIFImporter*.log", CShort(FormSettingsBase.txtDeleteDaysErrLog.Text), "", False, 50, 10, 0, 0, 0, 0, "")
-            vRC = DeleteOldFiles(ProdPath, "+LorveTor.*", CShort(FormSettingsBase.txtDeleteDaysErrLog.Text), "", False, 50, 10, 0, 0, 0, 0, "")
+            ' The delete-day settings go through Val, as the IPP log lines below do, which turns
+            ' empty or non-numeric text into 0.
+            vRC = DeleteOldFiles(WorkPath, "Debug*.log", CShort(Val(FormSettingsBase.txtDeleteDaysDebugErr.Text)), "", False, 50, 10, 0, 0, 0, 0, "")
+            vRC = DeleteOldFiles(WorkPath, "Err*.log", CShort(Val(FormSettingsBase.txtDeleteDaysErrLog.Text)), "", False, 50, 10, 0, 0, 0, 0, "")
+            vRC = DeleteOldFiles(WorkPath, "IIFImporter*.log", CShort(Val(FormSettingsBase.txtDeleteDaysErrLog.Text)), "", False, 50, 10, 0, 0, 0, 0, "")
+            vRC = DeleteOldFiles(ProdPath, "+LorveTor.*", CShort(Val(FormSettingsBase.txtDeleteDaysErrLog.Text)), "", False, 50, 10, 0, 0, 0, 0, "")
 
             Dim tmpParentPath As String
             tmpParentPath = OSCommon.ProdPath
@@ -486,9 +485,9 @@ Partial Friend Class frmMain
             Else
                 For vRC = 0 To CInt(cboQBCountry.Items.Count - 1)
                     If Len(cboQBCountry.Text) > 0 Then
-                        If bbregOrg = Microsoft.VisualBasic.Left(cboQBCountry.Text, 2) Then
+                        If Microsoft.VisualBasic.Left(CStr(cboQBCountry.Items(vRC)), 2) = Microsoft.VisualBasic.Left(cboQBCountry.Text, 2) Then
                             cboQBCountry.SelectedIndex = vRC
-                            qbCountryPrefix = bbregOrg
+                            qbCountryPrefix = Microsoft.VisualBasic.Left(CStr(cboQBCountry.Items(vRC)), 2)
                             Exit For 'whenever
                         End If
                     End If
@@ -566,7 +565,7 @@ LoadOthrForms:
 
                 For vRC = 0 To CInt(cboQBCountry.Items.Count - 1)
                     If Len(cboQBCountry.Text) > 0 Then
-                        If qbCountryPrefix = Microsoft.VisualBasic.Left(cboQBCountry.Text, 2) Then
+                        If qbCountryPrefix = Microsoft.VisualBasic.Left(CStr(cboQBCountry.Items(vRC)), 2) Then
                             cboQBCountry.SelectedIndex = vRC
 
                             Exit For 'whenever
@@ -1065,7 +1064,7 @@ LoadMonitor:
 
             lblNavigateFolderName.Text = labIIFFolder.Text
 
-            If qbCountry = "GB" Then
+            If qbCountry = "GB" OrElse qbCountry = "UK" Then
                 ' The zero tax code E is changed to "Exempt" when E is not among TaxCodeAR.
                 If cboTaxCodeZero.Text = "E" Then
                     vi = System.Array.IndexOf(BRIRORO.QBAPIV3Cl.TaxCodeAR, "EXEMPT")
