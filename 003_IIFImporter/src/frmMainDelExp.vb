@@ -709,12 +709,12 @@ nxtTypeDelete:
 
         TheName = GetFld(_cboCol_1.Text)
 
-        TheRefNoFrom = GetFld(_cboCol_1.Text)
-        TheRefNoTo = GetFld(_cboCol_2.Text)
-        TheDateCreatedFrom = GetFld(_cboCol_3.Text)
-        TheDateCreatedTo = GetFld(_cboCol_4.Text)
-        TheDateModifiedFrom = GetFld(_cboCol_4.Text)
-        TheDateModifiedTo = GetFld(_cboCol_5.Text)
+        TheRefNoFrom = GetFld(_cboCol_2.Text)
+        TheRefNoTo = GetFld(_cboCol_3.Text)
+        TheDateCreatedFrom = GetFld(_cboCol_8.Text)
+        TheDateCreatedTo = GetFld(_cboCol_9.Text)
+        TheDateModifiedFrom = GetFld(_cboCol_6.Text)
+        TheDateModifiedTo = GetFld(_cboCol_7.Text)
 
         'test them all so converts before validation so will sense a change
 
