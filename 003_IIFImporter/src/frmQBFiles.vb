@@ -82,6 +82,7 @@ Partial Friend Class frmQBFiles
                 lblCtl.ForeColor = System.Drawing.Color.Red
                 Msg = Msg & lblCtl.Text & vbCrLf
             End If
+            x = x + 1
         Next lblCtl
         If Msg <> "" Then
             Msg = "The following were not completed (QB File and/or IIF Folder)" & vbCrLf & vbCrLf & Msg
@@ -384,7 +385,7 @@ ProcError:
             ' After the first replacement, later code edits no longer change it.
             i = InStr(LCase(p), "%ccode%")
             If i > 0 Then
-                p = Replace(p, "%ccode%", txtQBCode(Index).Text)
+                p = Replace(p, "%ccode%", txtQBCode(Index).Text, 1, -1, CompareMethod.Text)
                 .txtPattern.Text = p   'make the filter the %ccode% company for testing
                 .filIIF.Pattern = .txtPattern.Text
                 .filIIF.Refresh()
