@@ -1347,7 +1347,7 @@ Partial Class frmSettings
         Me.SSTab1.ItemSize = New System.Drawing.Size(42, 18)
         Me.SSTab1.Location = New System.Drawing.Point(11, 12)
         Me.SSTab1.Name = "SSTab1"
-        Me.SSTab1.SelectedIndex = 3
+        Me.SSTab1.SelectedIndex = 2
         Me.SSTab1.Size = New System.Drawing.Size(799, 481)
         Me.SSTab1.TabIndex = 0
         '
