@@ -160,7 +160,7 @@ Err_Renamed:
 
     Private Sub frmSettings_Load(eventSender As System.Object, eventArgs As System.EventArgs) Handles MyBase.Load
         Me.lblCopyRight.Text = My.Application.Info.Copyright
-        MovedFromMain()
+        If iniRead Then MovedFromMain()
         SetPVEnables(Me, ToolTip1, "for testing", True, False, False, "internal use")
         ' The shared iniRead flag makes this setup run once, whether Load or Logical_Form_Load
         ' gets here first.
@@ -168,6 +168,7 @@ Err_Renamed:
             CreateCtlCollection(Me, -3)   ' entirely rewrote call 12/28/2018
             ' Lists must exist before ReadIni so saved values can reach the controls held in them.
             PopulateListOFs()
+            MovedFromMain()
             ' "None" is set before ReadIni so a saved value can replace it.
             cboNameMappingTrans.Text = "None"
             ReadIni(Me, True, True, Nothing, False, "")
