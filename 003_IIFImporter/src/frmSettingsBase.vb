@@ -60,7 +60,8 @@ Friend Class frmSettingsBase
         lblCopyRight.Text = My.Application.Info.Copyright
         lblMsg.Text = ""
         CacheOn = chkCacheEnabled.Checked And Not MyTesting
-        dtpCacheTransDaysBack.Value = DateTime.FromOADate(Today.ToOADate - Val(txtCacheTransDaysBack.Text))
+        dtpCacheTransDaysBack.Value = CDate("01/01/1990")
+        If Val(txtCacheTransDaysBack.Text) > 0 Then dtpCacheTransDaysBack.Value = DateTime.FromOADate(Today.ToOADate - Val(txtCacheTransDaysBack.Text))
         Call SetPVEnables(Me, ToolTip1, "for testing", True, False, False, "internal use")
         If Not MyTesting Then Call RemoveTabPages(SSTab1, False)
         B = fraPerformanceLists.Visible
@@ -121,10 +122,12 @@ Friend Class frmSettingsBase
     Private Sub txtWordingPriceDecimals_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtWordingPriceDecimals.Validating
         Dim ErrMsg As String = ""
         txtWordingPriceDecimals.Text = Trim(txtWordingPriceDecimals.Text)
-        ' A blank box falls back to 5 and returns before QBPriceDecs and FormatPrice are
-        ' recomputed.
+        ' A blank box falls back to 5, sets QBPriceDecs and FormatPrice to match, and
+        ' returns.
         If txtWordingPriceDecimals.Text = "" Then
             txtWordingPriceDecimals.Text = "5"
+            QBPriceDecs = 5
+            FormatPrice = "0.00" & New String("#"c, QBPriceDecs - 2)
             Exit Sub
         End If
         ' The 2 to 10 range keeps QBPriceDecs - 2 from going negative in the New String count
