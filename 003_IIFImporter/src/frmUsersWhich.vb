@@ -4,8 +4,8 @@
 ''' </summary>
 Public Class frmUsersWhich
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        ' Close only becomes enabled once an item is selected, so a click here always has a
-        ' selection.
+        ' Close stays enabled after a delete clears the list, so a click here may have no
+        ' selection; the closing handler then leaves the choice empty.
         Oauth2user = lstUsers.SelectedItem
         Me.DialogResult = DialogResult.OK
     End Sub
@@ -76,9 +76,9 @@ Public Class frmUsersWhich
                 Oauth2user = ""
                 dGood = Deleteuser(TheUser, "")
                 lstUsers.Items.Clear()
-                For Each TheUser In Oauth2userLO
-                    lstUsers.Items.Add(TheUser)
-                Next TheUser
+                For Each str As String In Oauth2userLO
+                    lstUsers.Items.Add(str)
+                Next str
 
             End If
         End If
@@ -98,9 +98,9 @@ Public Class frmUsersWhich
     End Sub
 
     Private Sub frmUsersWhich_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' A value holding three consecutive tabs is never returned as a user. This check runs on
-        ' every close path.
-        If Oauth2user.Contains(vbTab & vbTab & vbTab) Then Oauth2user = ""
+        ' No selection, or a value holding three consecutive tabs, is never returned as a user.
+        ' This check runs on every close path.
+        If Oauth2user Is Nothing OrElse Oauth2user.Contains(vbTab & vbTab & vbTab) Then Oauth2user = ""
 
     End Sub
 
