@@ -143,7 +143,8 @@ Partial Module qbCommon
                                 tmpName = tmpName & vbCr & vbLf & CStr(listNdx) & ". " & CustomerRet.FullyQualifiedName
                                 listNdx += 1
                             Next
-                            mynameNdx = 0
+                            mynameNdx = QBAPIV3Cl.GetCustomerNdx(CustomerList(0).FullyQualifiedName, False, False, CustomerList(0).Id, True,
+                                                                 "", "", Nothing, "", "", False, "", False, pOutReason)
                             CommonM.Msg = i & " duplicate names found matching (" & NameTypeStr & ") " & vbCr & vbLf & tmpName & vbCr & vbLf & "Continue using the first?. No to pick which by number"
                             ErrLogHandling.DoErrorsNoReturnCancelStop(CommonM.Msg, "WARNING" & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, -4,
                                                                       False, False, True, True)
@@ -265,7 +266,7 @@ Partial Module qbCommon
                     'find customer 
                     QBAPIV3Cl.ThisCustomerNdx = QBAPIV3Cl.GetCustomerNdx(MyName, True, False, "", True, "", "", Nothing, "", "", False, "", False, NameTypeStr)
 
-                    pOutReason = pOutReason & Trim(pOutReason & NameTypeStr)
+                    pOutReason = Trim(pOutReason & NameTypeStr)
                     pOutNameType = "Cust"
                 ElseIf RecType.ToUpper.StartsWith("VEND") Then
                     CommonM.WhereAT = "DLLUN,Vend " & MyName
@@ -450,7 +451,7 @@ Partial Module qbCommon
                                         If pOutReason.Contains("The name supplied already exists") Then
                                             pOutReason = "The name may be already defined as a vendor so cannot add it as a customer " & CommonM.AccntAP & " restriction. " & vbCr & vbLf & pOutReason
                                         End If
-                                        pOutReason = pOutReason & "Failed to add Customer (" & MyName & ") " & pOutReason & " Record#=" & CommonM.InCntWorkingOn
+                                        pOutReason = "Failed to add Customer (" & MyName & ") " & pOutReason & " Record#=" & CommonM.InCntWorkingOn
                                         ErrLogHandling.DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & CommonM.InCntWorkingOn & vbTab & MyName & vbTab & pOutReason,
                                                   "YES to continue, NO to terminate, Cancel to cancel operation",
                                                  MsgBoxStyle.YesNo, 7, False, False, True, True)
@@ -545,13 +546,17 @@ Partial Module qbCommon
                                                 Do
                                                     NameTypeStr = ""
                                                     ' Only the first letter counts, and the prompt
-                                                    ' repeats until it is C, V or E.
+                                                    ' repeats until it is C, V or E. A blank entry
+                                                    ' stops the import.
                                                     NameTypeStr = InputBox("Enter the Entity Type  " & vbCr & vbLf & "(C for Customer, V for Vendor, E for Employee " & vbCr & vbLf & "to be added for " & vbCr & vbLf & MyName & " i.e. C, V, E ", , "V").ToUpper
                                                     NameTypeStr = Left(NameTypeStr, 1)
                                                     Select Case NameTypeStr
                                                         Case "C", "V", "E"
                                                             Exit Do
                                                         Case ""
+                                                            CommonM.retB = 2
+                                                            aIIFImporterM.bStop = True
+                                                            GoTo DLLF2CCardDone
                                                     End Select
 
                                                 Loop

@@ -302,6 +302,20 @@ Public Class ImportTests
         Assert.True(R = "", R & LogText())
         Assert.Equal("Acme Stores", Query(Of Payment)("Payment", "PDF-1").CustomerRef.name)
     End Sub
+    ' A name with the wildcard that starts two customers' names, answered "continue using the
+    ' first": the invoice goes to the first customer found, not to another customer of the company.
+    <Fact>
+    Public Sub AWildcardNameOfTwoCustomersGoesToTheFirstOfThem()
+        Import("iif", Lists.Concat({"!CUST" & T & "NAME", "CUST" & T & "Zeta North", "CUST" & T & "Zeta South"}).ToArray())
+        thisPV = pvDiamond
+        FormMain.txtNameWildCards.Text = "*"
+        Try
+            Import("iif", Headers.Concat(Invoice("WC-1", "Widget").Select(Function(L) L.Replace("Acme Stores", "Zeta*"))).ToArray())
+        Finally
+            FormMain.txtNameWildCards.Text = ""
+        End Try
+        Assert.StartsWith("Zeta ", Query(Of Invoice)("Invoice", "WC-1").CustomerRef.name)
+    End Sub
     ' A check's payee address (ADDR1 to ADDR5 of its TRNS line) is sent a line for each field:
     ' the second field once, and the fifth kept.
     <Fact>
