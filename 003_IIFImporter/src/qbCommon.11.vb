@@ -235,6 +235,7 @@ BYPASSNAMEADD:
     Dim TempList() As String
     Dim TempList1 As String()
     Dim ErrMsg As String
+    Dim TheName As String = ""
 
     TheParentName = pParent
     ParentNm = ""
@@ -266,7 +267,6 @@ BYPASSNAMEADD:
 
       Dim UBoundFlds As Integer = UBound(MyFlds)
 
-      Dim TheName As String = ""
       Dim AccNum As String = ""
       Dim TheType As AccountTypeEnum = Nothing
       Dim Description As String = ""
@@ -406,8 +406,7 @@ BYPASSNAMEADD:
       If MyTesting = True Then
         Stop
       End If
-      ' TheName declared at the top of the Try is out of scope here, so this is the module-level
-      ' TheName, not the account being added.
+      ' TheName is declared at the top of the function, so this is the account being added.
       DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
     End Try
 
