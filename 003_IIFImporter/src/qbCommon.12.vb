@@ -119,11 +119,11 @@ DoMod:
                     GoTo AccountModSubIIFExit
                 End If
                 ' The description is cut to its first 100 characters. The subtype comes from the
-                ' cached entry at ThisAccntNdx.
+                ' cached entry at ThisAccntNdx when there is one, otherwise it is left empty.
                 AccountModSubIIF = QBAPIV3Cl.QBAPIAccountModSub(pName, qbt, pAcntRet,
                         pListID, pOutInNdx, pAccNum, pBankNum,
                         Left(pDesc, 100), "", "",
-                        acctErr, pEditSequence, AccountRet, QBAPIV3Cl.AccountSubTypeStrAR(QBAPIV3Cl.ThisAccntNdx), "", "", pOutReason)
+                        acctErr, pEditSequence, AccountRet, If(QBAPIV3Cl.ThisAccntNdx > -1, QBAPIV3Cl.AccountSubTypeStrAR(QBAPIV3Cl.ThisAccntNdx), ""), "", "", pOutReason)
                 If AccountModSubIIF Then
                     GoTo AccountModSubIIFExit
                 End If
@@ -137,7 +137,7 @@ DoMod:
                     pOutReason = "There Is a lock On the account (" & pName & ") In " & AccntAP & vbCrLf & pOutReason
                     NStr = "YES To RETRY, No To SKIP which might cause other errors, CANCEL To abort import "
                     DoErrorsNoReturnStdCancel(pOutReason, "ERROR", NStr, MsgBoxStyle.YesNoCancel, -9, False, False, True, 1, True, "")
-                    If MsgAns >= 0 OrElse retB <> 6 Then
+                    If retB <> 6 Then
 
                         GoTo AccountModSubIIFExit
                     End If
