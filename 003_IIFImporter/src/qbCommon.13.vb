@@ -91,7 +91,7 @@ Partial Module qbCommon
                 ' Rebuilds the name as uppercase "number name", or just the name when the
                 ' account has no number. Number 4000 and name Sales give "4000 SALES". The
                 ' comparison with the item's income account below depends on this form.
-                FldNameS = UCase(Trim(BRIRORO.QBAPIV3Cl.AccountNumAR(i) & " ") & BRIRORO.QBAPIV3Cl.AccountFNAR(i))
+                FldNameS = UCase(Trim(BRIRORO.QBAPIV3Cl.AccountNumAR(i) & " " & BRIRORO.QBAPIV3Cl.AccountFNAR(i)))
             End If
 
             GetFldSNdxIfThere(ItemS, pgmfEXTRA, True, False, Nothing)
@@ -157,6 +157,7 @@ Partial Module qbCommon
                             If retB = 2 Then
                                 GoTo AddJEsforIncomeAccntsByLineExit
                             End If
+                            GoTo AddJEsforIncomeAccntsByLineExit
                         End If
                     End If
                 End If
@@ -241,7 +242,9 @@ Partial Module qbCommon
                                     " Name=" & TheName &
                                     " Record#=" & InCntWorkingOn
             ' Any exception drops the entry in this slot, together with lines added earlier.
-            JournalEntryAddsPostNormalLO(ThisJEPostNdx) = Nothing
+            If JournalEntryAddsPostNormalLO IsNot Nothing AndAlso ThisJEPostNdx >= 0 AndAlso ThisJEPostNdx < JournalEntryAddsPostNormalLO.Count Then
+                JournalEntryAddsPostNormalLO(ThisJEPostNdx) = Nothing
+            End If
 
             DoErrorsNoReturnCancelStop(pOutReason,
                 "WARNING" & vbTab &
@@ -385,6 +388,7 @@ AddJEsforIncomeAccntsByLineExit:
 
                 Else
                     If BRIRORO.QBAPIV3Cl.TaxAgencyNameAR Is Nothing OrElse
+                        i < 0 OrElse
                         i >= BRIRORO.QBAPIV3Cl.TaxAgencyNameAR.Length Then
                         pOutReason = "Tax Agency array Not Set"
                         GoTo TaxCodeAddSubExit
