@@ -54,11 +54,11 @@ Partial Module qbCommon
     End Enum
 
     ''' <summary>
-    ''' Callers should read pOutReason for the outcome. The result is set True on entry and again at
-    ''' the end, and no path here sets it False.
+    ''' Callers should read pOutReason for the outcome. The result is set False on entry and True
+    ''' only at the end of a completed add.
     ''' </summary>
     Public Function QBOEAddCompany(Optional ByRef pOutReason As String = "") As Boolean
-        QBOEAddCompany = True
+        QBOEAddCompany = False
         Dim fso As Object, stime As String
         Dim i As Int16, InCompanySelected As String, DBCompanyName As String, iCompanyIndex As Integer
         Dim ss As String, CF As String, CName As String, CF2 As String
@@ -138,16 +138,24 @@ AddCompDoneA:
             ' Path is ProdPath, then the name with \ / : * ? " < > | replaced by "_", then "_" and
             ' OAuthProfileFn. For example, "A/B Co" gives "A_B Co_" & OAuthProfileFn.
             OAuthProfileFFn = ProdPath & MakeCleanFileName(QBCompanyName, "\/:*?""<>|", "_") & "_" & OAuthProfileFn
-            ' This save happens before the duplicate check, and its result is not checked.
-            QBAPIV3Cl.saveProfileToDisk(OAuthProfileFFn, False, "", pOutReason)  'V1239  allow cancel, Save at this point just for the company 
+            ' This save happens before the duplicate check. A failed save ends the add.
+            If Not QBAPIV3Cl.saveProfileToDisk(OAuthProfileFFn, False, "", pOutReason) Then  'V1239  allow cancel, Save at this point just for the company 
+                pOutReason = "Unable to save profile to disk for " & QBCompanyName & " file=" & OAuthProfileFFn & " " & pOutReason
+                aIIFImporterM.FormMain.lblMsg.Text = pOutReason
+                GoTo AddCompDoneB
+            End If
             s = "QBOE Add Company OAuthProfileFFn=" & OAuthProfileFFn
             fnDebug(s, 5, False, True, True, False, "")
             i = i
-            ' The warning does not stop the add. The name is still appended to the combo below.
+            ' A duplicate name is warned about, its entry is selected as the company now open, and
+            ' the add stops before the combo below.
             If iCompanyIndex > -1 Then ' We have a dup
                 pOutReason = "Company name has already been added Name=" & QBCompanyName
                 aIIFImporterM.FormMain.lblMsg.Text = pOutReason
                 MsgBox(pOutReason)
+                aIIFImporterM.FormMain.cboCompanyCurr.SelectedIndex = iCompanyIndex
+                aIIFImporterM.FormMain.Text = aIIFImporterM.OrigCaption & " " & QBCompanyName
+                GoTo AddCompDoneB
             End If
 
             aIIFImporterM.FormMain.cboCompanyCurr.Items.Add(QBCompanyName)
@@ -156,12 +164,12 @@ AddCompDoneA:
             fnDebug(s, 5, False, True, True, False, "")
             aIIFImporterM.FormMain.Text = aIIFImporterM.OrigCaption & " " & QBCompanyName
 
-            ' On first use the list is seeded from the combo entries, which already include the
+            ' On first use the list is seeded from the combo entries that were there before the
             ' new name.
             If QBCompanySelectedFromFormAR Is Nothing Then
                 GetFilesFromDirectory(ProdPath, OAuthProfileFnPattern, SearchOption.TopDirectoryOnly, QBCompanySelectedFromFormAR, pOutReason)
-                ReDim QBCompanySelectedFromFormAR(aIIFImporterM.FormMain.cboCompanyCurr.Items.Count - 1)
-                For i = 0 To aIIFImporterM.FormMain.cboCompanyCurr.Items.Count - 1
+                ReDim QBCompanySelectedFromFormAR(aIIFImporterM.FormMain.cboCompanyCurr.Items.Count - 2)
+                For i = 0 To aIIFImporterM.FormMain.cboCompanyCurr.Items.Count - 2
                     QBCompanySelectedFromFormAR(i) = aIIFImporterM.FormMain.cboCompanyCurr.Items(i).ToString
                 Next
             End If
