@@ -84,7 +84,7 @@ Partial Module qbCommon
             If pCompanyRet.CompanyAddr.PostalCode IsNot Nothing Then
                 CompanyPostalCode = pCompanyRet.CompanyAddr.PostalCode
             End If
-            If pCompanyRet.CompanyAddr.CountryCode IsNot Nothing Then
+            If pCompanyRet.CompanyAddr.Country IsNot Nothing Then
                 CompanyCountry = pCompanyRet.CompanyAddr.Country
             End If
 

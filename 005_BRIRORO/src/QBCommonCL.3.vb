@@ -93,7 +93,7 @@ Partial Public Class QBCommonCL
             If Not pCompanyRet.CompanyAddr.PostalCode Is Nothing Then
                 CompanyPostalCode = pCompanyRet.CompanyAddr.PostalCode
             End If
-            If Not pCompanyRet.CompanyAddr.CountryCode Is Nothing Then
+            If Not pCompanyRet.CompanyAddr.Country Is Nothing Then
                 CompanyCountry = pCompanyRet.CompanyAddr.Country
             End If
 
