@@ -67,12 +67,12 @@ Partial Module qbCommon
                 ReDim InvoiceConfirmedAR(0 To n)
             End If
         Else
-            ' Growth keeps existing entries, but the new upper bound comes from InvoicePtr, not
-            ' from pVal. With InvoicePtr 100 and pIncrVal 100 it becomes 200, so there are 201
+            ' Growth keeps existing entries, and the new upper bound comes from the larger of
+            ' InvoicePtr and v. With InvoicePtr 100 and pIncrVal 100 it becomes 200, so there are 201
             ' slots. The arrays must already exist (pNew) or UBound raises and the error handler
             ' runs.
             If v >= UBound(InvoiceRefNoAR) Then
-                n = InvoicePtr + pIncrVal
+                n = Math.Max(InvoicePtr, v) + pIncrVal
                 ReDim Preserve InvoiceRefNoAR(0 To n)
                 ReDim Preserve InvoiceTxnIDAR(0 To n)
                 ReDim Preserve InvoiceEditSequenceAR(0 To n)
@@ -229,9 +229,8 @@ ExitHandler:
         For ndx = ndx To QBAPIV3Cl.CustomerNdx - 1
             If upName <> "" AndAlso upName = UCase(CustomerFNAR(ndx)) Then
             ElseIf pDoJob Then
-                ' upJob is upper-cased but CustomerNameAR(ndx) is not, so a job only matches a
-                ' cache entry stored in upper case.
-                If upJob = CustomerNameAR(ndx) Then
+                ' upJob and CustomerNameAR(ndx) are both compared in upper case.
+                If upJob = UCase(CustomerNameAR(ndx)) Then
                 Else
                     Continue For
                 End If
@@ -351,11 +350,19 @@ ErrHandler:
 
 
         If pDoQuery Then
-            ' Even when the query succeeds, the return value here stays -4.
+            ' When the query succeeds, the collection is searched again for the class.
             If aQBCom.ClassQuerySub(ClassCollection, pName, "", "", "", Nothing, Nothing, Nothing, "", Nothing, Nothing, Nothing, pOutReason) = False Then
                 pOutReason = "Not Foound in QuickBooks"
             Else
                 n = n
+                n = 0
+                For Each pOutClassRet In ClassCollection
+                    If c = UCase(pOutClassRet.FullyQualifiedName) Then
+                        GetClassNdx = n
+                        GoTo ExitHandler
+                    End If
+                    n += 1
+                Next pOutClassRet
             End If
         Else
             pOutReason = "Not Foound in Col"
@@ -441,9 +448,9 @@ ErrHandler:
             End If
 
 
-            ' The match is case-insensitive on account number or Name only. ISAP also accepts
-            ' FullyQualifiedName, so a sub-account's full name is found as AP but not as AR.
-            If u = i OrElse u = UCase(AccountRet.Name) Then
+            ' The match is case-insensitive on account number, Name or FullyQualifiedName, as in
+            ' ISAP.
+            If u = i OrElse u = UCase(AccountRet.Name) OrElse u = UCase(AccountRet.FullyQualifiedName) Then
                 If AccountRet.AccountType = AccountTypeEnum.AccountsReceivable Then
                     ISAR = True
                     GoTo ExitHandler
