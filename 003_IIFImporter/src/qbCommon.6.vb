@@ -183,9 +183,8 @@ ErrHand:
                     End If
                 End If
                 If DoneOne Then
-                    ' This adds TheNdx, the number of entries before this one, not 1. With three
-                    ' pending entries and the option off, only the last is logged and 2 is added.
-                    TheCountsAR(16) += TheNdx
+                    ' This adds 1 for each entry that is posted and logged here.
+                    TheCountsAR(16) += 1
                     DoWriteLog("", "", "", "", "TRNS", "", InvoiceRet, " Changed ", "")
                 End If
 CONTINUE_NEXT:
