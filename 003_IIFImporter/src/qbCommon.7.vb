@@ -22,7 +22,7 @@ Partial Module qbCommon
                                          Optional ByVal pServiceDate As String = "", Optional ByVal pGroup As Boolean = False, Optional ByVal pAccnt As String = "",
                                          Optional ByRef pOutReason As String = "") As Boolean
 
-        Dim vTaxItem As String
+        Dim vTaxItem As String = pItem
         Dim vUnitPrice As String
         Dim vAmnt As String
         Dim vPriceLvl As String
@@ -100,7 +100,7 @@ ERH:
             Return -3
         End If
 
-        pName.Trim.ToUpper()
+        pName = pName.Trim.ToUpper()
 
         Dim vAcntNum As String = Trim(pAccntNum)
 
