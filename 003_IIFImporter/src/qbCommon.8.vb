@@ -201,9 +201,9 @@ Partial Module qbCommon
                 GoTo GetOut
             End If
 
-            ' A checked default option wins over the typed letter, and Vendor is tested first. So
-            ' with the Vendor option checked, an answer of "C" still creates a Vendor.
-            If UnknownTypeDefaultVend OrElse (pOutInEntityType = "V") Then
+            ' A known type letter wins over the checked default option. The default option is used
+            ' only when the type is not V, C or E.
+            If (pOutInEntityType = "V") OrElse (UnknownTypeDefaultVend AndAlso pOutInEntityType <> "C" AndAlso pOutInEntityType <> "E") Then
                 lPayeeType = "Vendor"
 
                 lOK = aQBCom.VendorAddSub(pName, Nothing, Nothing, Nothing, "", "", "", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, BAddrAR, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, False, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "",
@@ -217,7 +217,7 @@ Partial Module qbCommon
                 End If
 
 
-            ElseIf UnknownTypeDefaultCust OrElse (pOutInEntityType = "C") Then
+            ElseIf (pOutInEntityType = "C") OrElse (UnknownTypeDefaultCust AndAlso pOutInEntityType <> "E") Then
                 ' Only a Customer or Employee default (asterisk answer) changes the deposit
                 ' option. A Vendor default does not.
                 If DefautlEntityDefault <> "" Then
