@@ -269,7 +269,7 @@ Partial Module qbCommon
                             e = e
                         End If
                     End If
-                Else
+                ElseIf QBAPIV3Cl.ThisTermNdx < 0 Then
                     pOutReason = pOutReason & "Terms not found " & qbTermsName & " " & Trim(pOutReason & strJ)
                 End If
             End If
@@ -415,6 +415,7 @@ Partial Module qbCommon
                                     ' Any other failure prompts the user.
                                     If Not pOutReason.Contains("The name supplied already exists.") Then
                                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, LongName)
+                                        If retB = 2 Then GoTo badret
                                     Else
                                         WriteErr("WARNING" & vbTab & InCntWorkingOn & vbTab & LongName & vbTab & pOutReason, False, False)
                                     End If
@@ -427,6 +428,7 @@ Partial Module qbCommon
                             Else
                                 pOutReason = "Account Not Found in QuicBooks Online " & LongName & " record#=" & InCntWorkingOn
                                 DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, "")
+                                If retB = 2 Then GoTo badret
                             End If
                         End If
                     End If 'Not found account
@@ -443,10 +445,10 @@ L1:
                 ' with or without simulation mode.
                 e = QBAPIV3Cl.GetAccountNdx(LongName, False, "", True, "", -3, False, 0, True, "", "", Nothing, "true", , , , , , strJ)
                 If e < 0 Then
-                    pOutReason = pOutReason & Trim(pOutReason & strJ)
+                    pOutReason = Trim(pOutReason & " " & strJ)
                     If FormMain.chkDynaAddAccnts.Checked Then
                         If Not AccountAddSubIIF(sNdxAR, LongName, "", "", Intuit.Ipp.Data.AccountTypeEnum.OtherAsset, , ListAcct, ListAcct, AccountRet, , , strJ) Then
-                            pOutReason = pOutReason & Trim(pOutReason & strJ)
+                            pOutReason = Trim(pOutReason & " " & strJ)
                             If retB = 2 Then GoTo badret
                         End If
                     Else
@@ -464,7 +466,7 @@ L1:
                 If e < 0 Then
                     pOutReason = pOutReason & Trim(pOutReason & strJ)
                     If FormMain.chkDynaAddAccnts.Checked Then
-                        If Not AccountAddSubIIF(sNdxAR, LongName, "", "", Intuit.Ipp.Data.AccountTypeEnum.OtherAsset, , , , , , , strJ) Then
+                        If Not AccountAddSubIIF(sNdxAR, LongName, "", "", Intuit.Ipp.Data.AccountTypeEnum.CostofGoodsSold, , , , , , , strJ) Then
                             pOutReason = pOutReason & Trim(pOutReason & strJ)
                             If retB = 2 Then GoTo badret
                         End If
@@ -615,7 +617,7 @@ L1:
                                                             If gwAg = "" OrElse Not gwAg.EndsWith("%") Then GoTo L11
                                                             gwAg = gwAg.Trim("%"c)
 
-                                                            If QBAPIV3Cl.TaxServiceAddSub("5", ListAcct, TaxCode, LongName, "Sales", Nothing, strJ, ListID, pOutReason) Then
+                                                            If QBAPIV3Cl.TaxServiceAddSub(gwAg, ListAcct, TaxCode, LongName, "Sales", Nothing, strJ, ListID, pOutReason) Then
 
                                                                 'did ADD - track it so can be backed out
                                                                 Dim ret1 As Boolean = BackOutMod.Add2BackOutList("", -80, "", "", "", "TaxService_" & ListAcct & "_" & ListID & "_" & TaxCode,

@@ -316,6 +316,15 @@ Public Class ImportTests
         End Try
         Assert.StartsWith("Zeta ", Query(Of Invoice)("Invoice", "WC-1").CustomerRef.name)
     End Sub
+    ' An item whose COGS account is missing, with accounts added when missing (the default): the
+    ' account is added as a Cost of Goods Sold account.
+    <Fact>
+    Public Sub AMissingCogsAccountOfAnItemIsAddedAsCostOfGoodsSold()
+        Import("iif", Lists.Take(6).Concat({
+            "!INVITEM" & T & "NAME" & T & "INVITEMTYPE" & T & "ACCNT" & T & "COGSACCNT" & T & "PRICE",
+            "INVITEM" & T & "Gadget" & T & "SERV" & T & "Sales" & T & "Gadget Costs" & T & "5"}).ToArray())
+        Assert.Equal(AccountTypeEnum.CostofGoodsSold, New Intuit.Ipp.QueryFilter.QueryService(Of Account)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Account Where Name = 'Gadget Costs'").Single().AccountType)
+    End Sub
     ' A check's payee address (ADDR1 to ADDR5 of its TRNS line) is sent a line for each field:
     ' the second field once, and the fifth kept.
     <Fact>
