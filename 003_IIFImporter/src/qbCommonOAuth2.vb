@@ -91,7 +91,7 @@ SkipTools:
                 If DoThisRealmID <> "" Then 'if command is for a realmID then find it
                     For Each pf As Oauth2Profile In Oauth2Profiles
                         If pf.Realmid = DoThisRealmID Then
-                            Call UnMakeSData(pf.sData)
+                            If Not UnMakeSData(pf.sData, pOutReason) Then GoTo SkipTools
                             manageProfile = True
                             GoTo SkipTools
                         End If
@@ -219,13 +219,13 @@ SkipTools:
                 If Not Oauth2userLO Is Nothing AndAlso Oauth2userLO.Count > 0 Then
                     fullUser = ""
                     For Each eUser In Oauth2userLO
-                        If fullUser.Contains(eUser) Then
+                        If eUser = "" OrElse (OAuth2UserSepCon & fullUser).Contains(OAuth2UserSepCon & eUser & OAuth2UserSepCon) Then
                             iNop = iNop
                         Else
                             fullUser &= eUser & OAuth2UserSepCon
                         End If
                     Next
-                    If Oauth2user <> "" AndAlso fullUser.Contains(Oauth2user) Then
+                    If Oauth2user <> "" AndAlso (OAuth2UserSepCon & fullUser).Contains(OAuth2UserSepCon & Oauth2user & OAuth2UserSepCon) Then
                         iNop = iNop
                     Else
                         fullUser &= Oauth2user
@@ -280,6 +280,7 @@ SkipTools:
                         pOutReason = "Read User failed " & pOutReason
                         lblMsgCurr.Text = pOutReason
                         DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        GoTo SkipTools
                     End If
                     Dim bits As String() = decryptionPhrase.Split("~")
                     If bits.Length > 0 Then
@@ -315,7 +316,7 @@ SkipTools:
             If ex.InnerException IsNot Nothing Then
                 pOutReason &= " " & ex.InnerException.Message
             End If
-            If pOutReason.Contains("The input Is Not a valid Base-64 string as it contains") Then
+            If pOutReason.IndexOf("The input Is Not a valid Base-64 string as it contains", StringComparison.OrdinalIgnoreCase) >= 0 Then
                 pOutReason &= " data=" & fileData
             End If
             If MyTesting Then Stop 'Stop
@@ -514,6 +515,9 @@ SkipTools:
             End If
             oauthValidator = New OAuth2RequestValidator(_ippRealmOAuthProfile.accessToken)
             TheContext = New Intuit.Ipp.Core.ServiceContext(_ippRealmOAuthProfile.realmId, Intuit.Ipp.Core.IntuitServicesType.QBO, oauthValidator)
+            If isSandBox Then
+                TheContext.IppConfiguration.BaseUrl.Qbo = "https://sandbox-quickbooks.api.intuit.com/"
+            End If
             TheDataService = New Intuit.Ipp.DataService.DataService(TheContext)
             BRIRORO.QBAPIV3Cl._ippRealmOAuthProfile = New BRIRORO.IppRealmOAuthProfile
             aQBCom._IppRealmOAuthProfile = New BRIRORO.IppRealmOAuthProfile
