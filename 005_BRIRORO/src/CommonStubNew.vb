@@ -478,7 +478,7 @@ Public Module CommonStubNew
             If BackCnt > 0 Then stampStrAdd = stampStrAdd & " ---DebugRetryCnt=" & BackCnt
 
             If pReset = True Then stampStrAdd = stampStrAdd & "---DEBUGRESET---"
-            OutF.WriteLine(stampStr)
+            OutF.WriteLine(stampStr & stampStrAdd)
         End If
 
         If timerVal > 5 Then
@@ -890,9 +890,9 @@ L0:
     ''' <param name="pNdx">Index(start at 0)/element to remove</param>
     ''' <param name="pOutReason">If by chance have an error in this OK</param>
     ''' <returns>The new array</returns>
-    Public Function RemoveFromSTRArray(ByVal pAr() As String, pNdx As Int32, Optional pOutReason As String = "") As String()
+    Public Function RemoveFromSTRArray(ByVal pAr() As String, pNdx As Int32, Optional ByRef pOutReason As String = "") As String()
         pOutReason = ""
-        If pNdx > pAr.Length Then pOutReason = "Index too hi " & pNdx & " " & pAr.Length
+        If pNdx >= pAr.Length Then pOutReason = "Index too hi " & pNdx & " " & pAr.Length
 
         Dim lst As List(Of String) = pAr.ToList
         ' RemoveAt throws for pNdx below 0 or at or above pAr.Length. There is no handler here, so
