@@ -105,7 +105,7 @@ Partial Public Class QBAPIV3Cl
             Dim MyUnitPrice As Decimal = 0
 
             pOutReason = "Adding Item Based Exp for item=" & pItemName
-            If aIsNotNil(pItemName) OrElse aIsNotNil(pItemId) Then
+            If aIsNotNil(pItemName) Then
                 Dim ItemIdL As String = pItemId
                 Dim ItemList As List(Of Intuit.Ipp.Data.Item) = QBAPIItemQuerySub(pItemName, Nothing, "", False, CType(-1, Intuit.Ipp.Data.ItemTypeEnum), "", Nothing, True, True, False, CType(-4, ENMatchCriterion), "", "", False, "", False, Nothing, 0, -33, CType(-3, Intuit.Ipp.Data.ItemTypeEnum), Nothing, Nothing, False, "", "", "", "", "", "", "", "", "", "", False, "", "")
                 If ItemList Is Nothing OrElse ItemList.Count < 1 Then
@@ -148,7 +148,7 @@ Partial Public Class QBAPIV3Cl
             End If
 
             If String.IsNullOrEmpty(pAmt) = True Then
-                If String.IsNullOrEmpty(pQty) = True AndAlso String.IsNullOrEmpty(pUnitPrice) = True Then
+                If String.IsNullOrEmpty(pUnitPrice) = True Then
                     pOutReason = "No Amount, Price or Qty "
                     Return False
                 End If
@@ -162,6 +162,7 @@ Partial Public Class QBAPIV3Cl
                 Else
                     I = 2
                     pOutReason = CStr("Invalid Amt ") & pAmt
+                    GoTo TheExit
                 End If
             End If
 
@@ -296,7 +297,6 @@ TheExit:
         If theContext Is Nothing Then
             If Not QBAPIHouseKeeper(CompanyIDL, AppTokenL, ConsumerKeyL, ConsumerSecretL, AuthTokenL,
                                     oServiceContext, oDataService, False, Nothing, pOutReason) Then
-                pOutReason = "abapi House Keeper Failed " & pOutReason
                 pOutReason = "abapi House Keeper Failed " & pOutReason
                 GoTo TheExit
             End If
