@@ -181,7 +181,7 @@ Partial Public Class QBAPIV3Cl
             End If
 
             ' only allow intuit.project (if cust is not project)
-            If ProjectsEnabled AndAlso pProjectID = "" AndAlso pOutInCustomerRet Is Nothing Then
+            If ProjectsEnabled AndAlso pProjectID = "" AndAlso pOutInCustomerRet Is Nothing AndAlso pName <> "" Then
                 ProjName = pName
                 ' pName must not be Nothing when this block runs, since Split is called on it. A
                 ' name without a colon skips the project lookup entirely.
@@ -252,8 +252,8 @@ Partial Public Class QBAPIV3Cl
                 pOutInCommonSalesAddObj.ProjectRef.Value = pProjectID
             End If
 
-            ' The Include list is set on the shared context, and nothing here resets it, so it
-            ' stays in effect for later calls through that context. "allowduplicatedocnum" is
+            ' The Include list is set on the shared context, and it is emptied when neither option
+            ' is given, so it does not carry over to later calls. "allowduplicatedocnum" is
             ' added only when the caller gave no list. A caller's list is used exactly as given.
             If pAllowDupDocNum OrElse Not pIncludeQueryParam Is Nothing Then
                 If pIncludeQueryParam Is Nothing Then
@@ -263,6 +263,8 @@ Partial Public Class QBAPIV3Cl
                 Else
                     theContext.Include = pIncludeQueryParam
                 End If
+            Else
+                theContext.Include = New List(Of String)
             End If
             OutCust = Nothing
             If pName <> "" OrElse pOutInCustId <> "" Then
@@ -315,9 +317,9 @@ Partial Public Class QBAPIV3Cl
             End If
 
             ' BillEmail is always replaced, even when no address is found. When pEmailAddr is
-            ' empty, the customer's stored address is used.
+            ' empty and pUseEmailByDefault is True, the customer's stored address is used.
             pOutInCommonSalesAddObj.BillEmail = New EmailAddress
-            If pEmailAddr = "" Then pEmailAddr = GetEmailFromCustomerId(pOutInCustId, pOutReason)
+            If pEmailAddr = "" AndAlso pUseEmailByDefault Then pEmailAddr = GetEmailFromCustomerId(pOutInCustId, pOutReason)
             If pEmailAddr <> "" Then
                 pOutInCommonSalesAddObj.BillEmail.Address = pEmailAddr
             Else
@@ -327,7 +329,7 @@ Partial Public Class QBAPIV3Cl
             ' pTaxIncludedStr is converted implicitly to Boolean. "True" or "False" work; other
             ' text throws, and the Catch handles it. This setting is only applied outside the US.
             If QBCountry <> "US" AndAlso pTaxIncludedStr <> "" AndAlso pTaxIncludedStr Then
-                pOutInCommonSalesAddObj.GlobalTaxCalculation = GlobalTaxCalculationEnum.TaxExcluded
+                pOutInCommonSalesAddObj.GlobalTaxCalculation = GlobalTaxCalculationEnum.TaxInclusive
                 pOutInCommonSalesAddObj.GlobalTaxCalculationSpecified = True
             Else
                 Ndx = Ndx
@@ -431,13 +433,13 @@ Partial Public Class QBAPIV3Cl
                         CustFld.DefinitionId = Ndx + 1
                         CustFld.Name = TempSAR(0)
                         CustFld.AnyIntuitObject = TempSAR(1)
-                        CustFld.Type = CustomFieldTypeEnum.BooleanType
+                        CustFld.Type = CustomFieldTypeEnum.StringType
                         CustomFieldList.Add(CustFld)
                         CustFldAR(Ndx) = CustFld
                     ElseIf TempSAR.Length = 1 Then
                         CustFld.DefinitionId = Ndx + 1
                         CustFld.AnyIntuitObject = TempSAR(0)
-                        CustFld.Type = CustomFieldTypeEnum.BooleanType
+                        CustFld.Type = CustomFieldTypeEnum.StringType
                         CustomFieldList.Add(CustFld)
                         CustFldAR(Ndx) = CustFld
                     End If
@@ -463,7 +465,7 @@ Partial Public Class QBAPIV3Cl
                     End If
                 End If
             End If
-            If Not pClassId Is Nothing Then
+            If Not String.IsNullOrEmpty(pClassId) Then
                 pOutInCommonSalesAddObj.ClassRef = New ReferenceType With {
                     .name = pClass,
                     .Value = pClassId}
@@ -557,6 +559,11 @@ Partial Public Class QBAPIV3Cl
                         .Value = pOutInPaymentMethodId,
                         .name = PmList.Item(0).Name
                         }
+                Else
+                    pOutInCommonSalesAddObj.PaymentMethodRef = New ReferenceType With {
+                        .Value = pOutInPaymentMethodId,
+                        .name = pPaymentMethod
+                        }
                 End If
             End If
 
@@ -594,12 +601,12 @@ Partial Public Class QBAPIV3Cl
                         GoTo ExitFunct
                     End If
                 Else
-                    ' pTxnDate is converted to a date first, even when pAsOfDate is set. A
-                    ' non-empty pAsOfDate then takes precedence as the rate date. The lookup key
+                    ' pTxnDate is converted to a date only when pAsOfDate is not set. A
+                    ' non-empty pAsOfDate takes precedence as the rate date. The lookup key
                     ' is the currency code followed directly by the date in yyyy-MM-dd form, with
                     ' no separator.
-                    SD = pTxnDate
                     If pAsOfDate = Nothing Then
+                        SD = pTxnDate
                         TempStr = pCurrencyCode & Format(SD, "yyyy-MM-dd")
                     Else
                         TempStr = pCurrencyCode & Format(pAsOfDate, "yyyy-MM-dd")
@@ -620,9 +627,9 @@ Partial Public Class QBAPIV3Cl
                 pOutInCommonSalesAddObj.ExchangeRateSpecified = True
             End If
 
-            ' MethodName is only set when the caller passed in an object. A new Invoice built in
-            ' this function therefore does not get these payment flags.
-            If MethodName = "Invoice" Then
+            ' pType holds the object's own type here, so an Invoice gets these payment flags
+            ' whether it was passed in or built in this function.
+            If pType = "Invoice" Then
                 pOutInCommonSalesAddObj.AllowIPNPayment = pAllowIPNPayment
                 pOutInCommonSalesAddObj.AllowIPNPaymentSpecified = True
                 pOutInCommonSalesAddObj.AllowOnlineACHPayment = pAllowACHPayment

@@ -24,7 +24,7 @@ namespace Intuit.Ipp.Data
 
     public enum EntityTypeEnum { Customer, Vendor }
 
-    public enum GlobalTaxCalculationEnum { TaxExcluded, NotApplicable }
+    public enum GlobalTaxCalculationEnum { TaxExcluded, NotApplicable, TaxInclusive }
 
     // The callers name some types by number: Assembly 0, Category 1, FixedAsset 2, Group 3,
     // Inventory 4, NonInventory 5, OtherCharge 6, Payment 7, Service 8, Subtotal 9, Discount 10,
