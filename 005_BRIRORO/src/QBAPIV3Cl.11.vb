@@ -37,9 +37,9 @@ Partial Public Class QBAPIV3Cl
         pOutUploadID = ""
         Try
             CommonStubNew.fnDebug("QB API Attach Entered TxnID=" & pTxnID & " Type-" & pTransType, 5, False, True, True, False, False)
-            If pDoFunction Then
+            If pDoFunction Or pDoUploadFunction Then
                 ' xDataService was just declared, so this test always passes and the housekeeper
-                ' always runs when pDoFunction is set. If it fails, its reason is returned and the
+                ' always runs when pDoFunction or pDoUploadFunction is set. If it fails, its reason is returned and the
                 ' result is False.
                 If xDataService Is Nothing Then If Not QBAPIHouseKeeper(xCompanyID, xAppToken, xAccessToken, xAccessTokenSecret, xConsumerKey, xServiceContext, xDataService, pDesktop, _ippRealmOAuthProfile, pOutReason) Then GoTo EndFunction
             End If
@@ -86,7 +86,7 @@ Partial Public Class QBAPIV3Cl
                 End If
             End If
             '---------------------------------------------------------------------------------
-            Dim xAttachableRefs = New AttachableRef(1) {}
+            Dim xAttachableRefs = New AttachableRef(0) {}
             Dim xAttachableRef1 = New AttachableRef
             xAttachableRef1.EntityRef = New ReferenceType
             xAttachableRef1.EntityRef.type = pTransType
