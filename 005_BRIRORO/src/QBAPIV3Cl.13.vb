@@ -77,8 +77,6 @@ Partial Public Class QBAPIV3Cl
 					pOutReason = "invoice could not be updated "
 				End If
 
-				IsOk = True
-
 			Catch ex As Exception
 				Dim tAddExcpMsg As String = ""
 				Dim Excep As Intuit.Ipp.Exception.IdsException
@@ -129,9 +127,9 @@ Partial Public Class QBAPIV3Cl
 
 		Dim ItemType As ReferenceType
 		' Outputs are cleared first, so a failed call never returns values left from an earlier
-		' call.
+		' call. A request-only call keeps the prepared payment that it sends.
 		pOutReason = ""
-		pOutPaymentAdd = Nothing
+		If Not pDoRequestOnly Then pOutPaymentAdd = Nothing
 		pOutId = ""
 		pOutSyncToken = ""
 		pOutPaymentRet = Nothing
@@ -432,7 +430,7 @@ DoDoRequest:
 			End If
 
 			pOutReason = Convert.ToString(" " & ex.Message) & tAddExcpMsg
-			pOutReason = "AB API Payment Add Sub " & ex.Message
+			pOutReason = "AB API Payment Add Sub " & ex.Message & tAddExcpMsg
 			' The stack trace is added to the reason only when MyTesting is set.
 			If MyTesting AndAlso ex.StackTrace IsNot Nothing Then pOutReason &= " " & ex.StackTrace.ToString()
 		End Try
