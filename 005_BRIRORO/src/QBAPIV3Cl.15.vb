@@ -41,6 +41,7 @@ Partial Public Class QBAPIV3Cl
             If Not QBAPIHouseKeeper(myOAuthAccessToken, mySecretKey, myConsumerKey, myConsumerSecret, appToken, sc, ds, False, Nothing, pOutReason) Then Return False
         End If
         sc = theContext
+        If ds Is Nothing Then ds = New DataService(sc)
         Dim qService As QueryService(Of TaxCode) = New QueryService(Of TaxCode)(sc)
         Dim aTaxCode As TaxCode = Nothing
 
@@ -61,6 +62,10 @@ Partial Public Class QBAPIV3Cl
         If String.IsNullOrEmpty(workCustId) Then
             ' The first customer returned for the name is used.
             ListOfCustomers = QBAPICustomerQuerySub(pName, Nothing, Nothing, "", "", "", 0, DateTime.MinValue, DateTime.MinValue, False, False, DateTime.MinValue, "")
+            If ListOfCustomers Is Nothing OrElse ListOfCustomers.Count = 0 Then
+                pOutReason = "creditMemo Customer not found " & pName
+                Return OK2Go
+            End If
             Cust = ListOfCustomers(0)
             workCustId = Cust.Id
         End If
@@ -68,7 +73,7 @@ Partial Public Class QBAPIV3Cl
         ' And now for the header
         creditMemo = New CreditMemo
         creditMemo.CustomerRef = New ReferenceType
-        creditMemo.CustomerRef.name = "Sam Sample"
+        creditMemo.CustomerRef.name = If(Cust IsNot Nothing, Cust.DisplayName, pName)
         creditMemo.CustomerRef.Value = workCustId
         If pDocNum IsNot Nothing Then
             ' The document number is limited to 21 characters.
@@ -93,13 +98,15 @@ Partial Public Class QBAPIV3Cl
         ' pDoTax defaults to True, so a tax line is attempted unless the caller turns it off and
         ' passes no tax amount.
         If pTaxAmt <> 0 OrElse pDoTax Then
-            txlAmt = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
+            Dim taxReason As String = ""
+            txlAmt = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, taxReason)
             If txlAmt IsNot Nothing Then
                 creditMemo.TxnTaxDetail = txlAmt
             Else
                 ' A missing tax detail ends the call only when pOutReason contains "not found".
                 ' Otherwise the memo continues without TxnTaxDetail.
-                If pOutReason <> "" Then
+                If taxReason <> "" Then
+                    pOutReason = taxReason
                     If pOutReason.ToLower.Contains("not found") Then
                         GoTo LogAndExit
                     End If
@@ -117,7 +124,7 @@ Partial Public Class QBAPIV3Cl
         ' With no address given and defaulting on, the customer's address on file is looked up. An
         ' empty result leaves BillEmail without an address.
         If pEmailAddr = "" AndAlso pUseEmailByDefault Then
-            pEmailAddr = GetEmailFromCustomerId(pCustId, pOutReason)
+            pEmailAddr = GetEmailFromCustomerId(workCustId, pOutReason)
         End If
         If pEmailAddr <> "" Then creditMemo.BillEmail.Address = pEmailAddr
 
@@ -243,6 +250,10 @@ Partial Public Class QBAPIV3Cl
         workStr = "Select * From Item Where Name='Test'  MaxResults 1"
         ' The sample line uses the first item named Test.
         Dim aItem As Intuit.Ipp.Data.Item = qServiceItem.ExecuteIdsQuery(workStr).FirstOrDefault
+        If aItem Is Nothing Then
+            pOutReason = "Item not found Test"
+            GoTo LogAndExit
+        End If
 
         qCount = 3
         Dim Lines As New List(Of Line), aLine As New Line
