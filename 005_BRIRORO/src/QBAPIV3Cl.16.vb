@@ -87,6 +87,11 @@ Partial Public Class QBAPIV3Cl
             Return ret
         End If
 
+        If ldAmt = 0 AndAlso Not pAllowZero Then
+            pOutReason = "zero JE amt not allowed"
+            Return ret
+        End If
+
         ' The line's Amount is always non-negative: "-125.50" is stored as 125.50. Zero takes the
         ' Debit branch and is stored as 0.
         If ldAmt > 0 Then
@@ -233,6 +238,7 @@ Partial Public Class QBAPIV3Cl
                 End If
                 pName = EmployeeFNameAR(lNdx)
                 pNameId = EmployeeIDAR(lNdx)
+                JournalEntryLineDetail1.Entity.Type = Intuit.Ipp.Data.EntityTypeEnum.Employee
             Else
                 pOutReason = "Unknown Name type " & pNameTypeStr
                 GoTo LExit

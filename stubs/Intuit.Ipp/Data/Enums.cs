@@ -22,7 +22,7 @@ namespace Intuit.Ipp.Data
 
     public enum EmailStatusEnum { NotSet, NeedToSend }
 
-    public enum EntityTypeEnum { Customer, Vendor }
+    public enum EntityTypeEnum { Customer, Vendor, Employee }
 
     public enum GlobalTaxCalculationEnum { TaxExcluded, NotApplicable, TaxInclusive }
 
