@@ -53,6 +53,7 @@ Partial Public Class QBAPIV3Cl
         Dim APIName As String = ""
         Dim theService As DataService = Nothing
         Dim gContext As ServiceContext = Nothing
+        Dim ThisItemNdx As Integer = -1
 
         pOutReason = ""
         Try
@@ -157,7 +158,7 @@ Partial Public Class QBAPIV3Cl
                                 Dim ItemSQLAR As List(Of Item) = Nothing
                                 Dim AllowedTypes As String = True
                                 ' The result is an index into the ItemX arrays, and it is negative
-                                ' when nothing matches. It is kept in the shared ThisItemNdx,
+                                ' when nothing matches. It is kept in the local ThisItemNdx,
                                 ' which the service-quantity default below reads.
                                 ThisItemNdx = GetThisItemNdx(pItemName, piCount, pOutInItemId, whoknows, QBItemObj, QBItemObjX, ThisItemType, TestOnly, ItemCollection, BankAC, TheyWantEmpty, UseQB_InQty, theQuerySQLTest, DebugLevel, ItemName, SKU_AR, Sample, LastOneWins, PurchaseAC, DepositAC, InvAdjAC, InsertingItem, NoIQtyTransactions, ItemWhereSQL, ItemSQLAR, AllowedTypes)
 
@@ -301,8 +302,8 @@ Partial Public Class QBAPIV3Cl
 
             If pAmtIncludesTax Then
                 ' Val reads the leading number of the raw text and gives 0 for an empty string.
-                ' With no amount given, the inclusive amount becomes 0.
-                pssline.TaxInclusiveAmt = Val(pAmt)
+                ' With no amount given, the inclusive amount is the calculated amount.
+                pssline.TaxInclusiveAmt = If(String.IsNullOrEmpty(pAmt), Amt, CDec(Val(pAmt)))
                 pssline.TaxInclusiveAmtSpecified = True
             End If
             WhereAt = "Invoice Do Taxes"
@@ -488,6 +489,8 @@ ReturnError:
             Else
                 If Not String.IsNullOrEmpty(pItemId) Then
                     psline.ItemRef = New ReferenceType With {.name = pItemName, .Value = pItemId}
+                ElseIf Not q Is Nothing Then
+                    psline.ItemRef = New ReferenceType With {.name = q.Name, .Value = q.Id}
                 End If
             End If
             WhereAt = "Doing Invoice line add item=" + pItemName + " Have item "
@@ -546,6 +549,7 @@ ReturnError:
                 If DateTime.TryParse(pServiceDate, WhatDate) Then
                     pOutReason = "Invoice Do Service Date"
                     psline.ServiceDate = WhatDate
+                    psline.ServiceDateSpecified = True
                 End If
             End If
 

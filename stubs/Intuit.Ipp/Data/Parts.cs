@@ -197,6 +197,7 @@ namespace Intuit.Ipp.Data
     public class PurchaseOrderItemLineDetail : ItemLineDetail
     {
         public DateTime ServiceDate { get; set; }
+        public bool ServiceDateSpecified { get; set; }
     }
 
     public class TaxLineDetail
