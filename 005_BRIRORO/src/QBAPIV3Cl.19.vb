@@ -90,18 +90,21 @@ Partial Public Class QBAPIV3Cl
             ElseIf Not String.IsNullOrEmpty(pItemId) Then
                 dcd.ItemRef = New ReferenceType With {.name = pItemName,
                          .Value = pItemId}
+            ElseIf pItemObjTemp IsNot Nothing Then
+                dcd.ItemRef = New ReferenceType With {.name = pItemObjTemp.Name,
+                     .Value = pItemObjTemp.Id}
             End If
             WhereAt = "Doing Invoice line add item=" & pItemName & " Have item "
             If Not String.IsNullOrEmpty(pDesc) Then L.Description = pDesc
             L.DetailType = Intuit.Ipp.Data.LineDetailTypeEnum.PaymentLineDetail
             L.DetailTypeSpecified = True
             ' A missing quantity counts as 1, so a unit price alone gives the amount.
-            If String.IsNullOrEmpty(pQty) Then pQty = "1"  'this is how they default it when not specified by them.... must be some reason 20170407
             If String.IsNullOrEmpty(pAmt) Then
                 If String.IsNullOrEmpty(pQty) AndAlso String.IsNullOrEmpty(pUnitPrice) Then
                     pOutReason = "No Amount, Price or Qty "
                     Return False
                 End If
+                If String.IsNullOrEmpty(pQty) Then pQty = "1"  'this is how they default it when not specified by them.... must be some reason 20170407
                 ' Amount is price times quantity. For example, price "2.5" and quantity "4" give
                 ' 10.00, and price "12.50" with no quantity gives 12.50. Text that does not parse
                 ' counts as 0.
@@ -212,7 +215,7 @@ Partial Public Class QBAPIV3Cl
             lvRtn = Not pOutVendor Is Nothing
         Catch exCom As Exception
             Dim tNeedsRealResult As String = ""
-            Dim lvidsEx As IdsException = exCom.InnerException
+            Dim lvidsEx As IdsException = TryCast(exCom.InnerException, IdsException)
             ' The service's detailed errors sit in the inner IdsException; its message is appended
             ' only when it carries inner errors.
             If lvidsEx IsNot Nothing AndAlso lvidsEx.InnerExceptions IsNot Nothing AndAlso lvidsEx.InnerExceptions.Count > 0 Then tNeedsRealResult = vbCrLf & lvidsEx.Message
@@ -301,9 +304,9 @@ Partial Public Class QBAPIV3Cl
         ' The common sub fills fields by position, so each argument's place must match its
         ' parameter list. A failure here only sets pOutReason; the update below is still sent.
         If Not QBAPIVendorAddModCommonSub(lVendor, pName, pLName, pFName, pMName, pTitle, pSuffix, "", False _
-                                        , pPrintOnName, Nothing, Nothing, Nothing, pPhone, pPhoneAlt, Nothing _
+                                        , pPrintOnName, pCompany, pParent, pParentId, pPhone, pPhoneAlt, Nothing _
                                         , pPhoneMobile, pFax, pBAddrAR, pEmail, pWeb, pActive, pContact, pContactAlt _
-                                        , Nothing, Nothing, "", pNotes, False, Nothing, Nothing _
+                                        , TaxCode, Nothing, "", pNotes, False, Nothing, Nothing _
                                         , pTerms, pTermsId, Nothing, pTaxNumber, pAccntNo, p1099Str, "", "", False, pOutReason) Then pOutReason = " Add/Mod failed"
 
         Try
@@ -311,7 +314,7 @@ Partial Public Class QBAPIV3Cl
             lvRtn = Not pOutVendor Is Nothing
         Catch exCom As Exception
             pOutReason = exCom.Message & " "
-            Dim lvidsEx As IdsException = exCom.InnerException
+            Dim lvidsEx As IdsException = TryCast(exCom.InnerException, IdsException)
             If lvidsEx IsNot Nothing AndAlso lvidsEx.InnerExceptions IsNot Nothing AndAlso lvidsEx.InnerExceptions.Count > 0 Then pOutReason = pOutReason & vbCrLf & lvidsEx.Message
             If Not lVendor Is Nothing Then
                 ' The request object is serialized into the trace so the fields actually sent can
@@ -446,12 +449,12 @@ Partial Public Class QBAPIV3Cl
             Erd = er.Message
             pOutReason = "AB API Vendor Add Su Err=" & Err.Number & " " & er.Message
             If er.InnerException IsNot Nothing Then pOutReason = pOutReason & " " & er.InnerException.Message
-            Dim quickbooksEx As IdsException = er
+            Dim quickbooksEx As IdsException = TryCast(er, IdsException)
 
             Dim lx As Object = er
             ' Late binding reads the first inner error of the inner exception, which holds the
             ' service's detailed validation message.
-            If lx.InnerException IsNot Nothing AndAlso lx.InnerException.InnerExceptions IsNot Nothing Then pOutReason = pOutReason & " " & lx.InnerException.innerexceptions(0).ToString()
+            If TypeOf er.InnerException Is IdsException AndAlso lx.InnerException.InnerExceptions IsNot Nothing AndAlso lx.InnerException.InnerExceptions.Count > 0 Then pOutReason = pOutReason & " " & lx.InnerException.innerexceptions(0).ToString()
             Dim lastLines As String = Right(er.StackTrace, 10)
             ' Stops in the debugger only when MyTesting is set.
             If MyTesting Then System.Diagnostics.Debugger.Break()
