@@ -241,7 +241,7 @@ Partial Module DoQueriesM
                     ' whole export in the Catch.
                     For Each LineD As Intuit.Ipp.Data.Line In BillRet.Line
                         LineNum += 1
-                        Array.Clear(Flds, 0, Flds.Length) : Array.Copy(HdrVals, Flds, HdrVals.Length)
+                        Array.Copy(HdrVals, Flds, HdrVals.Length)
                         FldVal = ""
                         Fld = "Line.Description"
                         If LineD.Description Is Nothing Then

@@ -233,9 +233,7 @@ Partial Module aIIFImporterM
                     If qbCommon.CustFldPONumAR IsNot Nothing AndAlso qbCommon.CustFldPONumAR.Length > 1 AndAlso qbCommon.CustFldPONumAR(0) <> "" Then
                         Dim cfNdx As Integer = CInt(Val(qbCommon.CustFldPONumAR(1)))
                         If qbCommon.CFTrnsAR Is Nothing OrElse qbCommon.CFTrnsAR.Length <= cfNdx Then
-                            Dim newCF(cfNdx) As String
-                            If qbCommon.CFTrnsAR IsNot Nothing Then qbCommon.CFTrnsAR.CopyTo(newCF, 0)
-                            qbCommon.CFTrnsAR = newCF
+                            ReDim Preserve qbCommon.CFTrnsAR(cfNdx)
                         End If
                         qbCommon.CFTrnsAR(cfNdx) = qbCommon.CustFldPONumAR(0) & vbTab & ThePONum & vbTab
                     End If

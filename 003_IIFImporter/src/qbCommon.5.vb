@@ -355,14 +355,7 @@ ErrHandler:
                 pOutReason = "Not Foound in QuickBooks"
             Else
                 n = n
-                n = 0
-                For Each pOutClassRet In ClassCollection
-                    If c = UCase(pOutClassRet.FullyQualifiedName) Then
-                        GetClassNdx = n
-                        GoTo ExitHandler
-                    End If
-                    n += 1
-                Next pOutClassRet
+                GetClassNdx = GetClassNdx(pName, pOutClassRet, False)
             End If
         Else
             pOutReason = "Not Foound in Col"
