@@ -247,8 +247,8 @@ PROC_ERR:
                 End If
                 If pDateMinDays <> "" Then
                     AnyIntuitObjectsList.Add(pDateMinDays)
-                    lDiscDays += 1
-                    ItemsElementName.Add(ItemsChoiceType.DiscountDays)
+                    lDateMinDays += 1
+                    ItemsElementName.Add(ItemsChoiceType.DueDays)
                 End If
                 If AnyIntuitObjectsList IsNot Nothing AndAlso AnyIntuitObjectsList.Count > 0 Then
                     lTerm.AnyIntuitObjects = AnyIntuitObjectsList.ToArray
@@ -283,10 +283,10 @@ PROC_ERR:
             pOutReason = pOutReason & " " & Err.GetException.InnerException.Message
         End If
         Dim exe As Exception = Err.GetException
-        Dim ipe2 As IdsException = CType(exe, IdsException)
+        Dim ipe2 As IdsException = TryCast(exe, IdsException)
         ' Going through Object resolves InnerExceptions late, at runtime.
         Dim objEx As Object = exe
-        If objEx.InnerException.InnerExceptions IsNot Nothing Then
+        If ipe2 IsNot Nothing AndAlso objEx.InnerException IsNot Nothing AndAlso objEx.InnerException.InnerExceptions IsNot Nothing Then
             pOutReason = pOutReason & " " & objEx.InnerException.innerexceptions(0).ToString
         End If
 
@@ -323,6 +323,9 @@ PROC_ERR:
                 DoAddCreditMemo = False
                 GoTo PROC_EXIT
             End If
+        Else
+            theContext = QBAPIV3Cl.theContext
+            lDataService = QBAPIV3Cl.TheDataService
         End If
 
         Dim lCredMemo As New CreditMemo
