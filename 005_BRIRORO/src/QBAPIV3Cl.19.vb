@@ -307,7 +307,7 @@ Partial Public Class QBAPIV3Cl
                                         , pPrintOnName, pCompany, pParent, pParentId, pPhone, pPhoneAlt, Nothing _
                                         , pPhoneMobile, pFax, pBAddrAR, pEmail, pWeb, pActive, pContact, pContactAlt _
                                         , TaxCode, Nothing, "", pNotes, False, Nothing, Nothing _
-                                        , pTerms, pTermsId, Nothing, pTaxNumber, pAccntNo, p1099Str, "", "", False, pOutReason) Then pOutReason = " Add/Mod failed"
+                                        , pTerms, pTermsId, Nothing, pTaxNumber, pAccntNo, p1099Str, "", "", pSparse, pOutReason) Then pOutReason = " Add/Mod failed"
 
         Try
             pOutVendor = TheDataService.Update(lVendor)

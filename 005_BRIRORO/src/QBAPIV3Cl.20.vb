@@ -72,17 +72,20 @@ Partial Public Class QBAPIV3Cl
         myVen.sparse = pSparse
         myVen.sparseSpecified = pSparse
         Dim r As Boolean = QBAPIVendorAddModCommonSub(myVen, pName, pLName, pFName, pMName _
+                            , pCompany:=pCompany, pParent:=pParent, pParentId:=pParentId _
                             , pPhone:=pPhone, pPhoneAlt:=pPhoneAlt, pPhonePager:=pPhonePager, pPhoneMobile:=pPhoneMobile _
                             , pFax:=pFax, pBAddrAR:=pBAddrAR _
                             , pEmail:=pEmail, pWeb:=pWeb _
                             , pActive:=pActive, pContact:=pContact, pContactAlt:=pContactAlt _
                             , pNotes:=pNotes _
                             , pAccntNo:=pAccntNo, pTerms:=pTerms, pTermsId:=pTermsId _
-                            , pTaxNumber:=pTaxNumber _
-                            , p1099Str:=p1099str _
+                            , pTaxNumber:=pTaxNumber, pTaxCode:=TaxCode, pTaxCodeId:=TaxCodeId _
+                            , p1099Str:=p1099str, pSparse:=pSparse _
+                            , pOutReason:=pOutReason _
                           )
         If Not r Then
-            pOutReason = " Add/Mod failed"
+            pOutReason = " Add/Mod failed " & pOutReason
+            Return B
         End If
 
         Try
