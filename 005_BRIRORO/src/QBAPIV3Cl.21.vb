@@ -79,6 +79,8 @@ Partial Public Class QBAPIV3Cl
                         pOutReason = "Parent not found " & pParent
                         GoTo GetOut
                     End If
+                    pParentId = aResult(0).Id
+                    pOutParentId = pParentId
                 End If
                 QBSetValRV(pCustomer.ParentRef, pParentId, "")
                 ' Any parent, given by name or id, makes this record a job.
@@ -113,7 +115,7 @@ Partial Public Class QBAPIV3Cl
             End If
             If aIsNotNil(pWeb) Then
                 pCustomer.WebAddr = New WebSiteAddress
-                If Not pWeb.ToLower.StartsWith("http://") Then pWeb = "http://" & pWeb
+                If Not pWeb.ToLower.StartsWith("http://") AndAlso Not pWeb.ToLower.StartsWith("https://") Then pWeb = "http://" & pWeb
                 pCustomer.WebAddr.URI = pWeb
             End If
             Dim addr As New PhysicalAddress
