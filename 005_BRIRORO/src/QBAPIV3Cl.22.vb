@@ -129,11 +129,10 @@ Partial Public Class QBAPIV3Cl
 		If QBOGetLimit <> "" AndAlso Not Sql.Contains("MaxResults") Then Sql &= " MaxResults " & QBOGetLimit
 
 		Try
-			' Only the first row is kept, so the unfiltered query also returns at most one
-			' method.
-			Dim qryResult As PaymentMethod = AService.ExecuteIdsQuery(Sql).FirstOrDefault
-			If qryResult IsNot Nothing Then
-				retl.Add(qryResult)
+			' Every returned row is kept, so the unfiltered query returns all methods.
+			Dim qryResult = AService.ExecuteIdsQuery(Sql)
+			If qryResult IsNot Nothing AndAlso qryResult.Count > 0 Then
+				retl.AddRange(qryResult)
 			Else
 				pOutReason = "Payment Method not found " & pName
 			End If
@@ -247,7 +246,7 @@ CleanUp:
 				Sql = "SELECT * FROM Customer WHERE PrimaryEmailAddr = '" & EscapeQBOFld(pEmail) & "' "
 				If pName <> "" Then
 					If pDoStartingWith Then
-						Sql &= " AND DisplayName LIKE '" & EscapeQBOFld(pName) & "% ' " 'was pName & "% "
+						Sql &= " AND DisplayName LIKE '" & EscapeQBOFld(pName) & "%' " 'was pName & "% "
 					Else
 						Sql &= " AND DisplayName = '" & EscapeQBOFld(pName) & "' " 'was pName & "% "
 					End If
@@ -314,9 +313,9 @@ CleanUp:
 			ReturnPageSize = Val(Top)
 			pageNum = 0
 			Do
-				' The start position is pageNum times the page size; with Top "1000" the third
-				' pass asks from 2000. An e-mail-only search pages in steps of 10.
-				Dim getSQL As String = Sql.Replace("%start%", Format(pageNum * ReturnPageSize, "0"))
+				' The start position is pageNum times the page size plus one; with Top "1000" the third
+				' pass asks from 2001. An e-mail-only search pages in steps of 10.
+				Dim getSQL As String = Sql.Replace("%start%", Format(pageNum * ReturnPageSize + 1, "0"))
 
 				Try
 					Retv = qryService.ExecuteIdsQuery(getSQL)

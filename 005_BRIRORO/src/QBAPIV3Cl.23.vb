@@ -216,9 +216,9 @@ L0:
         Dim ExH As IdsException
         For CntTmp = 0 To 99999
             ' Each pass moves the start position by one page. With LimitCnt = 1000, passes 0, 1
-            ' and 2 start at 0, 1000 and 2000. Without the placeholder, Replace leaves the text
+            ' and 2 start at 1, 1001 and 2001. Without the placeholder, Replace leaves the text
             ' unchanged.
-            OutStr = SqlStr.Replace("%start%", Format(CntTmp * LimitCnt, "0"))
+            OutStr = SqlStr.Replace("%start%", Format(CntTmp * LimitCnt + 1, "0"))
             Try
                 entities = QBOQueryService.ExecuteIdsQuery(OutStr)
             Catch ExH

@@ -202,9 +202,9 @@ Partial Public Class QBAPIV3Cl
 
             ' we should not need paging anymore with the bulk load query is patched by intuit
             For i As Integer = 0 To 99999
-                ' The offset is the page number times the page size. With 1000 per page, pages 0,
-                ' 1 and 2 start at 0, 1000 and 2000.
-                sTmp = sFltDocNum.Replace("%start%", Format(i * factor, "0"))
+                ' The offset is the page number times the page size, plus one. With 1000 per page, pages 0,
+                ' 1 and 2 start at 1, 1001 and 2001.
+                sTmp = sFltDocNum.Replace("%start%", Format(i * factor + 1, "0"))
                 fnDebug("AB API Purchase Query Sub SQL=" + sTmp, 5, False, True, True, False, False)
                 entities = qsPurchase.ExecuteIdsQuery(sTmp)
 

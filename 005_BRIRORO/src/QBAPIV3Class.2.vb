@@ -235,10 +235,10 @@ CheckAgain:
             End If
             Dim pListCollection As Estimate = Nothing
             For jj As Integer = 0 To 99999
-                ' The page start is page number times page size, so with a size of 1000 the starts
-                ' are 0, 1000, 2000. Only range queries have the placeholder to fill; other
+                ' The page start is page number times page size plus one, so with a size of 1000 the starts
+                ' are 1, 1001, 2001. Only range queries have the placeholder to fill; other
                 ' queries run unchanged.
-                outError = Sql.Replace("%start%", Format(jj * dblPageSize, "0"))
+                outError = Sql.Replace("%start%", Format(jj * dblPageSize + 1, "0"))
                 BobAsDateObj = "AB API Estimate Query Sub SQL=" & outError
                 fnDebug(BobAsDateObj, 5, False, True, True, False, False)
                 pageListCollection = CustomerQueryService.ExecuteIdsQuery(outError)
@@ -555,7 +555,7 @@ CheckAgain:
             End If
             Dim pListCollection As Invoice = Nothing
             For jj As Integer = 0 To 99999
-                outError = Sql.Replace("%start%", Format(jj * dblPageSize, "0"))
+                outError = Sql.Replace("%start%", Format(jj * dblPageSize + 1, "0"))
                 BobAsDateObj = "AB API Invoice Query Sub SQL=" & outError
                 fnDebug(BobAsDateObj, 5, False, True, True, False, False)
                 pageListCollection = CustomerQueryService.ExecuteIdsQuery(outError)
