@@ -186,12 +186,12 @@ L0:
             ' the reason. The value is rebuilt as date, then T, then time.
             If Not DateTime.TryParse(pDateTimeCreateFromStr, DT1) Then pOutReason = "Invalid Date Time Create From " & pDateTimeCreateFromStr : GoTo L2
             ' " SELECT * from Payment where Metadata.LastUpdatedTime > 'Sep 1, 2011 11:03:02 PM'
-            SqlStr &= AndStr & " TxnDate >='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' " : AndStr = " AND "
+            SqlStr &= AndStr & " MetaData.CreateTime >= '" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' " : AndStr = " AND "
         End If
         If pDateTimeCreateToStr <> "" Then
             If Not DateTime.TryParse(pDateTimeCreateToStr, DT1) Then pOutReason = "Invalid Date Time Create To " & pDateTimeCreateToStr : GoTo L2
             ' " SELECT * from Payment where Metadata.LastUpdatedTime > 'Sep 1, 2011 11:03:02 PM'
-            SqlStr &= AndStr & " TxnDate <='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' " : AndStr = " AND "
+            SqlStr &= AndStr & " MetaData.CreateTime <= '" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' " : AndStr = " AND "
         End If
         If pDateTimeLastUpdatedFromStr <> "" Then
             If Not DateTime.TryParse(pDateTimeLastUpdatedFromStr, DT1) Then pOutReason = "Invalid Date Time LastUpdatedTime From " & pDateTimeLastUpdatedFromStr : GoTo L2
