@@ -15,7 +15,7 @@ Partial Public Class QBAPIV3Cl
     ''' empty or holding only what was read before an error. Errors are reported through
     ''' DoErrorsNoReturn rather than thrown.
     ''' </summary>
-    Public Shared Function QBAPIClassQuerySub(ByVal pName As String, Optional ByVal pId As String = Nothing, Optional ByVal pOutSyncToken As String = Nothing, Optional ByVal pActive As String = "", Optional ByRef pCol As Collection = Nothing, Optional ByRef pOutRetObj As [Class] = Nothing, Optional ByRef pOutID As String = Nothing, Optional pUseSubName As Boolean = False, Optional ByRef pOutReason As String = "") As List(Of [Class])
+    Public Shared Function QBAPIClassQuerySub(ByVal pName As String, Optional ByVal pId As String = Nothing, Optional ByRef pOutSyncToken As String = Nothing, Optional ByVal pActive As String = "", Optional ByRef pCol As Collection = Nothing, Optional ByRef pOutRetObj As [Class] = Nothing, Optional ByRef pOutID As String = Nothing, Optional pUseSubName As Boolean = False, Optional ByRef pOutReason As String = "") As List(Of [Class])
         ' ex: pName = "Costco" or "Costco:Camera' or "Costco:Camera:Lens"
 
         Dim WhereStr As String = pId
@@ -88,10 +88,10 @@ Partial Public Class QBAPIV3Cl
                 End If
                 SQLStr &= " MaxResults " & limitVal & " "
             End If
-            ' Each pass asks for the next block: pass 0 starts at 0, pass 1 at 1000, pass 2 at
-            ' 2000. An empty block ends the loop, and 10000 passes is the hard ceiling.
+            ' Each pass asks for the next block: pass 0 starts at 1, pass 1 at 1001, pass 2 at
+            ' 2001. An empty block ends the loop, and 10000 passes is the hard ceiling.
             For iii = 0 To 9999
-                sql1 = SQLStr.Replace("%start%", Format(iii * LimitCnt, "0"))
+                sql1 = SQLStr.Replace("%start%", Format(iii * LimitCnt + 1, "0"))
                 IntuitObjs = QMService.ExecuteIdsQuery(sql1)
                 If IntuitObjs Is Nothing OrElse IntuitObjs.count = 0 Then
                     GoTo doneall
@@ -288,7 +288,7 @@ TheExit:
             ' appended to the reason.
             If pOutReason.ToLower.Contains("validation") Then
                 Dim MyFault As Intuit.Ipp.Exception.IdsException
-                MyFault = CType(ex.InnerException, Intuit.Ipp.Exception.IdsException)
+                MyFault = TryCast(ex.InnerException, Intuit.Ipp.Exception.IdsException)
                 If MyFault IsNot Nothing Then
                     pOutReason = pOutReason & " " & MyFault.Message
                     If MyFault.InnerException IsNot Nothing Then
@@ -372,7 +372,7 @@ TheExit:
             End If
             If pOutReason.ToLower.Contains("validation") Then
                 Dim MyFault As Intuit.Ipp.Exception.IdsException
-                MyFault = CType(ex.InnerException, Intuit.Ipp.Exception.IdsException)
+                MyFault = TryCast(ex.InnerException, Intuit.Ipp.Exception.IdsException)
                 If MyFault IsNot Nothing Then
                     pOutReason = pOutReason & " " & MyFault.Message
                     If MyFault.InnerException IsNot Nothing Then
