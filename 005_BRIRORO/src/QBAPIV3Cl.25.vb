@@ -20,7 +20,7 @@ Imports Intuit.Ipp.GlobalTaxService
 Partial Public Class QBAPIV3Cl
 
 
-    Public Shared Function QBAPIDepartmentAddSub(ByVal pName As String, Optional ByVal pParent As String = "", Optional ByRef pOutID As String = "", Optional pOutSyncToken As String = "",
+    Public Shared Function QBAPIDepartmentAddSub(ByVal pName As String, Optional ByVal pParent As String = "", Optional ByRef pOutID As String = "", Optional ByRef pOutSyncToken As String = "",
                                                          Optional ByRef pOutRetObj As Intuit.Ipp.Data.Department = Nothing, Optional ByRef pOutReason As String = "") As Boolean
         ' A Static local in a Shared function keeps its value across every call, not just this
         ' recursion. It is only used for the exit log.
@@ -69,6 +69,10 @@ Partial Public Class QBAPIV3Cl
             Dim tmpOutID As String = ""
             Dim tmpOutSyncToken As String = ""
             Dim RetObj As List(Of Department) = QBAPIDepartmentQuerySub(tpFQN, Nothing, tmpOutID, tmpOutSyncToken, Nothing, pOutReason)
+            If RetObj Is Nothing OrElse (RetObj.Count = 0 AndAlso pOutReason <> "") Then
+                pOutReason = "Department Parent Query failed Name=" & pName & " Parent=" & ParentName & " " & pOutReason
+                GoTo L1
+            End If
             tmpOutSyncToken = ""
             If aIsNothingOrEmpty(RetObj, tmpOutSyncToken) Then
                 'see if have to add parent 
@@ -264,6 +268,9 @@ L1:
                 SQL = "SELECT * FROM Department "
             ElseIf pId <> "" Then
                 SQL = "SELECT * FROM Department WHERE Id = '" & EscapeQBOFld(pId) & "' "
+                tmp0 = "1"
+            ElseIf pName.Contains(":") Then
+                SQL = "SELECT * FROM Department WHERE FullyQualifiedName = '" & EscapeQBOFld(pName) & "' "
                 tmp0 = "1"
             Else
                 SQL = "SELECT * FROM Department WHERE Name = '" & EscapeQBOFld(pName) & "' "
@@ -538,10 +545,9 @@ L1:
                         End If
 
                         ' The active filter is applied here, on the client, because the REST query
-                        ' has no WHERE clause. String.StartsWith is case-sensitive and Option
-                        ' Compare Text does not affect it, so only values starting with "T" or "F"
-                        ' match. Any other non-empty pActiveStr keeps no record.
-                        If pActiveStr = "" OrElse (pActiveStr.StartsWith("T") AndAlso rec5.Active) OrElse (pActiveStr.StartsWith("F") AndAlso rec5.Active = False) Then
+                        ' has no WHERE clause. As on the query path, only the first character
+                        ' counts: "T", "Y" or "1" in any case means True, anything else False.
+                        If pActiveStr = "" OrElse ("TY1".Contains(UCase(Left(pActiveStr, 1))) = rec5.Active) Then
                             If tmp1 <> "" Then rec5.Code = tmp1
                             If tmp2 <> "" Then rec5.Name = tmp2
                             If tmp0 <> "" Then rec5.Id = tmp0
