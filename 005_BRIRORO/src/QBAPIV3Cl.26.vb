@@ -43,7 +43,7 @@ Partial Public Class QBAPIV3Cl
                 ' first.
                 AccntQuery = "SELECT * FROM employee WHERE Id = '" & CommonStubNew.EscapeQBOFld(pId) & "' MaxResults 1"
             ElseIf pAccntNo <> "" Then
-                AccntQuery = "SELECT * FROM employee WHERE EmployeeIDNumber = '" & CommonStubNew.EscapeQBOFld(pName) & "' MaxResults 1"
+                AccntQuery = "SELECT * FROM employee WHERE EmployeeIDNumber = '" & CommonStubNew.EscapeQBOFld(pAccntNo) & "' MaxResults 1"
             ElseIf pName.Contains(":") Then
                 AccntQuery = "SELECT * FROM employee WHERE FullyQualifiedName = '" & CommonStubNew.EscapeQBOFld(pName) & "' MaxResults 1"
             Else
@@ -91,7 +91,7 @@ Partial Public Class QBAPIV3Cl
                                      Optional pBankNum As String = "", Optional pDesc As String = "",
                                      Optional pParent As String = "", Optional pOpenBalAmtStr As String = "",
                                      Optional pOpenBalDate As String = "", Optional ByRef pOutID As String = "",
-                                     Optional pOutSyncToken As String = "", Optional ByRef pOutRetObj As Account = Nothing,
+                                     Optional ByRef pOutSyncToken As String = "", Optional ByRef pOutRetObj As Account = Nothing,
                                      Optional pAddParents As Boolean = True, Optional ByRef pOutReason As String = "") As Boolean
 
         Static AddLevel As Integer
@@ -169,7 +169,6 @@ Partial Public Class QBAPIV3Cl
                 pAccntNum = CommonStubNew.sAR3(0).Trim
             End If
             lName = CommonStubNew.sAR3(1).Trim
-            pAccntNum = CommonStubNew.sAR3(0).Trim
         End If
 
 
@@ -223,7 +222,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting = True Then CommonStubNew.L = 0
             ' This appends the service's own message when the inner exception carries detailed
             ' errors.
-            Dim ideA As IdsException = CType(ex.InnerException, Intuit.Ipp.Exception.IdsException)
+            Dim ideA As IdsException = TryCast(ex.InnerException, Intuit.Ipp.Exception.IdsException)
             If ideA IsNot Nothing AndAlso ideA.InnerExceptions IsNot Nothing AndAlso ideA.InnerExceptions.Count > 0 Then
                 pOutReason &= vbNewLine & ideA.Message
             End If
@@ -362,9 +361,11 @@ NoRetAdd:
                 pOutInSyncToken = pOutAccount.SyncToken
                 ' The Account* arrays are parallel: one index addresses the same account in each,
                 ' so every cached field for pOutInNdx is refreshed together.
+                If pOutInNdx > -1 Then
                 AccountRetAR(pOutInNdx) = pOutAccount
                 AccountSyncTokenAR(pOutInNdx) = pOutInSyncToken
                 AccountNameAR(pOutInNdx) = pOutAccount.Name
+                Dim OldFN As String = AccountFNAR(pOutInNdx)
                 AccountFNAR(pOutInNdx) = pOutAccount.FullyQualifiedName
                 AccountDescAR(pOutInNdx) = pOutAccount.Description
                 AccountNumAR(pOutInNdx) = pOutAccount.AcctNum
@@ -374,22 +375,22 @@ NoRetAdd:
                 ' 4 with length 5 meets 4 >= 4, so the list is resized to 0 To 6, length 7.
                 If AccountTypeAR(pOutInNdx) <> pOutAccount.AccountType Then
                     If AccountTypeAR(pOutInNdx) = AccountTypeEnum.Bank Then
-                        ll = Array.IndexOf(AccountBanksAR, pOutInSyncToken)
+                        ll = Array.IndexOf(AccountBanksAR, OldFN)
                         If ll > -1 Then
                             AccountBanksAR(ll) = ""
                         End If
                     ElseIf AccountTypeAR(pOutInNdx) = AccountTypeEnum.CreditCard Then
-                        ll = Array.IndexOf(AccountCreditCardsAR, pOutInSyncToken)
+                        ll = Array.IndexOf(AccountCreditCardsAR, OldFN)
                         If ll > -1 Then
                             AccountCreditCardsAR(ll) = ""
                         End If
                     ElseIf AccountTypeAR(pOutInNdx) = AccountTypeEnum.AccountsPayable Then
-                        ll = Array.IndexOf(AccountAPsAR, pOutInSyncToken)
+                        ll = Array.IndexOf(AccountAPsAR, OldFN)
                         If ll > -1 Then
                             AccountAPsAR(ll) = ""
                         End If
                     ElseIf AccountTypeAR(pOutInNdx) = AccountTypeEnum.AccountsReceivable Then
-                        ll = Array.IndexOf(AccountARsAR, pOutInSyncToken)
+                        ll = Array.IndexOf(AccountARsAR, OldFN)
                         If ll > -1 Then
                             AccountARsAR(ll) = ""
                         End If
@@ -402,31 +403,36 @@ NoRetAdd:
 
                         End If
                         AccountBanksAR(AccountBanksNdx) = pOutAccount.FullyQualifiedName
+                        AccountBanksNdx += 1
                     ElseIf AccountTypeAR(pOutInNdx) = AccountTypeEnum.CreditCard Then
                         If AccountCreditCardsNdx >= AccountCreditCardsAR.Length - 1 Then
                             ReDim Preserve AccountCreditCardsAR(0 To AccountCreditCardsNdx + 2)
 
                         End If
                         AccountCreditCardsAR(AccountCreditCardsNdx) = pOutAccount.FullyQualifiedName
+                        AccountCreditCardsNdx += 1
                     ElseIf AccountTypeAR(pOutInNdx) = AccountTypeEnum.AccountsPayable Then
                         If AccountAPsNdx >= AccountAPsAR.Length - 1 Then
                             ReDim Preserve AccountAPsAR(0 To AccountAPsNdx + 2)
 
                         End If
                         AccountAPsAR(AccountAPsNdx) = pOutAccount.FullyQualifiedName
+                        AccountAPsNdx += 1
                     ElseIf AccountTypeAR(pOutInNdx) = AccountTypeEnum.AccountsReceivable Then
                         If AccountARsNdx >= AccountARsAR.Length - 1 Then
                             ReDim Preserve AccountARsAR(0 To AccountARsNdx + 2)
 
                         End If
                         AccountARsAR(AccountARsNdx) = pOutAccount.FullyQualifiedName
+                        AccountARsNdx += 1
                     End If
+                End If
                 End If
             End If
         Catch ex As Exception
             pOutReason = "AB API Account Mod Sub Err=" & ex.Message & " name=" & pName
             If MyTesting = True Then Stop
-            Dim ideA As IdsException = CType(ex.InnerException, Intuit.Ipp.Exception.IdsException)
+            Dim ideA As IdsException = TryCast(ex.InnerException, Intuit.Ipp.Exception.IdsException)
             If ideA IsNot Nothing AndAlso ideA.InnerExceptions IsNot Nothing AndAlso ideA.InnerExceptions.Count > 0 Then
                 pOutReason &= vbNewLine & ideA.Message
             End If
