@@ -48,14 +48,14 @@ Partial Public Class QBAPIV3Cl
         'check the starting string for a match
 
         If pId <> "" Then
-            QBAPISQL = "SELECT * FROM Account WHERE Id = '" & pId 'find the specific account with the Id
+            QBAPISQL = "SELECT * FROM Account WHERE Id = '" & pId & "' " 'find the specific account with the Id
             Limit = "1"
         ElseIf Not String.IsNullOrEmpty(pAccountNo) Then
-            QBAPISQL = "SELECT * FROM Account WHERE AcctNum = '" & pId
+            QBAPISQL = "SELECT * FROM Account WHERE AcctNum = '" & EscapeQBOFld(pAccountNo) & "' "
             Limit = "1"
         ElseIf pFullName <> "" Then
             If pFullName.Contains(":") Then
-                sAR = Split(pName, ":")
+                sAR = Split(pFullName, ":")
                 pName = pFullName
                 QBAPISQL = "SELECT * FROM Account WHERE Name = '" & EscapeQBOFld(sAR(sAR.Length - 1)) & "' "
             Else
@@ -67,10 +67,14 @@ Partial Public Class QBAPIV3Cl
             QBAPISQL = "SELECT * FROM Account WHERE Name = '" & EscapeQBOFld(pName) & "' "
         End If
 
-        If Not String.IsNullOrEmpty(pAccountType) Then
+        If pId <> "" OrElse Not String.IsNullOrEmpty(pAccountNo) OrElse pFullName <> "" Then
+            WhereStr = WhereAnd
+        ElseIf Not String.IsNullOrEmpty(pAccountType) Then
             QBAPISQL = "SELECT * FROM Account WHERE AccountType = '" & EscapeQBOFld(pAccountType) & "' "
+            WhereStr = WhereAnd
         ElseIf pName <> "" Then
             QBAPISQL = "SELECT * FROM Account WHERE Name = '" & EscapeQBOFld(pName) & "' "
+            WhereStr = WhereAnd
         Else
             QBAPISQL = "SELECT * FROM Account"
         End If
