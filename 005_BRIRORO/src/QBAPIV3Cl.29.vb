@@ -237,7 +237,6 @@ Partial Public Class QBAPIV3Cl
                         If MyVendors IsNot Nothing AndAlso MyVendors.Count > 0 Then
                             pVendorId = MyVendors(0).Id
                         End If
-                        pVendorId = MyVendors(0).Id
                 End Select
                 pItem.PrefVendorRef = New ReferenceType With {
                     .Value = pVendorId
@@ -347,6 +346,7 @@ Partial Public Class QBAPIV3Cl
                         pItem.Taxable = False
                     Else
                         pOutReason = "Inavalid taxable " & pTaxable
+                        GoTo L1
                     End If
                 End If
                 pItem.TaxableSpecified = True
