@@ -95,9 +95,11 @@ Partial Public Class QBAPIV3Cl
                             pOutReason = "Discounts Account not found " & pDiscountAccnt
                         End If
                     End If
-                    DscntLnDetail.DiscountAccountRef = New ReferenceType() With {
-                        .Value = pOutInDiscountAccntId
-                    }
+                    If Not (pOutInDiscountAccntId = "") Then
+                        DscntLnDetail.DiscountAccountRef = New ReferenceType() With {
+                            .Value = pOutInDiscountAccntId
+                        }
+                    End If
                 End If
 
                 DscntLn.AnyIntuitObject = DscntLnDetail
@@ -134,10 +136,12 @@ Partial Public Class QBAPIV3Cl
             If Not (ExIds Is Nothing) Then
                 If Not (ExIds.InnerExceptions Is Nothing) Then
                     If (ExIds.InnerExceptions.Count > 0) Then
-                        ErrString = vbCrLf & ExIds.Message
+                        ErrString &= vbCrLf & ExIds.Message
                     End If
                 End If
             End If
+            pOutReason = ErrString
+            CommonStubNew.fnDebug(ErrString, 5, False, True, True, False, False)
             Return (RtLine)
         End Try
     End Function
