@@ -91,9 +91,9 @@ Partial Public Class QBAPIV3Cl
                 ColBaseOK = False
             End If
 
-            ' A full listing (no name and no Id) rebuilds the shared type collections from
+            ' A full listing (no name, Id or full name) rebuilds the shared type collections from
             ' scratch, so items are not added on top of an earlier load.
-            If pClearBaseCols OrElse ((pName = "") AndAlso (pId = "")) Then
+            If pClearBaseCols OrElse ((pName = "") AndAlso (pId = "") AndAlso (pFn = "")) Then
                 If ColBaseOK Then
 
                     ItemCollection = New Microsoft.VisualBasic.Collection
@@ -130,7 +130,7 @@ Partial Public Class QBAPIV3Cl
                         pName = pNameStartsWith
                     End If
                 End If
-                If (pName = "") AndAlso (pId = "") AndAlso (pSKU = "") AndAlso (pFnStartsWith = "") Then
+                If (pName = "") AndAlso (pId = "") AndAlso (pSKU = "") AndAlso (pFnStartsWith = "") AndAlso (pFn = "") Then
                     theSQL = "SELECT * FROM Item "
 
 
@@ -213,6 +213,29 @@ Partial Public Class QBAPIV3Cl
 
                 End If
 
+                If pToCreatedDate <> "" Then
+                    If Not (DateTime.TryParse(pToCreatedDate, indate)) Then
+                        pOutReason = "Invalid created date " & pToCreatedDate
+                        GoTo FX
+                    End If
+
+                    theSQL += AddCriteria & "MetaData.CreateTime <= '" & indate.ToString("yyyy-MM-ddTHH:mm:ss") & "' "
+                    AddCriteria = " AND "
+                    MaxResults = QBOGetLimit
+
+                End If
+
+                If pToModDate <> "" Then
+                    If pToModTime <> "" Then
+                        theSQL += AddCriteria & "MetaData.LastUpdatedTime <= '" & EscapeQBOFld(pToModDate) & " " & EscapeQBOFld(pToModTime) & "' "
+                    Else
+                        theSQL += AddCriteria & "MetaData.LastUpdatedTime <= '" & EscapeQBOFld(pToModDate) & " 23:59:59' "
+                    End If
+                    AddCriteria = " AND "
+                    MaxResults = QBOGetLimit
+
+                End If
+
                 ' A single type comes from pTypeStr, or else from pType when pTypeStr is empty.
                 ' Only the four enum values mapped below are accepted, and any other non-negative
                 ' pType ends with an invalid-type reason.
@@ -246,14 +269,17 @@ Partial Public Class QBAPIV3Cl
                     If pTypeStr <> "" Then
                         If pTypeStr.Contains(",") Then
                             sAR = Split(pTypeStr, ",")
+                            theSQL += AddCriteria & "Type IN ("
+                            AddCriteria = ""
 
 
-                            ' Each listed type after the first is joined with OR.
+                            ' The listed types go into one IN list.
                             For Each pTypeStr In sAR
-                                theSQL += AddCriteria & "Type = '" & EscapeQBOFld(pTypeStr) & "' "
-                                AddCriteria = " OR "
+                                theSQL += AddCriteria & "'" & EscapeQBOFld(pTypeStr) & "'"
+                                AddCriteria = ", "
 
                             Next
+                            theSQL += ") "
 
                         ElseIf pTypeNot Then
 
@@ -299,6 +325,8 @@ Partial Public Class QBAPIV3Cl
                     qboItemList.Add(oneItem)
                     pOutObj = oneItem
                     pOutOrObj = oneItem
+                    pOutOrType = oneItem.Type
+                    pOutCnt = 1
 
                     If pAddToARAndCollection Then
                         If Not (AddItemToARandCollection(oneItem.Name, oneItem, oneItem.Type, Nothing, ItemXndx, True, ItemCollection, False, pOutReason)) Then
@@ -341,7 +369,6 @@ Partial Public Class QBAPIV3Cl
                                 pOutObj = oneItem
                                 pOutOrObj = oneItem
                                 pOutOrType = oneItem.Type
-                            End If
 
                             If pAddToARAndCollection Then
                                 Xndx = ItemXndx
@@ -357,6 +384,7 @@ Partial Public Class QBAPIV3Cl
 
 
                             pOutCnt += 1
+                            End If
 
                         End If
 
