@@ -63,9 +63,9 @@ Partial Public Class QBAPIV3Cl
             ' Only the first matching filter is used, in this order: id, id list, document number,
             ' transaction dates, create dates, modify dates, then paid status alone.
             If pId <> "" Then
-                ' An id lookup is not a range query. Without pMaxResults QBOPageSize is empty, so
-                ' one call is made.
+                ' An id lookup is not a range query. QBOPageSize is cleared, so one call is made.
                 lvWS = "SELECT * FROM Bill WHERE Id = '" & EscapeQBOFld(pId) & "' MaxResults 2"
+                QBOPageSize = ""
             ElseIf pIDAR IsNot Nothing Then
                 If QBOPageSize = "" Then QBOPageSize = QBOGetLimit
 
@@ -122,7 +122,7 @@ Partial Public Class QBAPIV3Cl
                     lvDateFr = CDate(Trim(pCreateDateFrom & " " & pCreateTimeFrom))
                     ' The yyyy-MM-dd format keeps only the date, so a time given with it narrows
                     ' nothing in the query.
-                    lvWS &= lvWSand & " MetaData.LastUpdatedTime >='" & Replace(Format(lvDateFr, "yyyy-MM-dd"), " ", "T") & "' "
+                    lvWS &= lvWSand & " MetaData.CreateTime >='" & Replace(Format(lvDateFr, "yyyy-MM-dd"), " ", "T") & "' "
                     lvWSand = " AND "
                 End If
                 If pCreateDateTo <> "" Then
@@ -131,7 +131,7 @@ Partial Public Class QBAPIV3Cl
                         GoTo fini
                     End If
                     lvDateTo = CDate(Trim(pCreateDateTo & " " & pCreateTimeTo))
-                    lvWS &= lvWSand & " MetaData.LastUpdatedTime <='" & Replace(Format(lvDateTo, "yyyy-MM-dd"), " ", "T") & "' "
+                    lvWS &= lvWSand & " MetaData.CreateTime <='" & Replace(Format(lvDateTo, "yyyy-MM-dd"), " ", "T") & "' "
                     lvWSand = " AND "
                 End If
             ElseIf String.IsNullOrEmpty(pModDateFrom) = False OrElse String.IsNullOrEmpty(pModDateTo) = False _
@@ -154,7 +154,8 @@ Partial Public Class QBAPIV3Cl
                         GoTo fini
                     End If
                     lvDateTo = CDate(Trim(pModDateTo & " " & pModTimeTo))
-                    lvWS &= lvWSand & " MetaData.LastUpdatedTime <='" & Replace(Format(lvDateTo, "yyyy-MM-dd"), " ", "T") & "' "
+                    If Trim(pModTimeTo) = "" AndAlso lvDateTo.TimeOfDay = TimeSpan.Zero Then lvDateTo = lvDateTo.AddDays(1).AddSeconds(-1)
+                    lvWS &= lvWSand & " MetaData.LastUpdatedTime <='" & Replace(Format(lvDateTo, "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                     lvWSand = " AND "
                 End If
             Else
@@ -168,8 +169,9 @@ Partial Public Class QBAPIV3Cl
                         End If
                     End If
                     ' QBOPageSize stays empty here unless pMaxResults was given, so no
-                    ' STARTPOSITION is added and the loop runs once. At most 1000 bills come back.
-                    lvWS &= " MaxResults 1000 "
+                    ' STARTPOSITION is added and the loop runs once. Without pMaxResults at most
+                    ' 1000 bills come back.
+                    If QBOPageSize = "" Then lvWS &= " MaxResults 1000 "
                 End If
             End If
         Catch exCOM As Exception ''Any COM errors abort and return nothing
@@ -193,9 +195,9 @@ Partial Public Class QBAPIV3Cl
             Dim aBill As Intuit.Ipp.Data.Bill = Nothing
             Dim lvPNum As Integer = 0
             Do While True
-                ' The start offset is the page number times the page size. With a size of 1000 the
-                ' calls use 0, 1000, 2000 and so on.
-                lvSQL = lvWS.Replace("%start%", Format(lvPNum * lvPgSz, "0"))
+                ' The start position is the page number times the page size, plus one. With a size
+                ' of 1000 the calls use 1, 1001, 2001 and so on.
+                lvSQL = lvWS.Replace("%start%", Format(lvPNum * lvPgSz + 1, "0"))
                 lvV = "AB API Bill Query Sub SQL=" & lvSQL
                 fnDebug(lvV, 5, False, True, True, False, False)
 
@@ -274,12 +276,12 @@ fini:
                     lvUandOr = " AND "
                 ElseIf pDocNum <> "" Then
                     lvWSI = ""
-                    For Each lvV In pIDAR
+                    For Each lvV In New String() {pDocNum}
                         If lvV <> "" Then lvWSI = lvWSI & "'" & EscapeQBOFld(lvV) & "',"
                     Next
-                    lvV = Trim(lvV)
-                    If lvV.EndsWith(",") Then lvV = Left(lvV, Len(lvV) - 1)
-                    lvWS = lvWS & " IN (" & lvV & " ) "
+                    lvWSI = Trim(lvWSI)
+                    If lvWSI.EndsWith(",") Then lvWSI = Left(lvWSI, Len(lvWSI) - 1)
+                    lvWS = lvWS & lvUandOr & " DocNumber = " & lvWSI & " "
                     lvUandOr = " AND "
 
                 ElseIf String.IsNullOrEmpty(pTxnDateFrom) = False OrElse String.IsNullOrEmpty(pTxnDateTo) = False Then
@@ -317,8 +319,8 @@ fini:
         Dim aBill As Intuit.Ipp.Data.Bill = Nothing
         Try
 
-            Dim lv1 As Double = Val(QBOPageSize) - 1
-            Dim lvLoop As Double = lvPSz
+            Dim lv1 As Double = Math.Max(Val(QBOPageSize) - 1, 1)
+            Dim lvLoop As Double = Math.Max(lvPSz, 1)
             ' The bounds and step are fixed when the loop starts, so resetting lvPSz below does
             ' not change them. With a size of 1000 the only pass has ll1 = 1.
             For ll1 As Double = 1 To lv1 Step lvLoop
