@@ -62,7 +62,7 @@ Partial Public Class QBAPIV3Cl
                 sqlstr = "SELECT * FROM VendorCredit WHERE Id = '" & EscapeQBOFld(pId) & "' "
                 QBOLimit = ""
             ElseIf Not (pDocNum = "") Then
-                sqlstr = "SELECT * FROM VendorCredit WHERE DocNumber = '" & EscapeQBOFld(pDocNum) & "'  MaxResults " & QBOGetLimit & " "
+                sqlstr = "SELECT * FROM VendorCredit WHERE DocNumber = '" & EscapeQBOFld(pDocNum) & "' "
                 QBOLimit = "20"
             ElseIf Not (String.IsNullOrEmpty(pTxnDateFrom) AndAlso String.IsNullOrEmpty(pTxnDateTo)) Then
                 QBOLimit = QBOGetLimit
@@ -98,22 +98,22 @@ Partial Public Class QBAPIV3Cl
                 If sqlstr = "" Then
                     sqlstr = "SELECT * FROM VendorCredit "
                 End If
-                If Not (pTxnDateFrom = "") Then
-                    If Not (IsDate(pTxnDateFrom)) Then
-                        pOutReason = "Date From is not a proper date " & pTxnDateFrom
+                If Not (pCreateDateFrom = "") Then
+                    If Not (IsDate(pCreateDateFrom)) Then
+                        pOutReason = "Date From is not a proper date " & pCreateDateFrom
                         GoTo Lgetout
                     End If
                     StartDate = CDate(Trim(pCreateDateFrom & " " & pCreateTimeFrom))
-                    sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime >='" & Replace(Format(StartDate, "yyyy-MM-dd"), " ", "T") & "' "
+                    sqlstr = sqlstr & wherestr & " MetaData.CreateTime >='" & Replace(Format(StartDate, "yyyy-MM-dd"), " ", "T") & "' "
                     wherestr = " AND "
                 End If
-                If Not (pTxnDateTo = "") Then
-                    If Not (IsDate(pTxnDateTo)) Then
-                        pOutReason = "Date To is not a proper date " & pTxnDateTo
+                If Not (pCreateDateTo = "") Then
+                    If Not (IsDate(pCreateDateTo)) Then
+                        pOutReason = "Date To is not a proper date " & pCreateDateTo
                         GoTo Lgetout
                     End If
                     EndDate = CDate(Trim(pCreateDateTo & " " & pCreateTimeTo))
-                    sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime <='" & Replace(Format(EndDate, "yyyy-MM-dd"), " ", "T") & "' "
+                    sqlstr = sqlstr & wherestr & " MetaData.CreateTime <='" & Replace(Format(EndDate, "yyyy-MM-dd"), " ", "T") & "' "
                     wherestr = " AND "
                 End If
             ElseIf Not (String.IsNullOrEmpty(pModDateFrom) _
@@ -123,22 +123,23 @@ Partial Public Class QBAPIV3Cl
                 If sqlstr = "" Then
                     sqlstr = "SELECT * FROM VendorCredit "
                 End If
-                If Not (pTxnDateFrom = "") Then
-                    If Not (IsDate(pTxnDateFrom)) Then
-                        pOutReason = "Date From is not a proper date " & pTxnDateFrom
+                If Not (pModDateFrom = "") Then
+                    If Not (IsDate(pModDateFrom)) Then
+                        pOutReason = "Date From is not a proper date " & pModDateFrom
                         GoTo Lgetout
                     End If
-                    StartDate = CDate(pTxnDateFrom)
+                    StartDate = CDate(Trim(pModDateFrom & " " & pModTimeFrom))
                     sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime >='" & Replace(Format(StartDate, "yyyy-MM-dd"), " ", "T") & "' "
                     wherestr = " AND "
                 End If
-                If Not (pTxnDateTo = "") Then
-                    If Not (IsDate(pTxnDateTo)) Then
-                        pOutReason = "Date To is not a proper date " & pTxnDateTo
+                If Not (pModDateTo = "") Then
+                    If Not (IsDate(pModDateTo)) Then
+                        pOutReason = "Date To is not a proper date " & pModDateTo
                         GoTo Lgetout
                     End If
-                    EndDate = CDate(pTxnDateTo)
-                    sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime <='" & Replace(Format(EndDate, "yyyy-MM-dd"), " ", "T") & "' "
+                    EndDate = CDate(Trim(pModDateTo & " " & pModTimeTo))
+                    If Trim(pModTimeTo) = "" AndAlso EndDate.TimeOfDay = TimeSpan.Zero Then EndDate = EndDate.AddDays(1).AddSeconds(-1)
+                    sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime <='" & Replace(Format(EndDate, "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                     wherestr = " AND "
                 End If
             ElseIf aIsNil(pName) AndAlso aIsNil(pId) AndAlso aIsNil(pDocNum) Then
@@ -177,9 +178,9 @@ Partial Public Class QBAPIV3Cl
             Dim cnt As Integer = 0
             ' Caps the loop at 100000 passes even if the service keeps returning rows.
             While (cnt <= 99999)
-                ' The start position is the pass number times the page size. With the 1000 limit,
-                ' passes 0, 1 and 2 send STARTPOSITION 0, 1000 and 2000.
-                partSQL = sqlstr.Replace("%start%", Format(cnt * QBOLimitCnt, "0"))
+                ' The start position is one more than the pass number times the page size. With the
+                ' 1000 limit, passes 0, 1 and 2 send STARTPOSITION 1, 1001 and 2001.
+                partSQL = sqlstr.Replace("%start%", Format(cnt * QBOLimitCnt + 1, "0"))
                 msg = "AB API Vendor Credit Query Sub SQL=" & partSQL
                 fnDebug(msg, 5, False, True, True, False, False)
                 QBOdata = VendorCreditService.ExecuteIdsQuery(partSQL)
@@ -312,15 +313,43 @@ Lgetout:
             ElseIf Not (String.IsNullOrEmpty(pModDateFrom) _
                     AndAlso String.IsNullOrEmpty(pModDateTo) AndAlso String.IsNullOrEmpty(pModTimeFrom)) _
                     OrElse Not (String.IsNullOrEmpty(pModTimeTo)) Then
-            ElseIf (pName = "") AndAlso (pId = "") AndAlso (pDocNum = "") Then
+                QBOLimit = QBOGetLimit
+                If sqlstr = "" Then
+                    sqlstr = "SELECT * FROM CreditMemo "
+                End If
+                If Not (pModDateFrom = "") Then
+                    If Not (IsDate(pModDateFrom)) Then
+                        pOutReason = "Date From is not a proper date " & pModDateFrom
+                        Exit Try
+                    End If
+                    ' Only the date is queried; the credit memo scan passes a full date and time as
+                    ' pModTimeFrom.
+                    StartDate = CDate(pModDateFrom)
+                    sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime >='" & Replace(Format(StartDate, "yyyy-MM-dd"), " ", "T") & "' "
+                    wherestr = " AND "
+                End If
+                If Not (pModDateTo = "") Then
+                    If Not (IsDate(pModDateTo)) Then
+                        pOutReason = "Date To is not a proper date " & pModDateTo
+                        Exit Try
+                    End If
+                    EndDate = CDate(Trim(pModDateTo & " " & pModTimeTo))
+                    If Trim(pModTimeTo) = "" AndAlso EndDate.TimeOfDay = TimeSpan.Zero Then EndDate = EndDate.AddDays(1).AddSeconds(-1)
+                    sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime <='" & Replace(Format(EndDate, "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
+                    wherestr = " AND "
+                End If
+            ElseIf (pName = "") AndAlso (pId = "") AndAlso (pDocNum = "") AndAlso (pIDAR Is Nothing) Then
                 If ThisIsAWebApp Then
+                    Exit Try
                 Else
                     sqlstr = "SELECT * FROM CreditMemo "
                     QBOLimit = QBOGetLimit
                 End If
             ElseIf Not (pIDAR Is Nothing) Then
-                IDList = Join(pIDAR, ",")
-                sqlstr = sqlstr & " WHERE ID IN (" & IDList & ")"
+                IDList = "'" & Join(pIDAR, "','") & "'"
+                sqlstr = "SELECT * FROM CreditMemo WHERE Id IN (" & IDList & ") "
+                wherestr = " AND "
+                QBOLimit = QBOGetLimit
             End If
 
             If Not (pOpenStr = "") Then
@@ -329,10 +358,13 @@ Lgetout:
                 ' memos with a balance.
                 pOpenStr = pOpenStr.ToUpper
                 B = ((pOpenStr.StartsWith("T")) OrElse (pOpenStr.StartsWith("Y")) OrElse (pOpenStr.StartsWith("1")))
+                If InStr(sqlstr, " WHERE ") > 0 Then
+                    wherestr = " AND "
+                End If
                 If B Then
-                    sqlstr = " Balance = '0' "
+                    sqlstr = sqlstr & wherestr & " Balance = '0' "
                 Else
-                    sqlstr = " Balance <> '0' "
+                    sqlstr = sqlstr & wherestr & " Balance <> '0' "
                 End If
             End If
 
@@ -347,7 +379,7 @@ Lgetout:
             Dim antobj As CreditMemo = Nothing
             Dim cnt As Integer = 0
             While (cnt <= 99999)
-                partSQL = sqlstr.Replace("%start%", Format(cnt * QBOLimitCnt, "0"))
+                partSQL = sqlstr.Replace("%start%", Format(cnt * QBOLimitCnt + 1, "0"))
                 msg = "AB API Credit Memo Query Sub SQL=" & partSQL
                 fnDebug(msg, 5, False, True, True, False, False)
                 QBOdata = CreditMemoService.ExecuteIdsQuery(partSQL)
