@@ -272,7 +272,7 @@ Partial Public Class QBAPIV3Cl
         ' =====================
         Dim sSQLEx As String = ""
         ' Val("1000") gives 1000. A non-numeric limit would give 0, and every page would repeat
-        ' STARTPOSITION 0.
+        ' STARTPOSITION 1.
         Dim nChunk As Integer = Val(sStart)
         Try
             If pOutCollection Is Nothing Then
@@ -282,9 +282,9 @@ Partial Public Class QBAPIV3Cl
             ' The loop ends on an empty page, or after one request for non-range queries. The
             ' 99999 bound caps it at 100,000 requests.
             For nPage As Integer = 0 To 99999
-                ' Page n starts at n times nChunk, so with the 1000 limit the pages read
-                ' STARTPOSITION 0, 1000, 2000 and so on.
-                sSQLEx = sSQL.Replace("%start%", Format(nPage * nChunk, "0"))
+                ' Page n starts at n times nChunk plus one, so with the 1000 limit the pages read
+                ' STARTPOSITION 1, 1001, 2001 and so on.
+                sSQLEx = sSQL.Replace("%start%", Format(nPage * nChunk + 1, "0"))
                 sFldsAgainst = "AB API TimeActivity Query Sub SQL=" & sSQLEx
                 CommonStubNew.fnDebug(sFldsAgainst, 5, False, True, True, False, False)
                 oState = svcNew.ExecuteIdsQuery(sSQLEx)
@@ -524,7 +524,7 @@ nextsub:
             End If
             Dim tempPayment As Payment = Nothing
             For nPage As Integer = 0 To 99999
-                sSQLEx = sSQL.Replace("%start%", Format(nPage * nChunk, "0"))
+                sSQLEx = sSQL.Replace("%start%", Format(nPage * nChunk + 1, "0"))
                 sFldsAgainst = "AB API Payment Query Sub SQL=" & sSQLEx
                 CommonStubNew.fnDebug(sFldsAgainst, 5, False, True, True, False, False)
                 oState = svcNew.ExecuteIdsQuery(sSQLEx)
