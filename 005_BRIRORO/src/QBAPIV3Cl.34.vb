@@ -91,7 +91,7 @@ Partial Public Class QBAPIV3Cl
                 ElseIf pDocNum <> "" Then
                     strSQL = "SELECT * FROM JournalEntry WHERE DocNumber = '" & CommonStubNew.EscapeQBOFld(pDocNum) & "' "
                     If pType >= 0 Then
-                        strSQL = strSQL + " PaymentType = '" & pType.ToString & "' "
+                        strSQL = strSQL + " AND PaymentType = '" & pType.ToString & "' "
                     End If
                     strSQL = strSQL & "  MaxResults 1000 "
                 Else
@@ -162,7 +162,7 @@ Partial Public Class QBAPIV3Cl
                             If IsDate(Trim(pCreateDateTo & " " & pCreateTimeTo)) Then
                                 lDateTo = CType(Trim(pCreateDateTo & " " & pCreateTimeTo), DateTime)
                                 strSQL = strSQL & lOr & " MetaData.CreateTime <='" _
-                                    & Replace(Format(lDateTo, "yyyy-MM-dd"), " ", "T") & "' "
+                                    & Replace(Format(lDateTo, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
                                 lOr = " AND "
                             Else
                                 pOutReason = "Date To is not a proper date " & pCreateDateTo
@@ -224,11 +224,11 @@ Partial Public Class QBAPIV3Cl
 
                         ' pIDAR is only reached when pName is non-empty. The ids are joined with
                         ' commas into the IN list exactly as given.
+                        If strSQL = "" Then
+                            strSQL = "SELECT * FROM JournalEntry "
+                        End If
                         If pIDAR IsNot Nothing Then
                             sWhereIDs = Join(pIDAR, ",")
-                            If strSQL = "" Then
-                                strSQL = "SELECT * FROM JournalEntry "
-                            End If
                             strSQL = strSQL & " WHERE ID IN (" & sWhereIDs & ")"
                         End If
 
@@ -263,9 +263,9 @@ Partial Public Class QBAPIV3Cl
             Dim i As Int32 = 0
 
             Do
-                ' Page i starts at i * lmaxInt. With the default limit this gives 0, 1000, 2000
+                ' Page i starts at i * lmaxInt + 1. With the default limit this gives 1, 1001, 2001
                 ' and so on.
-                lRetSQL = strSQL.Replace("%start%", Format(i * lmaxInt, "0"))
+                lRetSQL = strSQL.Replace("%start%", Format(i * lmaxInt + 1, "0"))
 
                 CommonStubNew.fnDebug("AB API Journal Entry Query Sub SQL=" & lRetSQL, 5, False, True, True, False, False)
 
@@ -453,7 +453,7 @@ theJEExit:
                         GoTo theBWF2
                     End If
 
-                    strSQL += lOr & "LastUpdate >=  '" & Format(CommonStubNew.DT1, "yyyy-MM-dd") & "' "
+                    strSQL += lOr & "MetaData.LastUpdatedTime >=  '" & Format(CommonStubNew.DT1, "yyyy-MM-dd") & "' "
 
                     lOr = " AND "
                 End If
@@ -463,7 +463,7 @@ theJEExit:
                         GoTo theBWF2
                     End If
 
-                    strSQL += lOr & "LastUpdateDate <=  '" & Format(CommonStubNew.DT1, "yyyy-MM-dd") & "' "
+                    strSQL += lOr & "MetaData.LastUpdatedTime <=  '" & Format(CommonStubNew.DT1, "yyyy-MM-dd") & "' "
 
                     lOr = " AND "
                 End If
