@@ -204,9 +204,9 @@ Partial Public Class QBAPIV3Cl
                     Else
 
                         ' In this branch pId and pDocNum are already empty, so this test only
-                        ' checks pName. This path returns at most 1000 entries without paging and
+                        ' checks pName and pIDAR. This path returns at most 1000 entries without paging and
                         ' leaves pOutID, pOutSyncToken and pOutRetObj unset.
-                        If pName = "" AndAlso pId = "" AndAlso pDocNum = "" Then
+                        If pName = "" AndAlso pId = "" AndAlso pDocNum = "" AndAlso pIDAR Is Nothing Then
                             strSQL = "SELECT * FROM JournalEntry   "
                             If pType >= 0 Then
                                 strSQL = strSQL & " WHERE PaymentType = '" & pType.ToString & "' "
@@ -222,8 +222,7 @@ Partial Public Class QBAPIV3Cl
 
                         End If
 
-                        ' pIDAR is only reached when pName is non-empty. The ids are joined with
-                        ' commas into the IN list exactly as given.
+                        ' The ids are joined with commas into the IN list exactly as given.
                         If strSQL = "" Then
                             strSQL = "SELECT * FROM JournalEntry "
                         End If
@@ -408,7 +407,7 @@ theJEExit:
 
             Else
 
-                If pName = "" AndAlso pId = "" AndAlso pDocNum = "" Then
+                If pName = "" AndAlso pId = "" AndAlso pDocNum = "" AndAlso pIDAR Is Nothing Then
                     strSQL = "SELECT * FROM BillPayment   "
                     If pType >= 0 Then
                         strSQL = strSQL & " WHERE PaymentType = '" & pType.ToString & "' "

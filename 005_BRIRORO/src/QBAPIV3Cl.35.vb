@@ -123,10 +123,9 @@ Partial Public Class QBAPIV3Cl
                     CriteriaStr = " AND "
                 End If
             Else
-                ' pId and pDocNum are already empty here, so this tests pName alone. With pName
-                ' empty, pIDAR is ignored. The id list is used only when pName is non-empty, and
-                ' pName itself never enters the query.
-                If pName = "" AndAlso pId = "" AndAlso pDocNum = "" Then
+                ' pId and pDocNum are already empty here, so this tests pName and pIDAR. The id list
+                ' is used whenever it is given, and pName itself never enters the query.
+                If pName = "" AndAlso pId = "" AndAlso pDocNum = "" AndAlso pIDAR Is Nothing Then
                     lSQLStr = "SELECT * FROM Transfer   "
                     If pType >= 0 Then
                         lSQLStr = lSQLStr & " WHERE PaymentType = '" & pType.ToString() & "' "
@@ -167,7 +166,7 @@ Partial Public Class QBAPIV3Cl
 
                 If Not String.IsNullOrEmpty(pDateTimeLastUpdatedFromStr) Then
                     If Date.TryParse(pDateTimeLastUpdatedFromStr, DT1) Then
-                        lSQLStr = lSQLStr & CriteriaStr & "LastUpdate >=  '" &
+                        lSQLStr = lSQLStr & CriteriaStr & "MetaData.LastUpdatedTime >=  '" &
                 Format(DT1, "yyyy-MM-dd") & "' "
                         CriteriaStr = " AND "
                     Else
@@ -178,7 +177,7 @@ Partial Public Class QBAPIV3Cl
 
                 If Not String.IsNullOrEmpty(pDateTimeLastUpdatedToStr) Then
                     If Date.TryParse(pDateTimeLastUpdatedToStr, DT1) Then
-                        lSQLStr = lSQLStr & CriteriaStr & "LastUpdateDate <=  '" &
+                        lSQLStr = lSQLStr & CriteriaStr & "MetaData.LastUpdatedTime <=  '" &
                 Format(DT1, "yyyy-MM-dd") & "' "
                         CriteriaStr = " AND "
                     Else
@@ -384,8 +383,8 @@ ExitFunction:
                     CriteriaStr = " AND "
                 End If
             Else
-                ' Only pName is tested here, and pIDAR is used only when pName is non-empty.
-                If pName = "" AndAlso pId = "" AndAlso pDocNum = "" Then
+                ' Only pName and pIDAR are tested here, and pIDAR is used whenever it is given.
+                If pName = "" AndAlso pId = "" AndAlso pDocNum = "" AndAlso pIDAR Is Nothing Then
                     lSQLStr = "SELECT * FROM Deposit   "
                     If pType >= 0 Then
                         lSQLStr = lSQLStr & " WHERE PaymentType = '" & pType.ToString() & "' "
@@ -424,7 +423,7 @@ ExitFunction:
 
                 If Not String.IsNullOrEmpty(pDateTimeLastUpdatedFromStr) Then
                     If Date.TryParse(pDateTimeLastUpdatedFromStr, DT1) Then
-                        lSQLStr = lSQLStr & CriteriaStr & "LastUpdate >=  '" &
+                        lSQLStr = lSQLStr & CriteriaStr & "MetaData.LastUpdatedTime >=  '" &
                 Format(DT1, "yyyy-MM-dd") & "' "
                         CriteriaStr = " AND "
                     Else
@@ -435,11 +434,33 @@ ExitFunction:
 
                 If Not String.IsNullOrEmpty(pDateTimeLastUpdatedToStr) Then
                     If Date.TryParse(pDateTimeLastUpdatedToStr, DT1) Then
-                        lSQLStr = lSQLStr & CriteriaStr & "LastUpdateDate <=  '" &
+                        lSQLStr = lSQLStr & CriteriaStr & "MetaData.LastUpdatedTime <=  '" &
                 Format(DT1, "yyyy-MM-dd") & "' "
                         CriteriaStr = " AND "
                     Else
                         pOutReason = "Invalid LastUpdate To date " & pDateTimeLastUpdatedToStr
+                        GoTo ExitFunction
+                    End If
+                End If
+
+                If Not String.IsNullOrEmpty(pDateTimeCreatedFromStr) Then
+                    If Date.TryParse(pDateTimeCreatedFromStr, DT1) Then
+                        lSQLStr = lSQLStr & CriteriaStr & "MetaData.CreateTime >=  '" &
+                Format(DT1, "yyyy-MM-dd") & "' "
+                        CriteriaStr = " AND "
+                    Else
+                        pOutReason = "Invalid Created from date " & pDateTimeCreatedFromStr
+                        GoTo ExitFunction
+                    End If
+                End If
+
+                If Not String.IsNullOrEmpty(pDateTimeCreatedToStr) Then
+                    If Date.TryParse(pDateTimeCreatedToStr, DT1) Then
+                        lSQLStr = lSQLStr & CriteriaStr & "MetaData.CreateTime <=  '" &
+                Format(DT1, "yyyy-MM-dd") & "' "
+                        CriteriaStr = " AND "
+                    Else
+                        pOutReason = "Invalid Created To date " & pDateTimeCreatedToStr
                         GoTo ExitFunction
                     End If
                 End If
