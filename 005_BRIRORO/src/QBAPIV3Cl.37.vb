@@ -148,20 +148,20 @@ Partial Public Class QBAPIV3Cl
             If ((pModDateFrom <> "") OrElse (pModDateTo <> "") OrElse (pModTimeFrom <> "")) OrElse (pModTimeTo <> "") Then
                 SLimit = QBOGetLimit
                 If SQuery = "" Then SQuery = "SELECT * FROM SalesReceipt "
-                If pTxnDateFrom <> "" Then
-                    If Not IsDate(pTxnDateFrom) Then
-                        pOutReason = "Date From is not a proper date " & pTxnDateFrom : GoTo BailOutProc
+                If (pModDateFrom <> "") AndAlso (pModTimeFrom <> "") Then
+                    If Not IsDate(pModDateFrom & " " & pModTimeFrom) Then
+                        pOutReason = "Mod Date From not a date " & pModDateFrom & " " & pModTimeFrom : GoTo BailOutProc
                     End If
-                    DateFrom = CDate(pTxnDateFrom)
-                    SQuery = SQuery & SS & " MetaData.LastUpdatedTime >='" & Replace(Format(DateFrom, "yyyy-MM-dd"), " ", "T") & "' "
+                    DateFrom = CDate(pModDateFrom & " " & pModTimeFrom)
+                    SQuery = SQuery & SS & " MetaData.LastUpdatedTime >='" & Replace(Format(DateFrom, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
                     SS = " AND "
                 End If
-                If (pTxnDateTo <> "") Then
-                    If Not IsDate(pTxnDateTo) Then
-                        pOutReason = "Date To is not a proper date " & pTxnDateTo : GoTo BailOutProc
+                If (pModDateTo <> "") AndAlso (pModTimeTo <> "") Then
+                    If Not IsDate(pModDateTo & " " & pModTimeTo) Then
+                        pOutReason = "Mod Date To not a date " & pModDateTo & " " & pModTimeTo : GoTo BailOutProc
                     End If
-                    DateTo = CDate(pTxnDateTo)
-                    SQuery = SQuery & SS & " MetaData.LastUpdatedTime <='" & Replace(Format(DateTo, "yyyy-MM-dd"), " ", "T") & "' "
+                    DateTo = CDate(pModDateTo & " " & pModTimeTo)
+                    SQuery = SQuery & SS & " MetaData.LastUpdatedTime <='" & Replace(Format(DateTo, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
                     SS = " AND "
                 End If
                 If pModDateFrom <> "" Then
@@ -169,7 +169,7 @@ Partial Public Class QBAPIV3Cl
                         pOutReason = "Mod Date From not a date " & pModDateFrom : GoTo BailOutProc
                     End If
                     If pModTimeFrom = "" Then
-                        ' When a mod time is given, this date bound is left out of the query.
+                        ' When a mod time is given, the bound is set above from the date and time together.
                         ' Otherwise the date text goes in as typed, once IsDate has accepted it.
                         SQuery = SQuery & SS & "MetaData.LastUpdatedTime >= '" & pModDateFrom & "' "
                         SS = " AND "
@@ -188,20 +188,20 @@ Partial Public Class QBAPIV3Cl
                 If (pCreatedDateFrom <> "") OrElse (pCreatedDateTo <> "") OrElse (pCreatedTimeFrom <> "") OrElse (pCreatedTimeTo <> "") Then
                     SLimit = QBOGetLimit
                     If SQuery = "" Then SQuery = "SELECT * FROM SalesReceipt "
-                    If pTxnDateFrom <> "" Then
-                        If Not IsDate(pTxnDateFrom) Then
-                            pOutReason = "Date From is not a proper date " & pTxnDateFrom : GoTo BailOutProc
+                    If (pCreatedDateFrom <> "") AndAlso (pCreatedTimeFrom <> "") Then
+                        If Not IsDate(pCreatedDateFrom & " " & pCreatedTimeFrom) Then
+                            pOutReason = "Create Date From not a date " & pCreatedDateFrom & " " & pCreatedTimeFrom : GoTo BailOutProc
                         End If
-                        DateFrom = CDate(pTxnDateFrom)
-                        SQuery = SQuery & SS & " MetaData.CreateTime >='" & Replace(Format(DateFrom, "yyyy-MM-dd"), " ", "T") & "' "
+                        DateFrom = CDate(pCreatedDateFrom & " " & pCreatedTimeFrom)
+                        SQuery = SQuery & SS & " MetaData.CreateTime >='" & Replace(Format(DateFrom, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
                         SS = " AND "
                     End If
-                    If (pTxnDateTo <> "") Then
-                        If Not IsDate(pTxnDateTo) Then
-                            pOutReason = "Date To is not a proper date " & pTxnDateTo : GoTo BailOutProc
+                    If (pCreatedDateTo <> "") AndAlso (pCreatedTimeTo <> "") Then
+                        If Not IsDate(pCreatedDateTo & " " & pCreatedTimeTo) Then
+                            pOutReason = "Create Date To not a date " & pCreatedDateTo & " " & pCreatedTimeTo : GoTo BailOutProc
                         End If
-                        DateTo = CDate(pTxnDateTo)
-                        SQuery = SQuery & SS & " MetaData.CreateTime <='" & Replace(Format(DateTo, "yyyy-MM-dd"), " ", "T") & "' "
+                        DateTo = CDate(pCreatedDateTo & " " & pCreatedTimeTo)
+                        SQuery = SQuery & SS & " MetaData.CreateTime <='" & Replace(Format(DateTo, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
                         SS = " AND "
                     End If
                     If pCreatedDateFrom <> "" Then
@@ -246,9 +246,9 @@ Partial Public Class QBAPIV3Cl
         ' Pages are fetched until a page comes back empty, or after one run when the query has no
         ' %start% placeholder; subCtr caps the loop at 100000 pages.
         Do Until subCtr > 99999
-            ' The start offset is the page number times the page size: with Numto = 1000, pages 0,
-            ' 1 and 2 start at 0, 1000 and 2000.
-            FullSQuery = SQuery.Replace("%start%", Format(subCtr * Numto, "0"))
+            ' The start position is the page number times the page size plus one: with Numto = 1000,
+            ' pages 0, 1 and 2 start at 1, 1001 and 2001.
+            FullSQuery = SQuery.Replace("%start%", Format(subCtr * Numto + 1, "0"))
 
             SdebugStr = "AB API Sales Receipt Query Sub SQL=" & FullSQuery
             fnDebug(SdebugStr, 5, blTESTDEBUG, True, True, False, False)
@@ -276,9 +276,9 @@ Partial Public Class QBAPIV3Cl
         Loop
 
 
-        ' For an Id lookup the query runs once more, and its first row is appended to RetList
-        ' after the paged results.
-        If pId <> "" Then
+        ' For an Id lookup that returned no rows above, the query runs once more, and its first
+        ' row is appended to RetList.
+        If pId <> "" AndAlso RetList.Count = 0 Then
             Dim ent As Intuit.Ipp.Data.SalesReceipt
             ent = (From c In theService.ExecuteIdsQuery(SQuery)).FirstOrDefault
 
@@ -393,7 +393,7 @@ ErrHandler:
             If (pId IsNot Nothing) AndAlso (pId <> "") Then
                 SQuery = Convert.ToString("SELECT * FROM Company WHERE Id = '") & QBOQueryEscape(pId) & "' MaxResults 2"
             ElseIf pName <> "" Then
-                SQuery = Convert.ToString("SELECT * FROM Company WHERE Name = '") & QBOQueryEscape(pName) & "' " & " MaxResults 1000 "
+                SQuery = Convert.ToString("SELECT * FROM Company WHERE Name = '") & QBOQueryEscape(pName) & "' "
                 SQuery = SQuery & " MaxResults 2"
             ElseIf pName = "" AndAlso pId = "" Then
                 ' With neither name nor Id given, all companies up to 1000 are listed. The jump to
@@ -414,11 +414,12 @@ ErrHandler:
                     temp = ""
                     temp1 = ""
                     QBCompanyInfoLO = QBAPICompanyInfoQuerySub(Nothing, Nothing, temp, temp1, pOutReason)
-                    ' Indexing (0) throws when CompanyInfo comes back empty, and the Catch then
-                    ' returns Nothing as the list.
-                    pOutCompanyInfo = QBCompanyInfoLO(0)
-                    pOutId = pOutCompanyInfo.Id
-                    pOutCompanyName = pOutCompanyInfo.CompanyName
+                    ' When CompanyInfo comes back empty, the company outputs stay blank.
+                    If QBCompanyInfoLO IsNot Nothing AndAlso QBCompanyInfoLO.Count > 0 Then
+                        pOutCompanyInfo = QBCompanyInfoLO(0)
+                        pOutId = pOutCompanyInfo.Id
+                        pOutCompanyName = pOutCompanyInfo.CompanyName
+                    End If
                 End If
                 GoTo BailoutProc
 
