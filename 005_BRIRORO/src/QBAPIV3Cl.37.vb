@@ -377,11 +377,10 @@ ErrHandler:
         pOutCompanyName = ""
         pOutCompanyInfo = Nothing
 
-        ' In a desktop run with no OAuth profile, the housekeeper sets up the shared context and
-        ' the call returns an empty list without querying, so the caller has to query again.
+        ' In a desktop run with no OAuth profile, the housekeeper sets up the shared context
+        ' first, and the query below then runs.
         If ThisIsAWebApp = False AndAlso _ippRealmOAuthProfile Is Nothing Then
             QBAPIHouseKeeper(TheRealmID, accessToken, accessTokenSecret, consumerKey, consumerSecret, theContext, TheDataService, True, Nothing, pOutReason)
-            GoTo BailoutProc
         End If
         Dim theService As QueryService(Of Intuit.Ipp.Data.Company) = New QueryService(Of Intuit.Ipp.Data.Company)(theContext)
         Dim entries As Object = Nothing

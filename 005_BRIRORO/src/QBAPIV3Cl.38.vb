@@ -31,10 +31,10 @@ Partial Public Class QBAPIV3Cl
         pOutID = ""
 
         fnDebug("QB API Company Info Query Sub Entered " & pName & "/" & pId, 5, False, True, True, False, False)
-        ' In this branch no query runs, and an empty list is returned after the session is set up.
+        ' In this branch the session is set up first, and the query below then runs.
         If Not ThisIsAWebApp AndAlso _ippRealmOAuthProfile Is Nothing Then 'WebConnector does not maintain state
             QBAPIHouseKeeper(TheRealmID, accessToken, accessTokenSecret, consumerKey, consumerSecret, theContext, TheDataService, True, Nothing, pOutReason)
-        Else
+        End If
 
             ' Create query service
             Dim querySvc = New QueryService(Of CompanyInfo)(theContext)
@@ -46,7 +46,7 @@ Partial Public Class QBAPIV3Cl
                     SQL = Convert.ToString("SELECT * FROM CompanyInfo WHERE Id = '") & EscapeQBOFld(pId) & "' MaxResults 2"
                 Else
                     If pName <> "" Then
-                        SQL = Convert.ToString("SELECT * FROM CompanyInfo WHERE Name = '") & EscapeQBOFld(pName) & "'  MaxResults 1000 "
+                        SQL = Convert.ToString("SELECT * FROM CompanyInfo WHERE Name = '") & EscapeQBOFld(pName) & "'"
                         SQL = SQL + " MaxResults 2"
                     Else
                         If pName = "" AndAlso pId = "" Then 'If they don't ask for someting specific then they want it all
@@ -96,7 +96,6 @@ Partial Public Class QBAPIV3Cl
                 ' failure in the block above returns Nothing instead.
                 pOutReason = "abapi CompanyInfo query failed " & ex.Message & " SQL=" & SQL
             End Try
-        End If
 GETITSOUT:
 
         sNames = "Nothinng"
@@ -122,7 +121,7 @@ GETITSOUT:
 
         If pType = "C" Then
             ' An exact match returns the slot, which is the field number minus one, and leaves
-            ' pOutReason "" and pOutNo -4. A case-insensitive match sets pOutReason to the type
+            ' pOutReason "" and pOutNo -4. A case-insensitive match sets pOutType to the type
             ' and pOutNo to the slot. No match returns -1.
             GetCustomFldNdx = Array.IndexOf(CustFld4CustAR, pCFName)
             If GetCustomFldNdx < 0 Then 'try upcase one last time
@@ -132,7 +131,7 @@ GETITSOUT:
                     ' Array.IndexOf above.
                     If pCFName = UCase(CustFld4CustAR(iCFNdx)) Then
                         GetCustomFldNdx = iCFNdx
-                        pOutReason = "C" : pOutNo = iCFNdx : Return GetCustomFldNdx
+                        pOutType = "C" : pOutNo = iCFNdx : Return GetCustomFldNdx
                     End If
                 Next
             End If
@@ -143,7 +142,7 @@ GETITSOUT:
                 For iCFNdx = 0 To CustFld4VendAR.Length - 1
                     If pCFName = UCase(CustFld4VendAR(iCFNdx)) Then
                         GetCustomFldNdx = iCFNdx
-                        pOutReason = "V" : pOutNo = iCFNdx : Return GetCustomFldNdx
+                        pOutType = "V" : pOutNo = iCFNdx : Return GetCustomFldNdx
                     End If
                 Next
             End If
@@ -213,11 +212,14 @@ GETITSOUT:
                 SQL = "SELECT * FROM Preferences WHERE Id = '" & EscapeQBOFld(pId) & "' MaxResults 2"
             Else
                 If pName <> "" Then
-                    SQL = "SELECT * FROM Preferences WHERE Name = '" & EscapeQBOFld(pName) & "'  MaxResults 1000 "
+                    SQL = "SELECT * FROM Preferences WHERE Name = '" & EscapeQBOFld(pName) & "'"
                     SQL = SQL + " MaxResults 2"
                 Else
                     If pName = "" AndAlso pId = "" Then 'If they don't ask for someting specific then they want it all
                         SQL = "SELECT * FROM Preferences  MaxResults 1000 "
+                    End If
+                End If
+            End If
 
                         eachResponse = querySvc.ExecuteIdsQuery(SQL)
 
@@ -336,6 +338,7 @@ GETITSOUT:
                                     Next
                                 End If
                                 WhereAt = " Pref 16183 "
+                                If ThePreferences.SalesFormsPrefs.CustomField IsNot Nothing AndAlso ThePreferences.SalesFormsPrefs.CustomField.Length > 0 Then
                                 For j = 0 To ThePreferences.SalesFormsPrefs.CustomField(0).CustomField.Length - 1
                                     WhereAt = " Pref 16183 " & j
                                     sCustFldID = ThePreferences.SalesFormsPrefs.CustomField(0).CustomField(j).AnyIntuitObject
@@ -346,6 +349,7 @@ GETITSOUT:
                                     fnDebug("ThePrefs CustomFld (Booleans) " & j & "=" & sCustFldCaption & "/" & sCustFldID & "/" & sCustFldValue & "/" & sCustFldName, 5, False, False, False, False, False)
 
                                 Next
+                                End If
                                 j = j
 
 SHORTOUT:
@@ -425,9 +429,6 @@ SHORTOUT:
                         fnDebug("Classes supported=" & ClassSupported, 5, False, True, True, False, False)
                         fnDebug("Classes supported on txn=" & ClassSupportedOnTxn, 5, False, True, True, False, False)
                         fnDebug("Departments supported=" & DepartmentSupported, 5, False, True, True, False, False)
-                    End If
-                End If
-            End If
 
 
         Catch ex As Exception
