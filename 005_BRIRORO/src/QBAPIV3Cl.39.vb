@@ -88,6 +88,7 @@ Partial Public Class QBAPIV3Cl
                 pOutReason &= "Department not found " & pDepartment & "/" & pOutDepartmentId & " //"
             End If
         End If
+        T = (pOutReason = "")
         fnDebug("Get QuickBooks Ids Exit " & CStr(T) & " " & pOutReason, 5, False, True, True, False, False)
         Return T
     End Function
@@ -116,9 +117,9 @@ Partial Public Class QBAPIV3Cl
         ElseIf OAuthProfileFFn <> "" Then
             TheFFn = OAuthProfileFFn
         End If
-        ' The chosen path is remembered so later saves and readProfileFromDisk use the same file.
-        OAuthProfileFFn = TheFFn
-        Using fileStream As IO.FileStream = IO.File.OpenWrite(TheFFn)
+        ' The chosen path is remembered after the write, unless pDontSaveNameBol is set or the
+        ' path holds "~~~", so later saves and readProfileFromDisk use the same file.
+        Using fileStream As IO.FileStream = IO.File.Create(TheFFn)
             Dim TheSerializer As New XmlSerializer(_ippRealmOAuthProfile.GetType)
             Dim stringWriter As New IO.StringWriter()
             TheSerializer.Serialize(stringWriter, _ippRealmOAuthProfile)
@@ -150,7 +151,7 @@ Partial Public Class QBAPIV3Cl
     ''' nothing.
     ''' </summary>
     Public Shared Sub saveProfileToDiskOld()
-        Using fileStream As IO.FileStream = IO.File.OpenWrite(ProdPathGlobal & OAuthProfileFn)
+        Using fileStream As IO.FileStream = IO.File.Create(ProdPathGlobal & OAuthProfileFn)
             Dim TheSerializer As New XmlSerializer(_ippRealmOAuthProfile.GetType)
             Dim stringWriter As New IO.StringWriter()
             TheSerializer.Serialize(stringWriter, _ippRealmOAuthProfile)
@@ -236,7 +237,7 @@ Partial Public Class QBAPIV3Cl
                 .AlternatePhone = New TelephoneNumber
                 .AlternatePhone.FreeFormNumber = Left(pPhoneAlt, 21)
                 .Mobile = New TelephoneNumber
-                .Mobile.FreeFormNumber = Left(pPhoneAlt, 21)
+                .Mobile.FreeFormNumber = Left(pPhoneMobile, 21)
                 .Fax = New TelephoneNumber
                 .Fax.FreeFormNumber = Left(pFax, 21)
                 With pEmployee
@@ -247,7 +248,7 @@ Partial Public Class QBAPIV3Cl
 
                     If aIsNotNil(pWeb) Then
                         .WebAddr = New WebSiteAddress
-                        If pWeb.ToLower.StartsWith("http://") = False Then
+                        If pWeb.ToLower.StartsWith("http://") = False AndAlso pWeb.ToLower.StartsWith("https://") = False Then
                             pWeb = "http://" & pWeb
                         End If
                         .WebAddr.URI = pWeb
