@@ -209,7 +209,7 @@ Partial Public Class QBAPIV3Cl
                 If pIncludeQueryParam Is Nothing Then
                     If pAllowDupDocNum AndAlso pIncludeQueryParam Is Nothing Then
                         If (Not theContext.Include.Contains("allowduplicatedocnum")) Then
-                            pIncludeQueryParam = New List(Of String)
+                            pIncludeQueryParam = New List(Of String)(theContext.Include)
                             pIncludeQueryParam.Add("allowduplicatedocnum")
                             theContext.Include = pIncludeQueryParam
                         End If
