@@ -219,13 +219,10 @@ ExitNow2:
                 pOutSyncToken = pOutRet.SyncToken
                 pOutName = pOutRet.FullyQualifiedName
             Else
-                ' With pAddToARandCol False, a cache hit returns the index but leaves ID, token
-                ' and name blank.
-                If pAddToARandCol = True Then
-                    pOutId = CustomerIDAR(Res)
-                    pOutSyncToken = CustomerSyncTokenAR(Res)
-                    pOutName = CustomerFNAR(Res)
-                End If
+                ' A cache hit fills ID, token and name from the arrays.
+                pOutId = CustomerIDAR(Res)
+                pOutSyncToken = CustomerSyncTokenAR(Res)
+                pOutName = CustomerFNAR(Res)
             End If
         End If
         MyMMx = "Get Customer Ndx Exit " & Res & " " & pOutReason & " OutName=" & pOutName & " ID=" & pOutId & " ST=" & pOutSyncToken & " IsProject=" & pOutIsProject
@@ -432,8 +429,8 @@ ExitNow:
             End If
             If Res < 0 Then
                 If pDoQueryIfNotInNdx = True Then
-                    ' Queries by name only, since the ID was already tried against the cache.
-                    AL = QBAPIVendorQuerySub(pName, Nothing, "", "", "", "", "", "", Nothing, pOutReason)
+                    ' Queries by name, and by ID when one is given.
+                    AL = QBAPIVendorQuerySub(pName, If(pId <> "", pId, Nothing), "", "", "", "", "", "", Nothing, pOutReason)
                     MyMM = ""
                     If CommonStubNew.aIsNothingOrEmpty(AL, MyMM) = True Then
                         Res = -9992999

@@ -47,7 +47,7 @@ Partial Public Class QBAPIV3Cl
         If pId <> "" Then
             GetDepartmentNdx = Array.IndexOf(DepartmentIDAR, pId) 'id search
             If GetDepartmentNdx < 0 And pDoQueryIfNotInNdx Then
-                DepartmentList = QBAPIDepartmentQuerySub(pName, Nothing, "", "", Nothing, pOutReason)
+                DepartmentList = QBAPIDepartmentQuerySub(pName, pId, "", "", Nothing, pOutReason)
                 If aIsNothingOrEmpty(DepartmentList, "") Then
                     GetDepartmentNdx = -1
                     GoTo Xit
