@@ -196,18 +196,19 @@ Err_Renamed:
                         GetCurrencyNdx = I
                         Exit For
                     End If
-                    If GetCurrencyNdx < 0 And pDoQueryIfNotInNdx Then
-                        CompanyCurrencyList = QBAPICompanyCurrencyQuerySub(pName, Nothing, "", "", Nothing, "", "", False, pOutReason)
-                        If aIsNothingOrEmpty(CompanyCurrencyList, "") Then
-                            GetCurrencyNdx = -1
-                            Exit For
-                        End If
+                Next I
+                If GetCurrencyNdx < 0 And pDoQueryIfNotInNdx Then
+                    CompanyCurrencyList = QBAPICompanyCurrencyQuerySub(pName, Nothing, "", "", Nothing, "", "", False, pOutReason)
+                    If aIsNothingOrEmpty(CompanyCurrencyList, "") Then
+                        GetCurrencyNdx = -1
+                    Else
+                        I = CompanyCurrencyNdx
                         If Not AddCompanyCurrencyToARFromObj(CompanyCurrencyList(0), True, True, pOutReason) Then
                         End If
                         GetCurrencyNdx = I
                         CompanyCurrencyNdx = I + 1
                     End If
-                Next I
+                End If
             End If
         End If
 Xit:
@@ -228,7 +229,7 @@ Err_Renamed:
                                       Optional ByRef pOutInTermsId As String = "", _
                             Optional ByVal pDoQueryAlways As Boolean = False, _
                             Optional ByVal pDoQueryIfNotInNdx As Boolean = True, _
-                            Optional ByVal pOutTermRet As Intuit.Ipp.Data.Term = Nothing, _
+                            Optional ByRef pOutTermRet As Intuit.Ipp.Data.Term = Nothing, _
                                       Optional ByRef pOutReason As String = "") As Integer
         On Error GoTo Err_Renamed
         Dim I As Integer
@@ -332,11 +333,15 @@ MoveOn:
                 End If
             End If
         Else
-            ' With an id given, a term returned by the query above is added to the arrays here.
-            If Not TermsList Is Nothing Then
+            ' With an id given, a term returned by the query above and not yet in the arrays is
+            ' added to them here.
+            If Not TermsList Is Nothing AndAlso GetTermNdx < 0 Then
+                I = TermNdx
                 If Not AddToTermArrayFromObj(TermsList(0), True, True, pOutReason) Then
                     GetTermNdx = -3 : If RetB = 2 Then GoTo Xit
                 End If
+                GetTermNdx = I
+                TermNdx = I + 1
             End If
         End If
 Xit:
