@@ -53,7 +53,7 @@ Partial Public Class QBAPIV3Cl
                 ' A duplicate key is not added and the reason is reported. The row is still
                 ' written, the index still advances and the result is still True.
                 If Not CompanyCurrencyCollection.Contains(CompanyCurrencyFNAR(CompanyCurrencyNdx)) Then
-                    CompanyCurrencyCollection.Add(CompanyCurrencyCollection, CompanyCurrencyFNAR(CompanyCurrencyNdx))
+                    CompanyCurrencyCollection.Add(pCurrency, CompanyCurrencyFNAR(CompanyCurrencyNdx))
                 Else
                     pOutReason = "Currency already in collection " & CompanyCurrencyFNAR(CompanyCurrencyNdx)
                 End If
@@ -255,6 +255,7 @@ Partial Public Class QBAPIV3Cl
                 If TermNo > -1 Then
                     fnDebug("Add To Term Array From Obj resetting Term Ndx < 0 was=" & TermNdx & " now=" & TermNo + 1, 5, False, True, True, False, False)
                     TermNdx = TermNo + 1
+                    CheckTermBounds(False, 2000, 1000, -33, False, False, "")
                 Else
                     CheckTermBounds(False, 2000, 1000, -33, False, False, "")
                 End If
