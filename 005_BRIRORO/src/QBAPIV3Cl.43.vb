@@ -161,8 +161,9 @@ Partial Public Class QBAPIV3Cl
                         End If
                     Next
                     pOutReason = "Account Number not found " & vAccntNum
-                    GoTo ExitFn
+                    GoTo Start0
                 End If
+                If AccountNumAR Is Nothing OrElse AccountNameAR Is Nothing Then GoTo Start0
             Else
                 If AccountFNAR Is Nothing Then
                     pOutReason = "Account FN AR is nothing "
@@ -223,7 +224,7 @@ Partial Public Class QBAPIV3Cl
                 ' The position in AccountCollection is used as the index into AccountIDAR, so the
                 ' collection must stay in the same order as the arrays.
                 For Each vMyQueryAccnt In AccountCollection
-                    If pNum = (vMyQueryAccnt.FullyQualifiedName).ToUpper Then
+                    If pName = (vMyQueryAccnt.FullyQualifiedName).ToUpper Then
                         vIDr = vJ : vFndAID = AccountIDAR(vIDr)
                         GoTo Start0
                     End If
@@ -254,7 +255,7 @@ Start0:
 
             ' The first returned account is taken to be the match.
             If pDoQueryAlways OrElse (pDoQueryIfNotInNdx AndAlso vIDr < 0) Then
-                vMyAccntAR = QBAPIAccountQuerySub("", pName, Nothing, Nothing, Nothing, Nothing, Nothing, "", "", False, True, Nothing, pActiveStr, pOutReason)
+                vMyAccntAR = QBAPIAccountQuerySub("", pName, Nothing, Nothing, If(pName = "", vAccntNum, Nothing), Nothing, Nothing, "", "", False, True, Nothing, pActiveStr, pOutReason)
                 If CommonStubNew.aIsNothingOrEmpty(vMyAccntAR, "") Then
                     ' -500 means the online query returned no account.
                     vIDr = -500
@@ -269,13 +270,12 @@ Start0:
                     AccountsListOf(vIDr) = vMyAccntAR(0)
                     ' The Collection is 1-based and keyed by FullyQualifiedName, so the old item
                     ' must be removed before the new one is added. A duplicate key would raise an
-                    ' error. The clamp keeps the After position within Count when the removed item
-                    ' was the last one.
+                    ' error. The new item goes back at the same position, or at the end when the
+                    ' removed item was the last one.
                     For vNm = 1 To AccountCollection.Count 'sync the collection
                         If AccountIDAR(vIDr) = AccountCollection(vNm).id Then
                             AccountCollection.Remove(vNm)
-                            If AccountCollection.Count <= vNm Then vNm = AccountCollection.Count
-                            AccountCollection.Add(vMyAccntAR(0), vMyAccntAR(0).FullyQualifiedName, , vNm)
+                            If vNm > AccountCollection.Count Then AccountCollection.Add(vMyAccntAR(0), vMyAccntAR(0).FullyQualifiedName) Else AccountCollection.Add(vMyAccntAR(0), vMyAccntAR(0).FullyQualifiedName, vNm)
                             Exit For
                         End If
                     Next
