@@ -102,7 +102,7 @@ Partial Public Class QBAPIV3Cl
                 FNTemp = UCase(CustomerFNAR(i))
                 If pListID <> "" Then IDTemp = CustomerIDAR(i)
 
-                If (IDTemp = FNTemp) OrElse ((pDoStartingWith) AndAlso
+                If ((pListID <> "") AndAlso (IDTemp = pListID)) OrElse ((pListID = "") AndAlso (IDTemp = FNTemp)) OrElse ((pDoStartingWith) AndAlso
                     (HoldName <> "") AndAlso
                         FNTemp.StartsWith(HoldName)) Then
                     ThisCustomerNdx = i
@@ -208,11 +208,11 @@ FinishUp:
                         If AddCustomerToARFromRet(CustomerRet, CustomerNdx, , , , , B5, FoundNdx, pOutReason) = False Then 'adding new cust
                             i = i
                             pOutReason = "Add Customer To AR (18039) From Ret failed "
-                        Else
+                        ElseIf Not B5 Then
                             FoundNdx = CustomerNdx - 1
                         End If
-                        ' Only a newly added entry gets its cached sync token set here. A customer
-                        ' already in the cache refreshes only ThisCustomerEditSequence.
+                        ' Only an entry added or updated by this call gets its cached sync token set
+                        ' here. A customer matched by the loop refreshes only ThisCustomerEditSequence.
                         If FoundNdx > -1 Then CustomerSyncTokenAR(FoundNdx) = ThisCustomerEditSequence
                     End If
                 Else
@@ -259,7 +259,7 @@ FinishUp1:
         Dim ret As Boolean
         Dim DoNotAddNewToList As Boolean
         pOutReason = ""
-        Dim er As Short
+        Dim er As Integer
         Dim tstr As String
 
         Try
@@ -282,7 +282,7 @@ FinishUp1:
                 GoTo FinishUp
             End If
 
-            ' er is Short, so an index above 32767 overflows and is reported by the Catch.
+            ' er is the cached slot of this Id, or -1 when it is not cached.
             er = Array.IndexOf(CustomerIDAR, pRet.Id)
 
             pOutNdx = pNdx
