@@ -108,8 +108,8 @@ Partial Public Class QBAPIV3Cl
                         FNStr = NameStr
                         PrefVendorFQ = ""
                         QBGetVal(ItemInventoryRet.FullyQualifiedName, FNStr, False, False, False)
-                        QBGetValFN(ItemInventoryRet.PrefVendorRef, PrefVendorFQ, False, False)
                         QBGetVal(ItemInventoryRet, PrefVendorFQ, False, False, False)
+                        QBGetValFN(ItemInventoryRet.PrefVendorRef, PrefVendorFQ, False, False)
                         QBGetVal(ItemInventoryRet.Id, ThisID, False, False, False)
 
                         pMyNdx = pMyNdx
@@ -118,8 +118,8 @@ Partial Public Class QBAPIV3Cl
                             ItemInventoryAssemblyRet = pOrItemRet
                             QBGetVal(ItemInventoryAssemblyRet.Name, NameStr, False, False, False)
                             QBGetVal(ItemInventoryAssemblyRet.FullyQualifiedName, FNStr, False, False, False)
-                            QBGetValFN(ItemInventoryAssemblyRet.PrefVendorRef, PrefVendorFQ, False, False)
                             QBGetVal(ItemInventoryAssemblyRet, PrefVendorFQ, False, False, False)
+                            QBGetValFN(ItemInventoryAssemblyRet.PrefVendorRef, PrefVendorFQ, False, False)
                             QBGetVal(ItemInventoryAssemblyRet.Id, ThisID, False, False, False)
 
                             pMyNdx = pMyNdx
@@ -248,7 +248,9 @@ Partial Public Class QBAPIV3Cl
 
             WhereAt = "GIRFOT Try Sales tax code "
 
-            ItemXTaxCodeAR(ItemXndx) = GetItemTaxCode(ItemObj, "")
+            If pUpdateItemX OrElse pAddItemX Then
+                ItemXTaxCodeAR(ItemXndx) = GetItemTaxCode(ItemObj, "")
+            End If
             fnDebug("Get ItemRet From OrElse Type New  tax code=" & ItemXTaxCodeAR(ItemXndx) &
             " tax=" & ItemXTaxableAR(ItemXndx) & " item=" & ThItemStr & " ndx=" & ItemXndx, 8, False, True, True, False, False)
 
@@ -274,8 +276,8 @@ Partial Public Class QBAPIV3Cl
             On Error GoTo Err_
 
             CheckItemXBounds(False, 200, 100, -33, False, False, "")
-            ItemXTypeAR(ItemXndx) = pOrItemRet.Type
             If pUpdateItemX OrElse pAddItemX Then
+                ItemXTypeAR(ItemXndx) = pOrItemRet.Type
                 ItemXDescAR(ItemXndx) = ThisDesc
                 ItemXDescPurchAR(ItemXndx) = ThisPurchDesc
                 ItemXFNAR(ItemXndx) = ThItemStr
@@ -454,11 +456,9 @@ Err_:
             QBGetValRN(ItemObj2.ClassRef, ItemXClassAR(pNdx2), False, False)
             QBGetValRV(ItemObj2.ClassRef, ItemXClassIDAR(pNdx2), False, False)
 
-            ' When no index is given, ThisItemNdx records the slot just filled, and pNdx2 moves
-            ' past it.
+            ' When no index is given, ThisItemNdx records the slot being filled.
             If pNdx < 0 Then
-                pNdx2 = pNdx2 + 1
-                ThisItemNdx = pNdx2 - 1
+                ThisItemNdx = pNdx2
             End If
 
             If pAddToCol Then
@@ -474,10 +474,10 @@ Err_:
             End If
 
 
-            ItemXNameUCAR(ItemXndx) = ItemXNameAR(ItemXndx).ToUpper
-            ItemXFNUCAR(ItemXndx) = ItemXFNAR(ItemXndx).ToUpper
-            If ItemXParentAR(ItemXndx) IsNot Nothing Then
-                ItemXParentUCAR(ItemXndx) = ItemXParentAR(ItemXndx).ToUpper
+            ItemXNameUCAR(pNdx2) = ItemXNameAR(pNdx2).ToUpper
+            ItemXFNUCAR(pNdx2) = ItemXFNAR(pNdx2).ToUpper
+            If ItemXParentAR(pNdx2) IsNot Nothing Then
+                ItemXParentUCAR(pNdx2) = ItemXParentAR(pNdx2).ToUpper
             End If
 
             If Not AddItemToAR(pItem, pOrObj, ItemObj2, pItemType, pAddToCol, pNdx, pCol, pOutReason) Then
