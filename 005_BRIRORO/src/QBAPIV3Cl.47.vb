@@ -272,7 +272,7 @@ TheError:
             If NewNdx >= UBound(DepartmentNameAR) OrElse CBool(pForceReDim) Then
                 If CBool(pForceReDim) OrElse (NewNdx > CurInitVal) Then CurInitVal = NewNdx
                 If CBool(pForceReDim) Then
-                    If pVal < DepartmentNdx Then
+                    If pVal >= 0 AndAlso pVal < DepartmentNdx Then
                         DepartmentNdx = pVal
                     End If
                 End If
