@@ -212,7 +212,10 @@ MyErrorHandler:
                             Else
                                 ' A cached name match returns the index right away. This skips the
                                 ' output block at the end, so pOutId, pOutSyncToken and pOutName
-                                ' stay blank.
+                                ' are filled here from the cache.
+                                pOutId = EmployeeIDAR(mI)
+                                pOutSyncToken = EmployeeSyncTokenAR(mI)
+                                pOutName = EmployeeFNameAR(mI)
                                 GoTo GetOut
                             End If
                             Exit For
@@ -275,6 +278,10 @@ MyErrorHandler:
                             ' the loop and here would break this.
                             mI = I2
                             EmployeeNdx = I2 + 1
+                            pOutRetObj = mRetObjList.Item(0)
+                            pOutId = pOutRetObj.Id
+                            pOutSyncToken = pOutRetObj.SyncToken
+                            pOutName = pOutRetObj.FullyQualifiedName
                             GoTo GetOut
                         End If
                     End If 'If pDoQueryIfNotInNdx Then
@@ -395,9 +402,10 @@ MyErrorHandler:
             EmployeeCollection = New Collection
         End If
 
-        ' A reset restarts EmployeeNdx at 0 but leaves EmployeeCollection as it is. Names keyed
-        ' there before the reset are still seen as present by AddEmployeeToAR.
+        ' A reset restarts EmployeeNdx at 0 and clears EmployeeCollection. Names keyed
+        ' there before the reset are no longer seen as present by AddEmployeeToAR.
         If pNew OrElse EmployeeNameAR Is Nothing Then
+            EmployeeCollection.Clear()
             EmployeeNdx = 0
             Dim mUpperBound As Integer = pInitVal
             ReDim EmployeeNameAR(mUpperBound)
