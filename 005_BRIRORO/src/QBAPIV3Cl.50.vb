@@ -22,7 +22,7 @@ Partial Public Class QBAPIV3Cl
 
         On Error GoTo Err_Hand
 
-        If pDat = "" Then Exit Sub
+        If pDat = "" And Not pBlanksOK Then Exit Sub
         If Len(pDat) = 0 And Not pBlanksOK Then Exit Sub
 
         ' Errors are ignored here so that an object without GetMaxLength still gets its value.
@@ -158,7 +158,7 @@ Err_Hand:
                 End If
                 If lmaxlen > 0 Then
                     If lmaxlen > 0 Then
-                        If Len(pDat) > lmaxlen Then
+                        If Len(CStr(pDat)) > lmaxlen Then
                             OKTruncatedData = Left(CStr(pDat), pMaxLen)
                             fnDebug("Truncating data=" & pDat & " length=" & Len(pDat) & " to=" & OKTruncatedData & " maxlen=" & lmaxlen, 5, False, True, True, False, False)
                             pDat = OKTruncatedData
