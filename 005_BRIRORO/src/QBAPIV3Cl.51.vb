@@ -51,7 +51,7 @@ Partial Public Class QBAPIV3Cl
                 ' A forced resize sets the upper bound to exactly zVal. This can shrink the
                 ' arrays, and ReDim Preserve drops every entry above the new bound.
                 If pForceReDim = True OrElse zVal > zIncrVal Then
-                    If pForceReDim = True AndAlso pVal < PaymentMethodNdx Then
+                    If pForceReDim = True AndAlso pVal > -1 AndAlso pVal < PaymentMethodNdx Then
                         PaymentMethodNdx = pVal
                     End If
                     zIncrVal = zVal
@@ -156,7 +156,7 @@ CheckBoundsErr:
             zIncrVal = zVal + pIncrVal
             If zVal >= UBound(CustomerFNAR) OrElse pForceReDim = True Then
                 If pForceReDim = True OrElse zVal > zIncrVal Then
-                    If pForceReDim = True AndAlso pVal < CustomerNdx Then
+                    If pForceReDim = True AndAlso pVal > -1 AndAlso pVal < CustomerNdx Then
                         CustomerNdx = pVal
                     End If
                     zIncrVal = zVal
@@ -351,7 +351,7 @@ CheckBoundsErr:
             If zTermNdx >= UBound(TermNameAR) OrElse pForceReDim Then
                 zVal = zTermNdx + pIncrVal
                 zVal = zTermNdx
-                If pVal < AccountNdx Then AccountNdx = pVal
+                If zTermNdx < TermNdx Then TermNdx = zTermNdx
                 ReDim Preserve TermNameAR(zVal) : ReDim Preserve TermIDAR(zVal) : ReDim Preserve TermSyncTokenAR(zVal) : ReDim Preserve TermConfirmedAR(zVal)
                 ReDim Preserve TermTypeStrAR(zVal) : ReDim Preserve TermDaysAR(zVal)
             End If
