@@ -98,8 +98,8 @@ Partial Public Class QBAPIV3Cl
                 ' shrink the arrays. ReDim Preserve then drops every slot above that bound.
                 If pForceReDim OrElse i2 > i1 Then i1 = i2
 
-                ' A forced resize also lowers AccountNdx to pVal when pVal is smaller.
-                If pForceReDim AndAlso pVal < AccountNdx Then AccountNdx = pVal
+                ' A forced resize also lowers ItemXndx to the target index when that is smaller.
+                If pForceReDim AndAlso i2 < ItemXndx Then ItemXndx = i2
 
                 ReDim Preserve ItemXNameAR(i1)
                 ReDim Preserve ItemXFNAR(i1)
