@@ -333,7 +333,7 @@ Errand1:
                 End If
 
 
-                If pCol Is Nothing Then pCol = New Microsoft.VisualBasic.Collection
+                If pCol Is Nothing Then pCol = ItemCollection
                 If ItemCollection Is Nothing Then
                     If pCol Is Nothing Then
                         CollectionClear(ItemCollection)
@@ -360,7 +360,7 @@ Errand1:
                     For t = StartNdx To ItmCnt - 1
                         Dim tItem As Item = ItmCol(t + 1)
                         If tItem IsNot Nothing Then
-                            TmpStr = OrigOrItem.FullyQualifiedName
+                            TmpStr = tItem.FullyQualifiedName
                         End If
                         ' Option Compare Text makes this match ignore case.
                         If TmpStr = UCase(pItem) Then
@@ -381,7 +381,7 @@ Errand1:
                                     pCol.Add(pOrItemObj)
                                 Else
                                     If t < pCol.Count Then
-                                        pCol.Add(pOrItemObj, After:=t + 1)
+                                        pCol.Add(pOrItemObj, Before:=t + 1)
                                     Else
                                         pCol.Add(pOrItemObj)
                                     End If
@@ -465,7 +465,7 @@ L0:
             ItemXPriceAR(xNdx) = ""
             ItemXCostAR(xNdx) = ""
 
-            ItemXSKUAR(ItemXndx) = ""
+            ItemXSKUAR(xNdx) = ""
 
             If ItemXTypeAR(xNdx) = ItemTypeEnum.Inventory Or ItemXTypeAR(xNdx) = ItemTypeEnum.Assembly Then
                 QBGetValFN(lObj.PrefVendorRef, ItemXPrefVendorAR(xNdx), False, False)
