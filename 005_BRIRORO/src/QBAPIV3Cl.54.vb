@@ -329,9 +329,6 @@ Done:
          lItemID = kItemRet.Id
          lSyncToken = kItemRet.SyncToken
 
-         lDescStr = ""
-         PriceStr = ""
-         CostStr = ""
          CostAmtStr = ""
          CostDbl = 0.0#
          CostAmtDbl = 0.0#
