@@ -30,6 +30,8 @@ Partial Public Class QBAPIV3Cl
                 GetItemOrirFromString = ItemTypeEnum.Assembly
             ElseIf InStr(Uc, "DISCOUNT", CompareMethod.Text) Then
                 GetItemOrirFromString = ItemTypeEnum.Discount
+            ElseIf InStr(Uc, "TAXGROUP", CompareMethod.Text) > 0 OrElse InStr(Uc, "GROUPTAX", CompareMethod.Text) > 0 Then
+                GetItemOrirFromString = ItemTypeEnum.TaxGroup
             ElseIf InStr(Uc, "GROUP", CompareMethod.Text) Then
                 GetItemOrirFromString = ItemTypeEnum.Group
             ElseIf InStr(Uc, "OTHERCHARGE", CompareMethod.Text) Then
@@ -40,8 +42,6 @@ Partial Public Class QBAPIV3Cl
                 GetItemOrirFromString = ItemTypeEnum.Inventory
             ElseIf InStr(Uc, "PAYMENT", CompareMethod.Text) Then
                 GetItemOrirFromString = ItemTypeEnum.Payment
-            ElseIf InStr(Uc, "TAXGROUP", CompareMethod.Text) Then
-                GetItemOrirFromString = ItemTypeEnum.TaxGroup
             ElseIf InStr(Uc, "TAX", CompareMethod.Text) Then
                 GetItemOrirFromString = ItemTypeEnum.Tax
             ElseIf InStr(Uc, "SERVICE", CompareMethod.Text) Then
