@@ -76,13 +76,13 @@ Partial Public Class QBAPIV3Cl
 
             If pOutNdx < 0 Then
 
-                For i = 0 To UBound(AccountFNAR) - 1
+                For i = 0 To UBound(AccountFNAR)
 
                     S = UCase(AccountFNAR(i))
 
                     If AccountName = S Then
 
-                        GetAccntTypeFromArray = CType(i, AccountTypeEnum)
+                        pOutNdx = i
 
                         Exit For
 
@@ -103,7 +103,7 @@ Partial Public Class QBAPIV3Cl
 
                     If AccountName = S Then
 
-                        GetAccntTypeFromArray = CType(i, AccountTypeEnum)
+                        GetAccntTypeFromArray = ar.AccountType
 
                         Exit For
 
@@ -117,7 +117,7 @@ Partial Public Class QBAPIV3Cl
 
         End If
 
-        If pOutNdx > 0 Then
+        If pOutNdx > -1 Then
 
             GetAccntTypeFromArray = AccountTypeAR(pOutNdx)
 
@@ -178,7 +178,7 @@ Partial Public Class QBAPIV3Cl
 
                 pOutAccntTypeStr = AccountTypeStrAR(K)
 
-                If pOutNdx > -1 Then
+                If K <> AccountNdx Then
                     i = 0
                 Else
                     AccountNdx += 1
@@ -266,15 +266,12 @@ L1:
                 IDStr = listItem.id
                 SynStr = listItem.synctoken
 
-                ' Only types named in pDoTypesAR are processed, but each skipped item still adds
-                ' one to pOutDelCnt.
+                ' Only types named in pDoTypesAR are processed, but each skipped item still takes
+                ' one slot of pResultAR.
                 If pDoTypesAR IsNot Nothing AndAlso pDoTypesAR.Length > 0 Then
 
-                    K = Array.IndexOf(pDoTypesAR, TypeStr)
+                    If Array.IndexOf(pDoTypesAR, TypeStr) < 0 Then
 
-                    If K < 0 Then
-
-                        pOutDelCnt += 1
                         K += 1
                         Continue While
 
@@ -336,13 +333,6 @@ L1:
 
                 End If
 
-                ' A handled item adds to the counts twice, once for the Mod call and once for the
-                ' delete.
-                If Ret = True Then
-                    pOutDelCnt += 1
-                Else
-                    pOutNotDelCnt += 1
-                End If
 
                 ' TypeStr is passed as the ByRef reason here, so after a failed delete it holds
                 ' the error text, not the type name. The delete runs whatever the Mod call
@@ -351,7 +341,8 @@ L1:
                     pOutReason = pOutReason & TypeStr & " "
 
                     If pStopOnFirstErr = True Then
-                        pOutReason = TheReason
+                        pOutNotDelCnt += 1
+                        Exit While
                     End If
 
                     pOutNotDelCnt += 1
@@ -436,11 +427,8 @@ L1:
                 If pDoTypesAR IsNot Nothing AndAlso pDoTypesAR.Length > 0 Then
                     ' type is read late-bound and found with Equals, so it matches only a
                     ' TxnTypeEnum of the same value.
-                    L = Array.IndexOf(pDoTypesAR, listItem.type)
+                    If Array.IndexOf(pDoTypesAR, listItem.type) < 0 Then
 
-                    If L < 0 Then
-
-                        pOutDelCnt += 1
                         L += 1
                         Continue While
 
@@ -454,7 +442,8 @@ L1:
                     pOutReason = pOutReason & TypeStr & " "
 
                     If pStopOnFirstErr = True Then
-                        pOutReason = Reason
+                        pOutNotDelCnt += 1
+                        Exit While
                     End If
 
                     pOutNotDelCnt += 1
