@@ -66,7 +66,7 @@ Partial Public Class QBAPIV3Cl
             ' read as a Boolean.
             If I2 >= UBound(CompanyCurrencyNameAR) OrElse pForceReDim Then
                 If pForceReDim OrElse I2 > mUpperBound Then mUpperBound = I2
-                If pForceReDim AndAlso pVal < CompanyCurrencyNdx Then CompanyCurrencyNdx = pVal
+                If pForceReDim AndAlso I2 < CompanyCurrencyNdx Then CompanyCurrencyNdx = I2
                 WhereAt = "CVD, pForceReDim " & mUpperBound
                 ' Upper bound -1 gives empty arrays (0 To -1). The block below then sets them to
                 ' Nothing anyway.
@@ -420,7 +420,7 @@ MyErrorHandler:
             ' EmployeeNdx 20 with UBound 20 becomes UBound 40. After this call, slot EmployeeNdx
             ' always exists, which AddEmployeeToAR relies on before writing.
             If I2 >= UBound(EmployeeNameAR) OrElse pForceReDim Then
-                If pForceReDim AndAlso pVal < EmployeeNdx Then EmployeeNdx = pVal
+                If pForceReDim AndAlso I2 < EmployeeNdx Then EmployeeNdx = I2
                 Dim mUpperBound As Integer = I2 + pIncrVal
                 ' A forced ReDim sizes the arrays to I2 exactly. With pVal given, this can shrink
                 ' them and drop rows above it.

@@ -48,8 +48,8 @@ Partial Public Class QBAPIV3Cl
                 ' A forced ReDim sizes the arrays to exactly myVal, which can shrink them. The
                 ' index is pulled down so it stays inside.
                 If pForceReDim OrElse myVal > myMaxSize Then
-                    If pForceReDim AndAlso pVal < TaxCodeNdx Then
-                        TaxCodeNdx = pVal
+                    If pForceReDim AndAlso myVal < TaxCodeNdx Then
+                        TaxCodeNdx = myVal
                     End If
                     myMaxSize = myVal
                 Else
@@ -69,7 +69,7 @@ Partial Public Class QBAPIV3Cl
         If pMakeNothing Then
             TaxCodeAR = Nothing
             TaxCodeIDAR = Nothing
-            TaxCodeIDAR = Nothing
+            TaxCodeSyncTokenAR = Nothing
             TaxCodeNdx = 0
             ' -999 marks that no tax code entry is current.
             ThisTaxCodeNdx = -999
@@ -117,8 +117,8 @@ ErrHand:
             myMaxSize = myVal + pIncrVal
             If (myVal) >= UBound(TaxRateNmAR) Or pForceReDim Then
                 If pForceReDim OrElse myVal > myMaxSize Then
-                    If pForceReDim AndAlso pVal < TaxRateNdx Then
-                        TaxRateNdx = pVal
+                    If pForceReDim AndAlso myVal < TaxRateNdx Then
+                        TaxRateNdx = myVal
                     End If
                     myMaxSize = myVal
                 Else
@@ -144,7 +144,7 @@ ErrHand:
             TaxRateConfirmedAR = Nothing
 
             ThisTaxRateNdx = -999
-            TaxCodeNdx = 0
+            TaxRateNdx = 0
         End If
         Return True
 ErrHand:
@@ -204,7 +204,7 @@ ErrHand:
             pOutCollection = aQbase.ExecuteIdsQuery(aQuery)
             If pOutCollection IsNot Nothing Then
                 For Each aRet In pOutCollection
-                    myCustomer = aRet.CustomerRef.name
+                    If aRet.CustomerRef IsNot Nothing Then myCustomer = aRet.CustomerRef.name
                     B = True
                     aRetc.Add(aRet)
                 Next
@@ -221,7 +221,7 @@ ErrHand:
                 pOutCollection = aQbase.ExecuteIdsQuery(aQuery)
                 If pOutCollection IsNot Nothing Then
                     For Each aRet In pOutCollection
-                        myCustomer = aRet.CustomerRef.name
+                        If aRet.CustomerRef IsNot Nothing Then myCustomer = aRet.CustomerRef.name
                         B = True
                         aRetc.Add(aRet)
                     Next
