@@ -90,6 +90,7 @@ Partial Public Class QBAPIV3Cl
             End If
         End If
         lContext = theContext
+        If srvc Is Nothing Then srvc = New DataService(lContext)
         lTaxCodeQry = New QueryService(Of Intuit.Ipp.Data.TaxCode)(lContext)
 
         ' Create entity
@@ -134,7 +135,7 @@ Partial Public Class QBAPIV3Cl
             If AccountRet Is Nothing Then
                 ' Microsoft.VisualBasic.Collection is 1-based, so zero-based index n is read as
                 ' Item(n + 1); index 0 reads Item(1).
-                If lAccntIDRetNdx + 1 < AccountCollection.Count Then
+                If lAccntIDRetNdx + 1 <= AccountCollection.Count Then
                     AccountRet = AccountCollection.Item(lAccntIDRetNdx + 1)
                 End If
             End If
@@ -203,12 +204,12 @@ Partial Public Class QBAPIV3Cl
                     pOutReason = "Payment method not found " & pPaymentMethod
                     GoTo ExitFunction
                 End If
-                ' The ref is built only on this lookup path, from the value pOutInPaymentMethodId
-                ' holds after the query.
-                pOutRefundReceipt.PaymentMethodRef = New ReferenceType With {
+            End If
+            ' The ref is built from the value pOutInPaymentMethodId holds, whether given or
+            ' found by the query.
+            pOutRefundReceipt.PaymentMethodRef = New ReferenceType With {
             .Value = pOutInPaymentMethodId
                 }
-            End If
         End If
 
         ' Unlike TxnDate, bad ship and due dates leave through ExitFunction and are logged.
@@ -256,13 +257,13 @@ Partial Public Class QBAPIV3Cl
 
                 Try
                     ' When no department matches, FirstOrDefault gives Nothing and reading .Id
-                    ' throws. The catch keeps the message in pOutReason, and the receipt is built
-                    ' without DepartmentRef instead of aborting.
+                    ' throws. The catch keeps the message in pOutReason and aborts.
                     Dim department As Department = lQryDepartment.ExecuteIdsQuery(queryStr).FirstOrDefault()
 
                     lWorkID = department.Id
                 Catch exc As Exception
                     pOutReason = " Dept/loc query failed " & exc.Message
+                    GoTo ExitFunction
                 End Try
             End If
             ' if d is found, populate DepartmentRef
@@ -310,10 +311,13 @@ Partial Public Class QBAPIV3Cl
         lQryItem = New QueryService(Of Item)(lContext)
 
         queryStr = "Select * From Item StartPosition 1 MaxResults 1"
-        ' Replaces the query above. An item named Test must exist, because lItem is used without a
-        ' check.
+        ' Replaces the query above. An item named Test must exist, or the function exits.
         queryStr = "Select * From Item Where Name='Test'  MaxResults 1"
         lItem = lQryItem.ExecuteIdsQuery(queryStr).FirstOrDefault()
+        If lItem Is Nothing Then
+            pOutReason = "Item Test not found"
+            GoTo ExitFunction
+        End If
         lClassNdx = 3
         lLineCollection = New List(Of Line)()
 
@@ -354,7 +358,7 @@ Partial Public Class QBAPIV3Cl
             End If
         Catch exc As Exception
             Dim lMsg As String = ""
-            Dim lExc As IdsException = CType(exc.InnerException, IdsException)
+            Dim lExc As IdsException = TryCast(exc.InnerException, IdsException)
             If lExc IsNot Nothing AndAlso lExc.InnerExceptions IsNot Nothing AndAlso lExc.InnerExceptions.Count > 0 Then
                 lMsg = vbCrLf & lExc.Message
             End If

@@ -236,7 +236,7 @@ ExitSub:
             End If
             ' The Collection is 1-based, so array index Ndx maps to item Ndx + 1. AccountRet
             ' is shared and set only once, so it keeps the first account across calls.
-            If AccountRet Is Nothing AndAlso AccountNdx + 1 < AccountCollection.Count Then AccountRet = CType(AccountCollection(AccountNdx + 1), Account)
+            If AccountRet Is Nothing AndAlso AccountNdx + 1 <= AccountCollection.Count Then AccountRet = CType(AccountCollection(AccountNdx + 1), Account)
         End If
 
         If AccountRet IsNot Nothing AndAlso AccountRet.AccountSubType = "UndepositedFunds" Then
