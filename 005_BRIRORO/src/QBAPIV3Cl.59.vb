@@ -81,7 +81,7 @@ Partial Public Class QBAPIV3Cl
                      pIncludeQueryParam IsNot Nothing Then
             If pIncludeQueryParam Is Nothing Then
                 If pAllowDupDocNum AndAlso pIncludeQueryParam Is Nothing _
-                   AndAlso Not theContext.Include.Contains("allowduplicatedocnum") Then
+                   AndAlso (theContext.Include Is Nothing OrElse Not theContext.Include.Contains("allowduplicatedocnum")) Then
                     pIncludeQueryParam = New List(Of String)
                     pIncludeQueryParam.Add("allowduplicatedocnum")
                     theContext.Include = pIncludeQueryParam
@@ -164,6 +164,10 @@ Partial Public Class QBAPIV3Cl
 
         If pVendorId = "" Then
             lAt = GetVendorNdx(pVendor, False, True, pVendorId, ProductCommonHdr.pgmFCCRAVSStreet, Nothing, pVendorId, "", pOutReason)
+            If lAt < 0 Then
+                pOutReason = "Vendor not found " & pVendor & " " & pOutReason
+                GoTo BailOut
+            End If
         End If
 
         Dim lVendorRef As New ReferenceType
@@ -193,6 +197,7 @@ Partial Public Class QBAPIV3Cl
             Dim lChkPayment As New CheckPayment
             lChkPayment.BankName = pAccntBank
             QBSetVal(lChkPayment.CheckNum, pDocNum, False, False, False, True, False, -4, "")
+            lBillPaymentCheck.CheckDetail = lChkPayment
 
             ' The default of -1 cast to the enum means no print status was given, and any negative
             ' value leaves it out.
@@ -228,8 +233,10 @@ Partial Public Class QBAPIV3Cl
 
             Dim lBillPaymentCC As New CreditCardPayment
 
-            lOk = Decimal.TryParse(lBillPaymentCC.CreditChargeInfo.Amount, pAmtStr)
-            If lOk Then
+            lBillPaymentCC.CreditChargeInfo = New CreditChargeInfo
+            lOk = Decimal.TryParse(pAmtStr, lBillPaymentCC.CreditChargeInfo.Amount)
+            lBillPaymentCC.CreditChargeInfo.AmountSpecified = lOk
+            If Not lOk Then
                 pOutReason = "Check amount is invalid " & pAmtStr
                 GoTo BailOut
             End If
@@ -362,7 +369,7 @@ ErrHandler:
             If AccountRet Is Nothing Then
                 ' A VB Collection is 1-based, so array index lNdx matches collection item lNdx +
                 ' 1.
-                If (lNdx + 1) < AccountCollection.Count Then
+                If (lNdx + 1) <= AccountCollection.Count Then
                     AccountRet = AccountCollection(lNdx + 1)
                 End If
             End If

@@ -259,6 +259,7 @@ namespace Intuit.Ipp.Data
         public PhysicalAddress PayeeAddr { get; set; }
         public PrintStatusEnum PrintStatus { get; set; }
         public bool PrintStatusSpecified { get; set; }
+        public CheckPayment CheckDetail { get; set; }
     }
 
     public class BillPaymentCreditCard
@@ -279,6 +280,7 @@ namespace Intuit.Ipp.Data
     public class CreditChargeInfo
     {
         public decimal Amount { get; set; }
+        public bool AmountSpecified { get; set; }
     }
 
     public class CashBackInfo
