@@ -106,7 +106,7 @@ Partial Public Class QBAPIV3Cl
 
             'Currency now handled outside 
             If pCurrency <> "" Or pOutInCurrencyId <> "" Then
-                If pOutInCurrencyId <> "" Then
+                If pOutInCurrencyId = "" Then
                     Ndx = GetCurrencyNdx(pCurrency, "", "", False, True, pOutReason)
                     If Ndx > -1 Then
                         pOutInCurrencyId = CompanyCurrencyIDAR(Ndx)
@@ -248,8 +248,8 @@ ExitSub:
             TheLinkedTrns.TxnType = pLinkedLstTrns.TxnType
             TheLinkedTrns.TxnId = pLinkedLstTrns.TxnId
             TheLinkedTrns.TxnLineId = "0"
-            lineret.LinkedTxn = New LinkedTxn(ProductCommonHdr.pgmFAddToEachPrice10) {}
-            lineret.LinkedTxn(0) = pLinkedLstTrns
+            lineret.LinkedTxn = New LinkedTxn(0) {}
+            lineret.LinkedTxn(0) = TheLinkedTrns
 
         End If
 
