@@ -76,9 +76,9 @@ Partial Public Class QBAPIV3Cl
             Optional ByRef pId As String = "",
             Optional ByVal pSyncToken As String = "0",
             Optional ByVal pActive As Boolean = True,
-            Optional ByVal pOutObj As PaymentMethod = Nothing,
-            Optional ByVal pOutId As String = "",
-            Optional ByVal pOutSyncToken As String = "0",
+            Optional ByRef pOutObj As PaymentMethod = Nothing,
+            Optional ByRef pOutId As String = "",
+            Optional ByRef pOutSyncToken As String = "0",
             Optional ByRef pOutReason As String = "") As Boolean
 
         Dim q As String = ""
@@ -89,7 +89,7 @@ Partial Public Class QBAPIV3Cl
         pOutSyncToken = ""
 
         Try
-            pObj.Active = True
+            pObj.Active = pActive
             ' Without ActiveSpecified set to True the SDK does not send the Active value.
             pObj.ActiveSpecified = True
             pOutObj = TheDataService.Update(pObj)
@@ -266,6 +266,7 @@ Partial Public Class QBAPIV3Cl
             doDelay = False
             GLimit = ""
         Else
+            doDelay = True
             ' With no codes and no dates the whole table is queried. The arrays are sized first
             ' only when results are to be stored.
             If (pSourceCodeAR Is Nothing OrElse pSourceCodeAR.Length = 0) AndAlso
@@ -302,7 +303,7 @@ Partial Public Class QBAPIV3Cl
             ' A date later than the Date default takes precedence over pAsOfDateAR, which is then
             ' ignored.
             If pDateGTEQ > Nothing Then
-                SQL &= WHERE & " AsOfDate >= " & Format(pDateGTEQ, "yyyy-MM-dd")
+                SQL &= WHERE & " AsOfDate >= '" & Format(pDateGTEQ, "yyyy-MM-dd") & "' "
                 WHERE = " AND "
             Else
                 If pAsOfDateAR IsNot Nothing AndAlso pAsOfDateAR.Length = 1 Then
@@ -360,7 +361,7 @@ Partial Public Class QBAPIV3Cl
                             ExchangeRateNdx += 1
                         End If
                         If pDoDict Then
-                            ExchangeRateDict.Add(sKey, ExchangeRateRateDecAR(rowNdx))
+                            ExchangeRateDict.Add(sKey, CDec(Val(rate)))
                         End If
                         ' A placeholder Nothing is added so the caller's count shows a rate was
                         ' found, even though no ExchangeRate object is built from the response.
@@ -370,8 +371,8 @@ Partial Public Class QBAPIV3Cl
                 End If
             End If
         Else
-            ' k is the page size and kk*k is the start position. For example, GLimit "20" gives
-            ' starts 0, 20, 40.
+            ' k is the page size and kk*k + 1 is the start position, which counts from 1. For
+            ' example, GLimit "20" gives starts 1, 21, 41.
             k = Val(GLimit) ' 20
             q = ""
             If GLimit <> "" Then
@@ -381,7 +382,7 @@ Partial Public Class QBAPIV3Cl
                 SQL &= " MaxResults " & GLimit & " "
             End If
             For kk = 0 To 99999
-                q = SQL.Replace("%start%", Format(kk * k, "0"))
+                q = SQL.Replace("%start%", Format(kk * k + 1, "0"))
                 rate = "AB API Exchange Ratet Query Sub SQL=" & q
                 fnDebug(rate)
                 objectPart = QBOExchangeRateQueryService.ExecuteIdsQuery(q, QueryOperationType.query)
@@ -401,10 +402,10 @@ Partial Public Class QBAPIV3Cl
                             ' A duplicate key is not stored twice. It only sets pOutReason and
                             ' processing continues.
                             If Not ExchangeRateKeyAR.Contains(sKey) Then
-                                ExchangeRateKeyAR(rowNdx) = sKey
-                                ExchangeRateSourceCodeAR(rowNdx) = pRet.SourceCurrencyCode
-                                ExchangeRateRateDecAR(rowNdx) = pRet.Rate
-                                ExchangeRateAsOfDateAR(rowNdx) = pRet.AsOfDate
+                                ExchangeRateKeyAR(ExchangeRateNdx) = sKey
+                                ExchangeRateSourceCodeAR(ExchangeRateNdx) = pRet.SourceCurrencyCode
+                                ExchangeRateRateDecAR(ExchangeRateNdx) = pRet.Rate
+                                ExchangeRateAsOfDateAR(ExchangeRateNdx) = pRet.AsOfDate
                                 ExchangeRateNdx += 1
                             Else
                                 pOutReason = "Array already contains " & sKey
@@ -426,9 +427,10 @@ Partial Public Class QBAPIV3Cl
                         End If
 
                         If pDoDict Then
-                            ' Dictionary.Add raises an error on an existing key. That jumps to L1,
-                            ' which sets pOutReason and returns what pOut holds so far.
-                            ExchangeRateDict.Add(sKey, ExchangeRateRateDecAR(rowNdx))
+                            ' An existing key is left as it is and processing continues.
+                            If Not ExchangeRateDict.ContainsKey(sKey) Then
+                                ExchangeRateDict.Add(sKey, pRet.Rate)
+                            End If
                         End If
                         ' Only the first result is returned through pOutRetObj.
                         If pOut.Count = 1 Then
@@ -491,6 +493,7 @@ L1:
         On Error GoTo L2
 
         pOutReason = ""
+        j = -1
         pOutRate = -99
         WhereAt = "GERndx, " & pKey
 
