@@ -311,7 +311,7 @@ ErrorHandler:
                         pOutOrType = thisRec.Type
                     End If
 
-                    If pAddToARAndCollection Then
+                    If pAddToARAndCollection AndAlso (Not (pName <> "" AndAlso pName.Contains(":")) OrElse pNameU = thisRec.FullyQualifiedName.ToUpper()) Then
                         If Not AddItemToARandCollection(thisRec.Name, thisRec, thisRec.Type, Nothing, ItemXndx, True, ItemCollection, False, pOutReason) Then
                             If RetB = 2 Then
                                 Return qboLO
@@ -518,8 +518,8 @@ ErrorHandler:
                         Dim thisTaxRate As Intuit.Ipp.Data.TaxRate = TaxRateLO(m)
 
                         ' Set as soon as any rate detail of an active code is reached. A failure
-                        ' after that point still returns True, with pOutReason carrying the error
-                        ' text.
+                        ' after that point is caught below and returns False, with pOutReason
+                        ' carrying the error text.
                         LoadTaxCodes = True
 
                         ' A rate without a specified value goes into neither list.
@@ -562,6 +562,7 @@ ErrorHandler:
             Ern = Err.Number
             Erd = ex.Message
 
+            LoadTaxCodes = False
             pOutReason = "Load Tax Code Err=" & Err.Number & " " & ex.Message
 
             If ex.InnerException IsNot Nothing Then pOutReason &= " " & ex.InnerException.Message
