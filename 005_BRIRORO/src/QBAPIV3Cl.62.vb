@@ -163,7 +163,7 @@ Partial Public Class QBAPIV3Cl
         ' FndNdx stays negative after the code is added here, so this call still returns a
         ' negative value. A later call finds the new entry by name.
         If FndNdx < 0 Then
-            Dim taxCodeList As List(Of Intuit.Ipp.Data.TaxCode) = QBAPITaxCodeQuerySub(pName, , pOutReason)
+            Dim taxCodeList As List(Of Intuit.Ipp.Data.TaxCode) = QBAPITaxCodeQuerySub(pName, pId, pOutReason)
             If CommonStubNew.aIsNothingOrEmpty(taxCodeList, "") = True Then
                 pOutReason = "Tax Code Not found in QuickBooks " & pName
                 GoTo LeaveFunc
@@ -503,7 +503,8 @@ LeaveFunc:
         pOutSyncToken = ""
         pOutTaxAgency = Nothing
         Dim TheTaxAgency As New Intuit.Ipp.Data.TaxAgency
-        ' Only FullyQualifiedName is set on the new agency.
+        ' Only DisplayName and FullyQualifiedName are set on the new agency.
+        TheTaxAgency.DisplayName = pTaxAgencyName
         TheTaxAgency.FullyQualifiedName = pTaxAgencyName
         Try
             pOutTaxAgency = TheDataService.Add(Of Intuit.Ipp.Data.TaxAgency)(TheTaxAgency)
@@ -515,9 +516,10 @@ LeaveFunc:
             pOutReason = "QB API Tax Agency Add sub Err=" & ex.Message
             If ex.InnerException IsNot Nothing Then pOutReason = pOutReason & ex.InnerException.Message
             If MyTesting = True Then Stop
+            Return False
         End Try
-        ' Returns True even when the add fails. Check pOutReason or an empty pOutTaxAgencyID
-        ' instead.
+        ' Returns False when the add raises an error. Check pOutReason or an empty
+        ' pOutTaxAgencyID as well.
         Return True
 
     End Function
