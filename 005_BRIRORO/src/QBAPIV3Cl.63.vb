@@ -245,7 +245,7 @@ bye:
             End If
             ' The service expects a date-time with a T between date and time, so the space
             ' from the format is replaced.
-            SQL = SQL & SQLPre & " TxnDate >='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
+            SQL = SQL & SQLPre & " MetaData.CreateTime >='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
             SQLPre = " AND "
         End If
         If pDateTimeCreateToStr <> "" Then
@@ -254,7 +254,7 @@ bye:
                 pOutReason = "Invalid Date Time Create To " & pDateTimeCreateToStr
                 GoTo get_out
             End If
-            SQL = SQL & SQLPre & " TxnDate <='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
+            SQL = SQL & SQLPre & " MetaData.CreateTime <='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
             SQLPre = " AND "
         End If
         If pDateTimeLastUpdatedFromStr <> "" Then
@@ -263,7 +263,7 @@ bye:
                 pOutReason = "Invalid Date Time LastUpdatedTime From " & pDateTimeLastUpdatedFromStr
                 GoTo get_out
             End If
-            SQL = SQL & SQLPre & "'" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
+            SQL = SQL & SQLPre & " MetaData.LastUpdatedTime >='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
             SQLPre = " AND "
         End If
         If pDateTimeLastUpdatedToStr <> "" Then
@@ -272,13 +272,13 @@ bye:
                 pOutReason = "Invalid Date Time LastUpdatedTime To " & pDateTimeLastUpdatedToStr
                 GoTo get_out
             End If
-            SQL = SQL & SQLPre & "'" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
+            SQL = SQL & SQLPre & " MetaData.LastUpdatedTime <='" & Replace(Format(DT1, "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
             SQLPre = " AND "
         End If
 
         If QueryLimit <> "" Then
             ' Only unfiltered queries page. For example, with a limit of 1000, istart = 2
-            ' becomes STARTPOSITION 2000.
+            ' becomes STARTPOSITION 2001.
             If doall Then SQL = SQL & " STARTPOSITION %start% "
             SQL = SQL & " MaxResults " & QueryLimit & " "
         End If
@@ -289,7 +289,7 @@ bye:
         Dim obj As Intuit.Ipp.Data.TaxAgency
         Do
             ' Queries without the placeholder are sent unchanged.
-            tsql = SQL.Replace("%start%", Format((istart * iMaxResults), "0"))
+            tsql = SQL.Replace("%start%", Format((istart * iMaxResults) + 1, "0"))
             Try
                 ' Only IdsException is caught here, so any other exception propagates to the
                 ' caller.
@@ -388,7 +388,7 @@ get_out:
         If workNdx < 0 Then
             For Ndx = 0 To TaxAgencyNdx - 1
                 If UCase(TaxAgencyNameAR(Ndx)) = workLookup Then
-                    Ndx = workNdx
+                    workNdx = Ndx
                     Exit For
                 End If
             Next Ndx
