@@ -412,7 +412,7 @@ PROC_ERR:
             DoAddCreditMemo = ldisplay
         Catch ex As Exception
             pOutReason = "Do Add Credit Memo Err=" & ex.Message & " " & pOutReason
-            Dim ipe2 As IdsException = CType(ex.InnerException, IdsException)
+            Dim ipe2 As IdsException = TryCast(ex.InnerException, IdsException)
 
             If Not ipe2 Is Nothing Then
                 If ipe2.InnerExceptions IsNot Nothing AndAlso ipe2.InnerExceptions.Count > 0 Then
@@ -506,7 +506,7 @@ PROC_EXIT:
                 Debugger.Break()
             End If
 
-            Dim ipe2 As IdsException = CType(ex.InnerException, IdsException)
+            Dim ipe2 As IdsException = TryCast(ex.InnerException, IdsException)
 
             If Not ipe2 Is Nothing Then
                 If ipe2.InnerExceptions IsNot Nothing AndAlso ipe2.InnerExceptions.Count > 0 Then

@@ -209,7 +209,7 @@ L2:
                 pOutReason &= " " & excp.InnerException.InnerException.Message
             End If
             If pOutReason.ToLower.Contains("validation") Then
-                Dim idsExcp As IdsException = excp.InnerException
+                Dim idsExcp As IdsException = TryCast(excp.InnerException, IdsException)
                 If idsExcp IsNot Nothing Then
                     pOutReason &= " " & idsExcp.Message
                     If idsExcp.InnerException IsNot Nothing Then

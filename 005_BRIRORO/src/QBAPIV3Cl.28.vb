@@ -238,7 +238,7 @@ ADDtemindat:
         Catch ex As Exception
             pOutReason = "QB API Item Add Sub With Subs  Err= " & ex.Message & vbCrLf & pOutReason
 
-            Dim tex As IdsException = ex.InnerException()
+            Dim tex As IdsException = TryCast(ex.InnerException, IdsException)
             If tex IsNot Nothing AndAlso tex.InnerExceptions IsNot Nothing AndAlso tex.InnerExceptions.Count > 0 Then pOutReason &= vbCrLf & tex.Message
 
             ' Logs the request as XML so a rejected add can be compared with what was sent.

@@ -101,10 +101,10 @@ Partial Public Class QBAPIV3Cl
 					' The first matching account is used.
 					pAccntAccPayId = theAccount.Item(0).Id
 				End If
-				pVendorCredit.APAccountRef = New ReferenceType
-				pVendorCredit.APAccountRef.Value = pAccntAccPayId
-				QBSetVal(pVendorCredit.APAccountRef.name, pAccntAccPay, False, False, False, True, False, -4, "")
 			End If
+			pVendorCredit.APAccountRef = New ReferenceType
+			pVendorCredit.APAccountRef.Value = pAccntAccPayId
+			QBSetVal(pVendorCredit.APAccountRef.name, pAccntAccPay, False, False, False, True, False, -4, "")
 		End If
 		Dim theQueryVendor As QueryService(Of Intuit.Ipp.Data.Vendor)
 		Try
@@ -131,7 +131,7 @@ Partial Public Class QBAPIV3Cl
 			End If
 		Catch ex As Exception
 			pOutReason = "AB API Vendor Credit Add Sub Err=" & ex.Message & vbNewLine
-			Dim theIpps As Intuit.Ipp.Exception.IdsException = ex.InnerException
+			Dim theIpps As Intuit.Ipp.Exception.IdsException = TryCast(ex.InnerException, Intuit.Ipp.Exception.IdsException)
 			If theIpps IsNot Nothing AndAlso theIpps.InnerExceptions IsNot Nothing AndAlso theIpps.InnerExceptions.Count > 0 Then
 				pOutReason &= vbNewLine & theIpps.Message
 			End If
@@ -243,6 +243,10 @@ Partial Public Class QBAPIV3Cl
 			SQLstrg = "Select * From Item Where Name='Test' " & " MaxResults 1"
 			' An item named Test must exist for the sample line to get an item reference.
 			Dim theItem = (From item1 In theItemQS.ExecuteIdsQuery(SQLstrg)).FirstOrDefault
+			If theItem Is Nothing Then
+				pOutReason = "VendorCredit line item not found Test"
+				GoTo errout
+			End If
 			iRet = 3
 
 			Dim theLines As New List(Of Intuit.Ipp.Data.Line)
@@ -280,7 +284,7 @@ Partial Public Class QBAPIV3Cl
 					pOutReason = "VendorCredit could not be created " & pOutReason
 				End If
 			Catch ex As Exception
-				Dim exIds As IdsException = ex.InnerException
+				Dim exIds As IdsException = TryCast(ex.InnerException, IdsException)
 				Dim theInnerExceptions As String = ""
 				If exIds IsNot Nothing AndAlso exIds.InnerExceptions IsNot Nothing AndAlso exIds.InnerExceptions.Count > 0 Then
 					theInnerExceptions = vbNewLine & exIds.Message
