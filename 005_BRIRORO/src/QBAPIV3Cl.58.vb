@@ -150,10 +150,14 @@ Partial Public Class QBAPIV3Cl
         End If
         lTxnTaxDetail = New TxnTaxDetail
         ' Tax detail is built whenever pDoTax is True, which is the default, or a tax amount is
-        ' given. pTaxAmt itself is not put on the receipt.
+        ' given. A nonzero pTaxAmt is put on the receipt as the total tax.
         If pTaxAmt <> 0 OrElse (pDoTax = True) Then
             lTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
             If lTxnTaxDetail IsNot Nothing Then
+                If pTaxAmt <> 0 Then
+                    lTxnTaxDetail.TotalTax = pTaxAmt
+                    lTxnTaxDetail.TotalTaxSpecified = True
+                End If
                 pOutRefundReceipt.TxnTaxDetail = lTxnTaxDetail
             Else
                 ' A Nothing tax detail aborts only if pOutReason already holds "not found"
@@ -352,6 +356,7 @@ Partial Public Class QBAPIV3Cl
             Dim lRefundReceiptAdded As RefundReceipt = srvc.Add(pOutRefundReceipt)
             retval = Not lRefundReceiptAdded Is Nothing
             If retval Then
+                pOutRefundReceipt = lRefundReceiptAdded
                 pOutReason = "pOutRefundReceipt created OK "
             Else
                 pOutReason = "pOutRefundReceipt could not be created "

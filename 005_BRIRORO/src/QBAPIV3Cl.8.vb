@@ -158,6 +158,10 @@ Partial Public Class QBAPIV3Cl
 		If pTaxAmt <> Nothing OrElse pDoTax Then
 			theTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
 			If theTxnTaxDetail IsNot Nothing Then
+				If pTaxAmt <> 0 Then
+					theTxnTaxDetail.TotalTax = pTaxAmt
+					theTxnTaxDetail.TotalTaxSpecified = True
+				End If
 				pVendorCredit.TxnTaxDetail = theTxnTaxDetail
 			Else
 				' A missing tax detail stops the build only when the reason says "not found". Any
@@ -279,6 +283,7 @@ Partial Public Class QBAPIV3Cl
 				' the credit.
 				DupExists = theVendorCredit IsNot Nothing
 				If DupExists = True Then
+					pVendorCredit = theVendorCredit
 					CommonStubNew.WhereAt = "VendorCredit created OK "
 				Else
 					pOutReason = "VendorCredit could not be created " & pOutReason

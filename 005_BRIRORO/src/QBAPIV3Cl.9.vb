@@ -96,6 +96,10 @@ Partial Public Class QBAPIV3Cl
         If pTaxAmt <> 0 OrElse pDoTax Then
             TxnDetStr = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, pOutReason)
             If TxnDetStr IsNot Nothing Then
+                If pTaxAmt <> 0 Then
+                    TxnDetStr.TotalTax = pTaxAmt
+                    TxnDetStr.TotalTaxSpecified = True
+                End If
                 pOutSalesReceipt.TxnTaxDetail = TxnDetStr
             Else
                 If pOutReason <> "" AndAlso pOutReason.ToLower.Contains("not found") Then
@@ -260,9 +264,12 @@ Partial Public Class QBAPIV3Cl
         lQuery = "Select * From Item StartPosition 1 MaxResults 1"
         lQuery = "Select * From Item Where Name='Test'  MaxResults 1"
 
-        ' An item named Test must exist, because the line detail below reads its Name and Id
-        ' outside the Try block.
+        ' An item named Test must exist, or the call returns False.
         Dim tmpItem As Intuit.Ipp.Data.Item = ItemQrySvc.ExecuteIdsQuery(lQuery).FirstOrDefault
+        If tmpItem Is Nothing Then
+            pOutReason = "Item not found Test"
+            Return tmpBool
+        End If
         Indx = 3
         Dim pOutTxnLineAR As New List(Of Line)
 
@@ -297,6 +304,7 @@ Partial Public Class QBAPIV3Cl
             ' Add returns the created receipt, so Nothing is treated as not created.
             tmpBool = If(newSRec Is Nothing, False, True)
             If tmpBool Then
+                pOutSalesReceipt = newSRec
                 pOutReason = "pOutSalesReceipt created OK "
             Else
                 pOutReason = "pOutSalesReceipt could not be created "
@@ -305,7 +313,7 @@ Partial Public Class QBAPIV3Cl
 
         Catch ex As System.Exception
             Dim tstr As String = ""
-            Dim iex1 As IdsException = CType(ex.InnerException, IdsException)
+            Dim iex1 As IdsException = TryCast(ex.InnerException, IdsException)
 
             ' Extra detail is appended only when the SDK exception wraps inner exceptions.
             If Not iex1 Is Nothing AndAlso iex1.InnerExceptions IsNot Nothing AndAlso iex1.InnerExceptions.Count > 0 Then
