@@ -62,10 +62,10 @@ Partial Public Class QBAPIV3Cl
             Call fnDebug(TR, 5, False, False, False, False, False)
             TR = "Preference CustomTxn=" & ThePreferences.SalesFormsPrefs.CustomTxnNumbers
             Call fnDebug(TR, 5, False, False, False, False, False)
-            TR = "Preference CustomFldsCount=" & ThePreferences.SalesFormsPrefs.CustomField.Count
+            TR = "Preference CustomFldsCount=" & If(ThePreferences.SalesFormsPrefs.CustomField Is Nothing, 0, ThePreferences.SalesFormsPrefs.CustomField.Count)
             Call fnDebug(TR, 5, False, False, False, False, False)
             If ThePreferences.SalesFormsPrefs.CustomField IsNot Nothing AndAlso ThePreferences.SalesFormsPrefs.CustomField.Length > 1 Then
-                For Cnt = 0 To ThePreferences.SalesFormsPrefs.CustomField.Length - 1
+                For Cnt = 0 To Math.Min(ThePreferences.SalesFormsPrefs.CustomField(0).CustomField.Count, ThePreferences.SalesFormsPrefs.CustomField(1).CustomField.Count) - 1
                     SWork = ThePreferences.SalesFormsPrefs.CustomField(1).CustomField(Cnt).AnyIntuitObject & " " & ThePreferences.SalesFormsPrefs.CustomField(0).CustomField(Cnt).AnyIntuitObject & " " & ThePreferences.SalesFormsPrefs.CustomField(0).CustomField(Cnt).Name
                     TR = "Preference CustomFld " & Cnt & "=" & SWork
                     Call fnDebug(TR, 5, False, False, False, False, False)
@@ -363,10 +363,12 @@ Partial Public Class QBAPIV3Cl
         Else
 
             ' Reached when either a service item id or a payroll item id is known.
-            pTimeActivityAdd.ItemRef = New ReferenceType() With {
-                .name = pItem,
-                .Value = ServiceItemId
-            }
+            If ServiceItemId <> "" Then
+                pTimeActivityAdd.ItemRef = New ReferenceType() With {
+                    .name = pItem,
+                    .Value = ServiceItemId
+                }
+            End If
             If EmployeeId = "" AndAlso VendorId = "" Then
                 pOutReason = "No Employee or Vendor found "
             Else
@@ -414,14 +416,16 @@ Partial Public Class QBAPIV3Cl
                             ' StartsWith is case-sensitive whatever Option Compare says, so
                             ' "billable" matches none of these branches. Only the first character
                             ' is examined, e.g. "Has been billed" gives HasBeenBilled.
+                            pTimeActivityAdd.BillableStatusSpecified = True
                             If pBillableStatus.StartsWith("B") Then
                                 pTimeActivityAdd.BillableStatus = BillableStatusEnum.Billable
                             ElseIf pBillableStatus.StartsWith("N") Then
                                 pTimeActivityAdd.BillableStatus = BillableStatusEnum.NotBillable
                             ElseIf pBillableStatus.StartsWith("H") Then
                                 pTimeActivityAdd.BillableStatus = BillableStatusEnum.HasBeenBilled
+                            Else
+                                pTimeActivityAdd.BillableStatusSpecified = False
                             End If
-                            pTimeActivityAdd.BillableStatusSpecified = True
                         End If
                         If Not String.IsNullOrEmpty(CustomerId) Then
                             pTimeActivityAdd.CustomerRef = New ReferenceType() With {
@@ -437,12 +441,12 @@ Partial Public Class QBAPIV3Cl
                         pTimeActivityAdd.BreakHoursSpecified = pBreakHrs > 0
                         pTimeActivityAdd.BreakMinutesSpecified = pBreakMins > 0
                         'ClassRef
-                        If ClassId IsNot Nothing Then
+                        If Not String.IsNullOrEmpty(ClassId) Then
                             pTimeActivityAdd.ClassRef = New ReferenceType()
                             pTimeActivityAdd.ClassRef.Value = ClassId
                         End If
                         'DepartmentRef
-                        If DepartmentId IsNot Nothing Then
+                        If Not String.IsNullOrEmpty(DepartmentId) Then
                             pTimeActivityAdd.DepartmentRef = New ReferenceType()
                             pTimeActivityAdd.DepartmentRef.Value = DepartmentId
                         End If
@@ -494,11 +498,13 @@ Partial Public Class QBAPIV3Cl
                         Catch ex As Exception
                             pOutReason = "AB API Time Activity Add Sub Err="
                             ' The service message is appended only when the inner exception is an
-                            ' IdsException carrying inner exceptions. Otherwise only the prefix is
-                            ' returned.
+                            ' IdsException carrying inner exceptions. Otherwise the caught
+                            ' exception's own message is appended.
                             Dim iEx As Intuit.Ipp.Exception.IdsException = TryCast(ex.InnerException, Intuit.Ipp.Exception.IdsException)
                             If iEx IsNot Nothing AndAlso iEx.InnerExceptions IsNot Nothing AndAlso iEx.InnerExceptions.Count > 0 Then
                                 pOutReason &= vbCrLf & iEx.Message
+                            Else
+                                pOutReason &= vbCrLf & ex.Message
                             End If
                             If MyTesting Then
                                 System.Diagnostics.Debugger.Break()
