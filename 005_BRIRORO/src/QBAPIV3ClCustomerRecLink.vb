@@ -104,13 +104,13 @@ Partial Public Class QBAPIV3Cl
 
       TName1 = ""
 
-      BigName = Replace(Replace(BigName, " :", ":"), ": ", ":")
       If Len(TName) = 0 Then
         TName = Trim(BigName)
       End If
       If Len(pName) > 0 Then
         BigName = Trim(pName)
       End If
+      BigName = Replace(Replace(BigName, " :", ":"), ": ", ":")
       BigCName = BigName ' remember thr Full Name with parents
 
       ASs = Split(BigCName, ":")
@@ -121,7 +121,7 @@ Partial Public Class QBAPIV3Cl
       Next
 
 
-      If UBnd < 0 Then
+      If UBnd < 0 OrElse Len(BigCName) = 0 Then
         Msg = "Cust record has Blank name " & InCnt
         pOutReason = Msg
         GoTo ProcExit
