@@ -214,7 +214,7 @@ Partial Public Class QBAPIV3Cl
                     pName = pFullName
 
 
-                    SQLStr = "SELECT * FROM Account" & MyWhereAnd & "FullyQualifiedName = '" & EscapeQBOFld(CStr(sAR.Length - 1)) & "' "
+                    SQLStr = "SELECT * FROM Account" & MyWhereAnd & "FullyQualifiedName = '" & EscapeQBOFld(pFullName) & "' "
                     MyWhereAnd = " AND "
 
                 Else
@@ -321,10 +321,10 @@ Partial Public Class QBAPIV3Cl
 
             For SQLX = 0 To 99999 Step 1
 
-                ' Each page swaps %start% for SQLX * QryLimit, so with a limit of 1000 the third
-                ' pass (SQLX = 2) sends STARTPOSITION 2000; queries without the placeholder send
+                ' Each page swaps %start% for SQLX * QryLimit + 1, so with a limit of 1000 the third
+                ' pass (SQLX = 2) sends STARTPOSITION 2001; queries without the placeholder send
                 ' the same SQL each time.
-                PageSQL = SQLStr.Replace("%start%", Format(SQLX * QryLimit, "0"))
+                PageSQL = SQLStr.Replace("%start%", Format(SQLX * QryLimit + 1, "0"))
                 Dim cDstr As String
 
                 fnDebug("AB API Account Query Sub SQL=" & PageSQL, 5, False, True, True, False, False)
@@ -566,14 +566,14 @@ Partial Public Class QBAPIV3Cl
         ElseIf RetValue = "OA" OrElse RetValue = "OtherAsset".ToUpper OrElse RetValue = "OtherAsset".ToUpper Then
             Return Intuit.Ipp.Data.AccountTypeEnum.OtherAsset
 
-        ElseIf RetValue = "OCASSET" Then
+        ElseIf RetValue = "OCASSET" OrElse RetValue = "OtherCurrentAsset".ToUpper Then
             Return Intuit.Ipp.Data.AccountTypeEnum.OtherCurrentAsset
         ElseIf RetValue = "OCLIAB" OrElse RetValue = "OtherCurrentLiability".ToUpper OrElse RetValue = "OCL" Then
             Return Intuit.Ipp.Data.AccountTypeEnum.OtherCurrentLiability
 
         ElseIf RetValue = "OE" OrElse RetValue = "EXEXP" OrElse RetValue = "OtherExpense".ToUpper Then
             Return Intuit.Ipp.Data.AccountTypeEnum.OtherExpense
-        ElseIf RetValue = "OI" OrElse RetValue = "EXINC" OrElse RetValue = "OtherCurrentIncome".ToUpper OrElse RetValue = "OCI" Then
+        ElseIf RetValue = "OI" OrElse RetValue = "EXINC" OrElse RetValue = "OtherCurrentIncome".ToUpper OrElse RetValue = "OCI" OrElse RetValue = "OtherIncome".ToUpper Then
             Return Intuit.Ipp.Data.AccountTypeEnum.OtherIncome
         ElseIf RetValue = "OASSET" OrElse RetValue = "OA" Then
             Return Intuit.Ipp.Data.AccountTypeEnum.OtherAsset
