@@ -237,7 +237,7 @@ PROC_ERR:
         QBEntity = "Sales Receipt Query Sub  Err=" & Ern & " " & Erd
         fnDebug(QBEntity, 5, False, True, True, False, False)
         ' The reason tells the user that the duplicate check for this order could not be run.
-        Msg = "An internal error has prevented this order from being checked for a duplicate " & vbCrLf & vbCrLf & Msg
+        Msg = "An internal error has prevented this order from being checked for a duplicate " & vbCrLf & vbCrLf & QBEntity
         pOutReason = Msg
 
         pOutReason = Msg
@@ -245,6 +245,7 @@ PROC_ERR:
         DoErrorsNoReturnStdCancel(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         ' A failed query always reports False, even if vRet was set before the error.
         SalesReceiptQuerySub = False
+        vRet = False
         If QBAPIV3Cl.MyTesting Then
             On Error GoTo 0
             Resume
