@@ -164,7 +164,7 @@ Optional ByVal pDoTax As Boolean = True, Optional ByVal pTaxIncludedStr As Strin
         ' The function's return value is whatever this shared sales routine reports.
         EstimateAddSub = QBAPIV3Cl.QBAPICommonSalesAddSub("I", pOutAddObj, pOutInListID, pName, pDate, pRefNo, "", False, pMemo, pCustomerMsg,
                                                           pBAddrAR, pSAddrAR, pClass, pClassListID, Nothing, Nothing, pDueDate, pShipDate, pShipMethod, Nothing,
-                                                          pPrintStatus, pEmailStatus, Nothing, Nothing, "", "", False, pEmailAddr, True, pDepartment,
+                                                          tPrintStatus, tEmailStatus, Nothing, Nothing, "", "", False, pEmailAddr, True, pDepartment,
                                                           pDepartmentId, True, pTerms, Nothing, pTaxCode, pTaxCodeId, pTaxAmt, pTaxLetQBODo, pTaxIncludedStr, False,
                                                           pDoTax, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, CommonStubNew.FormMainchkRefNoBlankOKChecked, pPONum, pRep,
                                                           False, Nothing, "", "", "", "", "", "", pAllowDupDocNum, pIncludeQueryParam,
