@@ -166,7 +166,7 @@ Optional ByVal pDoTax As Boolean = True, Optional ByVal pTaxIncludedStr As Strin
                                                           pBAddrAR, pSAddrAR, pClass, pClassListID, Nothing, Nothing, pDueDate, pShipDate, pShipMethod, Nothing,
                                                           tPrintStatus, tEmailStatus, Nothing, Nothing, "", "", False, pEmailAddr, True, pDepartment,
                                                           pDepartmentId, True, pTerms, Nothing, pTaxCode, pTaxCodeId, pTaxAmt, pTaxLetQBODo, pTaxIncludedStr, False,
-                                                          pDoTax, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, CommonStubNew.FormMainchkRefNoBlankOKChecked, pPONum, pRep,
+                                                          pDoTax, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, pAllowBlankRefNO OrElse CommonStubNew.FormMainchkRefNoBlankOKChecked, pPONum, pRep,
                                                           False, Nothing, "", "", "", "", "", "", pAllowDupDocNum, pIncludeQueryParam,
                                                           pAllowIPNPayment, True, True, True, pCFAR, "", pCurrencyCode, pExchangeRate, pAsOfDate, "",
                                                           pStatusStr, "", Nothing, "", False, pOutReason)
