@@ -128,9 +128,9 @@ Partial Public Class QBCommonCL
         ' and custom fields are all passed on to the shared sales routine.
         Return QBAPICommonSalesAddSub("I", pOutAddObj, pOutInListID, pName, pDate, pRefNo, "", False, pMemo, pCustomerMsg,
                                       pBAddrAR, pSAddrAR, pClass, pClassListID, pPaymentMethod, pOutInPaymentMethodId, Nothing, pShipDate, Nothing, Nothing,
-                                      pPrintStatus, pEmailStatus, pAccntRec, pOutInAccntRecId, "", "", False, Nothing, True, Nothing,
+                                      pPrint, pEmail, pAccntRec, pOutInAccntRecId, "", "", False, Nothing, True, Nothing,
                                       Nothing, True, pTerms, Nothing, pTaxCode, Nothing, 0D, False, "", False,
-                                      True, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, FormMainchkRefNoBlankOKChecked, pPONum, pRep,
+                                      True, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, pAllowBlankRefNO OrElse FormMainchkRefNoBlankOKChecked, pPONum, pRep,
                                       False, Nothing, pLinkedId, pLinkedAmt, pLinkedType, pOutTxnId, pOutEditSequence, "", pAllowDups, Nothing,
                                       True, True, True, True, pCFAR, "", pCurrencyCode, pExchangeRate, pAsOfDate, "",
                                       "", "", Nothing, "", False, pOutReason)
@@ -273,7 +273,7 @@ L1:
                         Exit Try
                     End If
                 End If
-                QBGetValRN(pOutMyInvoiceRetList(0), NewValue, False, False)
+                If pOutMyInvoiceRetList IsNot Nothing Then QBGetValRN(pOutMyInvoiceRetList(0), NewValue, False, False) Else NewValue = pInvoiceRefNo
                 ' Under Option Compare Text this test ignores case. For example, "inv-7" and
                 ' "INV-7" count as equal.
                 If pInvoiceRefNo <> NewValue Then
@@ -303,9 +303,9 @@ L1:
             End If
             CreditMemoAddSub = QBAPICommonSalesAddSub("I", pOutAddObj, pOutInListID, pName, pDate, pRefNo, "", False, pMemo, pCustomerMsg,
                                                       pBAddrAR, pSAddrAR, pClass, pClassListID, Nothing, Nothing, Nothing, pShipDate, pShipMethod, Nothing,
-                                                      pPrintStatus, pEmailStatus, pAccntRec, pOutInAccntRecId, "", "", False, Nothing, True, pDepartment,
+                                                      pPrint, pEmail, pAccntRec, pOutInAccntRecId, "", "", False, Nothing, True, pDepartment,
                                                       pDepartmentId, True, pTerms, Nothing, pTaxCode, pTaxCodeId, pTaxAmt, pTaxLetQBODo, pTaxIncludedStr, False,
-                                                      pDoTax, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, FormMainchkRefNoBlankOKChecked, pPONum, pRep,
+                                                      pDoTax, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, pAllowBlankRefNO OrElse FormMainchkRefNoBlankOKChecked, pPONum, pRep,
                                                       False, Nothing, pLinkedId, pLinkedAmt, pLinkedType, pOutTxnId, pOutEditSequence, "", pAllowDups, Nothing,
                                                       True, True, True, True, pCFAR, "", pCurrencyCode, pExchangeRate, pAsOfDate, "",
                                                       "", "", Nothing, "", False, pOutReason)
@@ -318,8 +318,8 @@ L1:
             If Not ex.InnerException Is Nothing Then pOutReason = pOutReason & " " & ex.InnerException.Message
             Dim pOutStackTrace = Right(ex.StackTrace, 20)
             pOutReason = pOutReason & " " & ex.StackTrace.ToString
-            Stop
-            pOutReason = Msg
+            If MyTesting Then Stop
+            Msg = pOutReason
             DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         End Try
         ' This runs on every path, including early exits and caught exceptions, so each call logs
