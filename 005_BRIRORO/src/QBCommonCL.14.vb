@@ -94,9 +94,9 @@ Partial Public Class QBCommonCL
         ' wrong slot.
         Dim acl As Boolean = QBAPICommonSalesAddSub("CreditMemo", pOutAddObj, pOutInListID, pName, pDate, pRefNo, "", False, pMemo, pCustomerMsg,
             Nothing, Nothing, pClass, pClassListID, Nothing, Nothing, Nothing, pShipDate, pShipMethod, Nothing,
-            "", "", Nothing, Nothing, "", "", False, Nothing, True, Nothing,
+            lePrintStatus, leEmailStatus, Nothing, Nothing, "", "", False, Nothing, True, Nothing,
             Nothing, True, pTerms, Nothing, pTaxCode, pTaxCodeId, TaxAmt_Decimal, False, "", False,
-            True, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, FormMainchkRefNoBlankOKChecked, pPONum, pRep,
+            True, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, pPending, pAllowBlankRefNO OrElse FormMainchkRefNoBlankOKChecked, pPONum, pRep,
             True, pLineAR, "", "", "", "", "", "", False, Nothing,
             True, True, True, True, pCFAR, "", pCurrencyCode, pExchangeRate, pAsOfDate, "",
             "", "", Nothing, "", False, pOutReason)
@@ -206,10 +206,10 @@ trap:
         End If
         If pEmailStatus <> "" Then EmailStatus = pEmailStatus Else If pSetToEmail Then EmailStatus = "NeedToSend".ToString()
         OrderAddSub = QBAPICommonSalesAddSub(IPPType, pOutInCommonSalesAddObj, pOutInListID, pName, pDate, pRefNo, "", False, pMemo, pCustomerMsg,
-            pBAddrAR, pSAddrAR, Nothing, Nothing, pPaymentMethod, pOutInPaymentMethodId, pDueDate, pShipDate, pShipMethod, Nothing,
+            pBAddrAR, pSAddrAR, pClass, pClassListID, pPaymentMethod, pOutInPaymentMethodId, pDueDate, pShipDate, pShipMethod, Nothing,
             PrintStatus, EmailStatus, pAccntRec, pOutInAccntRecId, pDepositTo, pOutInDepositToId, False, pEmailAddr, True, pDepartment,
-            pDepartmentId, True, Nothing, Nothing, pTaxCode, pTaxCodeId, pTaxAmt, False, pIsTaxIncluded, False,
-            True, Nothing, Nothing, Nothing, "", "", Nothing, False, pPONum, "",
+            pDepartmentId, True, pTerms, Nothing, pTaxCode, pTaxCodeId, pTaxAmt, False, pIsTaxIncluded, False,
+            True, Nothing, Nothing, Nothing, pTemplate, pTemplateListid, LPending, pAllowBlankRefNO, pPONum, pRep,
             True, Nothing, "", "", "", "", "", pTrackingNum, pAllowDupDocNum, pIncludeQueryParam,
             pAllowIPNPayment, True, True, True, pCFAR, "", pCurrencyCode, pExchangeRate, pAsOfDate, "",
             "", "", Nothing, "", False, pOutReason)
