@@ -149,7 +149,7 @@ Cont5:
             CreditMemoLinesAR.Add(CreditMemoLineAdd)
         End If
 TryExit:
-        Return True
+        Return CreditMemoLineAddSub
 Catch1:
         Ern = Err.Number : Erd = Err.Description
         Msg = "CreditMemo Add Line Sub Err=" & Ern & " " & Erd
