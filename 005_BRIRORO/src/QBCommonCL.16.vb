@@ -222,8 +222,11 @@ NotGoodItem:
             QBSetValRV(lclQBSalesItemLineDetail.ClassRef, pLineClassListID, False)
 
             Dim tmpNewTaxDetail As New TxnTaxDetail
-            pAddObj.TxnTaxDetail = New Intuit.Ipp.Data.ReferenceType
+            tmpNewTaxDetail.TxnTaxCodeRef = New Intuit.Ipp.Data.ReferenceType
+            pAddObj.TxnTaxDetail = tmpNewTaxDetail
             pAddObj.TxnTaxDetail.TxnTaxCodeRef.name = pTaxCode
+            QBAPIV3Cl.QBSetValRN(lclQBSalesItemLineDetail.TaxCodeRef, pTaxCode, False, "")
+            lbAdded = True
 
         End If
 
