@@ -136,14 +136,15 @@ L0:
         While lloop <> 0
             If pFromModDate = "" Then
             Else
-                ' TryParse writes its result back into pFromModDate as text, and being ByRef, into
+                ' The parsed date is written back into pFromModDate as text, and being ByRef, into
                 ' the caller's variable too.
-                If Not Date.TryParse(pFromModDate, pFromModDate) Then
+                If Not Date.TryParse(pFromModDate, lFromModDateTime) Then
                     pOutReason = "Invalid from mod date " + pFromModDate
                     GoTo L2
                 Else
-                    ' A from date without a time leaves lFromModDateTime at its default value when
-                    ' it is passed to the query.
+                    pFromModDate = CStr(lFromModDateTime)
+                    ' A from date without a time is passed to the query as that date at
+                    ' midnight.
                     If pFromModTime = "" Then
                     Else
                         If Not IsDate(pFromModTime) Then
@@ -340,8 +341,8 @@ L3:     Ern = Err.Number
                                         pCompany, pParent, pParentId, pPhone, pPhoneAlt, pPhoneMobile, pFax,
                                         pBAddrAR, pSAddrAR, pEmail,
                                         pWeb, pActive, pContact, pContactAlt,
-                                         pTaxCode, pTaxCodeId, pIsTaxableStr, pNotes, False, False,
-                                    pPaymentMethod, Nothing, pTerms, pTermsId, pDeliveryMethod, pResaleNum,
+                                         pTaxCode, pTaxCodeId, pIsTaxableStr, pNotes, pIsJob, pBillWithParent,
+                                    pPaymentMethod, pPaymentMethodId, pTerms, pTermsId, pDeliveryMethod, pResaleNum,
                                   pAccntNo, "", "", pLimit, pOpenBalStr, pOpenBalDate, pOutListID, pOutEditSequence, True, True,
                                   pAddToARandCol, pCurrencyName, pCurrencyCode, pOutInCurrencyId, 9, pOutNdx, pOutReason)
             ' Success is judged by the returned customer, not by the value the add call returns.
