@@ -133,9 +133,8 @@ L1:
         If myRes Then
             pLineAR.Add(myLine)
         End If
-        ' The result is forced to True whether or not a line was added. A failed add shows only as
-        ' no new entry in pLineAR and as the reason in the exit log.
-        myRes = True
+        ' The result is True only when a line was added. A failed add also shows as no new entry in
+        ' pLineAR and as the reason in the exit log.
 
         myMsg = "Trans Discount Line Add Sub Exit " & myRes & " " & pOutReason
         fnDebug(myMsg, 5, False, True, True, False, False)
@@ -155,7 +154,7 @@ L0:
                 Case 2 : Resume Next
             End Select
         End If
-        pOutReason = Msg
+        Msg = pOutReason
         fnDebug(pOutReason, 5, False, True, True, False, False)
         ' Nothing converts to False for the Boolean result.
         TrnsDiscountLineAddSub = Nothing
@@ -210,9 +209,8 @@ L0:
                                                pDesc, pDescPurchase, pPrice, pCost, pTaxCode, pTaxCodeId, pTaxCodePurchase, pTaxCodePurchaseId, _
                                                pTaxIncludedStr, pTaxable, pVendor, pVendorId, pMPN, pActive, pParent, pParentId, pQty, pReOrderPoint,
                                                True, pListID, pEditSequence, pAccntAsset, pAccntAssetId, pSKU, "", pOutReason)
-        ' This reports success whatever QBAPIItemModSub returned. False comes back only through
-        ' the missing-id path or an error raised before this line.
-        ItemModSub = True
+        ' This reports what QBAPIItemModSub returned. False also comes back through the
+        ' missing-id path or an error raised before this line.
 L0:
         myMsg = "Item Mod Sub Exit " & ItemModSub & " " & pOutReason
         fnDebug(myMsg, 5, False, True, True, False, False)
