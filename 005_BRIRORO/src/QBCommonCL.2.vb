@@ -262,6 +262,7 @@ Partial Public Class QBCommonCL ' where QBO interfacing code is to move to
             End If
 
         End If
+        CompanyQuerySub = IsOK
 
 ' Common exit for both success and error. It logs realm, country, the collected company-info pairs
 ' and the name/id.
