@@ -95,6 +95,7 @@ ErrHand:
         Dim Retval As Boolean
         Dim IsTaxable As Boolean
         On Error GoTo ErrHand
+        y = y + 1
         fnDebug("Item Inventory AddSub Entered " & pName & "\" & pParent)
         IsTaxable = False
         ' Either code equal to TAX marks the item taxable, and outside the US every item is
@@ -179,6 +180,7 @@ ErrHand:
         Optional pUseNewSubItems As Boolean = False, Optional ByRef pOutReason As String = "") As Boolean
         Dim rtnbool As Boolean
         Dim rettext As Boolean
+        On Error GoTo ErrHand
 
         fnDebug("ItemInventoryAssembly AddSub Entered ")
         If pUseNewSubItems Then
