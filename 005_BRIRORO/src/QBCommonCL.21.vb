@@ -135,6 +135,8 @@ Partial Public Class QBCommonCL
         Dim wkStr As String = "Item Discount Add Sub Entered " & pName & "/" & pParent
         fnDebug(wkStr, 5, False, True, True, False, False)
 
+        On Error GoTo Err
+
         ' The created item goes into the shared ItemServiceRet. Id, SyncToken, SKU and class
         ' outputs are passed as literals, so only pOutReason reaches the caller.
         ItemDiscountAddSub = QBAPIItemAddSub(ItemServiceRet, pName _
@@ -248,8 +250,8 @@ ErrorHandler:
     , Optional ByVal pDoCol As Boolean = True _
     , Optional ByVal pListID As String = "" _
     , Optional ByVal pAddToCol As Boolean = False _
-    , Optional ByVal pOutListID As String = "" _
-    , Optional ByVal pOutEditSequence As String = "" _
+    , Optional ByRef pOutListID As String = "" _
+    , Optional ByRef pOutEditSequence As String = "" _
     , Optional ByVal pActiveStr As String = "true" _
     , Optional ByRef pOutReason As String = "") As Boolean
 
