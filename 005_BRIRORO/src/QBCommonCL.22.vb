@@ -89,7 +89,7 @@ Partial Public Class QBCommonCL
         ' While Doing is "L" the payment header already exists, so this call only appends a line.
         ' Otherwise the header is created first.
         If Doing <> "L" Then
-            If Not ReceivePaymentAddSub(pOutReceivePaymentAdd, pName, "", pDate, pRefNo, "", "", "", "", "", "", AutoApplyByTxnId, "", "", "", "", pOutRetObj, "", "", False, "", False, True, pAllowDups, pAllowBlankRefNO, False, False, "", "", Date.MinValue, False, "", False, pOutReason) Then
+            If Not ReceivePaymentAddSub(pOutReceivePaymentAdd, pName, "", pDate, pRefNo, "", "", "", pMemo, "", "", AutoApplyByTxnId, "", "", "", "", pOutRetObj, "", "", False, "", False, True, pAllowDups, pAllowBlankRefNO, False, False, "", "", Date.MinValue, False, "", False, pOutReason) Then
                 pOutReason = "ReceivePayment Add sub Failed " & pOutReason
                 ' Goes to the exit log and returns False with the header failure reason.
                 GoTo L1
@@ -202,9 +202,9 @@ Optional ByRef pOutReason As String = ""
                 End If
             End If
             ReceivePaymentAddSub = QBAPIV3Cl.QBAPIPaymentAddSub(pOutRetObj, pOutReceivePaymentAdd, pListID, pName, pDate, pRefNo, False, pMemo, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, pAccntRec, Nothing, False, Nothing, True, Nothing, "", pTotalAmt, pPaymentMethod, "", pDepositTo, pDepositToId, pTxnID, Nothing, False, pDoQBReq, pOutTxnID, pOutEditSequence, pAddLine, pAddLineOnly, 0, pCurrencyCode, pExchangeRate, pAsOfDate, "Invoice", False, pLineAmt, pDoNotAddLine, "", False, pOutReason)
-            ' Set whenever the service call returns without an exception, whatever it returned, so
-            ' later line calls skip header creation.
-            Doing = "L"
+            ' Set only when the service call reports success, so later line calls skip header
+            ' creation.
+            If ReceivePaymentAddSub Then Doing = "L"
         Catch ex As Exception
             pOutReason = "AB API Payment Add Sub " & ex.Message
             ' Service errors often wrap an IdsException. Its message is added so the caller sees
