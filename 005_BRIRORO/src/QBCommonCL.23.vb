@@ -197,7 +197,7 @@ L1:
     ''' With no name and no id, this lists every department into pCol, pNameAR and pFNAR at matching
     ''' indexes. With a name or id, only the pOut values are set.
     ''' </summary>
-    Public Function DepartmentQuerySub(Optional ByRef pCol As Collection = Nothing, Optional ByRef pName As String = "", Optional ByVal pListID As String = "", Optional ByVal pActive As String = "", Optional ByRef pOutAR() As String = Nothing, Optional ByRef pOutRetObj As Department = Nothing, Optional ByRef pOutListID As String = Nothing, Optional ByVal pOutEditSequence As String = "", Optional ByRef pOutListOf As List(Of Department) = Nothing, Optional ByRef pFNAR() As String = Nothing, Optional ByRef pNameAR() As String = Nothing, Optional ByRef pOutReason As String = "") As Boolean
+    Public Function DepartmentQuerySub(Optional ByRef pCol As Collection = Nothing, Optional ByRef pName As String = "", Optional ByVal pListID As String = "", Optional ByVal pActive As String = "", Optional ByRef pOutAR() As String = Nothing, Optional ByRef pOutRetObj As Department = Nothing, Optional ByRef pOutListID As String = Nothing, Optional ByRef pOutEditSequence As String = "", Optional ByRef pOutListOf As List(Of Department) = Nothing, Optional ByRef pFNAR() As String = Nothing, Optional ByRef pNameAR() As String = Nothing, Optional ByRef pOutReason As String = "") As Boolean
 
         Dim PartCnt As Integer
         Dim ItemCnt As Integer
@@ -230,8 +230,8 @@ L1:
                 ItemCnt = ItemCnt + 1
             Next
         End If
-        ' Success depends only on pCol holding items, not on the returned list.
-        hmmReturn = (Not pCol Is Nothing AndAlso pCol.Count > 0)
+        ' Success depends on the returned list holding items.
+        hmmReturn = (pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0)
 L0:
         ' From here, errors are skipped so that exit logging cannot re-enter the handler.
         On Error Resume Next
@@ -262,7 +262,7 @@ L1:
     ''' Same flow as DepartmentQuerySub, but errors are caught with Try/Catch and shown to the
     ''' operator, not only logged.
     ''' </summary>
-    Public Function ClassQuerySub(Optional ByRef pCol As Microsoft.VisualBasic.Collection = Nothing, Optional ByRef pName As String = "", Optional ByVal pListID As String = "", Optional ByVal pParent As String = "", Optional ByVal pActive As String = "", Optional ByRef pOutAR() As String = Nothing, Optional ByRef pOutRetObj As Intuit.Ipp.Data.Class = Nothing, Optional ByRef pOutListID As String = Nothing, Optional ByVal pOutEditSequence As String = "", Optional ByRef pOutListOf As List(Of Intuit.Ipp.Data.Class) = Nothing, Optional ByRef pFNAR() As String = Nothing, Optional ByRef pNameAR() As String = Nothing, Optional ByRef pOutReason As String = "") As Boolean
+    Public Function ClassQuerySub(Optional ByRef pCol As Microsoft.VisualBasic.Collection = Nothing, Optional ByRef pName As String = "", Optional ByVal pListID As String = "", Optional ByVal pParent As String = "", Optional ByVal pActive As String = "", Optional ByRef pOutAR() As String = Nothing, Optional ByRef pOutRetObj As Intuit.Ipp.Data.Class = Nothing, Optional ByRef pOutListID As String = Nothing, Optional ByRef pOutEditSequence As String = "", Optional ByRef pOutListOf As List(Of Intuit.Ipp.Data.Class) = Nothing, Optional ByRef pFNAR() As String = Nothing, Optional ByRef pNameAR() As String = Nothing, Optional ByRef pOutReason As String = "") As Boolean
         pOutReason = "" : pOutAR = Nothing : pOutListID = ""
         pOutListOf = Nothing : pOutRetObj = Nothing : pOutEditSequence = ""
         Dim ItemCnt As Integer
@@ -284,9 +284,8 @@ L1:
                     ItemCnt = ItemCnt + 1
                 Next
             End If
-            ' Unlike the department query, a lookup by name or id also counts as success when the
-            ' returned list has items.
-            hmmReturn = (pCol IsNot Nothing AndAlso pCol.Count > 0) OrElse (pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0)
+            ' As in the department query, success depends on the returned list holding items.
+            hmmReturn = (pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0)
         Catch ex As System.Exception
             Ern = Err.Number
             Erd = ex.Message
