@@ -37,7 +37,7 @@ Partial Public Class QBCommonCL
             vTT = ItemTypeEnum.NonInventory
         ElseIf InStr(es, "ITEMPAYMENT", CompareMethod.Text) Then
             vTT = ItemTypeEnum.Payment
-        ElseIf InStr(es, "ItemSalesTAXGROUP", CompareMethod.Text) Then
+        ElseIf InStr(es, "ItemSalesTAXGROUP", CompareMethod.Text) > 0 OrElse InStr(es, "ITEMSALESGROUPTAX", CompareMethod.Text) > 0 Then
             vTT = ItemTypeEnum.TaxGroup
         ElseIf InStr(es, "ItemSalesTAX", CompareMethod.Text) Then
             vTT = ItemTypeEnum.Tax
