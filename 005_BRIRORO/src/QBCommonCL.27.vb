@@ -80,7 +80,6 @@ Partial Public Class QBCommonCL
                     pFromDateTimeToModDateStr = pFromModDate & "T" & pFromModTime
                 End If
 
-                pFromDateTimeToModDateStr = ""
                 pFromTimeToModTimeStr = ""
                 pTimeToModTimeToModTimeStr = ""
                 If pToModDate <> "" Then
@@ -111,6 +110,7 @@ Partial Public Class QBCommonCL
                         End If
                         pCol.Add(VendorRet)
                         pAR(vARIndex) = pVendor
+                        vARIndex += 1
                         ' These out values end up holding the last vendor in the list.
                         pOutListID = VendorRet.Id
                         pOutEditSequence = VendorRet.SyncToken
