@@ -22,7 +22,7 @@ Partial Public Class QBCommonCL
 
     ''' <summary>
     ''' Looks up payment terms by name or id and appends each match to pCol. Returns True whenever
-    ''' pCol holds any entries afterwards. When a name or id is given, it also records the first
+    ''' the lookup returns any terms. When a name or id is given, it also records the first
     ''' match's Id and SyncToken.
     ''' </summary>
     Public Function TermsQuerySub(ByRef pCol As Collection,
@@ -62,17 +62,16 @@ Partial Public Class QBCommonCL
         Else
             QBAddVal(TermsQuery.Id, pListID)
         End If
-        ' Only pName is passed to the lookup. pOutReason receives any reason the lookup reports.
-        pOutListOf = QBAPIV3Cl.QBAPITermQuerySub(pName, , , , , pOutReason)
+        ' pName and pListID are passed to the lookup. pOutReason receives any reason it reports.
+        pOutListOf = QBAPIV3Cl.QBAPITermQuerySub(pName, pListID, , , , pOutReason)
         If pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0 Then
             For Each TermX In pOutListOf
                 pCol.Add(TermX)
             Next
         End If
 
-        ' This counts everything in pCol, including entries it held before the call when it was
-        ' not cleared.
-        TermsQuerySub = pCol IsNot Nothing AndAlso pCol.Count > 0
+        ' Success depends on the lookup returning terms, not on entries pCol held before.
+        TermsQuerySub = pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0
         If TermsQuerySub Then
             If pName <> "" OrElse pListID <> "" Then
                 ' Only the first match is recorded. SyncToken is the change token the service
@@ -206,8 +205,8 @@ Exit_Sub:
 
 PErr:
         If QBAPIV3Cl.MyTesting Then System.Diagnostics.Debugger.Break()
-        fnDebug(RequestMsgSetI.ToXMLString())
-        fnDebug(ResponseMsgSetI.ToXMLString())
+        If RequestMsgSetI IsNot Nothing Then fnDebug(RequestMsgSetI.ToXMLString())
+        If ResponseMsgSetI IsNot Nothing Then fnDebug(ResponseMsgSetI.ToXMLString())
 
         If Len(pName) > 0 And pReportErr Then
             Msg = "Item " & pName & " could not be retried from QuickBooks" & vbCrLf &
@@ -242,7 +241,7 @@ PErr:
             fnDebug("Item Inventory Query Problem Comm with QuickBooks " & vbCrLf &
                         Msg)
 
-            fnDebug(RequestMsgSetI.ToXMLString())
+            If RequestMsgSetI IsNot Nothing Then fnDebug(RequestMsgSetI.ToXMLString())
 
             ' The response set may be unset when the failure happened before a reply arrived.
             If ResponseMsgSetI Is Nothing Then
