@@ -35,9 +35,9 @@ Partial Public Class QBCommonCL
 
         ' The query takes TxnID before RefNo, the reverse of this function's own order. Only
         ' name, IDs, ref number, transaction dates, the from-modified date and time, the
-        ' to-modified date and pTxnIDAR are passed on. Max count, job, paid status,
-        ' to-modified time and the iteration settings have no effect here.
-        pOutBillRetList = QBAPIBillQuerySub(pName, pTxnID, pRefNo, pFromTxnDate, pToTxnDate, pFromModDate, pFromModTime, pToModDate, Nothing, Nothing, Nothing, Nothing, Nothing, 0, "", "", Nothing, pTxnIDAR, "", pOutReason)
+        ' to-modified date and time and pTxnIDAR are passed on. Max count, job, paid status
+        ' and the iteration settings have no effect here.
+        pOutBillRetList = QBAPIBillQuerySub(pName, pTxnID, pRefNo, pFromTxnDate, pToTxnDate, pFromModDate, pFromModTime, pToModDate, pToModTime, Nothing, Nothing, Nothing, Nothing, 0, "", "", Nothing, pTxnIDAR, "", pOutReason)
 
         ' A Nothing or empty list leaves the result False and all outputs Nothing.
         If aIsNothingOrEmpty(pOutBillRetList, "") = False Then
@@ -100,8 +100,8 @@ Handler:
         QBOpen("", True, False, "", False, True, "XML", "")
 
         ' The result goes into the shared field and is replaced only when the call returns, so
-        ' after an error the field still holds the previous call's list. Unlike the bill
-        ' query, the to-modified time is passed through here.
+        ' after an error the field still holds the previous call's list. The
+        ' to-modified time is passed through here.
         VendorCreditRetList = QBAPIVendorCreditQuerySub(pName, pTxnID, pRefNo, pFromTxnDate, pToTxnDate, pFromModDate, pFromModTime, pToModDate, pToModTime, Nothing, Nothing, Nothing, Nothing, 0, "", "", Nothing, pOutReason)
         ' Ignores job and vendorcredit num
 
