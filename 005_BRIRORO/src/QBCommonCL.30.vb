@@ -103,7 +103,7 @@ L1:
             pOutReason = "Vendor name/id is missing "
         Else
             VendorCreditAddSub = QBAPIVendorCreditAddSub(pOutVendorCreditAdd, Nothing, pName, pTxnDate, pRefNo, Nothing, False, Nothing, Nothing, Nothing, Nothing, pClass, pClassListId, pDueDate, Nothing, Nothing, Nothing, Nothing,
-                           Nothing, Nothing, False, Nothing, True, pDepartment, pDepartment, pTerms, pTermsListId, Nothing, Nothing, 0, True, Nothing, Nothing, Nothing, pCust, pCust, False, pOutReason)
+                           Nothing, Nothing, False, Nothing, True, pDepartment, pDepartmentListId, pTerms, pTermsListId, Nothing, Nothing, 0, True, Nothing, Nothing, Nothing, pCust, pCust, False, pOutReason)
         End If
 L1:
         QBF = "VendorCredit Add Sub Exit " & VendorCreditAddSub & " " & pOutReason
