@@ -91,8 +91,6 @@ Partial Public Class QBCommonCL
                 GoTo ExitFunction
             End If
 
-            line = lineDetailObj.InvoiceLineAdd
-
             '* get a line
             If (Not line Is Nothing) Then
                 ItemName = line.Itemref.name
@@ -111,7 +109,7 @@ Partial Public Class QBCommonCL
 
 ExitFunction:
 
-        fnDebug("Fine Line Object In Request msg Set exit " & FindLineObjectInRequestMsgSet & " " & pOutReason, 5, False, True, True, False, False)
+        fnDebug("Fine Line Object In Request msg Set exit " & IIf(FindLineObjectInRequestMsgSet Is Nothing, "Nothing", "Found") & " " & pOutReason, 5, False, True, True, False, False)
         Exit Function
 ErrHandler:
         Ern = Err.Number
@@ -233,7 +231,7 @@ ErrHandler:
 
             ' The sign is dropped, so "-12.50" is sent as "12.5"; an empty amount is passed on
             ' unchanged as "".
-            D = Math.Abs(Val(pAmt))
+            D = Math.Abs(Amt)
             pAmt = CStr(CDec(D))
         End If
         CheckAddSub = QBAPIV3Cl.QBAPIPurchaseAddSub(pOutCheckAdd, pAmt, pNameTypeStr, pPaymentType, pNameId, pName, pAccntFrom, pOutInAccntId, pDepartment,
@@ -342,7 +340,7 @@ ExitCancel:
             End If
 
             ' As with checks, "-12.50" becomes "12.5".
-            D = Math.Abs(Val(pAmt))
+            D = Math.Abs(Amt)
             pAmt = CStr(CDec(D))
         End If
         ' The payment type is always CreditCard, the print status passed is always -1 and no
