@@ -64,7 +64,7 @@ Partial Public Class QBCommonCL
             End If
             ' The amount is always made positive, and pCredit carries the direction. For example,
             ' "-25.50" becomes 25.5 and is passed on as "25.5".
-            D = Math.Abs(Val(pAmt))
+            D = Math.Abs(AmtDec)
             pAmt = CStr(CDec(D))
         End If
         CreditCardCreditAddSub = QBAPIV3Cl.QBAPIPurchaseAddSub(pOutCreditCardCreditAdd, pAmt, pNameTypeStr, ENPaymentType.ptCreditCard, pNameId, pName, pAccntFrom, pOutInAccntId, pDepartment, pOutInDepartmentID, pDate, pRefNo, False, pMemo, pMemo, pClass, pOutInClassID, ENPrintStatus.asNA, Nothing, pCredit, False, pAllowDupDocNum, pIncludeQueryParam, pOutReason)
@@ -173,23 +173,21 @@ LError1:
         Dim drfRC As Boolean
         Dim SaveMsg As String
         drfRC = False
-        pOutReason = Msg
+        pOutReason = Msg1
         Call DoErrorsNoReturnCancelStop(Msg1, "WARNING" + vbTab + vbTab + Msg1, "Hit Yes to retry the Transaction without the Set To Email flag, " + vbCrLf + vbCrLf + "No to not turn it the email flag off but you will fix in QuickBooks " + vbCrLf + "OR to skip transaction - will ask later, " + vbCrLf + vbCrLf + "Cancel to cancel import", vbYesNoCancel, -3, False, False, True, 1, True, Nothing)
         If RetB = vbYes Then
             ' Every occurrence in the XML is rewritten, not only the first one.
             pOutXML = Replace(pXML, "<EmailStatus>1", "<EmailStatus>0")
             Call fnDebug("Do Email FixRetry Retry ", 5, False, True, True, False, False)
 
-            ' On the first Yes for this instance the function returns False. Only later Yes
-            ' answers return True with pOutMsg set.
+            ' Every Yes answer returns True with pOutMsg set.
             If AskAboutChangingDefaultForEmail = False Then
                 AskAboutChangingDefaultForEmail = True
                 MM = "Change the default to always turn off email flag for invalid/missing email addresses?" + vbCrLf + "Must save the settings to make 'permanent'"
                 pOutReason = Msg
-            Else
-                DoEmailFixRetry = True ' retry with no email set flag
-                pOutMsg = pMsg
             End If
+            DoEmailFixRetry = True ' retry with no email set flag
+            pOutMsg = pMsg
         ElseIf RetB = vbCancel Then
             ' Cancel returns False, and the reason stops the import.
             pOutReason = "User Cancelled (DEFR19449)"
