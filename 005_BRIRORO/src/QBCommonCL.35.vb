@@ -139,7 +139,6 @@ ErrHand:
 
         On Error GoTo ErrHand
         pOutReason = ""
-        TransTypeStr = pTransRet.type.ToString
         pOutLineFnAR = Nothing
         pOutLineNamesAR = Nothing
         pOutLineOrTypeAR = Nothing
@@ -156,6 +155,7 @@ ErrHand:
             pOutReason = "Trans Ret is Nothing "
             GoTo TryExit
         End If
+        TransTypeStr = pTransRet.type.ToString
         Cnt = 0
         ' The order of the checks matters. "I" is tested first and matches any type name starting
         ' with I. "SalesR" and "SalesO" are needed to tell receipts from orders, since both start
