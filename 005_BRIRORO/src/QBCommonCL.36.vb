@@ -113,7 +113,7 @@ Partial Public Class QBCommonCL
             If Index < 0 Then
                 zAccntItem = ""
                 'Add the parent - seems parent will always be an Inventory Assembly or Inventory
-                If Not AddTheItem(zARParent, pItemTypeStr, pOutOrItemType, pOutObj, pAI, pAC, pAA, pAE, zPrice, zCost, pTax, pDesc, pTaxable, "", "", False, False, "", "", "", pInventoryDateStr, "", pOutReason) Then
+                If Not AddTheItem(zARParent, pItemTypeStr, pOutOrItemType, pOutObj, pAI, pAC, pAA, pAE, pPrice, pCost, pTax, pDesc, pTaxable, "", "", False, False, "", "", "", pInventoryDateStr, "", pOutReason) Then
                     Msg = "Unable to add Parent=" & zARParent & " for item=" & Item
                     pOutReason = Msg
                     Call DoErrorsNoReturnStdCancel(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
@@ -247,13 +247,12 @@ Partial Public Class QBCommonCL
 
 
             Dim ob As Object = pOutObj
-            Dummy = pOutObj.Type
+            If pOutObj IsNot Nothing Then Dummy = pOutObj.Type
 
-            ' Only results whose Type contains "ITEM", in any case, update ListID, EditSequence
-            ' and the item collection.
-            If InStr(UCase(Dummy), "ITEM") > 0 Then
+            ' Only a returned result object updates ListID, EditSequence and the item collection.
+            If ob IsNot Nothing Then
                 ListID = ob.Id
-                EditSequence = ob.SyncToken.getValue
+                EditSequence = ob.SyncToken
 
                 Ok = AddItemToARandCollection(pItem, Nothing, pOutOrItemType, ob, -9999, False, Nothing, "")
             End If
