@@ -329,7 +329,7 @@ ProcExit:
           Else
             ' Collapses runs of spaces so that Split does not produce empty words.
             pName = Replace(Replace(Replace(pName, "    ", " "), "   ", " "), "  ", " ")
-            sAR = Split(pName, " ")
+            sAR = Split(Trim(pName), " ")
             ' Three or more words map to first, middle and last, and words after the third are
             ' dropped. A single word sets only the first name.
             If sAR.Length > 2 Then

@@ -31,6 +31,7 @@ Partial Public Class QBCommonCL
     If Not pAddObj Is Nothing Then
     End If
 
+    On Error GoTo ErrHnd
     RC = QBAPIV3Cl.QBAPIVendorAddSub(pName, "", pLName, pFName, pMName, pSalutation, pSuffix, pPrintOnName, pCompany, pParent, pParentId, pPhone, pPhoneAlt, pPhoneMobile, pPhonePager, pFax, pBAddrAR, Nothing, pEmail, pWeb, pActive, pContact, pContactAlt, Nothing, Nothing, pNotes, False, False, pPaymentMethod, Nothing, pTerms, pTermsId, pDeliveryMethod, pTaxNumber, pAccntNo, pOpenBalStr, pOpenBalDate, p1099Str, pBillRateStr, pLimit, pOutVendor, pOutListId, pOutEditSequence, False, False, pOutReason)
     ' Success is judged by the returned vendor, not by the call's Boolean, so both must agree
     ' before a caller treats the add as done.
@@ -90,7 +91,7 @@ ErrHnd:
 
       ' The result of the API call becomes this function's return value. If it throws, the result
       ' stays False.
-      VendorModSub = BRIRORO.QBAPIV3Cl.QBAPIVendorModSub(pListID, pEditSequence, pOutVendor, pName, pLName, pFName, pMName, pSalutation, pSuffix, pPrintOnName, pCompany, Nothing, Nothing, pPhone, pPhoneAlt, pPhoneMobile, pPager, pFax, pBAddrAR, Nothing, pEmail, pWeb, pActive, pContact, pContactAlt, Nothing, Nothing, pNotes, pTaxNumber, pAccntNo, pTerms, pTermsId, p1099Str, True, pOutListId, pOutEditSequence, pOutReason)
+      VendorModSub = BRIRORO.QBAPIV3Cl.QBAPIVendorModSub(pListID, pEditSequence, pOutVendor, pName, pLName, pFName, pMName, pSalutation, pSuffix, pPrintOnName, pCompany, Nothing, Nothing, pPhone, pPhoneAlt, pPhoneMobile, pPhonePager, pFax, pBAddrAR, Nothing, pEmail, pWeb, pActive, pContact, pContactAlt, Nothing, Nothing, pNotes, pTaxNumber, pAccntNo, pTerms, pTermsId, p1099Str, True, pOutListId, pOutEditSequence, pOutReason)
     Catch ex As Exception
       Ern = Err.Number
       Erd = ex.Message
@@ -135,9 +136,9 @@ jmp:
       ' An empty or Nothing last name is taken from the last word of the full name. For example,
       ' "Mary  Ann Smith" gives "Smith".
       If pLName = "" Then
-        ' The two passes collapse runs of up to four spaces into one. A longer run, or a trailing
-        ' space, leaves an empty word, and a trailing space makes the derived last name empty.
-        nme = Replace(Replace(pName, "   ", " "), "  ", " ")
+        ' The two passes collapse runs of up to four spaces into one. A longer run leaves an empty
+        ' word; leading and trailing spaces are trimmed so the last word is never empty.
+        nme = Trim(Replace(Replace(pName, "   ", " "), "  ", " "))
         If nme <> "" Then
           pNameArray = Split(nme, " ")
           pLName = pNameArray.Last
