@@ -240,12 +240,13 @@ BailTry:
         If pFFn = "" Then pFFn = ProdPath & "CLXML.XML"
         ' A Nothing object writes no file and returns an empty string.
         If pMyAddObj IsNot Nothing Then
-            Dim myWriter As New StreamWriter(pFFn)
-            Dim mySerialize As New XmlSerializer(pMyAddObj.GetType())
-            mySerialize.Serialize(myWriter, pMyAddObj)
+            Using myWriter As New StreamWriter(pFFn)
+                Dim mySerialize As New XmlSerializer(pMyAddObj.GetType())
+                mySerialize.Serialize(myWriter, pMyAddObj)
 
-            myWriter.Close()
-            myRet = myWriter.ToString
+                myWriter.Close()
+            End Using
+            myRet = File.ReadAllText(pFFn)
         End If
         Return myRet
     End Function
