@@ -245,9 +245,6 @@ SkipCase:
             ' go to the query. The OR-type list, created-to date and subname match are applied to
             ' each returned item below.
             ItemsRetList = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, "", False, pType, pNameTypeStr, Nothing, True, True, False, ENMatchCriterion.mcNone, "", "", False, "", False, Nothing, 0, -33, CType(-3, ItemTypeEnum), Nothing, Nothing, pAddToARandCollection, "", "", "", "", "", "", pFromCreatedDate, "", "", "", False, "", pOutReason)
-            ' Every returned item is added here, before the type, date and name filters, so
-            ' pOutItemsLO can hold more items than pOutCnt counts.
-            pOutItemsLO.AddRange(ItemsRetList)
             If UseBulk Then
                 If DoingQBOE = False Then
                     IterationIDStr = Response.iteratorID
@@ -260,6 +257,9 @@ SkipCase:
                 pOutReason = "IE/ ItemsRetList is nothing " & pOutReason
                 GoTo ItemError
             End If
+            ' Every returned item is added here, before the type, date and name filters, so
+            ' pOutItemsLO can hold more items than pOutCnt counts.
+            pOutItemsLO.AddRange(ItemsRetList)
             CommonStubNew.WhereAt = "IQS, 2137 "
             Dim OneItemDoneBool As Boolean = False
 
@@ -514,6 +514,13 @@ SkipOrTypeQuery:
                         ItemObj = ORItemRet
                         LongName = QBAPIV3Cl.ItemSubTotalRet.Name
                         QBAPIV3Cl.ItemFN = LongName
+                        QBGetVal(QBAPIV3Cl.ItemSubTotalRet.MetaData.CreateTime, TmpDate, False, False, False)
+                        If Len(pFromCreatedDate) > 0 Then
+                            If TmpDate < pFromCreatedDate Then GoTo NextItemLE
+                        End If
+                        If Len(pToCreatedDate) > 0 Then
+                            If TmpDate > pToCreatedDate Then GoTo NextItemLE
+                        End If
                         If Found Then
                             QBAPIV3Cl.ItemServiceCollection.Add(ORItemRet)
                             TmpColObj = QBAPIV3Cl.ItemServiceCollection
@@ -523,6 +530,13 @@ SkipOrTypeQuery:
                         CommonStubNew.WhereAt = "IQS, Good Type Tax"
                         QBAPIV3Cl.ItemSalesTaxRet = ORItemRet
                         ItemObj = ORItemRet
+                        QBGetVal(QBAPIV3Cl.ItemSalesTaxRet.MetaData.CreateTime, TmpDate, False, False, False)
+                        If Len(pFromCreatedDate) > 0 Then
+                            If TmpDate < pFromCreatedDate Then GoTo NextItemLE
+                        End If
+                        If Len(pToCreatedDate) > 0 Then
+                            If TmpDate > pToCreatedDate Then GoTo NextItemLE
+                        End If
                         If Found Then
                             QBAPIV3Cl.ItemSalesTaxCollection.Add(ORItemRet)
                             TmpColObj = QBAPIV3Cl.ItemSalesTaxCollection
@@ -555,6 +569,13 @@ SkipOrTypeQuery:
                         QBAPIV3Cl.ItemDiscountRet = ORItemRet
                         ItemObj = ORItemRet
                         LongName = QBAPIV3Cl.ItemDiscountRet.Name
+                        QBGetVal(QBAPIV3Cl.ItemDiscountRet.MetaData.CreateTime, TmpDate, False, False, False)
+                        If Len(pFromCreatedDate) > 0 Then
+                            If TmpDate < pFromCreatedDate Then GoTo NextItemLE
+                        End If
+                        If Len(pToCreatedDate) > 0 Then
+                            If TmpDate > pToCreatedDate Then GoTo NextItemLE
+                        End If
                         If Found Then
                             If QBAPIV3Cl.ItemDiscountCollection Is Nothing Then
                                 QBAPIV3Cl.ItemDiscountCollection = New Collection
@@ -569,6 +590,13 @@ SkipOrTypeQuery:
                         QBAPIV3Cl.ItemPaymentRet = ORItemRet
                         ItemObj = ORItemRet
                         LongName = QBAPIV3Cl.ItemPaymentRet.Name
+                        QBGetVal(QBAPIV3Cl.ItemPaymentRet.MetaData.CreateTime, TmpDate, False, False, False)
+                        If Len(pFromCreatedDate) > 0 Then
+                            If TmpDate < pFromCreatedDate Then GoTo NextItemLE
+                        End If
+                        If Len(pToCreatedDate) > 0 Then
+                            If TmpDate > pToCreatedDate Then GoTo NextItemLE
+                        End If
                         If Found Then
                             QBAPIV3Cl.ItemPaymentCollection.Add(ORItemRet)
                             TmpColObj = QBAPIV3Cl.ItemPaymentCollection
@@ -613,8 +641,7 @@ SkipOrTypeQuery:
                     pOutEditSequence = EditSequence
                     pCollectionItemRet.Add(ItemObj)
                     ' The output arrays grow by the size of the current batch whenever the index
-                    ' passes their bound. The index itself comes from ItemXndx after AddItemToAR,
-                    ' not from a local counter.
+                    ' passes their bound. The index advances by one for each item stored.
                     If pOutItemNdx > UBound(pOutItemFNAR) Then
                         ReDim Preserve pOutItemOrTypeAR(pOutItemNdx + ItemsRetList.Count)
 
@@ -647,7 +674,9 @@ SkipOrTypeQuery:
 
 
                     CommonStubNew.WhereAt = "IQS, 2411 " & FullName
-                    pOutItemNdx = QBAPIV3Cl.ItemXndx
+                    pOutItemFNAR(pOutItemNdx) = FullName
+                    pOutItemNameAR(pOutItemNdx) = LongName
+                    pOutItemNdx = pOutItemNdx + 1
                 End If
 
                 If Found = True And pAddToARandCollection = False Then
