@@ -57,7 +57,7 @@ Partial Public Class QBCommonCL
             End If
 
             If ln2 > 0 Then
-                If Len(pDat) > ln2 Then
+                If Len(CStr(pDat)) > ln2 Then
                     Msg = "Length Exceeded Maximum - truncating " & pDat
                     fnDebug(Msg, 5, False, True, True, False, False)
                     ' Truncation runs before formatting, so a formatted amount can still be longer
@@ -83,8 +83,9 @@ Partial Public Class QBCommonCL
                     pObj.SetAsString(nData)
 
                 Catch ex As Exception
-                    ' A SetAsString failure is ignored, and the function still returns True.
-                    iNop = iNop
+                    ' A SetAsString failure returns False with the reason in pOutReason.
+                    pOutReason = ex.Message
+                    Return False
                 End Try
             Else
                 Try
@@ -165,7 +166,7 @@ QBSetVal_Err:
         ' v84 - must truncate value if field too long
         Dim ln2 As Object
         On Error Resume Next
-        ln2 = pObj.FullyQualifiedName.GetMaxLength
+        ln2 = pObj.value.GetMaxLength
         Ern = Err.Number : Erd = Err.Description
         If Ern Then ln2 = -3 'Not Sure - use fake one!
         On Error GoTo 0
