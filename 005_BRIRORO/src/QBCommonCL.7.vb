@@ -109,6 +109,7 @@ RetryRequest:
                 If formSpecialchkRepSpecCharsB4DoChecked AndAlso (formSpecialchkRepSpecCharsChecked OrElse frmSpecialchkRepAllSpecCharsChecked) AndAlso bFirstPass Then
                     CommonStubNew.fnDebug("QuickBooks Do Request - Doing the Request XML string " & SpecXML, 5, False, True, True, False, False)
                     pResponseMsgSet = QBSessionManager.DoRequestsFromXMLString(SpecXML)
+                    bFirstPass = False
                 ElseIf MyXML <> "" Then
                     CommonStubNew.fnDebug("QuickBooks Do Request Using my XML" & MyXML, 5, False, True, True, False, False)
                     pResponseMsgSet = QBSessionManager.DoRequestsFromXMLString(MyXML)
