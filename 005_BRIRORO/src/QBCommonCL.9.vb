@@ -125,13 +125,13 @@ L1:
             Tmp = "CreditMemo Query Sub Request " & RequestMsgSetQ.ToXMLString
             fnDebug(Tmp, 5, False, True, True, False, False)
         Else
-            Tmp = "CreditMemo Query Sub Request " & RequestMsgSetQ.ToXMLString : fnDebug(Tmp, 5, False, True, True, False, False)
+            Tmp = "CreditMemo Query Sub Request Nothing" : fnDebug(Tmp, 5, False, True, True, False, False)
         End If
         If ResponseMsgSetQ IsNot Nothing Then
             Tmp = "CreditMemo Query Sub Resposne " & ResponseMsgSetQ.ToXMLString
             fnDebug(Tmp, 5, False, True, True, False, False)
         Else
-            Tmp = "CreditMemo Query Sub Resposne " & ResponseMsgSetQ.ToXMLString
+            Tmp = "CreditMemo Query Sub Resposne Nothing"
             fnDebug(Tmp, 5, False, True, True, False, False)
         End If
         pOutReason = Msg
