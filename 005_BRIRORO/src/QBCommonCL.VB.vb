@@ -37,7 +37,7 @@ Partial Public Class QBCommonCL
         pOutReason = ""
         AddTo = QBAPIV3Cl.ItemXndx
         WhereAt = "ARTARC, Entered " & pItem
-        ' The default of -9999 writes at ItemXndx and advances it below; any index of 0 or more
+        ' The default of -9999 writes at ItemXndx and records it in ThisItemNdx below; any index of 0 or more
         ' overwrites that slot and does not advance.
         If pNdx > -1 Then
             AddTo = pNdx
@@ -91,9 +91,8 @@ Partial Public Class QBCommonCL
 
             QBAPIV3Cl.ItemXTypeStrAR(AddTo) = pItemType
             If pNdx < 0 Then
-                AddTo = AddTo + 1
-                ' ThisItemNdx keeps the slot index from before the increment.
-                QBAPIV3Cl.ThisItemNdx = AddTo - 1
+                ' ThisItemNdx keeps the slot index just filled.
+                QBAPIV3Cl.ThisItemNdx = AddTo
             End If
 
             If pAddToCol Then
@@ -152,9 +151,9 @@ Partial Public Class QBCommonCL
 
             End Select
 
-            ' The fifth character of the type string decides whether the vendor is read. Types
+            ' The first character of the type string decides whether the vendor is read. Types
             ' starting with "S" skip the part number.
-            OtherType = Mid(QBAPIV3Cl.ItemXTypeStrAR(AddTo), 5, 1)
+            OtherType = Left(QBAPIV3Cl.ItemXTypeStrAR(AddTo), 1)
             If OtherType = "I" Or OtherType = "A" Or OtherType = "N" Or OtherType = "S" Then
                 QBGetValFN(tPOItem.PrefVendorRef, QBAPIV3Cl.ItemXPrefVendorAR(AddTo), False, False)
                 If Left(QBAPIV3Cl.ItemXTypeStrAR(AddTo), 1) <> "S" Then
@@ -172,7 +171,7 @@ Partial Public Class QBCommonCL
         End If
         If QBAPIV3Cl.ThisItemNdx > -1 Then
             WhereAt = "after items 222555"
-            If QBAPIV3Cl.ItemXTypeAR(QBAPIV3Cl.ThisItemNdx) = ItemTypeEnum.Inventory Then
+            If QBAPIV3Cl.ItemXTypeAR(QBAPIV3Cl.ThisItemNdx) = ItemTypeEnum.Group Then
                 WhereAt = "after items 222556"
                 bIsItemGroup = True
             End If
