@@ -55,6 +55,8 @@ IIMErr:
 			Resume Next
 		ElseIf QBAPIV3Cl.MyTesting Then
 			Stop
+			pOutReason = Msg
+			DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
 		Else
 			If QBAPIV3Cl.MyTesting Then
 				Stop
@@ -172,9 +174,9 @@ IIMErr:
 					AvPct = ((TrnsTotalNum - SubTot) / SubTot)
 					TestTtl = (SubTot + STaxAmt)
 					TmpAmtCalc = Math.Round(SubTot * PrmtPctNum, 2)
-					' This compares the unrounded product exactly. With 7% of 100 that is 7 = 7.
+					' This compares the product rounded to cents. With 7% of 100 that is 7 = 7.
 					' Any difference reports the mismatch and returns False.
-					If STaxAmt <> STaxAmtCalc Then
+					If STaxAmt <> Math.Round(STaxAmtCalc, 2) Then
 						Msg = "Tax amount (" & pAmt & ") is not = tax rate (" & pPrice & ") * SubTotal (" & SubTot
 						pOutReason = Msg
 						DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
@@ -242,7 +244,7 @@ tab2:
 				pOutReason = Msg
 				DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
 			Else
-				QBSetValFN(pLineObj.ItemRef, ListName, False)
+				QBSetValFN(pLineObj.ItemRef, Item, False)
 				If Len(pAmt) > 0 Then
 					' The amount is written positive with two decimals, e.g. "-7" becomes "7.00".
 					tmpStr = Format(-Val(pAmt), CurrencyPurchaseFormat)
@@ -250,6 +252,7 @@ tab2:
 				End If
 				ListName = QBAPIV3Cl.Desc
 				QBSetVal(pLineObj.Description, XMLClean2QBFC(ListName, False, False, ""), False, False, False, True, False, "")
+				RtnVal = True
 			End If
 		End If
 ' Both labels share one exit, so error paths return with RtnVal still False.
