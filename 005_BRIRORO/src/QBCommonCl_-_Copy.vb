@@ -64,7 +64,7 @@ ErrorHandler:
         If pName = "" Then
             pOutReason = "No name "
         Else
-            If pName.ToUpper().StartsWith("NET") AndAlso Len(pName) > 4 AndAlso pDueDays = "" Then
+            If pName.ToUpper().StartsWith("NET") AndAlso Len(pName) > 3 AndAlso pDueDays = "" Then
                 netDays = CInt(Val(Mid(pName, 4)))
                 If netDays > 0 Then
                     pDueDays = CStr(netDays)
@@ -93,6 +93,7 @@ ErrorHandler:
         If Err.Number = qbErrNotInVer Then
             Resume Next
         End If
+        pOutReason = CommonStubNew.Msg
         CommonStubNew.DoErrorsNoReturnStd(CommonStubNew.Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         If QBAPIV3Cl.MyTesting Then
             Stop
@@ -148,7 +149,7 @@ ErrorHandler:
             pOutReason = "No name "
         Else
             QBOpen("", True, False, "", False, True, "XML", "")
-            If pName.ToUpper().StartsWith("NET") AndAlso Len(pName) > 4 AndAlso pDueDays = "" Then
+            If pName.ToUpper().StartsWith("NET") AndAlso Len(pName) > 3 AndAlso pDueDays = "" Then
                 netDays = CInt(Val(Mid(pName, 4)))
                 If netDays > 0 Then
                     pDueDays = CStr(netDays)
@@ -172,6 +173,7 @@ ErrorHandler:
         If Err.Number = qbErrNotInVer Then
             Resume Next
         End If
+        pOutReason = CommonStubNew.Msg
         CommonStubNew.DoErrorsNoReturnStd(CommonStubNew.Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         If QBAPIV3Cl.MyTesting Then
             Stop
