@@ -132,7 +132,7 @@ Partial Public Class QBAPIV3Cl
                                             , Optional pTaxApplicableOn As String = "Sales" _
                                     , Optional ByRef pOutRetObj As TaxService = Nothing _
                                             , Optional pTaxRateName As String = "TaxRateName" _
-                                            , Optional pOutSyncToken As String = "" _
+                                            , Optional ByRef pOutSyncToken As String = "" _
                                             , Optional ByRef pOutReason As String = "") As Boolean
 
         Dim myTaxCodeService As TaxService = New TaxService
@@ -218,6 +218,12 @@ Partial Public Class QBAPIV3Cl
             End If
 
         Catch ex As Exception
+            If saveRequestFmt IsNot Nothing Then
+                With theContext.IppConfiguration.Message
+                    .Request.SerializationFormat = saveRequestFmt
+                    .Response.SerializationFormat = saveResponseFmt
+                End With
+            End If
             pOutReason = "Tax Service Add Sub Err=" & ex.Message
             If Not ex.InnerException Is Nothing Then
                 pOutReason &= " " & ex.InnerException.Message
