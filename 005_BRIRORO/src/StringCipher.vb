@@ -96,9 +96,13 @@ Public NotInheritable Class StringCipher
         ReDim plainTextBytes(cipherTextBytes.Length - 1)
 
         Dim decryptedByteCount As Integer
-        decryptedByteCount = cryptoStream.Read(plainTextBytes,
-        0,
-        plainTextBytes.Length)
+        Dim readCount As Integer
+        Do
+            readCount = cryptoStream.Read(plainTextBytes,
+            decryptedByteCount,
+            plainTextBytes.Length - decryptedByteCount)
+            decryptedByteCount += readCount
+        Loop While readCount > 0
 
         memoryStream.Close()
         cryptoStream.Close()
