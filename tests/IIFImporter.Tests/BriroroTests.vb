@@ -117,4 +117,126 @@ Public Class BriroroTests
         Assert.False(Com.CustomerAddSub("Acme Stores", pOutReason:=Reason))
         Assert.Contains("Duplicate Name", Reason)
     End Sub
+
+    ' A department three levels deep goes in under a two-level parent that is already there.
+    <Fact>
+    Public Sub DepartmentIsAddedUnderAnExistingTwoLevelParent()
+        Dim Reason As String = ""
+        QBAPIV3Cl.DepartmentSupported = True
+        Assert.True(QBAPIV3Cl.QBAPIDepartmentAddSub("East:North:Store", pOutReason:=Reason), Reason)
+        Assert.True(QBAPIV3Cl.QBAPIDepartmentAddSub("East:North:Shop", pOutReason:=Reason), Reason)
+    End Sub
+
+    ' A customer's web address that starts with https is stored as given.
+    <Fact>
+    Public Sub CustomerWebAddressKeepsItsHttpsScheme()
+        Dim Reason As String = "", Cust As Customer = Nothing
+        Assert.True(Com.CustomerAddSub("Acme Stores", pWeb:="https://acme.example", pOutReason:=Reason), Reason)
+        Assert.True(Com.CustomerQuerySub("Acme Stores", pOutRet:=Cust, pOutReason:=Reason), Reason)
+        Assert.Equal("https://acme.example", Cust.WebAddr.URI)
+    End Sub
+
+    ' The duplicate check of a vendor credit asks for its document number.
+    <Fact>
+    Public Sub AVendorCreditIsFoundByItsDocumentNumber()
+        QBAPIV3Cl.TheDataService.Add(New VendorCredit With {.DocNumber = "VC-1"})
+        Dim Reason As String = ""
+        Dim Found As List(Of VendorCredit) = QBAPIV3Cl.QBAPIVendorCreditQuerySub(pDocNum:="VC-1", pOutReason:=Reason)
+        Assert.True(Found IsNot Nothing AndAlso Found.Single().DocNumber = "VC-1", Reason)
+    End Sub
+
+    ' The credit memo scan asks for those changed since a day, given as a date and a date and time.
+    <Fact>
+    Public Sub TheCreditMemoScanFindsACreditMemoChangedToday()
+        Dim Reason As String = "", Id As String = ""
+        Assert.True(Com.CustomerAddSub("Acme Stores", pOutListID:=Id, pOutReason:=Reason), Reason)
+        QBAPIV3Cl.TheDataService.Add(New CreditMemo With {.DocNumber = "CM-1", .CustomerRef = New ReferenceType With {.Value = Id}})
+        Assert.True(Com.CreditMemoQuerySub(pFromModDate:=Format(Now, "yyyy-MM-dd"), pFromModTime:=Format(Now, "yyyy-MM-dd HH:mm:ss"), pOutReason:=Reason), Reason)
+        Assert.Equal("CM-1", Com.CreditMemoRetList.Single().DocNumber)
+    End Sub
+
+    ' An account the lists do not hold yet is found online by its number alone, as the importer
+    ' looks up an account name that is a number.
+    <Fact>
+    Public Sub AnAccountOnlyOnlineIsFoundByNumber()
+        Dim Reason As String = ""
+        Assert.True(Com.AccountAddSub("Sales", AccountTypeEnum.Income, pOutReason:=Reason), Reason)
+        Dim Rent As Account = QBAPIV3Cl.TheDataService.Add(New Account With {.Name = "Rent", .AcctNum = "6100", .AccountType = AccountTypeEnum.Expense, .AccountTypeSpecified = True})
+        Dim N As Integer = QBAPIV3Cl.GetAccountNdx("", False, "", True, "6100")
+        Assert.True(N >= 0)
+        Assert.Equal(Rent.Id, QBAPIV3Cl.AccountIDAR(N))
+    End Sub
+
+    ' A bill payment by check, as the importer starts one from a BILLPMT record, carries the
+    ' record's document number as its check number.
+    <Fact>
+    Public Sub BillPaymentByCheckCarriesTheCheckNumber()
+        Dim Reason As String = ""
+        Assert.True(Com.AccountAddSub("Checking", AccountTypeEnum.Bank, pOutReason:=Reason), Reason)
+        Assert.True(Com.AccountAddSub("Accounts Payable", AccountTypeEnum.AccountsPayable, pOutReason:=Reason), Reason)
+        Assert.True(Com.VendorAddSub("Paper Mill", pOutReason:=Reason), Reason)
+        Dim Pmt As New BillPayment
+        Assert.True(QBAPIV3Cl.QBAPIBillPaymentAddSub(Pmt, BillPaymentTypeEnum.Check, "40.00", "Paper Mill", Nothing, "Checking", Nothing, "Accounts Payable", Nothing, Nothing, Nothing, "03/06/2024", "777", False, "", pOutReason:=Reason), Reason)
+        Assert.Equal("777", CType(Pmt.AnyIntuitObject, BillPaymentCheck).CheckDetail.CheckNum)
+    End Sub
+
+    ' A credit memo added with the to-print and to-email flags (IIF TOPRINT/TOSEND) is marked so.
+    <Fact>
+    Public Sub CreditMemoSetToPrintAndEmailIsMarkedSo()
+        AddSaleables()
+        Dim Reason As String = ""
+        Dim Memo As CreditMemo = Nothing
+        Assert.True(Com.CreditMemoAddSub("Acme Stores", "2024-03-01", pRefNo:="CM-1", pSetToPrint:=True, pSetToEmail:=True, pOutAddObj:=Memo, pOutReason:=Reason), Reason)
+        Assert.Equal(PrintStatusEnum.NeedToPrint, Memo.PrintStatus)
+        Assert.Equal(EmailStatusEnum.NeedToSend, Memo.EmailStatus)
+    End Sub
+
+    ' A vendor credit with a department (location) name, as the vendor credit import passes it,
+    ' refers to that department by its id.
+    <Fact>
+    Public Sub AVendorCreditRefersToItsDepartmentById()
+        Dim Reason As String = ""
+        Dim VC As VendorCredit = Nothing
+        Assert.True(Com.VendorAddSub("Paper Mill", pOutReason:=Reason), Reason)
+        Dim DeptId As String = QBAPIV3Cl.TheDataService.Add(New Department With {.Name = "East"}).Id
+        Assert.True(Com.VendorCreditAddSub(VC, "Paper Mill", "", "2024-03-01", "VC-1", pDepartment:="East", pDepartmentListId:="", pOutReason:=Reason), Reason)
+        Assert.Equal(DeptId, VC.DepartmentRef.Value)
+    End Sub
+
+    ' A terms name such as "Net5" with no due days given takes its due days from the name.
+    <Fact>
+    Public Sub NetTermsWithoutDueDaysTakeThemFromTheName()
+        Dim Reason As String = "", T As Term = Nothing
+        Assert.True(Com.StandardTermsAddSub("Net5", pOutRetObj:=T, pOutReason:=Reason), Reason)
+        Assert.Equal(5, CInt(T.AnyIntuitObjects(0)))
+    End Sub
+
+    ' An employee's full name with a trailing space and no last name given still gives the last name.
+    <Fact>
+    Public Sub EmployeeNamesAreTakenFromAFullNameWithATrailingSpace()
+        Dim Reason As String = "", Emp As Employee = Nothing
+        Assert.True(Com.EmployeeAddSub(Emp, "John Smith ", pOutReason:=Reason), Reason)
+        Assert.Equal("Smith", Emp.FamilyName)
+    End Sub
+
+    ' A new sign-in saved over a longer profile file is read back (the old bytes are gone).
+    <Fact>
+    Public Sub AProfileSavedOverALongerOneIsReadBack()
+        Dim Reason As String = "", FFn As String = Path.Combine(Store, "profile.dat")
+        QBAPIV3Cl._ippRealmOAuthProfile.accessSecret = New String("s"c, 400)
+        Assert.True(QBAPIV3Cl.saveProfileToDisk(FFn, False, "", Reason), Reason)
+        QBAPIV3Cl._ippRealmOAuthProfile.accessSecret = "secret"
+        Assert.True(QBAPIV3Cl.saveProfileToDisk(FFn, False, "", Reason), Reason)
+        Assert.Equal("secret", New QBAPIV3Cl().readProfileFromDisk(FFn, Reason)?.accessSecret)
+    End Sub
+
+    ' The deposit export asks for the deposits changed since a date.
+    <Fact>
+    Public Sub DepositsAreFoundByTheirLastUpdatedDate()
+        Dim Reason As String = ""
+        QBAPIV3Cl.TheDataService.Add(New Deposit With {.DocNumber = "D-1"})
+        Dim Found = QBAPIV3Cl.QBAPIDepositQuerySub("", "", "", "", "", CType(-3, PaymentTypeEnum), "", "", Date.Today.AddDays(-1).ToString("yyyy-MM-dd"), pOutReason:=Reason)
+        Assert.True(Found IsNot Nothing, Reason)
+        Assert.Equal("D-1", Found.Single().DocNumber)
+    End Sub
 End Class
