@@ -111,7 +111,7 @@ Partial Public Class QBAPIV3Cl
                     If Ndx > -1 Then
                         pOutInCurrencyId = CompanyCurrencyIDAR(Ndx)
                     Else
-                        pOutReason = CStr("Currency/Currency not found ") & pCurrency
+                        pOutReason = "Currency/Currency not found " & pCurrency
                         Exit Function
                     End If
                 End If

@@ -161,7 +161,7 @@ Partial Public Class QBAPIV3Cl
                     NewExpLine.AmountSpecified = True
                 Else
                     I = 2
-                    pOutReason = CStr("Invalid Amt ") & pAmt
+                    pOutReason = "Invalid Amt " & pAmt
                     GoTo TheExit
                 End If
             End If
@@ -182,7 +182,7 @@ Partial Public Class QBAPIV3Cl
                 If String.IsNullOrEmpty(pOutInClassID) = True Then
                     Dim ClassList As List(Of Intuit.Ipp.Data.[Class]) = QBAPIClassQuerySub(pClass, Nothing, Nothing, "", Nothing, Nothing, Nothing, False, "")
                     If ClassList Is Nothing OrElse ClassList.Count < 1 Then
-                        pOutReason = CStr("Class not found ") & pClass
+                        pOutReason = "Class not found " & pClass
                         Return RetVal
                     End If
                     pOutInClassID = ClassList(0).Id
@@ -312,7 +312,7 @@ TheExit:
         Dim MyTotal As Decimal = 0
         Dim MyUnitPrice As Decimal = 0
 
-        pOutReason = CStr("Adding Account Based Exp for Account=") & pAccountName
+        pOutReason = "Adding Account Based Exp for Account=" & pAccountName
 
         Try
             Dim NewExpLine As New Intuit.Ipp.Data.Line
@@ -337,7 +337,7 @@ TheExit:
                 End If
             End If
 
-            pOutReason = CStr(" Account=") & pAccountName & " Have Account "
+            pOutReason = " Account=" & pAccountName & " Have Account "
 
             If String.IsNullOrEmpty(pDesc) = False Then
                 ' Descriptions are cut to their first 100 characters, so a 150-character text
@@ -430,7 +430,7 @@ TheExit:
         End Try
 
 TheExit:
-        MN = CStr("AB API Add Account Based Expense Line Exit ") & CStr(RetVal) & " " & pOutReason & " accnt=" & pAccountName & "/" & pOutInAccountId
+        MN = "AB API Add Account Based Expense Line Exit " & CStr(RetVal) & " " & pOutReason & " accnt=" & pAccountName & "/" & pOutInAccountId
         fnDebug(MN, 5, False, True, True, False, False)
         Return RetVal
     End Function

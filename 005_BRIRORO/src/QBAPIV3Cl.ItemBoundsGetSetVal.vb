@@ -264,7 +264,7 @@ On Error Resume Next
 On Error Resume Next
         If (pObj IsNot Nothing) Then
             If pAsString Then
-                pDat = CStr(pObj.ToString)
+                pDat = pObj.ToString
             Else
                 pDat = pObj
             End If

@@ -423,7 +423,7 @@ L0:
                 ItemXParentAR(xNdx) = lObj.ParentRef.name
             End If
             ItemXTaxCodeAR(xNdx) = GetItemTaxCode(lObj, "")
-            fnDebug("AI2AR, ItemX Tax Code=" & CStr(ItemXTaxCodeAR(xNdx)) & " ndx=" & CStr(xNdx), 5, False, True, True, False, False)
+            fnDebug("AI2AR, ItemX Tax Code=" & ItemXTaxCodeAR(xNdx) & " ndx=" & CStr(xNdx), 5, False, True, True, False, False)
             ItemXIDAR(xNdx) = lObj.Id
 
             WhereAt = "AITAR 6666 "
