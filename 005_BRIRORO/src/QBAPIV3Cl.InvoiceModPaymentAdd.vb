@@ -234,7 +234,7 @@ Partial Public Class QBAPIV3Cl
 
 			If pAccntRec <> "" OrElse pAccntAccRecId <> "" Then
 
-				n = GetAccountNdx(pAccntRec, False, pAccntAccRecId, True, "", CType(1, AccountTypeEnum), False, Nothing, True, pAccntAccRecId, "", Nothing, "true", False, False, False, False, False, pOutReason)
+				n = GetAccountNdx(pAccntRec, False, pAccntAccRecId, True, "", AccountTypeEnum.AccountsReceivable, False, Nothing, True, pAccntAccRecId, "", Nothing, "true", False, False, False, False, False, pOutReason)
 				If n < 0 Then
 					pOutReason = "Account Receivable account not found " & pAccntRec & " (" & pAccntAccRecId & ")"
 					GoTo DoExit

@@ -241,13 +241,13 @@ Partial Public Class QBAPIV3Cl
                 ' pType ends with an invalid-type reason.
                 If (Not ((pTypeStr = "") OrElse pTypeStr.Contains(","))) OrElse (CInt(pType) > -1) Then
                     If pTypeStr = "" Then
-                        If pType = 8 Then
+                        If pType = ItemTypeEnum.Service Then
                             pTypeStr = "Service"
-                        ElseIf pType = 5 Then
+                        ElseIf pType = ItemTypeEnum.NonInventory Then
                             pTypeStr = "NonInventory"
-                        ElseIf pType = 4 Then
+                        ElseIf pType = ItemTypeEnum.Inventory Then
                             pTypeStr = "Inventory"
-                        ElseIf pType = 1 Then
+                        ElseIf pType = ItemTypeEnum.Category Then
                             pTypeStr = "Category"
 
                         Else

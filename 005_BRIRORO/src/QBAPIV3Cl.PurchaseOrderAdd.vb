@@ -228,13 +228,13 @@ Partial Public Class QBAPIV3Cl
         poLine.Amount = 100D
         poLine.AmountSpecified = True
         poLine.Description = "line 1"
-        poLine.DetailType = CType(7, LineDetailTypeEnum)
+        poLine.DetailType = LineDetailTypeEnum.ItemBasedExpenseLineDetail
         poLine.DetailTypeSpecified = True
         lineDetail.Qty = 4D
         lineDetail.QtySpecified = True
         lineDetail.ItemRef = New ReferenceType With {.name = testItem.Name, .Value = testItem.Id}
         lineDetail.AnyIntuitObject = 25D
-        lineDetail.ItemElementName = CType(2, ItemChoiceType)
+        lineDetail.ItemElementName = ItemChoiceType.UnitPrice
         lineDetail.TaxCodeRef = New ReferenceType With {.Value = "TAX"}
         poLine.AnyIntuitObject = lineDetail
         lines.Add(poLine)
