@@ -355,7 +355,7 @@ EH:     CommonStubNew.Ern = Err.Number : CommonStubNew.Erd = Err.Description : C
         End If
         pOutReason = CommonStubNew.Msg
         CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "CRITICAL" & vbTab & CommonStubNew.Msg,
-                                  "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+                                  "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Return vIDr
 
     End Function
@@ -457,7 +457,7 @@ EH:     CommonStubNew.Ern = Err.Number : CommonStubNew.Erd = Err.Description : C
         End If
         pOutReason = CommonStubNew.Msg
         CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "CRITICAL" & vbTab & CommonStubNew.Msg,
-                              "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+                              "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Return vFnd
     End Function
 

@@ -416,7 +416,7 @@ Done:
             dbg = "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason
             ' Besides the reason string, failures here also go through DoErrorsNoReturn with a
             ' line marked CRITICAL.
-            Call DoErrorsNoReturn(pOutReason, dbg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            Call DoErrorsNoReturn(pOutReason, dbg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
             GoTo Done
         End Try
 Done:

@@ -72,7 +72,7 @@ Partial Public Class QBAPIV3Cl
 
                 Dim pStackTrace2 As String
                 pStackTrace2 = Right(ex.StackTrace, 10)
-                DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn.ToString & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+                DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn.ToString & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
             End Try
         End If
         ' This log line is written on every call, including a Nothing currency.
@@ -210,7 +210,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting Then
                 Debugger.Break()
             End If
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn.ToString & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn.ToString & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         ' The exit is logged only on failure or when a reason was set.
         If Not AddToAccountArrayFromObjRet OrElse (pOutReason <> "") Then
@@ -312,7 +312,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting Then
                 Debugger.Break()
             End If
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn.ToString & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn.ToString & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         If Not AddToTermArrayFromObj OrElse pOutReason <> "" Then
             fnDebug("Add Term 2 Array From Obj exit " & AddToTermArrayFromObj & " " & pOutReason, 5, False, True, True, False, False)
@@ -467,7 +467,7 @@ ErrHandler:
             End If
         End If
 
-        DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Exit Function
     End Function
 

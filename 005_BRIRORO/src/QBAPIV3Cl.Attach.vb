@@ -134,7 +134,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting Then Stop
             CommonStubNew.DoErrorsNoReturn(pOutReason,
                                "CRITICAL" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate",
-                               4, 7, False, False, True, 1, True, Nothing)
+                               vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 EndFunction:
         CommonStubNew.fnDebug("QB API Attach Exit " & xAns & " " & pOutReason, 5, False, True, True, False, False)

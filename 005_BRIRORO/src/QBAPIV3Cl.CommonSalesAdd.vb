@@ -706,7 +706,7 @@ Partial Public Class QBAPIV3Cl
             DoErrorsNoReturn(pOutReason,
                           "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason,
                           "Hit YES to continue, NO to terminate",
-                          4, 7, False, False, True, 1, True, Nothing)
+                          vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 ' Every exit except a failed context setup passes through here and logs the result, reason and
 ' notes.

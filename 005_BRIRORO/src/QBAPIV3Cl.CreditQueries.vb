@@ -411,7 +411,7 @@ Lgetout:
                 Debugger.Break()
             End If
             ' Failures also go to DoErrorsNoReturn, not only to pOutReason.
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try   ' End of for each row in datatable
 Lgetout:
 

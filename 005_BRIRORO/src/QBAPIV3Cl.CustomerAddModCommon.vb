@@ -244,7 +244,7 @@ Partial Public Class QBAPIV3Cl
                 pOutReason &= " " & ex.StackTrace.ToString
                 Debugger.Break()
             End If
-            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 GetOut:
         fnDebug("QBAP Customer Mod Common Sub exit " & QBAPICustomerAddModCommonSub & " " & pOutReason & " ParentId=" & pParentId, 5, False, True, True, False, False)

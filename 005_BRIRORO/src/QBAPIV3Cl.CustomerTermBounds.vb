@@ -91,7 +91,7 @@ CheckBoundsErr:
         If MyTesting Then Stop : Resume
         pOutReason = Msg
         ' The user is asked Yes to continue or No to terminate, and False is returned either way.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
         Return False
 
     End Function
@@ -226,7 +226,7 @@ CheckBoundsErr:
         Msg = "Check Customer Bounds Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
         Return False
 
     End Function
@@ -312,7 +312,7 @@ CheckBoundsErr:
         Msg = "Check Customer Bounds Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
         Return False
 
     End Function
@@ -381,7 +381,7 @@ CheckBoundsErr:
         ' statement.
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
         Return False
 
     End Function

@@ -572,7 +572,7 @@ L1:
             If excp.InnerException IsNot Nothing Then pOutReason &= " " & excp.InnerException.Message
             Dim ErrorMsg As String = Right(excp.StackTrace, 10)
             If MyTesting Then Stop
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
         End Try
 

@@ -119,7 +119,7 @@ Err_Renamed:
             If L = 1 Then Resume Next ' ie after next line
             If L = 2 Then Return -32
         End If
-        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
     End Function
     Public Shared Function GetCurrencyNdx(ByVal pName As String, _
                                           Optional ByVal pCode As String = "", _
@@ -222,7 +222,7 @@ Err_Renamed:
             If L = 1 Then Resume Next ' ie after next line
             If L = 2 Then Return -32
         End If
-        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
     End Function
 
     Public Shared Function GetTermNdx(ByVal pName As String, _
@@ -355,7 +355,7 @@ Err_Renamed:
             If L = 1 Then Resume Next ' ie after next line
             If L = 2 Then Return -32
         End If
-        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
     End Function
 
     Public Shared Function AddDepartmentToARFromObj(ByVal pDepartment As Department, _
@@ -404,7 +404,7 @@ Err_Renamed:
             If L = 1 Then Resume Next ' ie after next line
             If L = 2 Then Return -32
         End If
-        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, Nothing)
+        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True, Nothing)
     End Function
 
     Shared Function AddCurrencyToArrayFromObjDoneUse(ByVal pCurrency As Intuit.Ipp.Data.Currency, _

@@ -112,7 +112,7 @@ MyErrorHandler:
             End Select
         End If
         pOutReason = Msg
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         ' Leaves through ExitHere, so after the error is reported the function returns False.
         Resume ExitHere
     End Function
@@ -328,7 +328,7 @@ MyErrorHandler:
             End If
             mS2 = Right(ex.StackTrace, 10)
             If MyTesting Then Stop
-            Call DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            Call DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 
 GetOut:
@@ -385,7 +385,7 @@ MyErrorHandler:
             End Select
         End If
         pOutReason = Msg
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
     End Function 'AddEmployeeToAR
     Public Shared Function CheckEmployeeBounds(Optional ByRef pNew As Boolean = False,
                                           Optional ByRef pInitVal As Integer = 20, Optional ByRef pIncrVal As Integer = 20,
@@ -464,7 +464,7 @@ MyErrorHandler:
                 Case 2 : Return False
             End Select
         End If
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         ' Reports the error first, then returns False to the caller.
         Return False
     End Function

@@ -478,7 +478,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting Then
                 Diagnostics.Debugger.Break()
             End If
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4S, 7S, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
         End Try
 ' Every exit except the early Returns logs the result and reason here.

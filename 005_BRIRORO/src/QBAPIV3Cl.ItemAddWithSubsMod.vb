@@ -353,7 +353,7 @@ Return1:
             If MyTesting Then Stop
             ' Shows the error with continue, terminate or stop choices. If control comes back,
             ' this call returns False.
-            CommonStubNew.DoErrorsNoReturnCancelStop(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
+            CommonStubNew.DoErrorsNoReturnCancelStop(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
 
         End Try
 Get_Out:

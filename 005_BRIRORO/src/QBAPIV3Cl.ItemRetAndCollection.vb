@@ -374,7 +374,7 @@ Err_:
         pOutReason = Msg
         ' After the report, execution reaches End Function, so an error raised before the return
         ' value is set makes the function return Nothing.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
     End Function
 
     ''' <summary>
@@ -498,7 +498,7 @@ Err_:
                 Msg = "AITARaC - bad Orir Type=" & TypeStr
                 pOutReason = Msg
                 pOutReason = Msg
-                DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
+                DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
                 If RetB = 2 Then
                     frmMain_lblMsg_Text = "Operation canceled (AITC 120)"
                 End If
@@ -584,7 +584,7 @@ Err_:
         End If
         pOutReason = Msg
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         ' The return value was never set to True here, so an error always returns False.
         Resume Exit_Function
     End Function

@@ -297,7 +297,7 @@ Errand1:
         Msg = "Error occurred " & ControlChars.CrLf & Msg
         pOutReason = Msg
 
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
     End Function
 #End Region 'GetItemRetFromOrType
@@ -580,7 +580,7 @@ Errand1:
         pOutReason = Msg
 
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume L1
 
 

@@ -86,7 +86,7 @@ Partial Public Class QBAPIV3Cl
          pOutReason = "Fix Accnt Num Sp Err=" & Err.Number & " " & ex.Message
          If ex.InnerException IsNot Nothing Then pOutReason &= " " & ex.InnerException.Message
          If MyTesting Then Debugger.Break()
-         Call CommonStubNew.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+         Call CommonStubNew.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
       End Try
 Done:
       ' Logs only when the result differs from the input, which includes a change from trimming
@@ -432,7 +432,7 @@ ErrHandler:
       Msg = "Error occurred " & vbCrLf & Msg
       pOutReason = Msg
 
-      Call CommonStubNew.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+      Call CommonStubNew.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
    End Function
 
@@ -496,7 +496,7 @@ ErrHandler:
       If Ern = qbErrNotInVer OrElse Ern = 438 Then Resume Next
       pOutReason = Msg
 
-      Call CommonStubNew.DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+      Call CommonStubNew.DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
    End Function
 

@@ -65,7 +65,7 @@ L1:
         End If
         pOutReason = Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate",
-            4, 7, False, False, True, 1, True, Nothing)
+            vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         ' Returns whatever value was assigned before the error, possibly -3 or the enum default.
         Resume returnpt
     End Function
@@ -135,7 +135,7 @@ L0:
         End If
         pOutReason = Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate",
-            4, 7, False, False, True, 1, True, Nothing)
+            vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume returnpt
 
     End Function
@@ -165,7 +165,7 @@ L0:
         pOutReason = Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, _
                          "Hit YES to continue, NO to terminate", _
-                         4, 7, False, False, True, 1, True, Nothing)
+                         vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume returnpt
 
     End Function
@@ -400,7 +400,7 @@ ItemFound:
             End If
             If MyTesting Then Stop
             DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate",
-            4, 7, False, False, True, 1, True, Nothing)
+            vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 returnpt:
         ' Name and Id are always read back from the cache slot. The return is the slot index, -333

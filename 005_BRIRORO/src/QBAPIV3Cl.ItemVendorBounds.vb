@@ -229,7 +229,7 @@ TryExit:
         If MyTesting Then Stop : Resume
         pOutReason = Msg
         ' The function then reaches its end without setting a result, so it returns False.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
     End Function
 
     ''' <summary>
@@ -303,7 +303,7 @@ TryExit:
         ' When testing, this stops in the debugger and then retries the failing statement.
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         ' CheckVendorBounds1 is still unset here, so the caller receives False.
         Resume FnExit
     End Function
@@ -370,7 +370,7 @@ TryExit:
         ' When testing, this stops in the debugger and then retries the failing statement.
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume FnExit
     End Function
 End Class

@@ -394,7 +394,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting Then
                 Stop
             End If
-            CommonStubNew.DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True, Nothing)
+            CommonStubNew.DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         CommonStubNew.fnDebug("AB API Purchase Add Sub Exit " & myRetBool & " " & pOutReason, 5, False, True, True, False, False)
         Return myRetBool

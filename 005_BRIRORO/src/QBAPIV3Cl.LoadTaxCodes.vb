@@ -123,7 +123,7 @@ ErrorHandler:
         End If
 
         ' Outside testing, every error is reported and the function returns False.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Return False
 
     End Function
@@ -399,7 +399,7 @@ ErrorHandler:
             If L = 2 Then Resume Next
         End If
 
-        DoErrorsNoReturnStd(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturnStd(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
 
         ' After the error is reported, execution resumes at L1, so the result is False.
         Resume L1
@@ -570,7 +570,7 @@ ErrorHandler:
 
             If MyTesting Then Stop
 
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
         End Try
 

@@ -120,7 +120,7 @@ err0:
         Msg = "Unable to complete Payment Line Add " & vbNewLine & Msg
         pOutReason = Msg
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
         If RetB = 2 Then formMainlblMsgText = "Operation aborted (ILA38)"
         ' Any other error is reported and then leaves through bail.
         Resume bail

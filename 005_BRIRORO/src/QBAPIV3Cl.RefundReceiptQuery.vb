@@ -83,7 +83,7 @@ ErrHand:
         ' and False returned.
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Return False
     End Function
     Public Shared Function CheckTaxRateBounds(Optional ByRef pNew As Boolean = False _
@@ -153,7 +153,7 @@ ErrHand:
         Msg = "Check TaxRate Bounds Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Return False
     End Function
     Public Shared Function GetQBTypeStr(ByVal pObj As Object) As String

@@ -413,7 +413,7 @@ Partial Public Class QBAPIV3Cl
             ' When MyTesting is on, execution halts in the debugger before the error is reported.
             If MyTesting Then Stop
 
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 ' This is the shared exit for success and failure. It logs the final state and returns whether a
 ' line was added.

@@ -81,7 +81,7 @@ ErrHand1:
         Msg = "Error - data (" & pDat & ") is not acceptable to " & AccntAp
         fnDebug(Msg, 5, False, True, True, False, False)
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
         ' A Cancel answer sets bStop, which stops the whole run, not just this record.
         If RetB = vbCancel Then bStop = True : formMainlblMsgText = "Operation Stopped (QSV2057)"
         ' In testing mode execution breaks into the debugger before the message is shown.
@@ -100,7 +100,7 @@ Err_Hand:
 
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
         If RetB = vbCancel Then bStop = True : formMainlblMsgText = "Operation Stopped (QSV2057)"
         Resume Returner
 
@@ -198,7 +198,7 @@ Err_Hand:
                         & vbCrLf & Ern & " " & Erd & " type=" & lErrorMSG & " vartype=" & lvc & " " & lfvt
                     fnDebug(Msg, 5, False, True, True, False, False)
                     pOutReason = Msg
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, 7, False, False, True, 1, True, Nothing)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
                     If RetB = vbCancel Then bStop = True
                     ' A rejected value returns False; Exit Function below does the same when not
                     ' testing.
@@ -224,7 +224,7 @@ Err_Hand:
 
             If MyTesting Then Stop
             DoErrorsNoReturn(pOutReason,
-                            "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason & " Line=" & ldebug, "Hit YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True, Nothing)
+                            "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason & " Line=" & ldebug, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
     End Function
 
@@ -251,7 +251,7 @@ Err_Hand:
             Msg = "Invalid Trans string " & pDat & vbCrLf & Msg
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
     End Sub
 
@@ -396,7 +396,7 @@ Err_Hand:
         If MyTesting Then Stop : Resume
         pOutReason = Msg
 
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
         ' Leaving through the error path returns False.
         Exit Function

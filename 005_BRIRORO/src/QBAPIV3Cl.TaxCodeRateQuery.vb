@@ -97,7 +97,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting = True AndAlso ex.StackTrace IsNot Nothing Then pOutReason = pOutReason & " " & ex.StackTrace.ToString
             ' Stop breaks into the debugger only in test runs.
             If MyTesting = True Then Stop
-            CommonStubNew.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            CommonStubNew.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         TempStr = ""
         TheTaxCodeNm = ""
@@ -370,7 +370,7 @@ LeaveFunc:
             If ex.InnerException IsNot Nothing Then pOutReason = pOutReason & " " & ex.InnerException.Message
             Dim S5 As String = Right(ex.StackTrace, 10)
             If MyTesting = True Then Stop
-            CommonStubNew.DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            CommonStubNew.DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         S = " none "
         If outTaxCodeLO IsNot Nothing Then S = " cnt=" & outTaxCodeLO.Count
@@ -480,7 +480,7 @@ LeaveFunc:
             If ex.InnerException IsNot Nothing Then pOutReason = pOutReason & " " & ex.InnerException.Message
             Dim S5 As String = Right(ex.StackTrace, 10)
             If MyTesting = True Then Stop
-            CommonStubNew.DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            CommonStubNew.DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonStubNew.InCntWorkingOn & vbTab & CommonStubNew.TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 
         If outTaxRateLO IsNot Nothing Then

@@ -229,7 +229,7 @@ L1:
         End If
 
         pOutReason = CommonStubNew.Msg
-        CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
         ' Outside testing the error is reported and the routine still logs and returns. The result
         ' is Nothing unless the detail was already built.
@@ -380,7 +380,7 @@ L2:
             End If
         End If
         pOutReason = CommonStubNew.Msg
-        CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume L1
     End Function
 
@@ -543,7 +543,7 @@ L2:
         End If
 
         pOutReason = CommonStubNew.Msg
-        CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
 
         Resume L1
     End Function

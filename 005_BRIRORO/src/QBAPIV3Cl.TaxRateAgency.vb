@@ -175,7 +175,7 @@ bye:
             pOutReason = Msg
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         AddTaxRateToArray = retval
     End Function
     ''' <summary>
@@ -466,7 +466,7 @@ bye:
         End If
         pOutReason = Msg
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         GetTaxAgencyNdx = workNdx
         Exit Function
     End Function
@@ -548,7 +548,7 @@ bye:
             pOutReason = Msg
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         AddTaxAgencyToArray = retval
     End Function
 

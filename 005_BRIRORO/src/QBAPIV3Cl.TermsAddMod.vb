@@ -151,7 +151,7 @@ PROC_ERR:
             If L = 1 Then Return False
             If L = 2 Then Resume Next
         End If
-        DoErrorsNoReturnStd(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturnStd(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True, Nothing)
         ' The return value keeps whatever was assigned before the error, so an error after a
         ' successful Add still returns True.
         Resume PROC_EXIT
@@ -299,7 +299,7 @@ PROC_ERR:
             If L = 1 Then Return False
             If L = 2 Then Resume Next
         End If
-        DoErrorsNoReturnStd(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturnStd(pOutReason, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True, Nothing)
         Resume PROC_EXIT
 
     End Function

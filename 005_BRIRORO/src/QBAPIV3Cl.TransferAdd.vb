@@ -482,7 +482,7 @@ Err_:
         Msg = "Unable to complete Transfer Line Add " & vbCrLf & Msg
         pOutReason = Msg
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
         ' When RetB holds 2 after the prompt, the main form message records the abort before the
         ' exit log runs.
         If RetB = 2 Then formMainlblMsgText = "Operation aborted (ILA38)"

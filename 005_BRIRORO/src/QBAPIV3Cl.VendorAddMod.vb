@@ -459,7 +459,7 @@ Partial Public Class QBAPIV3Cl
             ' Stops in the debugger only when MyTesting is set.
             If MyTesting Then System.Diagnostics.Debugger.Break()
 
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         tstr = "AB API Vendor Add Sub Exit " & lvRtn & " " & pOutReason & " Id=" & pOutId & " SyncToken=" & pOutSyncToken
         Call fnDebug(tstr, 5)

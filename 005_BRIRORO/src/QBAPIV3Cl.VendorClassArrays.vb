@@ -54,7 +54,7 @@ FoundIt:
             If ex.InnerException IsNot Nothing Then pOutReason &= " " & ex.InnerException.Message
             [TO] = Right(ex.StackTrace, 20)
             If MyTesting Then Stop
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         fnDebug("Find Account By Num exit " & RV & " reason=" & pOutReason & " fnd ndx=" & pOutFndNdx, 5, False, True, True, False, False)
         ' Returns the number as stored in AccountNumAR, or "" when nothing matched.
@@ -120,7 +120,7 @@ FoundIt:
             [TO] = Right(ex.StackTrace, 20)
             If MyTesting AndAlso ex.StackTrace IsNot Nothing Then pOutReason &= " " & ex.StackTrace.ToString
             If MyTesting Then Stop
-            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
 DoneWithFunction:
         ' Logs only on failure or when a note was recorded, such as a duplicate.
@@ -148,7 +148,7 @@ DoneWithFunction:
             If ex.InnerException IsNot Nothing Then pOutReason &= " " & ex.InnerException.Message
             Dim MyTrace As String = Right(ex.StackTrace, 10)
             If MyTesting Then Stop
-            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         fnDebug("Class Remove Entry Exit " & RV & " " & pOutReason, 5, False, True, True, False, False)
         Return RV
@@ -198,7 +198,7 @@ TheEnd:
             If L = 1 Then Resume Next
             If L = 2 Then Return False
         End If
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Return False
     End Function
 

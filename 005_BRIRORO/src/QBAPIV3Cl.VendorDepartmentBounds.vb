@@ -111,7 +111,7 @@ TheError:
         pOutReason = Msg
         ' Without testing, the error is reported to the user and the function exits through
         ' TheExit.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume TheExit
     End Function
     Public Shared Function CheckTaxAgencyBounds(Optional ByRef pNew As Boolean = False, Optional ByRef pInitVal As Integer = 2000,
@@ -189,7 +189,7 @@ TheError:
             End Select
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume TheExit
     End Function
     Public Shared Sub QBGetValRN(ByVal pObj As Object, ByRef pDat As String, Optional pDoSpec As Boolean = False, Optional pUCase As Boolean = False)
@@ -304,7 +304,7 @@ TheError:
             Resume
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         Resume TheExit
     End Function
     Public Shared Function RemoveDepartmentEntry(pNdx As Integer, Optional ByRef pOutReason As String = "") As Boolean

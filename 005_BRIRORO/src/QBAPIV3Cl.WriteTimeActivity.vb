@@ -187,7 +187,7 @@ Partial Public Class QBAPIV3Cl
             If MyTesting Then
                 System.Diagnostics.Debugger.Break()
             End If
-            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CStr(InCntWorkingOn) & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
+            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CStr(InCntWorkingOn) & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True, Nothing)
         End Try
         ' Any reason, from the error path or the sales-tax check, is also written to the debug
         ' log.
