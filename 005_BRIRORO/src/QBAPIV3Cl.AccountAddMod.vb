@@ -95,7 +95,7 @@ Partial Public Class QBAPIV3Cl
                                      Optional pAddParents As Boolean = True, Optional ByRef pOutReason As String = "") As Boolean
 
         Static AddLevel As Integer
-        Dim Ascid As Boolean
+        Dim Succeeded As Boolean
         Dim ll As Integer = 0
         Dim xml As String = Nothing
         Dim objToAdd As Account
@@ -210,9 +210,9 @@ Partial Public Class QBAPIV3Cl
             ' On success, the new account is also appended to the in-memory arrays. A failure
             ' there does not change the return value.
             pOutRetObj = TheDataService.Add(objToAdd)
-            Ascid = pOutRetObj IsNot Nothing
+            Succeeded = pOutRetObj IsNot Nothing
 
-            If Ascid = True Then
+            If Succeeded = True Then
                 pOutID = pOutRetObj.Id
                 pOutSyncToken = pOutRetObj.SyncToken
                 If AddToAccountArrayFromObj(pOutRetObj, True, True, pOutReason) = False Then CommonStubNew.L = CommonStubNew.L
@@ -238,14 +238,14 @@ Partial Public Class QBAPIV3Cl
                 Stop
             End If
             ' Returning from the Catch skips the exit log at NoRetAdd.
-            Return Ascid
+            Return Succeeded
         End Try
 
 NoRetAdd:
 
         AddLevel -= 1
-        CommonStubNew.fnDebug("AB API Account Add Sub Exit " & Ascid & " " & pOutReason & " Level=" & AddLevel, 5, False, True, True, False, False)
-        Return Ascid
+        CommonStubNew.fnDebug("AB API Account Add Sub Exit " & Succeeded & " " & pOutReason & " Level=" & AddLevel, 5, False, True, True, False, False)
+        Return Succeeded
     End Function
     ''' <summary>
     ''' Changes an account's active flag with a sparse update and refreshes the cached arrays at its
@@ -264,7 +264,7 @@ NoRetAdd:
                   Optional pActiveStr As String = "",
                   Optional pSyncToken As String = "",
                                      Optional ByRef pOutReason As String = "") As Boolean
-        Dim Ascid As Boolean
+        Dim Succeeded As Boolean
         Dim ll As Integer = 0
         Dim xml As String = ""
         Dim objToAdd As Account
@@ -355,8 +355,8 @@ NoRetAdd:
 
             pOutAccount = TheDataService.Update(pAccount)
 
-            Ascid = pOutAccount IsNot Nothing
-            If Ascid = True Then
+            Succeeded = pOutAccount IsNot Nothing
+            If Succeeded = True Then
                 pOutID = pOutAccount.Id
                 pOutInSyncToken = pOutAccount.SyncToken
                 ' The Account* arrays are parallel: one index addresses the same account in each,
@@ -439,11 +439,11 @@ NoRetAdd:
             If pAccount IsNot Nothing Then
                 CommonStubNew.fnDebug("Account Request=" & vbNewLine & XmlSerializeObj2String(pAccount, "", ""), 5, False, True, True, False, False)
             End If
-            Return Ascid
+            Return Succeeded
         End Try
 ExitE1:
-        CommonStubNew.fnDebug("AB API Account Mod Sub Exit " & Ascid & " " & pOutReason & " ActiveStr=" & pActiveStr, 5, False, True, True, False, False)
-        Return Ascid
+        CommonStubNew.fnDebug("AB API Account Mod Sub Exit " & Succeeded & " " & pOutReason & " ActiveStr=" & pActiveStr, 5, False, True, True, False, False)
+        Return Succeeded
     End Function
 
 End Class

@@ -40,7 +40,7 @@ Partial Public Class QBAPIV3Cl
         IS0 = Nothing
         ' Only the unfiltered query pages. Filtered queries run once, with no start position.
         Dim BringAll As Boolean = (pId = "" AndAlso pName = "")
-        Dim iii As Integer
+        Dim PassNo As Integer
         Dim jjj As Integer
         Dim sql1 As String = ""
         ' LimitCnt stays 1000 even when limitVal is cut to "1". It only matters for the full list,
@@ -90,8 +90,8 @@ Partial Public Class QBAPIV3Cl
             End If
             ' Each pass asks for the next block: pass 0 starts at 1, pass 1 at 1001, pass 2 at
             ' 2001. An empty block ends the loop, and 10000 passes is the hard ceiling.
-            For iii = 0 To 9999
-                sql1 = SQLStr.Replace("%start%", Format(iii * LimitCnt + 1, "0"))
+            For PassNo = 0 To 9999
+                sql1 = SQLStr.Replace("%start%", Format(PassNo * LimitCnt + 1, "0"))
                 IntuitObjs = QMService.ExecuteIdsQuery(sql1)
                 If IntuitObjs Is Nothing OrElse IntuitObjs.count = 0 Then
                     GoTo doneall

@@ -206,8 +206,8 @@ GETITSOUT:
         Dim eachResponse = Nothing
         Dim result = Nothing
         Try
-            Dim sLkd4 As String = "QB API Preferences Query Sub Entered name=" & pName & " id=" & pId
-            fnDebug(sLkd4, 5, False, True, True, False, False)
+            Dim EntryMsg As String = "QB API Preferences Query Sub Entered name=" & pName & " id=" & pId
+            fnDebug(EntryMsg, 5, False, True, True, False, False)
             If pId <> "" Then
                 SQL = "SELECT * FROM Preferences WHERE Id = '" & EscapeQBOFld(pId) & "' MaxResults 2"
             Else

@@ -207,7 +207,7 @@ bye:
         Dim queryResponse As Intuit.Ipp.Exception.IdsException
 
         Dim QueryLimit As String = QBOGetLimit
-        Dim cusq As New QueryService(Of Intuit.Ipp.Data.TaxAgency)(theContext)
+        Dim taxAgencyQS As New QueryService(Of Intuit.Ipp.Data.TaxAgency)(theContext)
         returnVal = Nothing
         queryCtxt = Nothing
 
@@ -293,7 +293,7 @@ bye:
             Try
                 ' Only IdsException is caught here, so any other exception propagates to the
                 ' caller.
-                returnVal = cusq.ExecuteIdsQuery(tsql)
+                returnVal = taxAgencyQS.ExecuteIdsQuery(tsql)
             Catch ex As IdsException
                 queryResponse = ex
                 pOutReason = "AB API TaxAgency Query sub err=" & queryResponse.Message.ToString & " sql=" & tsql & " "

@@ -495,8 +495,8 @@ PROC_EXIT:
 
 ' Both the success path and the tax-code failure reach here and log the codes used.
 PROC_EXIT:
-                Dim AAA As String = "AB API Shipping Line Add Sub Exit TaxCode=" & pTaxCode & " taxId=" & pTaxCodeId & " " & pOutReason
-                fnDebug(AAA, 5, False, True, True, False, False)
+                Dim ExitMsg As String = "AB API Shipping Line Add Sub Exit TaxCode=" & pTaxCode & " taxId=" & pTaxCodeId & " " & pOutReason
+                fnDebug(ExitMsg, 5, False, True, True, False, False)
                 Return lLine
             End If
 

@@ -67,9 +67,9 @@ Partial Public Class QBAPIV3Cl
         Dim Start = 1
         Dim Loopsql As String = ""
         Dim QBTransfer As Intuit.Ipp.Data.Transfer
-        Dim ODBCTL As String
+        Dim EntryMsg As String
 
-        ODBCTL = "AB API Bill Payment Check Query Sub Entry " _
+        EntryMsg = "AB API Bill Payment Check Query Sub Entry " _
             & "Name=" & pName _
         & " Bank=" & pBankAccnt _
         & " BankId=" & pOutInBankAccntId _
@@ -83,7 +83,7 @@ Partial Public Class QBAPIV3Cl
                 & " pDateTimeCreatedFromStr=" & pDateTimeCreatedFromStr _
                 & " pDateTimeCreatedToStr=" & pDateTimeCreatedToStr
 
-        fnDebug(ODBCTL, 5, False, True, True, False, False)
+        fnDebug(EntryMsg, 5, False, True, True, False, False)
 
         ' pType is overwritten before any branch reads it. Every pType >= 0 test below is
         ' therefore false, and no payment type condition is added whatever the caller passed.
@@ -332,9 +332,9 @@ ExitFunction:
         Dim Start = 1
         Dim Loopsql As String = ""
         Dim QBDeposit As Intuit.Ipp.Data.Deposit
-        Dim ODBCTL As String
+        Dim EntryMsg As String
 
-        ODBCTL = "AB API Bill Payment Check Query Sub Entry " _
+        EntryMsg = "AB API Bill Payment Check Query Sub Entry " _
             & "Name=" & pName _
         & " Bank=" & pBankAccnt _
         & " BankId=" & pOutInBankAccntId _
@@ -348,7 +348,7 @@ ExitFunction:
                 & " pDateTimeCreatedFromStr=" & pDateTimeCreatedFromStr _
                 & " pDateTimeCreatedToStr=" & pDateTimeCreatedToStr
 
-        fnDebug(ODBCTL, 5, False, True, True, False, False)
+        fnDebug(EntryMsg, 5, False, True, True, False, False)
 
         ' pType is overwritten here, so no payment type condition is added below.
         pType = CType(-9, Intuit.Ipp.Data.PaymentTypeEnum)
