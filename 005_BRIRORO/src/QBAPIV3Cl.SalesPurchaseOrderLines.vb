@@ -134,7 +134,7 @@ Partial Public Class QBAPIV3Cl
                             ' With only an amount, price or SKU, no item reference is set and the
                             ' line continues as a priced line without an item.
                             If pItemName <> "" OrElse pOutInItemId <> "" Then
-                                Dim whoknows As Boolean
+                                Dim DoQuery As Boolean
                                 Dim piCount As Integer = -4
                                 Dim QBItemObj As Item = Nothing
                                 Dim QBItemObjX As Item = Nothing
@@ -160,7 +160,7 @@ Partial Public Class QBAPIV3Cl
                                 ' The result is an index into the ItemX arrays, and it is negative
                                 ' when nothing matches. It is kept in the local ThisItemNdx,
                                 ' which the service-quantity default below reads.
-                                ThisItemNdx = GetThisItemNdx(pItemName, piCount, pOutInItemId, whoknows, QBItemObj, QBItemObjX, ThisItemType, TestOnly, ItemCollection, BankAC, TheyWantEmpty, UseQB_InQty, theQuerySQLTest, DebugLevel, ItemName, SKU_AR, Sample, LastOneWins, PurchaseAC, DepositAC, InvAdjAC, InsertingItem, NoIQtyTransactions, ItemWhereSQL, ItemSQLAR, AllowedTypes)
+                                ThisItemNdx = GetThisItemNdx(pItemName, piCount, pOutInItemId, DoQuery, QBItemObj, QBItemObjX, ThisItemType, TestOnly, ItemCollection, BankAC, TheyWantEmpty, UseQB_InQty, theQuerySQLTest, DebugLevel, ItemName, SKU_AR, Sample, LastOneWins, PurchaseAC, DepositAC, InvAdjAC, InsertingItem, NoIQtyTransactions, ItemWhereSQL, ItemSQLAR, AllowedTypes)
 
                                 If ThisItemNdx < 0 Then
                                     pOutReason = "Item Not found " + pItemName
