@@ -72,7 +72,7 @@ Partial Public Class QBAPIV3Cl
         Dim SA_TableCol() As String
         Dim SA_Values() As String
         Dim bRangeQuery As Boolean
-        Dim outError As String
+        Dim PageSQL As String
 
         Dim wMsg As String = "AB API Estimate Query Sub Entered name=" + pName + " Doc=" + pDocNum + " id=" + pId + " txndatefrom=" + pTxnDateFrom + " txdateto=" + pTxnDateTo _
             + " moddatefrom" + pModDateFrom + " ModTimeFrom=" + pModTimeFrom _
@@ -102,7 +102,7 @@ Partial Public Class QBAPIV3Cl
         Dim PWhere = " WHERE "
         Dim IdMaxPerPage As String = QBOGetLimit
         Dim TxnCustomer As Customer
-        Dim BobAsDateObj As String
+        Dim LogText As String
 
         Dim bResult As Boolean
 
@@ -129,9 +129,9 @@ Recheck:
                     End If
                     wMsg = ""
                     TxnCustomer = Nothing
-                    BobAsDateObj = ""
+                    LogText = ""
                     i = GetCustomerNdx(pName, True, False, "", True,
-                        pNameId, wMsg, TxnCustomer, BobAsDateObj, "",
+                        pNameId, wMsg, TxnCustomer, LogText, "",
                         False, "",
                         pOutIsProject, pOutReason)
                     ' A negative index means no match. Exiting here returns the empty list created
@@ -224,7 +224,7 @@ CheckAgain:
             QBO = Nothing
             GoTo finish
         End Try
-        outError = ""
+        PageSQL = ""
         ' Val("1000") gives 1000, used as the start-position step.
         Dim dblPageSize As Integer = Val(MaxPerPage)
         Try
@@ -238,10 +238,10 @@ CheckAgain:
                 ' The page start is page number times page size plus one, so with a size of 1000 the starts
                 ' are 1, 1001, 2001. Only range queries have the placeholder to fill; other
                 ' queries run unchanged.
-                outError = Sql.Replace("%start%", Format(jj * dblPageSize + 1, "0"))
-                BobAsDateObj = "AB API Estimate Query Sub SQL=" & outError
-                fnDebug(BobAsDateObj, 5, False, True, True, False, False)
-                pageListCollection = CustomerQueryService.ExecuteIdsQuery(outError)
+                PageSQL = Sql.Replace("%start%", Format(jj * dblPageSize + 1, "0"))
+                LogText = "AB API Estimate Query Sub SQL=" & PageSQL
+                fnDebug(LogText, 5, False, True, True, False, False)
+                pageListCollection = CustomerQueryService.ExecuteIdsQuery(PageSQL)
 
                 ' Results are late-bound through Object. A Nothing or empty page is the only way
                 ' the paging loop ends before 100000 passes.
@@ -276,7 +276,7 @@ CheckAgain:
         Catch exH As Exception
             ' The inner exception message, when present, replaces this text. QBO becomes Nothing,
             ' but pOutCollection keeps whatever records were added before the failure.
-            pOutReason = "abapi Estimate query failed " & exH.Message & " SQL=" & Sql & "///" & outError
+            pOutReason = "abapi Estimate query failed " & exH.Message & " SQL=" & Sql & "///" & PageSQL
             If exH.InnerException IsNot Nothing AndAlso exH.InnerException.Message IsNot Nothing Then
                 pOutReason = exH.InnerException.Message
             End If
@@ -288,8 +288,8 @@ finish:
         If QBO IsNot Nothing Then
             lCnt = QBO.Count
         End If
-        BobAsDateObj = "AB API Estimate Query Sub Exit " & lCnt & " Range=" & bRangeQuery
-        fnDebug(BobAsDateObj, 5, False, True, True, False, False)
+        LogText = "AB API Estimate Query Sub Exit " & lCnt & " Range=" & bRangeQuery
+        fnDebug(LogText, 5, False, True, True, False, False)
         Return QBO
     End Function
     ''' <summary>
@@ -349,7 +349,7 @@ finish:
         Dim SA_TableCol() As String
         Dim SA_Values() As String
         Dim bRangeQuery As Boolean
-        Dim outError As String
+        Dim PageSQL As String
 
         Dim wMsg As String = "AB API Invoice Query Sub Entered name=" + pName + " Doc=" + pDocNum + " DocFrom=" + pDocNumFrom + " DocTo=" + pDocNumTo + " id=" + pId + " txndatefrom=" + pTxnDateFrom + " txdateto=" + pTxnDateTo _
             + " moddatefrom" + pModDateFrom + " ModTimeFrom=" + pModTimeFrom _
@@ -375,7 +375,7 @@ finish:
         Dim PWhere = " WHERE "
         Dim IdMaxPerPage As String = QBOGetLimit
         Dim TxnCustomer As Customer
-        Dim BobAsDateObj As String
+        Dim LogText As String
 
         Dim bResult As Boolean
 
@@ -403,9 +403,9 @@ Recheck:
                     Else
                         wMsg = ""
                         TxnCustomer = Nothing
-                        BobAsDateObj = ""
+                        LogText = ""
                         i = GetCustomerNdx(pName, True, False, "", True,
-                                pNameId, wMsg, TxnCustomer, BobAsDateObj, "",
+                                pNameId, wMsg, TxnCustomer, LogText, "",
                                 pDoStartingWith, pEndingWildCard,
                                 pOutIsProject, pOutReason)
                         If i < 0 Then
@@ -547,7 +547,7 @@ CheckAgain:
             GoTo finish
         End Try
         ' Holds the last executed query text so the error message can show it.
-        outError = ""
+        PageSQL = ""
         Dim dblPageSize As Integer = Val(MaxPerPage)
         Try
             If pOutCollection Is Nothing Then
@@ -555,10 +555,10 @@ CheckAgain:
             End If
             Dim pListCollection As Invoice = Nothing
             For jj As Integer = 0 To 99999
-                outError = Sql.Replace("%start%", Format(jj * dblPageSize + 1, "0"))
-                BobAsDateObj = "AB API Invoice Query Sub SQL=" & outError
-                fnDebug(BobAsDateObj, 5, False, True, True, False, False)
-                pageListCollection = CustomerQueryService.ExecuteIdsQuery(outError)
+                PageSQL = Sql.Replace("%start%", Format(jj * dblPageSize + 1, "0"))
+                LogText = "AB API Invoice Query Sub SQL=" & PageSQL
+                fnDebug(LogText, 5, False, True, True, False, False)
+                pageListCollection = CustomerQueryService.ExecuteIdsQuery(PageSQL)
 
                 If pageListCollection IsNot Nothing AndAlso pageListCollection.count > 0 Then
                     For Each pListCollection In pageListCollection
@@ -598,7 +598,7 @@ CheckAgain:
             Next
 
         Catch exH As Exception
-            pOutReason = "abapi Invoice query failed " & exH.Message & " SQL=" & Sql & "///" & outError
+            pOutReason = "abapi Invoice query failed " & exH.Message & " SQL=" & Sql & "///" & PageSQL
             If exH.InnerException IsNot Nothing AndAlso exH.InnerException.Message IsNot Nothing Then
                 pOutReason = exH.InnerException.Message
             End If
@@ -609,8 +609,8 @@ finish:
         If QBO IsNot Nothing Then
             lCnt = QBO.Count
         End If
-        BobAsDateObj = "AB API Invoice Query Sub Exit " & lCnt & ", Reason=" & pOutReason & " Range=" & bRangeQuery
-        fnDebug(BobAsDateObj, 5, False, True, True, False, False)
+        LogText = "AB API Invoice Query Sub Exit " & lCnt & ", Reason=" & pOutReason & " Range=" & bRangeQuery
+        fnDebug(LogText, 5, False, True, True, False, False)
         Return QBO
     End Function
 

@@ -69,14 +69,14 @@ Partial Public Class QBAPIV3Cl
         Dim QryLimit As Integer
         Dim RowPos As Integer = 0
 
-        Dim ComboName As String
+        Dim EntryMsg As String
         Dim TempN As String
 
         Try
 
-            ComboName = "QB API Account Query Sub Entered Fn=" & pFullName & " name=" & pName & " id=" & pId
+            EntryMsg = "QB API Account Query Sub Entered Fn=" & pFullName & " name=" & pName & " id=" & pId
 
-            fnDebug(ComboName, 5, False, True, True, False, False)
+            fnDebug(EntryMsg, 5, False, True, True, False, False)
 
 
             ' A new collection is made when none is passed; an existing one is cleared only for
