@@ -472,7 +472,7 @@ Partial Public Class QBAPIV3Cl
                                Optional ByRef pOutReason As String = "") As Integer
 
         Dim fnRetn As Integer = -20 ' 10/6/14
-        Dim trc As Integer
+        Dim FoundNdx As Integer
         pOutReason = ""
         pOutItemName = ""
         If ItemXIDAR Is Nothing Then
@@ -480,12 +480,12 @@ Partial Public Class QBAPIV3Cl
         ElseIf ItemXIDAR.Length = 0 Then
             pOutReason = "ItemXIdAR is empty"
         Else
-            trc = Array.IndexOf(ItemXIDAR, pID)
-            If trc < 0 Then
+            FoundNdx = Array.IndexOf(ItemXIDAR, pID)
+            If FoundNdx < 0 Then
                 pOutReason = "Not Found "
             Else
-                fnRetn = trc
-                pOutItemName = ItemXNameAR(trc)
+                fnRetn = FoundNdx
+                pOutItemName = ItemXNameAR(FoundNdx)
             End If
         End If
 
