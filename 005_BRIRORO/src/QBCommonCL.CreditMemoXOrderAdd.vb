@@ -92,7 +92,7 @@ Partial Public Class QBCommonCL
         ' This argument list is positional and must follow the parameter order of
         ' QBAPICommonSalesAddSub exactly. Shifting one value moves every later argument into the
         ' wrong slot.
-        Dim acl As Boolean = QBAPICommonSalesAddSub("CreditMemo", pOutAddObj, pOutInListID, pName, pDate, pRefNo, "", False, pMemo, pCustomerMsg,
+        Dim Added As Boolean = QBAPICommonSalesAddSub("CreditMemo", pOutAddObj, pOutInListID, pName, pDate, pRefNo, "", False, pMemo, pCustomerMsg,
             Nothing, Nothing, pClass, pClassListID, Nothing, Nothing, Nothing, pShipDate, pShipMethod, Nothing,
             lePrintStatus, leEmailStatus, Nothing, Nothing, "", "", False, Nothing, True, Nothing,
             Nothing, True, pTerms, Nothing, pTaxCode, pTaxCodeId, TaxAmt_Decimal, False, "", False,
@@ -101,7 +101,7 @@ Partial Public Class QBCommonCL
             True, True, True, True, pCFAR, "", pCurrencyCode, pExchangeRate, pAsOfDate, "",
             "", "", Nothing, "", False, pOutReason)
 
-        CreditMemoAddSubX = acl
+        CreditMemoAddSubX = Added
         TrnsAddObj = CreditMemoAdd
 
         Exit Function

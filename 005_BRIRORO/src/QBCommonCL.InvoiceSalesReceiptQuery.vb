@@ -193,7 +193,7 @@ PROC_ERR:
         pOutCollection = New Collection
         CollectionClear(pColItems)
 
-        Dim QBEntity As String = ""
+        Dim LogText As String = ""
         Dim vLLItems As Object
 
         Dim LP As Boolean = True
@@ -209,7 +209,7 @@ PROC_ERR:
         Dim SalesReceiptRetList As List(Of SalesReceipt)
         Dim vRet As Boolean
 
-        SalesReceiptRetList = QBAPIV3Cl.QBAPISalesReceiptQuerySub(pName, Nothing, pTxnID, pRefNo, pFromTxnDate, pToTxnDate, pFromModDate, pFromModTime, pToModDate, pToModTime, Nothing, Nothing, Nothing, Nothing, vLLItems, "", "", Nothing, QBEntity, True, True, False, pOutReason)
+        SalesReceiptRetList = QBAPIV3Cl.QBAPISalesReceiptQuerySub(pName, Nothing, pTxnID, pRefNo, pFromTxnDate, pToTxnDate, pFromModDate, pFromModTime, pToModDate, pToModTime, Nothing, Nothing, Nothing, Nothing, vLLItems, "", "", Nothing, LogText, True, True, False, pOutReason)
         ' Success requires a non-null list with at least one receipt.
         vRet = (SalesReceiptRetList IsNot Nothing AndAlso SalesReceiptRetList.Count > 0)
 
@@ -226,18 +226,18 @@ PROC_ERR:
         End If
 
 PROC_RETURN:
-        ' QBEntity is reused here only as the exit log text.
-        QBEntity = "SalesReceipt Query Sub Exit " & CStr(vRet) & " " & pOutReason
-        fnDebug(QBEntity, 5, False, True, True, False, False)
+        ' LogText, passed above as the (empty) e-mail address, now holds the exit log text.
+        LogText = "SalesReceipt Query Sub Exit " & CStr(vRet) & " " & pOutReason
+        fnDebug(LogText, 5, False, True, True, False, False)
         Return vRet
 
 PROC_ERR:
         Ern = Err.Number : Erd = Err.Description
         If QBAPIV3Cl.MyTesting Then Stop : Resume
-        QBEntity = "Sales Receipt Query Sub  Err=" & Ern & " " & Erd
-        fnDebug(QBEntity, 5, False, True, True, False, False)
+        LogText = "Sales Receipt Query Sub  Err=" & Ern & " " & Erd
+        fnDebug(LogText, 5, False, True, True, False, False)
         ' The reason tells the user that the duplicate check for this order could not be run.
-        Msg = "An internal error has prevented this order from being checked for a duplicate " & vbCrLf & vbCrLf & QBEntity
+        Msg = "An internal error has prevented this order from being checked for a duplicate " & vbCrLf & vbCrLf & LogText
         pOutReason = Msg
 
         pOutReason = Msg

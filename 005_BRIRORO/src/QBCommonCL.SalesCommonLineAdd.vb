@@ -106,7 +106,7 @@ Partial Public Class QBCommonCL
             Ern = Err.Number : Erd = ex.Message
             pOutReason = "Refund Receipt Add Line Sub  Err=" & Err.Number & " " & ex.Message
             If Not ex.InnerException Is Nothing Then pOutReason &= " " & ex.InnerException.Message
-            Dim myFavLine As String = Right(ex.StackTrace, 10)
+            Dim StackTail As String = Right(ex.StackTrace, 10)
             If QBAPIV3Cl.MyTesting Then Debugger.Break()
             DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
 

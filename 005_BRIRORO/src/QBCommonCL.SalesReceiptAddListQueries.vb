@@ -123,13 +123,13 @@ L1:
 
     Public Function PaymentMethodQuerySub(Optional ByRef pName As String = "", Optional ByRef pListID As String = "", Optional ByRef pType As Object = "", Optional ByRef pActive As Object = "", Optional ByRef pOutReason As String = "") As Boolean
 
-        Dim hmmReturn As Boolean
+        Dim vRet As Boolean
 
         On Error GoTo L0
 
         fnDebug("Payment Method Query sub entered ", 5, False, True, True, False, False)
         QBOpen("", True, False, "", False, True, "XML", "")
-        Return hmmReturn
+        Return vRet
 L0:
         Ern = Err.Number : Erd = Err.Description
         Msg = "Payment Method Sub Err=" & Ern & " " & Erd
@@ -202,7 +202,7 @@ L1:
         Dim PartCnt As Integer
         Dim ItemCnt As Integer
         Dim pReturn As String
-        Dim hmmReturn As Boolean
+        Dim vRet As Boolean
 
         On Error GoTo L1
 
@@ -231,7 +231,7 @@ L1:
             Next
         End If
         ' Success depends on the returned list holding items.
-        hmmReturn = (pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0)
+        vRet = (pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0)
 L0:
         ' From here, errors are skipped so that exit logging cannot re-enter the handler.
         On Error Resume Next
@@ -239,8 +239,8 @@ L0:
         ItemCnt = -3
         ItemCnt = pCol.Count
         pReturn = ""
-        fnDebug("Department Query Sub Exit " & hmmReturn & " " & pOutReason & " Count=" & PartCnt & " col cnt=" & ItemCnt, 5, False, True, True, False, False)
-        Return hmmReturn
+        fnDebug("Department Query Sub Exit " & vRet & " " & pOutReason & " Count=" & PartCnt & " col cnt=" & ItemCnt, 5, False, True, True, False, False)
+        Return vRet
 L1:
         Ern = Err.Number : Erd = Err.Description
         pOutReason = "Department Query Sub Err=" & Ern & " " & Erd & " " & WhereAt
@@ -249,7 +249,7 @@ L1:
             Stop : Resume
         End If
         fnDebug(pOutReason, 5, False, True, True, False, False)
-        ' hmmReturn keeps whatever value it had when the error struck.
+        ' vRet keeps whatever value it had when the error struck.
         Resume L0
 
     End Function
@@ -266,7 +266,7 @@ L1:
         pOutReason = "" : pOutAR = Nothing : pOutListID = ""
         pOutListOf = Nothing : pOutRetObj = Nothing : pOutEditSequence = ""
         Dim ItemCnt As Integer
-        Dim hmmReturn As Boolean = False
+        Dim vRet As Boolean = False
         Dim PartCnt As Integer = 0
         Try
             fnDebug("Class Query Sub Entered " & pName & "/" & pListID, 5, False, True, True, False, False)
@@ -285,7 +285,7 @@ L1:
                 Next
             End If
             ' As in the department query, success depends on the returned list holding items.
-            hmmReturn = (pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0)
+            vRet = (pOutListOf IsNot Nothing AndAlso pOutListOf.Count > 0)
         Catch ex As System.Exception
             Ern = Err.Number
             Erd = ex.Message
@@ -301,8 +301,8 @@ L1:
         ItemCnt = -3
         If pCol IsNot Nothing Then ItemCnt = pCol.Count
         Dim pReturn As String = ""
-        fnDebug("Class Query Sub Exit " & hmmReturn & " " & pOutReason & " Count=" & PartCnt & " col cnt=" & ItemCnt, 5, False, True, True, False, False)
-        Return hmmReturn
+        fnDebug("Class Query Sub Exit " & vRet & " " & pOutReason & " Count=" & PartCnt & " col cnt=" & ItemCnt, 5, False, True, True, False, False)
+        Return vRet
     End Function
 
 #End Region
