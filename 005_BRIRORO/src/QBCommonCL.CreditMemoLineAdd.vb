@@ -121,11 +121,11 @@ Cont5:
             If Len(pAmt) > 0 AndAlso Right(pAmt, 1) <> "%" Then
                 ' Two-decimal text of the amount, e.g. "12.5" gives "12.50".
                 VarStr2 = Format(Val(pAmt), CurrencyPurchaseFormat)
-                QBSetVal(CType(CreditMemoLineAdd, Intuit.Ipp.Data.Line).Amount,
+                QBSetVal(CreditMemoLineAdd.Amount,
                          CDec(Val(pAmt)),
                          False, False, False, True, False, "")
             End If
-            QBSetVal(CType(CreditMemoLineAdd, Intuit.Ipp.Data.Line).Description, pDesc,
+            QBSetVal(CreditMemoLineAdd.Description, pDesc,
                      pBlanksOK, False, False, True, False, "")
             CheckClass(pLineClass, "")
             If Len(pLineClassListID) = 0 Then

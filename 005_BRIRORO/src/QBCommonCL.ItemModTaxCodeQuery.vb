@@ -26,7 +26,6 @@ Partial Public Class QBCommonCL
 
         pOutReason = ""
 
-        Dim MQRet As Boolean
         QBOpen("", True, False, "", False, True, "XML", "")
         QBAPIV3Cl.ItemNonInventoryMod = New Intuit.Ipp.Data.Item
         QBAPIV3Cl.ItemNonInventoryMod.Id = pListID
@@ -38,8 +37,7 @@ Partial Public Class QBCommonCL
         ' default.
         doItemInventoryCommon(QBAPIV3Cl.ItemNonInventoryMod)
 
-        MQRet = qbDoRequest("ItemNonInvMOD", False, RequestMsgSetI, ResponseMsgSetI, False, True, Nothing, False, False, False, "", "", "", False, False, False, "")
-        Return MQRet
+        Return qbDoRequest("ItemNonInvMOD", False, RequestMsgSetI, ResponseMsgSetI, False, True, Nothing, False, False, False, "", "", "", False, False, False, "")
 
 [Catch]:
         Ern = Err.Number

@@ -90,11 +90,11 @@ Partial Public Class QBCommonCL
 			' The result is set before the loop. If an error occurs later and the handler resumes
 			' to EarlyExit, the function still returns True.
 			ItemSubTotalQuerySub = True
-			ItmSubTotalListCnt = CInt(ItmSubTotalList.Count)
+			ItmSubTotalListCnt = ItmSubTotalList.Count
 			' pAR gets Count + 1 slots. With 3 items, names fill 0..2 and slot 3 stays Nothing.
 			' With an empty list, pAR has one empty slot and the function still returns True.
 			ReDim pAR(ItmSubTotalListCnt)
-			ItmSubTotalListCnt3 = CInt(ItmSubTotalList.Count) - 1
+			ItmSubTotalListCnt3 = ItmSubTotalList.Count - 1
 			For ItmSubTotalListCnt2 = 0 To ItmSubTotalListCnt3
 
 				ItmCnt = ItmCnt + 1
