@@ -298,7 +298,7 @@ SkipOrTypeQuery:
                 LongName = ""
                 Select Case pOutOrObj.Type
 
-                    Case CType(8, ItemTypeEnum) ' Service
+                    Case ItemTypeEnum.Service ' Service
                         CommonStubNew.WhereAt = "IQS, Good Type Service "
                         QBAPIV3Cl.ItemServiceRet = ORItemRet
                         If QBAPIV3Cl.ItemServiceRet Is Nothing Then
@@ -349,7 +349,7 @@ SkipOrTypeQuery:
                             TmpColObj = QBAPIV3Cl.ItemServiceCollection
                         End If
 
-                    Case CType(4, ItemTypeEnum) ' Inventory
+                    Case ItemTypeEnum.Inventory ' Inventory
                         CommonStubNew.WhereAt = "IQS, Good Type Inv "
                         QBAPIV3Cl.ItemInventoryRet = ORItemRet
 
@@ -393,7 +393,7 @@ SkipOrTypeQuery:
                         End If
 
 
-                    Case CType(0, ItemTypeEnum) ' Assembly
+                    Case ItemTypeEnum.Assembly ' Assembly
                         CommonStubNew.WhereAt = "IQS, Good Type Ass "
                         QBAPIV3Cl.ItemInventoryAssemblyRet = ORItemRet
 
@@ -437,7 +437,7 @@ SkipOrTypeQuery:
                             TmpColObj = QBAPIV3Cl.ItemInventoryAssemblyCollection
                         End If
 
-                    Case CType(5, ItemTypeEnum) ' Non inventory
+                    Case ItemTypeEnum.NonInventory ' Non inventory
                         CommonStubNew.WhereAt = "IQS, Good Type Non I "
                         QBAPIV3Cl.ItemNonInventoryRet = ORItemRet
                         ItemObj = ORItemRet
@@ -470,7 +470,7 @@ SkipOrTypeQuery:
                     ' to AddItemToAR, with an empty name.
                     Case CType(1, ItemTypeEnum)
 
-                    Case CType(6, ItemTypeEnum) ' Other charge
+                    Case ItemTypeEnum.OtherCharge ' Other charge
                         CommonStubNew.WhereAt = "IQS, Good Type Other "
                         ItemOrRet = ORItemRet
                         ItemObj = ORItemRet
@@ -508,7 +508,7 @@ SkipOrTypeQuery:
 
                         End If
 
-                    Case CType(9, ItemTypeEnum) ' Subtotal, no retvals for search subtotal
+                    Case ItemTypeEnum.Subtotal ' Subtotal, no retvals for search subtotal
                         CommonStubNew.WhereAt = "IQS, Good Type SubT "
                         QBAPIV3Cl.ItemSubTotalRet = ORItemRet
                         ItemObj = ORItemRet
@@ -526,7 +526,7 @@ SkipOrTypeQuery:
                             TmpColObj = QBAPIV3Cl.ItemServiceCollection
                         End If
 
-                    Case CType(11, ItemTypeEnum) ' Tax
+                    Case ItemTypeEnum.Tax ' Tax
                         CommonStubNew.WhereAt = "IQS, Good Type Tax"
                         QBAPIV3Cl.ItemSalesTaxRet = ORItemRet
                         ItemObj = ORItemRet
@@ -555,16 +555,16 @@ SkipOrTypeQuery:
                         ' still go into the sales tax collection.
                         If QBAPIV3Cl.ItemSalesTaxRet.Active Then
                             TaxNamesAR(TaxNamesNdx) = QBAPIV3Cl.ItemSalesTaxRet.Name
-                            TaxNameTypeAR(TaxNamesNdx) = CType(11, ItemTypeEnum)
+                            TaxNameTypeAR(TaxNamesNdx) = ItemTypeEnum.Tax
                             TaxNamesNdx = TaxNamesNdx + 1
                         End If
 
                         QBAPIV3Cl.ItemFN = LongName
 
-                    Case CType(12, ItemTypeEnum) ' Tax group
+                    Case ItemTypeEnum.TaxGroup ' Tax group
                         CommonStubNew.WhereAt = "IQS, Good Type Tax G "
 
-                    Case CType(10, ItemTypeEnum) ' Discount
+                    Case ItemTypeEnum.Discount ' Discount
                         CommonStubNew.WhereAt = "IQS, Good Type Disc"
                         QBAPIV3Cl.ItemDiscountRet = ORItemRet
                         ItemObj = ORItemRet
@@ -585,7 +585,7 @@ SkipOrTypeQuery:
                         End If
                         QBAPIV3Cl.ItemFN = LongName
 
-                    Case CType(7, ItemTypeEnum) ' Payment
+                    Case ItemTypeEnum.Payment ' Payment
                         CommonStubNew.WhereAt = "IQS, Good Type Pay "
                         QBAPIV3Cl.ItemPaymentRet = ORItemRet
                         ItemObj = ORItemRet
@@ -602,7 +602,7 @@ SkipOrTypeQuery:
                             TmpColObj = QBAPIV3Cl.ItemPaymentCollection
                         End If
 
-                    Case CType(2, ItemTypeEnum) ' Fixed asset
+                    Case ItemTypeEnum.FixedAsset ' Fixed asset
                         CommonStubNew.WhereAt = "IQS, Good Type Fixed "
                     Case Else
                         CommonStubNew.WhereAt = "IQS, Good Type Else"

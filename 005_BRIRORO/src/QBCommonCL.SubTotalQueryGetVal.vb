@@ -58,7 +58,7 @@ Partial Public Class QBCommonCL
 		z = 1
 		' This loop runs once: the body always ends with Exit Do, and z is never changed.
 		Do While z <> 0
-			ItmSubTotalList = QBAPIV3Cl.QBAPIItemQuerySub(pName, Nothing, "", False, CType(9, Intuit.Ipp.Data.ItemTypeEnum), "", Nothing, True, True, False, CType(-4, QBAPIV3Cl.ENMatchCriterion), "", "", False, "", False, Nothing, 0, -33, CType(-3, Intuit.Ipp.Data.ItemTypeEnum), Nothing, Nothing, False, "", "", "", "", "", "", "", "", "", "", False, "", pOutReason)
+			ItmSubTotalList = QBAPIV3Cl.QBAPIItemQuerySub(pName, Nothing, "", False, Intuit.Ipp.Data.ItemTypeEnum.Subtotal, "", Nothing, True, True, False, CType(-4, QBAPIV3Cl.ENMatchCriterion), "", "", False, "", False, Nothing, 0, -33, CType(-3, Intuit.Ipp.Data.ItemTypeEnum), Nothing, Nothing, False, "", "", "", "", "", "", "", "", "", "", False, "", pOutReason)
 			' Status is read from the shared Response object, not from the list the query
 			' returned. ItmSubTotalList is then replaced by Response.Detail, so Response must hold
 			' the reply to this call.
