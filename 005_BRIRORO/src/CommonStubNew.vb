@@ -520,7 +520,7 @@ L0:
         ' button.
         If Left(QBCompanyName, 7) = "Testing" Then
             RetB = MsgBox("FindMeTesting " & Msg, MsgBoxStyle.YesNo)
-            If RetB = 7 Then
+            If RetB = vbNo Then
                 CloseEnd()
             End If
         End If

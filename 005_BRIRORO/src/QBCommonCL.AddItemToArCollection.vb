@@ -101,7 +101,7 @@ Partial Public Class QBCommonCL
 
             If bStop Then
                 bStopIgnore = False 'only prompt once
-                RetB = 2
+                RetB = vbCancel
                 GoTo ItemToARandCollectionExit
             End If
 
@@ -128,7 +128,7 @@ Partial Public Class QBCommonCL
                     pOutReason = Msg
 
                     DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-                    If RetB = 2 Then 'cancel
+                    If RetB = vbCancel Then 'cancel
                         frmMain_lblMsg_Text = "Operation canceled (AITC 120)"
 
                     End If

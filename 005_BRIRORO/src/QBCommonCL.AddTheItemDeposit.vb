@@ -119,7 +119,7 @@ Partial Public Class QBCommonCL
                     Call DoErrorsNoReturnStdCancel(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
                     ' RetB = 2 is the Cancel answer and stops at once. Any other answer goes on to
                     ' add the child even though its parent failed.
-                    If RetB = 2 Then
+                    If RetB = vbCancel Then
                         frmMain_lblMsg_Text = "Canceled (ATI007334) " & Msg
                         GoTo L0
 
@@ -153,7 +153,7 @@ Partial Public Class QBCommonCL
             Ok = ItemServiceAddSub(zItem2Add, QBAPIV3Cl.Desc, zPrice, pAI, "", pAE, "", "", "", zARParent, "", "", zTax, zCost, "",
                 pOutObj, "", pTaxIncludedStr, "", "", pOutId, pOutSyncToken, pSKU, False, "", "", pOutReason)
             If Not Ok Then
-                If RetB = 2 Then
+                If RetB = vbCancel Then
                     GoTo L0
                 End If
             End If
@@ -163,7 +163,7 @@ Partial Public Class QBCommonCL
             Ok = ItemInventoryAddSub(zItem2Add, zARParent, QBAPIV3Cl.Desc, "", zPrice, pAI, "", pAC, "", pAA, "", zTax, pTaxIncludedStr, zCost, QBQty, pInventoryDateStr, pOutObj,
                 pOutId, pOutSyncToken, pSKU, "", False, pOutReason)
             If Not Ok Then
-                If RetB = 2 Then
+                If RetB = vbCancel Then
                     GoTo L0
                 End If
             End If
@@ -172,7 +172,7 @@ Partial Public Class QBCommonCL
             pOutOrItemType = Intuit.Ipp.Data.ItemTypeEnum.Assembly
             Ok = ItemInventoryAssemblyAddSub(zItem2Add, zARParent, QBAPIV3Cl.Desc, zPrice, pAI, pAC, pAA, zTax, zCost, QBQty, False, pOutReason)
             If Not Ok Then
-                If RetB = 2 Then
+                If RetB = vbCancel Then
                     GoTo L0
                 End If
             End If
@@ -182,7 +182,7 @@ Partial Public Class QBCommonCL
             Ok = ItemNonInventoryAddSub(zItem2Add, zARParent, QBAPIV3Cl.Desc, "", zPrice, pAI, "", pAE, "",
                 zTax, pTaxIncludedStr, zCost, pOutObj, pOutId, pOutSyncToken, pSKU, "", False, pOutReason)
             If Not Ok Then
-                If RetB = 2 Then
+                If RetB = vbCancel Then
                     GoTo L0
                 End If
             End If
@@ -190,7 +190,7 @@ Partial Public Class QBCommonCL
             pOutOrItemType = Intuit.Ipp.Data.ItemTypeEnum.Group
             Ok = ItemGroupAddSub(zItem2Add, QBAPIV3Cl.Desc, zPrice, pAI, pAE, zARParent, zTax, zCost, pOutReason)
             If Not Ok Then
-                If RetB = 2 Then
+                If RetB = vbCancel Then
                     GoTo L0
                 End If
             End If
@@ -203,7 +203,7 @@ Partial Public Class QBCommonCL
             ' Discount items are always sent a positive amount, e.g. Val("-5.00") gives 5.
             Ok = ItemDiscountAddSub(zItem2Add, QBAPIV3Cl.Desc, Math.Abs(Val(zPrice)), pAI, pAE, zARParent, zTax, zCost, pOutReason)
             If Not Ok Then
-                If RetB = 2 Then
+                If RetB = vbCancel Then
                     GoTo L0
                 End If
             End If
@@ -213,7 +213,7 @@ Partial Public Class QBCommonCL
             Msg = "Unknown Item Type in Add The Item=" & pItemTypeStr & ". Map may be incorrect"
             pOutReason = Msg
             Call DoErrorsNoReturnStdCancel(Msg, ErrorToString(), "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-            If RetB = 2 Then
+            If RetB = vbCancel Then
                 frmMain_lblMsg_Text = "Operation Canceled (DTIA5332)"
             End If
             Ok = False
@@ -221,7 +221,7 @@ Partial Public Class QBCommonCL
         End If
         If Not Ok Then
             If Not Ok Then
-                If RetB = 2 Then
+                If RetB = vbCancel Then
                     GoTo L0
                 End If
             End If
@@ -230,7 +230,7 @@ Partial Public Class QBCommonCL
             Msg = "Add Item failed " & pItem & vbNewLine & pOutReason
             pOutReason = Msg
             Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & pItem & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-            If RetB = 2 Then
+            If RetB = vbCancel Then
                 frmMain_lblMsg_Text = "Operation Stopped (DTIA5341)"
             End If
         Else
@@ -277,7 +277,7 @@ L1:
         End If
         pOutReason = Msg
         Call DoErrorsNoReturnStdCancel(Msg, ErrorToString(), "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then
+        If RetB = vbCancel Then
             lblMsg_Text = "Operation Stopped(5359)"
         End If
 

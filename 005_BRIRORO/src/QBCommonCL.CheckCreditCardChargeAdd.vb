@@ -272,7 +272,7 @@ ErrHandler2:
         DoErrorsNoReturnCancelStop(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         ' RetB of 2, from the Cancel choice, goes to ExitCancel, which sets the cancel message
         ' before exiting.
-        If (RetB = 2) Then GoTo ExitCancel
+        If (RetB = vbCancel) Then GoTo ExitCancel
         Resume ExitFunction
 ExitCancel:
 
@@ -383,7 +383,7 @@ ErrHandler2:
         DoErrorsNoReturnCancelStop(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         ' RetB of 2, from the Cancel choice, goes to ExitCancel, which sets the cancel message
         ' before exiting.
-        If (RetB = 2) Then GoTo ExitCancel
+        If (RetB = vbCancel) Then GoTo ExitCancel
         Resume ExitFunction
 ExitCancel:
 

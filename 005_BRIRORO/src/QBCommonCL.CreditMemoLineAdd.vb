@@ -172,7 +172,7 @@ Catch1:
         pOutReason = Msg
         ' A RetB of 2 from the error dialog marks the operation as aborted in the status text.
         ' Either way the call then resumes at TryExit.
-        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing) : If RetB = 2 Then formMainlblMsgText = "Operation aborted (ILA38)"
+        DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing) : If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (ILA38)"
         Resume TryExit
     End Function
 End Class

@@ -129,7 +129,7 @@ trap:
         ' If the user picked abort, the function exits with a status message. In every path
         ' through trap, the result keeps whatever value it had before the error, which is False if
         ' the add call never returned.
-        If RetB = 2 Then formMainlblMsgText = "Operation aborted (AAQ38)" : Exit Function
+        If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (AAQ38)" : Exit Function
 
     End Function 'CreditMemoAddSubX
     ''' <summary>
@@ -233,7 +233,7 @@ trap:
         pOutReason = Msg
         DoErrorsNoReturnStd(Msg, "ERROR",
     "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then formMainlblMsgText = "Operation aborted (AAQ38)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (AAQ38)"
         ' Resume clears the error state before leaving. The function still returns False unless
         ' the add call had already returned True.
         Resume ExitX

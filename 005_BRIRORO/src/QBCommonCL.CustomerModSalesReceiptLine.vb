@@ -88,7 +88,7 @@ Partial Public Class QBCommonCL
             pOutReason = Msg
             Call DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
             ' RetB is read after the dialog returns; 2 means the user chose to abort.
-            If RetB = 2 Then formMainlblMsgText = "Operation aborted (CMD38)"
+            If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (CMD38)"
         End Try
         Done: LogIt = "Customer Mod Sub Exit " & QBv3Stat & " " & pOutReason
         fnDebug(LogIt, 5)
@@ -222,7 +222,7 @@ Partial Public Class QBCommonCL
         pOutReason = Msg
         ' After the report, control falls through to End Function, which returns False.
         Call DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then
+        If RetB = vbCancel Then
             formMainlblMsgText = "Operation aborted (CAAA38)"
         End If
 

@@ -230,7 +230,7 @@ L0:
                 If pAddToARandCollection Then
                     If QBAPIV3Cl.AddCustomerToARFromRet(QBAPIV3Cl.CustomerRet, QBAPIV3Cl.CustomerNdx, True, Nothing, True, "", False, -5, pOutReason) Then
                     Else
-                        If RetB = 2 Then GoTo L2
+                        If RetB = vbCancel Then GoTo L2
                     End If
                 End If
             Next
@@ -287,7 +287,7 @@ L3:     Ern = Err.Number
         pOutReason = Msg
         DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         ' RetB = 2 marks the operation as aborted on the main form.
-        If RetB = 2 Then
+        If RetB = vbCancel Then
             formMainlblMsgText = "Operation aborted (CUQ38)"
         End If
         ' Resume clears the error and leaves through the common exit.

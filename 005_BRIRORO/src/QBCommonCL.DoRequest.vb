@@ -57,7 +57,7 @@ Partial Public Class QBCommonCL
         End If
         If CommonStubNew.bStop Then
             CommonStubNew.bStopIgnore = False
-            CommonStubNew.RetB = 2
+            CommonStubNew.RetB = vbCancel
             CommonStubNew.formMainlblMsgText = "User Cancelled (QDR003038)"
         Else
             ' Elapsed session time is measured under Resume Next so that a bad value cannot abort
@@ -94,7 +94,7 @@ RetryRequest:
             ' retries.
             If CommonStubNew.bStop Then
                 CommonStubNew.bStopIgnore = False
-                CommonStubNew.RetB = 2
+                CommonStubNew.RetB = vbCancel
             ElseIf RetryCnt > 16 Then
                 CommonStubNew.Msg = "QuickBooks Do Request - Max Number of retries per request reached"
                 pOutReason = CommonStubNew.Msg
@@ -176,10 +176,10 @@ RetryRequest:
                                 CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "WARNING" & vbTab & CommonStubNew.Msg & vbTab & CommonStubNew.InCntWorkingOn & vbTab & vbTab & CommonStubNew.Msg, "Hit Yes to Retry, No to Skip or Cancel to terminate", 3, 99, False, False, True, 1, True, Nothing)
                                 ' Only RetB 6 retries and only 2 cancels. Any other answer falls
                                 ' through to the normal error exit with False.
-                                If CommonStubNew.RetB = 6 Then
+                                If CommonStubNew.RetB = vbYes Then
                                     GoTo RetryRequest
                                 End If
-                                If CommonStubNew.RetB = 2 Then
+                                If CommonStubNew.RetB = vbCancel Then
                                     CommonStubNew.formMainlblMsgText = "Cancelled " & CommonStubNew.Msg
                                     GoTo ExitRequest
                                 End If
@@ -261,7 +261,7 @@ ErrRequest:
             CommonStubNew.Msg = "Clipboard not functioning - being disabled"
             pOutReason = CommonStubNew.Msg
             CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "WARNING" & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-            If CommonStubNew.RetB = 2 Then
+            If CommonStubNew.RetB = vbCancel Then
                 CommonStubNew.formMainlblMsgText = "Operation Canceled (QDR0521)"
                 GoTo ExitRequest
             End If
@@ -286,7 +286,7 @@ ErrRequest:
                 CommonStubNew.Msg = "Clipboard not functioning - being disabled"
                 pOutReason = CommonStubNew.Msg
                 CommonStubNew.DoErrorsNoReturn(CommonStubNew.Msg, "WARNING" & vbTab & vbTab & CommonStubNew.Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-                If CommonStubNew.RetB = 2 Then
+                If CommonStubNew.RetB = vbCancel Then
                     CommonStubNew.formMainlblMsgText = "Operation Canceled (QDR0521)"
                     GoTo ExitRequest
                 End If

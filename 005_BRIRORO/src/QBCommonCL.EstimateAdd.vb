@@ -201,7 +201,7 @@ L1:
         Msg = "Unable to complete Estimate add " & vbCrLf & Msg
         pOutReason = Msg
         DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then
+        If RetB = vbCancel Then
             formMainlblMsgText = "Operation aborted (AAQ38)"
         End If
     End Function

@@ -88,7 +88,7 @@ Partial Public Class QBCommonCL
         ' result stays False.
         If CommonStubNew.bStop Then
             CommonStubNew.bStopIgnore = False
-            CommonStubNew.RetB = 2
+            CommonStubNew.RetB = vbCancel
             GoTo Xit
         End If
 
@@ -241,7 +241,7 @@ ErrorHandler:
         ' returned whatever the answer.
         Call DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process",
             vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then formMainlblMsgText = "Operation aborted (AAQ38)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (AAQ38)"
         Return False
     End Function
 
@@ -485,7 +485,7 @@ ErrorHandler:
 
         Call DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process",
             vbYesNoCancel, vbNo, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then formMainlblMsgText = "Operation aborted (AAQ38)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (AAQ38)"
         Return False
     End Function
 

@@ -666,7 +666,7 @@ SkipOrTypeQuery:
                         ' When AddItemToAR fails, RetB equal to 2 ends the whole query. Any other
                         ' failure just moves on to the next item.
                         If Not QBAPIV3Cl.AddItemToAR(FullName, ItemObj, Nothing, ItemObj.Type, False, -99999, Nothing, pOutReason) Then
-                            If CommonStubNew.RetB = 2 Then
+                            If CommonStubNew.RetB = vbCancel Then
                                 GoTo ExitItemQuerySub
                             End If
                         End If

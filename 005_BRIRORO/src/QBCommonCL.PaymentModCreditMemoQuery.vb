@@ -80,7 +80,7 @@ L1:
         If MyTesting Then Stop : Resume
         pOutReason = Msg : DoErrorsNoReturnStdCancel(Msg, ErrorToString(), "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         ' A prompt result of 2 records a cancel message on the main form.
-        If RetB = 2 Then formMainlblMsgText = "Operation Canceled (IMS2829)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation Canceled (IMS2829)"
         ' Jumps back to the exit log so the function returns through one path.
         Resume L0
     End Function

@@ -140,7 +140,7 @@ L2:     Ern = Err.Number : Erd = Err.Description : Msg = "ReceivePayment Add Lin
         ' Offers Yes to continue, No to terminate and Cancel to stop. A RetB of 2 afterwards posts
         ' the abort text to the main form.
         DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then formMainlblMsgText = "Operation aborted (ILA38)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (ILA38)"
         ' Clears the error and leaves through L1, so the function still returns False.
         Resume L1
     End Function
@@ -312,7 +312,7 @@ L2:     Ern = Err.Number : Erd = Err.Description : Msg = "ReceivePayment Add Lin
         pOutReason = Msg
         pOutReason = Msg
         DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then formMainlblMsgText = "Operation aborted (ILA38)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation aborted (ILA38)"
         Resume L1
     End Function
 

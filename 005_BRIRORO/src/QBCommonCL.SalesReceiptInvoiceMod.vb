@@ -56,7 +56,7 @@ Partial Public Class QBCommonCL
                                      "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
                     ' RetB = 2 means Cancel. Exit Function then returns the default False, not
                     ' vRtnBool.
-                    If RetB = 2 Then formMainlblMsgText = "Operation Canceled (229AA)" : Exit Function
+                    If RetB = vbCancel Then formMainlblMsgText = "Operation Canceled (229AA)" : Exit Function
                 Else
                     fnDebug("Check If Not In List " & Msg, 5, False, True, True, False, False)
                 End If
@@ -72,7 +72,7 @@ Partial Public Class QBCommonCL
                 pOutReason = Msg
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg,
                                  "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-                If RetB = 2 Then formMainlblMsgText = "Operation Canceled (229DF)" : Exit Function
+                If RetB = vbCancel Then formMainlblMsgText = "Operation Canceled (229DF)" : Exit Function
             Else
                 fnDebug("Check If Not In List (2) " & Msg, 5, False, True, True, False, False)
             End If
@@ -173,7 +173,7 @@ ErrorHandler:
                                   3, 7, False, False, True)
         ' Cancel only sets the status text. The function still resumes at ExitFunction and returns
         ' RetBool.
-        If RetB = 2 Then formMainlblMsgText = "Operation Canceled (IMS2829)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation Canceled (IMS2829)"
         Resume ExitFunction
     End Function
 
@@ -270,7 +270,7 @@ ErrorHandler:
         pOutReason = Msg
         DoErrorsNoReturnStdCancel(Msg, ErrorToString(), "Hit YES to continue, NO to terminate, Cancel to STOP process",
                                   3, 7, False, False, True)
-        If RetB = 2 Then formMainlblMsgText = "Operation Canceled (IMS2829)"
+        If RetB = vbCancel Then formMainlblMsgText = "Operation Canceled (IMS2829)"
         Resume ExitFunction
     End Function
 

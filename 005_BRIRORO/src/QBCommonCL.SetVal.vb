@@ -112,7 +112,7 @@ Partial Public Class QBCommonCL
             DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & Msg, "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
             ' The first dialog can set bStop, and the second dialog is shown in either case. After
             ' an error the function returns False.
-            If RetB = 2 Then bStop = True
+            If RetB = vbCancel Then bStop = True
 
             DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & TheName & vbTab & pOutReason, "Hit YES to continue, NO to terminate", 4, 7, False, False, True, 1, True, Nothing)
 

@@ -44,7 +44,7 @@ ErrorHandler:
         End If
         pOutReason = CommonStubNew.Msg
         CommonStubNew.DoErrorsNoReturnStd(CommonStubNew.Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If CommonStubNew.RetB = 2 Then
+        If CommonStubNew.RetB = vbCancel Then
             CommonStubNew.formMainlblMsgText = "Operation Canceled (STAS1231)"
         End If
         If QBAPIV3Cl.MyTesting Then
@@ -128,7 +128,7 @@ ErrorHandler:
         End If
         pOutReason = CommonStubNew.Msg
         CommonStubNew.DoErrorsNoReturnStd(CommonStubNew.Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If CommonStubNew.RetB = 2 Then
+        If CommonStubNew.RetB = vbCancel Then
             CommonStubNew.formMainlblMsgText = "Operation Canceled (STAS1231)"
         End If
         If QBAPIV3Cl.MyTesting Then

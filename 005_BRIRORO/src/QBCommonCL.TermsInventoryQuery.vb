@@ -191,7 +191,7 @@ Partial Public Class QBCommonCL
                 If Not AddItemToARandCollection(lItem.FullyQualifiedName, lItem, lItemType, lItem, -9999, True, pCol, pOutReason) Then
                     ' RetB = 2 stops processing the remaining items. The function then returns
                     ' False, because the result is never set.
-                    If RetB = 2 Then GoTo Exit_Sub
+                    If RetB = vbCancel Then GoTo Exit_Sub
                 End If
             Next
             ' This line is reached only with a non-empty list, so it always yields True.

@@ -98,7 +98,7 @@ ErrHand:
             L = 0
             Stop
             If L = 0 Then Resume
-            RetB = 2
+            RetB = vbCancel
             Exit Function
             Resume
         End If

@@ -65,7 +65,7 @@ L1:
         DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         ' RetB is read after the prompt, and 2 is treated as abort. Either way the function falls
         ' through to End Function and returns False.
-        If RetB = 2 Then
+        If RetB = vbCancel Then
             formMainlblMsgText = "Operation aborted (TST38)"
         End If
     End Function
@@ -228,7 +228,7 @@ L1:
         pOutReason = Msg
         pOutReason = Msg
         DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
-        If RetB = 2 Then
+        If RetB = vbCancel Then
             formMainlblMsgText = "Operation aborted (CMD38)"
         End If
         ' Resume L0 clears the error and writes the exit log. The result stays False unless it was

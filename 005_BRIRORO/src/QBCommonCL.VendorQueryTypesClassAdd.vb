@@ -121,7 +121,7 @@ Partial Public Class QBCommonCL
 
                             If QBAPIV3Cl.AddVendorToArray(VendorRet, True, True, -3, pOutReason) Then
 
-                            ElseIf RetB = 2 Then
+                            ElseIf RetB = vbCancel Then
                                 ' RetB of 2 skips the remaining vendors and their structure
                                 ' entries and goes straight to the exit log.
                                 GoTo SkipTheRest
@@ -380,7 +380,7 @@ ClassAddSubErrorHand:
         DoErrorsNoReturnStd(Msg, "ERROR", "Hit YES to continue, NO to terminate, Cancel to STOP process", 3, 7, False, False, True, 1, True, Nothing)
         ' RetB of 2 means the user chose Cancel on the prompt, and the main form label reports the
         ' cancel.
-        If RetB = 2 Then
+        If RetB = vbCancel Then
             formMainlblMsgText = "Operation Canceled (CAS1231)"
         End If
         ae = -991
