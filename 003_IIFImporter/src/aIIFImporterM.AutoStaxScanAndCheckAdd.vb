@@ -167,7 +167,7 @@ Partial Module aIIFImporterM
 
                             WhereAT = "GASFIT 11111 " & I & "/" & AllRecsPtr
                             Call GetIfThere(NewHdr, tNdxAR, pgmfACCNT, pOutFlds, True, 0, B, True, True, "")
-                            Call GetIfThere(ExtRA, tNdxAR, CType(pgmfEXTRA, Short), pOutFlds, True, 0, B, True, True, "")
+                            Call GetIfThere(ExtRA, tNdxAR, pgmfEXTRA, pOutFlds, True, 0, B, True, True, "")
                             ' When EXTRA is absent, its column is taken from the shared map.
                             If Not B Then
                                 ThisFld = sNdxAR(pgmfEXTRA)
@@ -196,7 +196,7 @@ Partial Module aIIFImporterM
                                     pOutFlds(AutoSTAXNdxAR(pgmfEXTRA)) = "AUTOSTAX"
                                 End If
                                 WhereAT = "GASFIT 2222 " & I & "/" & AllRecsPtr
-                                Call GetIfThere(pOutInvItem, tNdxAR, CShort(pgmfInvItem), pOutFlds, False, 0, B, True, True, "")
+                                Call GetIfThere(pOutInvItem, tNdxAR, pgmfInvItem, pOutFlds, False, 0, B, True, True, "")
                                 pOutIFlds = UBound(pOutFlds)
 
                                 GetAutoSTAXFromInTRNSNewNG = I

@@ -194,7 +194,7 @@ vbErrorHandler:
                 QBSetValFlds(pAmount, sNdxAR(pgmfMEMO), False, , , False)
                 .PrivateNote = pAmount
                 With .AccountRef
-                    pAmount = CStr(.name)
+                    pAmount = .name
                     QBSetValFlds(pAmount, sNdxAR(pgmfACCNT), False, , , False)
                     .name = pAmount
                 End With
@@ -207,7 +207,7 @@ vbErrorHandler:
             qbCommon.ItemLineAdd = qbCommon.ORItemLineAdd
             With qbCommon.ItemLineAdd
                 .itemref = New ReferenceType
-                .itemref.name = CStr(qbCommon.Item)
+                .itemref.name = qbCommon.Item
                 GetFldSNdxIfThere(pStr, pgmFCost)
                 If pStr <> "" Then
                     pStr = FixAmt(pStr, False)
@@ -298,7 +298,7 @@ vbErrorHandler:
         Else
             With qbCommon.ItemLineAdd
                 With .CustomerRef
-                    pStr = CStr(.name)
+                    pStr = .name
                     QBSetValFlds(pStr, sNdxAR(pgmfNAME), False, , , False)
                     .name = pStr
                 End With
@@ -307,7 +307,7 @@ vbErrorHandler:
         End If
         With qbCommon.ItemLineAdd
             With .ClassRef 'ClassRef
-                pStr = CStr(.name)
+                pStr = .name
                 QBSetValFlds(pStr, sNdxAR(pgmfClass), False, , , False)
                 .name = pStr
             End With

@@ -440,7 +440,7 @@ L0:
 ' resumes at the statement after the failing one, and every other error is logged and prompted.
 L0:
         CommonM.Ern = Err.Number
-        CommonM.Erd = CStr(Err.Description)
+        CommonM.Erd = Err.Description
         CommonM.Msg = "Receive Payment Add Sub IIF ERR=" & CommonM.Ern & " " & CommonM.Erd
         If MyTesting Then
             Stop : Resume

@@ -135,7 +135,7 @@ derr:
                     ' back through the ByRef parameters.
                     pOutAccntType = qbCommon.AccountRet.AccountType
                     pOutAccntFN = qbCommon.AccountRet.FullyQualifiedName
-                    strType = CType(qbCommon.AccountRet.AccountType, Intuit.Ipp.Data.AccountTypeEnum).ToString
+                    strType = qbCommon.AccountRet.AccountType.ToString
                 End If
             End If
         Catch ex As Exception

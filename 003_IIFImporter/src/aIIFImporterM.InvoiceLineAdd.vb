@@ -92,7 +92,7 @@ Partial Module aIIFImporterM
                     If taxstring <> "" Then
                         ' Val reads only the leading numeric part, so text gives 0. The result is
                         ' rounded to QBPriceDecs places.
-                        qbCommon.PriceStr = CStr(Math.Round(CDbl(Val(qbCommon.PriceStr)), CInt(qbCommon.QBPriceDecs), MidpointRounding.AwayFromZero))
+                        qbCommon.PriceStr = CStr(Math.Round(Val(qbCommon.PriceStr), CInt(qbCommon.QBPriceDecs), MidpointRounding.AwayFromZero))
                     End If
                 End If
 
@@ -100,9 +100,9 @@ Partial Module aIIFImporterM
                 ' settings. It is also written back to the field so later steps see it. If the
                 ' setting is blank, the item stays empty.
                 If qbCommon.Item = "" Then
-                    If CDbl(Val(qbCommon.PriceStr)) <> 0 OrElse
-                        CDbl(Val(qbCommon.LineAmtStr)) <> 0 OrElse
-                        CDbl(Val(qbCommon.CostStr)) <> 0 Then
+                    If Val(qbCommon.PriceStr) <> 0 OrElse
+                        Val(qbCommon.LineAmtStr) <> 0 OrElse
+                        Val(qbCommon.CostStr) <> 0 Then
                         If FormSettings.cboItemBlank.Text <> "" Then
                             qbCommon.Item = FormSettings.cboItemBlank.Text
                             PutFldSNdxIfThere(qbCommon.Item, pgmfInvItem, False)
@@ -110,7 +110,7 @@ Partial Module aIIFImporterM
                     End If
                 End If
 
-                If Len(qbCommon.Item) > 0 AndAlso CDbl(Val(qbCommon.PriceStr)) > 0 Then
+                If Len(qbCommon.Item) > 0 AndAlso Val(qbCommon.PriceStr) > 0 Then
                     'Only if amounts on line
 
                     TaxBehavior = CheckRegItem(qbCommon.Item)

@@ -295,7 +295,7 @@ HouseKeeperErr:
             Resume
         End If
         MsgBox(Msg)
-        CloseEnd(CStr(""))
+        CloseEnd("")
 
     End Sub
 

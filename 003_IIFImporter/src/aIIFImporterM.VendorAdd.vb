@@ -188,7 +188,7 @@ Partial Module aIIFImporterM
 
             ' Success is the only exit that returns True.
             If RetBo Then
-                SubRetID = CType(qbCommon.VendorRet, Vendor).Id
+                SubRetID = qbCommon.VendorRet.Id
                 LogMsg = "INFO" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & "Terms" & pName & " " & Termadding & " via ref=" & TheRefNo & " Rec#=" & InCntWorkingOn
                 DoWriteLog(pName, "", "", "", "Vendor", SubRetID, qbCommon.VendorRet, Termadding, "", "")
                 Exit Do
