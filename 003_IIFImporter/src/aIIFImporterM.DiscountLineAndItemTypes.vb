@@ -277,9 +277,7 @@ L_ERR:
 
 
         If Obj1 IsNot Nothing Then
-            Dim ItemName As String
-            ItemName = qbCommon.aQBCom.GetItemTypeStringFromOrir(pItemTypeOrir, Nothing, "")
-            ItemXTypeStrAR(ItemXndx) = ItemName
+            ItemXTypeStrAR(ItemXndx) = qbCommon.aQBCom.GetItemTypeStringFromOrir(pItemTypeOrir, Nothing, "")
 
 
             ' ThisItemNdx is only set when appending. It points at the slot just filled, because

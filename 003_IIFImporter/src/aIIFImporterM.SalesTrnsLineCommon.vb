@@ -66,7 +66,6 @@ Partial Module aIIFImporterM
             Dim SL3 As String  ' Sales Receipt
             Dim SL4 As String  ' Cash Sales
             Dim L As String   'Line object  (ex: OrderLine Object)
-            Dim Ernm As String  'Ern Errror Name
 
             Dim Cnt As Object
             Dim DoLKClass As Boolean
@@ -560,22 +559,21 @@ Partial Module aIIFImporterM
 
             ' The type names are matched with and without spaces. A payment type adds nothing and
             ' returns False.
-            Ernm = TrnsTySt
-            If Ernm = "SALESRECEIPT" OrElse Ernm = "CASH SALE" Then
+            If TrnsTySt = "SALESRECEIPT" OrElse TrnsTySt = "CASH SALE" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.SalesReceiptLineAddSub(TheName, qbCommon.IPPLineAR, TheDate, TheRefNo, qbCommon.Memo, qbCommon.Item _
                                                                      , pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True _
                                                                      , "", "", "", "", "", "", "", CLAmt, ClassID, pOutServiceDate, False, "", Nothing, ItemOnTheLine _
                                                                      , pOutTaxCode, "", pOutTaxable, False, "", False, "", "", "", False, "", "", "" _
                                                                      , "", "", "", "", "", False, Nothing, False, pOutReason)
 
-            ElseIf Ernm = "INVOICE" Then
+            ElseIf TrnsTySt = "INVOICE" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.InvoiceLineAddSub(TheName, qbCommon.IPPLineAR, TheDate, pOutServiceDate, "", "", qbCommon.Item, True, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, "", True, "", "", "", "", "", "", CLAmt, ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "" _
                                 , "", False, pOutTaxable, "", "", False, False, Nothing, "", "", pOutReason)
 
 
-            ElseIf Ernm = "RECEIVEPAYMENT" OrElse Ernm = "RECEIVE PAYMENT" Then
+            ElseIf TrnsTySt = "RECEIVEPAYMENT" OrElse TrnsTySt = "RECEIVE PAYMENT" Then
 
-            ElseIf Ernm = "CREDITMEMO" OrElse Ernm = "CREDIT MEMO" Then
+            ElseIf TrnsTySt = "CREDITMEMO" OrElse TrnsTySt = "CREDIT MEMO" Then
                 ' A credit memo sends the quantity as read from the file, so the sign flip and the
                 ' default 1 do not apply. When the original price was negative and the quantity
                 ' positive or missing, the amount is sent positive. Example: price -20, quantity
@@ -590,18 +588,18 @@ Partial Module aIIFImporterM
 
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.CreditMemoLineAddSub(qbCommon.IPPLineAR, TheName, TheDate, "", qbCommon.Item, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True, pOutTaxable, "", "", "", "", "", "", CLAmt, ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "", "", "", False, "", Nothing, "", pOutReason)
 
-            ElseIf Ernm = "CREDITCARDCREDIT" OrElse Ernm = "CCARD REFUND" OrElse Ernm = "CCARD CREDIT" Then
+            ElseIf TrnsTySt = "CREDITCARDCREDIT" OrElse TrnsTySt = "CCARD REFUND" OrElse TrnsTySt = "CCARD CREDIT" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.CreditCardCreditLineAddSub(qbCommon.IPPLineAR, TheName, TheDate, qbCommon.Item _
                                                                                     , ItemOnTheLine, pOutQty, "", pOutAmt, qbCommon.Desc, "", "" _
                                                                                         , "", ClassID, qbCommon.Memo, "", "", pOutTaxCode, "" _
                                                                                             , Nothing, Nothing, False, False, False, Nothing, "", pOutReason)
 
-            ElseIf Ernm = "REFUNDRECEIPT" OrElse Ernm = "REFUND RECEIPT" OrElse Ernm = "CREDITCARDCREDIT" OrElse Ernm = "CCARD REFUND" OrElse Ernm = "CCARD CREDIT" Then
+            ElseIf TrnsTySt = "REFUNDRECEIPT" OrElse TrnsTySt = "REFUND RECEIPT" OrElse TrnsTySt = "CREDITCARDCREDIT" OrElse TrnsTySt = "CCARD REFUND" OrElse TrnsTySt = "CCARD CREDIT" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.RefundReceiptLineAddSub(qbCommon.IPPLineAR _
                                                             , TheName, TheDate, "", qbCommon.Item, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True, pOutTaxable, "", "", "", "", "", "", CLAmt, ClassID, False, "" _
                                                                 , qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "", "", "", False, "", Nothing, "", pOutReason)
 
-            ElseIf Ernm = "Estimate".ToUpper Then
+            ElseIf TrnsTySt = "Estimate".ToUpper Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.EstimateLineAddSub(TheName, qbCommon.IPPLineAR, TheDate, "", "", "", qbCommon.Item _
                                                                     , True, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, "", True, "", "", "", "", "", "", CLAmt _
                                                                         , ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode _
