@@ -152,7 +152,7 @@ Partial Module aIIFImporterM
                 ' Nothing.
                 If pDoQueryIfFound Then
                     With qbCommon.aQBCom
-                        If Not .ItemQuerySub("", CType(1, QBCommonCL.ENActiveStatus), "", "", "", "",
+                        If Not .ItemQuerySub("", QBCommonCL.ENActiveStatus.asAll, "", "", "", "",
                                              CType(-9, ItemTypeEnum), "", ItemListID, "", False, True, 100, "",
                                              Nothing, Nothing, pItemObjOut, False, "", "", Nothing, True, "", "",
                                              CType(-4, QBCommonCL.ENMatchCriterion), True, CType(-5, ItemTypeEnum),
@@ -173,7 +173,7 @@ Partial Module aIIFImporterM
         ' cache. Its index comes from ThisItemNdx.
         If pDoQueryIfNotFound Then
             With qbCommon.aQBCom
-                If Not .ItemQuerySub(pName, CType(1, QBCommonCL.ENActiveStatus), "", "", "", "",
+                If Not .ItemQuerySub(pName, QBCommonCL.ENActiveStatus.asAll, "", "", "", "",
                                      CType(-9, ItemTypeEnum), "", Nothing, "", False, True, 100, "",
                                      Nothing, aItemIn, tItemType, False, "", "", Nothing, True, "", "",
                                      CType(-4, QBCommonCL.ENMatchCriterion), True, pItemObjOut,

@@ -404,8 +404,8 @@ Partial Module aIIFImporterM
         ReDim TheAmtsAR(32)
 
 
-        ReDim ForExeCountsAR(3)
-        ReDim ForExeAmtsAR(3)
+        ReDim ForExeCountsAR(ForExeMaxEn)
+        ReDim ForExeAmtsAR(ForExeMaxEn)
 
         e = 1
         MonthsAR(e) = "January"

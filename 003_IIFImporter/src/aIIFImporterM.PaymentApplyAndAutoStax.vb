@@ -93,8 +93,8 @@ ItFDone:
         ' Linking happens only when a credit transaction ID was passed in, because retCMTxnID
         ' always takes pCMTxnID.
         If (pDoInvoiceLink) AndAlso (retCMTxnID <> "") Then
-            B5 = FormSettingsBase.lstOptMisc.GetItemChecked(0)
-            If PostCreditToInvoice(TrnsIDAR(ThisTrnNdx), TrnsESAR(ThisTrnNdx), (retCMTxnID <> ""), D, retCMTxnID, True, True, qbCommon.custNm, , FormSettingsBase.lstOptMisc.GetItemChecked(1),, pOutReason) = False Then
+            B5 = FormSettingsBase.lstOptMisc.GetItemChecked(lstOptMiscCreditInvoiceOneAtATimeEn)
+            If PostCreditToInvoice(TrnsIDAR(ThisTrnNdx), TrnsESAR(ThisTrnNdx), (retCMTxnID <> ""), D, retCMTxnID, True, True, qbCommon.custNm, , FormSettingsBase.lstOptMisc.GetItemChecked(lstOptMiscCreditViaRPEn),, pOutReason) = False Then
                 InitEndTrns = InitEndTrns
                 pOutReason = "Do Credit Memos failed " & pOutReason
                 qbCommon.RequestMsgSet.ClearRequests()

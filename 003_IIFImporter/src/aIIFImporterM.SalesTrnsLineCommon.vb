@@ -315,7 +315,7 @@ Partial Module aIIFImporterM
                 WhereAT = "DoSTJC Unique "
                 Acct = qbCommon.GetAccntFnFrom(N, sNdxAR, pgmfACCNT, Flds, i, "", "")
 
-                If Not FormMain.lstOptQBOE.GetItemChecked(0) Then
+                If Not FormMain.lstOptQBOE.GetItemChecked(lstOptQBOEDONTuseDiscountLineEn) Then
 
                     D = FixVal(pOutPrice, False, True)
                     D2 = FixVal(pOutAmt, False, True)

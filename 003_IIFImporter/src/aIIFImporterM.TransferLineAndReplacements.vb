@@ -353,7 +353,7 @@ Partial Module aIIFImporterM
                 RtnS = qbCommon.Invoice
             Else
                 pOutReason = pOutReason & " Account not AR/AP"
-                If RtnS = "" AndAlso AccntVEType = 0 Then
+                If RtnS = "" AndAlso AccntVEType = Intuit.Ipp.Data.AccountTypeEnum.Bank Then
                     If TestingAmt > 0 Then
                         RtnS = "DEPOSIT"
                     ElseIf TestingAmt < 0 Then
@@ -394,7 +394,7 @@ Partial Module aIIFImporterM
 
 
                 Else
-                    If RecsThisTrnsSPLCnt = 1 AndAlso AccntVEType = 0 Then
+                    If RecsThisTrnsSPLCnt = 1 AndAlso AccntVEType = Intuit.Ipp.Data.AccountTypeEnum.Bank Then
                         GetFldSNdxIfThere(Accnt1, pgmfACCNT, False, B2)
                         If Accnt1 <> "" Then
                             RecdNdx = QBAPIV3Cl.GetAccountNdx(Accnt2)

@@ -196,20 +196,20 @@ Partial Module aIIFImporterM
                 CustRetry = CustRetry + 1
                 pOutReason = "Failed to add/modify Vendor (" & VendName & ") " & pOutReason
 
-                ' A sync-conflict message skips the prompt and sets retB to 6 (vbYes), so the
+                ' A sync-conflict message skips the prompt and sets retB to vbYes, so the
                 ' vendor is queried again and retried without asking the user.
                 If Not pOutReason.Contains("were working on this at the same time") Then
                     DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCrLf & vbCrLf & "Retry? Hit Yes to RETRY, No to SKIP, Cancel to abort import" & vbCrLf, vbYesNoCancel, -5, False, False, True, 1, True, "")
                 Else
                     fnDebug(pOutReason, 5, False, True, True, False, "")
-                    retB = 6
+                    retB = vbYes
                 End If
 
 
                 ' CustRetry counts failed attempts and the loop exits when it reaches 5. The
                 ' vendor is therefore sent at most five times: four re-queries, and the fifth
                 ' failure ends the call with False.
-                If retB = 6 Then
+                If retB = vbYes Then
                     If CustRetry < 5 Then
                         ' Re-reading the vendor refreshes qbCommon.ListID and
                         ' qbCommon.EditSequence, the sync token the next VendorModSub call must
