@@ -16,9 +16,9 @@ Partial Module aIIFImporterM
         Dim FName As String
         Dim FMName As String
         Dim CName As String
-        Dim BAddr1 As String
-        Dim BAddr2 As String
-        Dim BAddr3 As String
+        Dim Contact1 As String
+        Dim Contact2 As String
+        Dim NoteFld As String
         Dim DeliveryMethodName As String
         Dim Email As String
         Dim Fax As String
@@ -38,11 +38,11 @@ Partial Module aIIFImporterM
         Dim CT1 As String
         Dim ResaleNum As String
         Dim PayMeth As String
-        Dim CT3 As String
-        Dim CT2 As String
+        Dim Salutation As String
+        Dim Suffix As String
         Dim MainPhone As String
         Dim PHONE2 As String
-        Dim PHONE1 As String
+        Dim MobilePhone As String
         Dim JOBCUSTTOLD As String
         Dim Msg As String
         Try
@@ -64,22 +64,22 @@ Partial Module aIIFImporterM
                 GetIfThere(FName, pNdxAR, pgmfFName, Flds, False, 0, False, True, True, "")
                 GetIfThere(FMName, pNdxAR, pgmFMName, Flds, False, 0, False, True, True, "")
                 GetIfThere(CName, pNdxAR, pgmfCOMPANYNAME, Flds, False, 0, False, True, True, "")
-                GetIfThere(BAddr1, pNdxAR, pgmfCont1, Flds, False, 0, False, True, True, "")
-                GetIfThere(BAddr2, pNdxAR, pgmfCont2, Flds, False, 0, False, True, True, "")
-                GetIfThere(BAddr3, pNdxAR, pgmfNOTE, Flds, False, 0, False, True, True, "")
+                GetIfThere(Contact1, pNdxAR, pgmfCont1, Flds, False, 0, False, True, True, "")
+                GetIfThere(Contact2, pNdxAR, pgmfCont2, Flds, False, 0, False, True, True, "")
+                GetIfThere(NoteFld, pNdxAR, pgmfNOTE, Flds, False, 0, False, True, True, "")
                 GetIfThere(Email, pNdxAR, pgmfEMAIL, Flds, False, 0, False, True, True, "")
 
                 GetIfThere(Fax, pNdxAR, pgmfFAXNUM, Flds, False, 0, False, True, True, "")
                 GetIfThere(MainPhone, pNdxAR, pgmfPHONE1, Flds, False, 0, False, True, True, "")
                 GetIfThere(PHONE2, pNdxAR, pgmfPHONE2, Flds, False, 0, False, True, True, "")
-                GetIfThere(PHONE1, pNdxAR, pgmFMobile, Flds, False, 0, False, True, True, "")
+                GetIfThere(MobilePhone, pNdxAR, pgmFMobile, Flds, False, 0, False, True, True, "")
 
                 GetIfThere(ResaleNum, pNdxAR, pgmfResaleNum, Flds, False, 0, False, True, True, "")
                 GetIfThere(Terms, pNdxAR, pgmFTERMS, Flds, False, 0, False, True, True, "")
                 GetIfThere(PayMeth, pNdxAR, pgmfPayMeth, Flds, False, 0, False, True, True, "")
                 GetIfThere(DeliveryMethodName, pNdxAR, pgmfDeliveryMethod, Flds, False, 0, False, True, True, "")
-                GetIfThere(CT3, pNdxAR, pgmfSALUTATION, Flds, False, 0, False, True, True, "")
-                GetIfThere(CT2, pNdxAR, pgmfSuffix, Flds, False, 0, False, True, True, "")
+                GetIfThere(Salutation, pNdxAR, pgmfSALUTATION, Flds, False, 0, False, True, True, "")
+                GetIfThere(Suffix, pNdxAR, pgmfSuffix, Flds, False, 0, False, True, True, "")
                 i = i
                 Note = Replace(Replace(Replace(Replace(Note, NLc, vbCrLf), CRc, vbCr), LFc, vbLf), Tabc, vbTab)
 
@@ -98,9 +98,9 @@ Partial Module aIIFImporterM
                     GoTo L0
                 End If
 
-                If aQBCom.CustomerAddSub(AName, LName, FName, FMName, CT3, CT2, CName, Nothing, Nothing,
-                     MainPhone, PHONE2, PHONE1, Fax, BAddrAR, SAddrAR, Email, CT1, Nothing, BAddr1, BAddr2, Nothing, Nothing, "",
-                     Note, CustomerIsJob, OkToDupJobName, PayMeth, Nothing, Terms, Nothing, DeliveryMethodName, ResaleNum, BAddr3, "",
+                If aQBCom.CustomerAddSub(AName, LName, FName, FMName, Salutation, Suffix, CName, Nothing, Nothing,
+                     MainPhone, PHONE2, MobilePhone, Fax, BAddrAR, SAddrAR, Email, CT1, Nothing, Contact1, Contact2, Nothing, Nothing, "",
+                     Note, CustomerIsJob, OkToDupJobName, PayMeth, Nothing, Terms, Nothing, DeliveryMethodName, ResaleNum, NoteFld, "",
                      "", "", Date.MinValue, "", "", CustomerRet, NewId, NewSyncToken, "", "",
                      CF1, CF2, CF3, CF4, CF5, CF6, CF7, Nothing, False, False, True, "", "", "", "", -49, "", pOutReason) = False Then
                     iCnt += 1

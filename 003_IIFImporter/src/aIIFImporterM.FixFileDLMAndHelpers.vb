@@ -14,7 +14,7 @@ Partial Module aIIFImporterM
                                 Optional ByRef pOutReason As String = "") As Boolean
         'Rejoins records that were split by line breaks embedded in a field
 
-        Dim Vendorndx As Integer
+        Dim TrnsTypeNdx As Integer
         Dim Flds() As String
         Dim OneRec As String
         Dim x As Integer
@@ -40,7 +40,7 @@ Partial Module aIIFImporterM
         For x = 0 To pOutRecsAllAR.Length - 1
             OneRec = pOutRecsAllAR(x)
             Flds = Split(OneRec, pOutInFldDLM)
-            Vendorndx = Array.IndexOf(qbCommon.IIFTrnsTypesAR, Trim(Flds(0)))
+            TrnsTypeNdx = Array.IndexOf(qbCommon.IIFTrnsTypesAR, Trim(Flds(0)))
             If OneRec <> "" Then
                 ' The first line is never joined because it has no line before it.
                 If x > 0 Then
@@ -52,7 +52,7 @@ Partial Module aIIFImporterM
                     ElseIf Flds(0) = "SPL" Then
                     ElseIf Flds(0) = "ENDTRNS" Then
 
-                    ElseIf Vendorndx > -1 Then
+                    ElseIf TrnsTypeNdx > -1 Then
                     Else
                         'Broken record: join it to the previous one
                         pOutRecsAllAR(LastNdx) &= " " & pOutRecsAllAR(x)

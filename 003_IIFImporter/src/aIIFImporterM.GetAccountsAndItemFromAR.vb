@@ -9,7 +9,7 @@ Imports BRIRORO
 Partial Module aIIFImporterM
 
     Sub GetAccounts()
-        Dim fldNdx, LineOfText, strArray As Object
+        Dim fldNdx, LineOfText, ChartFFn As Object
         Dim iRowCnt As Integer
         Dim acctNumNdx As Integer
 
@@ -19,16 +19,16 @@ Partial Module aIIFImporterM
         ReDim qbCommon.AccntAR(aNdx + 10)
         ReDim qbCommon.AccntNumAR(aNdx + 10)
         ' qbPth is joined to the file name directly, so it must end with a path separator.
-        strArray = qbPth & "Chart.iif"
+        ChartFFn = qbPth & "Chart.iif"
         ' A missing folder or file ends the whole program, not just this routine.
         If Not My.Computer.FileSystem.DirectoryExists(qbPth) Then
-            CommonM.Msg = "Account iif file " & strArray & " not found"
+            CommonM.Msg = "Account iif file " & ChartFFn & " not found"
             CommonM.fnDebug(CommonM.Msg, 5, False, True, True, False, "")
             CommonM.retB = MsgBox(CommonM.Msg, MsgBoxStyle.Critical, "IIFImporter")
             End
         End If
-        If Not My.Computer.FileSystem.FileExists(strArray) Then
-            CommonM.Msg = "Account iif file " & strArray & " not found"
+        If Not My.Computer.FileSystem.FileExists(ChartFFn) Then
+            CommonM.Msg = "Account iif file " & ChartFFn & " not found"
             CommonM.fnDebug(CommonM.Msg, 5, False, True, True, False, "")
             CommonM.retB = MsgBox(CommonM.Msg, MsgBoxStyle.Critical, "IIFImporter")
             End
@@ -70,7 +70,7 @@ Partial Module aIIFImporterM
                 Next
             ElseIf CommonM.Flds(0) = "ACCNT" Then
                 If acctNumNdx = 0 Then
-                    CommonM.Msg = "ACCNUM column not found in " & strArray
+                    CommonM.Msg = "ACCNUM column not found in " & ChartFFn
                     CommonM.fnDebug(CommonM.Msg, 5, False, True, True, False, "")
                     CommonM.retB = MsgBox(CommonM.Msg, MsgBoxStyle.Critical, "IIFImporter")
                     End

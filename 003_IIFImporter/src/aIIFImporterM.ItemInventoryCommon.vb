@@ -30,21 +30,21 @@ Partial Module aIIFImporterM
 		Dim pType As Object
 		pType = pObj.Type.ToString
 		Dim TmpAmt As String
-		Dim isSubItem As String
+		Dim ActiveStr As String
 		Dim I As Integer
 
 		' A hidden flag of "Y" writes "false" to Active. Any other value passes an empty string
 		' instead.
 		GetIfThere(TmpAmt, pNdxAR, pgmFHIDDEN, Flds, False, 0, False, True, True, "")
-		isSubItem = ""
+		ActiveStr = ""
 		If TmpAmt = "Y" Then
-			isSubItem = "false"
+			ActiveStr = "false"
 		Else
 			I = I
 		End If
 
 		' active
-		qbCommon.aQBCom.QBSetVal(pObj.Active, isSubItem, False, False, False, True, False, "")
+		qbCommon.aQBCom.QBSetVal(pObj.Active, ActiveStr, False, False, False, True, False, "")
 
 		' SalesDesc
 		QBSetValFlds(pObj.SalesDesc, pNdxAR(pgmFDesc), False, Nothing, False, False, False, "")

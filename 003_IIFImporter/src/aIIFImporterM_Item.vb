@@ -23,8 +23,8 @@ Partial Module aIIFImporterM
         Dim QBItem As Boolean
         Dim TaxStr As String
 
-        Dim TmpAccnt As String
-        Dim TmpAccntId As String
+        Dim TmpItemId As String
+        Dim TmpItemSyncToken As String
 
         Dim TmpItemRet As Intuit.Ipp.Data.Item
 
@@ -184,8 +184,8 @@ Partial Module aIIFImporterM
                     End If
                 End If
             End If
-            TmpAccnt = ""
-            TmpAccntId = ""
+            TmpItemId = ""
+            TmpItemSyncToken = ""
 
             ' The income account is filled in only when it is blank, a first income account is
             ' known, and both simulation and dynamic account adding are checked. A new item uses
@@ -213,7 +213,7 @@ Partial Module aIIFImporterM
             ' Zero or more indexes the cached arrays for an update.
             If (BRIRORO.QBAPIV3Cl.ThisItemNdx < 0) Then
                 ' The last flag is the inverse of the "done use new sub item add code" checkbox.
-                QBItem = aQBCom.ItemInventoryAddSub(Item, pParent, Desc, pDescPurchase, PriceStr, pAccnt, pAccntId, pAccntCogs, pAccntCogsId, pAccntAsset, "", "", "", CostStr, "", "", TmpItemRet, TmpAccnt, TmpAccntId, pSKU, TaxStr, Not FormInternal.chkDoneUseNewSubItemAddCode.Checked, pOutReason)
+                QBItem = aQBCom.ItemInventoryAddSub(Item, pParent, Desc, pDescPurchase, PriceStr, pAccnt, pAccntId, pAccntCogs, pAccntCogsId, pAccntAsset, "", "", "", CostStr, "", "", TmpItemRet, TmpItemId, TmpItemSyncToken, pSKU, TaxStr, Not FormInternal.chkDoneUseNewSubItemAddCode.Checked, pOutReason)
                 If Not QBItem Then
                     If (pOutReason.ToLower.Contains("already exists")) Then
                         If (DoingTrns = "ITEM") Then
@@ -224,18 +224,18 @@ Partial Module aIIFImporterM
                 End If
             ElseIf (BRIRORO.QBAPIV3Cl.ThisItemNdx >= 0) Then
                 TmpItemRet = ItemRet
-                ' On update, TmpAccnt and TmpAccntId carry the cached item Id and SyncToken into
+                ' On update, TmpItemId and TmpItemSyncToken carry the cached item Id and SyncToken into
                 ' the modify call. QuickBooks Online rejects updates without the current
                 ' SyncToken.
-                TmpAccnt = BRIRORO.QBAPIV3Cl.ItemXIDAR(BRIRORO.QBAPIV3Cl.ThisItemNdx)
-                TmpAccntId = BRIRORO.QBAPIV3Cl.ItemXSyncTokenAR(BRIRORO.QBAPIV3Cl.ThisItemNdx)
+                TmpItemId = BRIRORO.QBAPIV3Cl.ItemXIDAR(BRIRORO.QBAPIV3Cl.ThisItemNdx)
+                TmpItemSyncToken = BRIRORO.QBAPIV3Cl.ItemXSyncTokenAR(BRIRORO.QBAPIV3Cl.ThisItemNdx)
                 ' With this option set, an existing item is left untouched and the call returns
                 ' False without a prompt.
                 If (FormMain.chkDONTModListIfThere.Checked) Then
                     pOutReason = "List exists but not settings is not to modify " & Item
                     GoTo FuncExit ' now blow on up
                 End If
-                QBItem = aQB.QBAPIItemModSub(ItemRet, TmpItemRet, CType(-3, ItemTypeEnum), Item, pAccnt, pAccntId, pAccntCogs, pAccntCogsId, Desc, pDescPurchase, PriceStr, CostStr, TaxStr, , , , "", , , , , , pParent, , pQty, , True, TmpAccnt, TmpAccntId, pAccntAsset, "", "", "", pOutReason)  'use new code'
+                QBItem = aQB.QBAPIItemModSub(ItemRet, TmpItemRet, CType(-3, ItemTypeEnum), Item, pAccnt, pAccntId, pAccntCogs, pAccntCogsId, Desc, pDescPurchase, PriceStr, CostStr, TaxStr, , , , "", , , , , , pParent, , pQty, , True, TmpItemId, TmpItemSyncToken, pAccntAsset, "", "", "", pOutReason)  'use new code'
                 If Not QBItem Then
                     pOutReason = "Failed to add service item " & Item & " Record#=" & InCntWorkingOn & " " & pOutReason
                     ErrText = "YES to continue, NO to terminate, Cancel to cancel operation"
