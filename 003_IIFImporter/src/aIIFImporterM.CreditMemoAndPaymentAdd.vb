@@ -38,9 +38,9 @@ Partial Module aIIFImporterM
         Dim TaxStat As String = ""
         Dim TheMemo As String
         Dim TheCLSName As String  'ref class name
-        Dim TheSTaxRate As String
+        Dim TheShipVia As String
 
-        Dim TheSTaxshipdate As String
+        Dim TheShipDate As String
         Dim TheInvoiceDate As String
         Dim TheCLSListID1 As String
         Dim MainAdded As Boolean
@@ -183,8 +183,7 @@ Partial Module aIIFImporterM
 
             DidIt = CommonM.GetFldTrnsNdxIfThere(TheCLSName, pgmfClass, False, False)
             DidIt = CommonM.GetFldTrnsNdxIfThere(TheMemo, pgmfMEMO, False, False)
-            ' Despite its name, TheSTaxRate carries the SHIPVIA field.
-            DidIt = CommonM.GetFldTrnsNdxIfThere(TheSTaxRate, pgmfSHIPVIA, False, False)
+            DidIt = CommonM.GetFldTrnsNdxIfThere(TheShipVia, pgmfSHIPVIA, False, False)
             DidIt = CommonM.GetFldTrnsNdxIfThere(TheInvoiceDate, pgmfDATE, False, False)
             DidIt = CommonM.FixDate(TheInvoiceDate, TheInvoiceDate, False, "")
             If Not DidIt Then
@@ -201,8 +200,8 @@ Partial Module aIIFImporterM
             tPrint = (ToPrint = "T" OrElse ToPrint = "1" OrElse ToPrint = "Y" OrElse FormMain.chkSetToPrint.Checked)
             tEmail = (Email = "T" OrElse Email = "1" OrElse Email = "Y" OrElse FormMain.chkSetToEmail.Checked)
 
-            DidIt = CommonM.GetFldTrnsNdxIfThere(TheSTaxshipdate, pgmfSHIPDATE, False, False)  'in trns
-            DidIt = CommonM.FixDate(TheSTaxshipdate, TheSTaxshipdate, False, "")
+            DidIt = CommonM.GetFldTrnsNdxIfThere(TheShipDate, pgmfSHIPDATE, False, False)  'in trns
+            DidIt = CommonM.FixDate(TheShipDate, TheShipDate, False, "")
 
             ' The bounds test keeps the index inside CustomerFNAR. When no customer is matched,
             ' ARLName and TheCustIDStr stay Nothing.
@@ -255,11 +254,11 @@ Partial Module aIIFImporterM
                                 "Department=" & Dept & "/" & DeptID, 5, False, True, True, False, "")
 
             DidIt = qbCommon.aQBCom.CreditMemoAddSub(ARLName, TheInvoiceDate, TheMemo, ParentRefListID, "",
-                                                     TheCustIDStr, "", "", TheSTaxRate, "",
+                                                     TheCustIDStr, "", "", TheShipVia, "",
                                                      TheCLSName, TheCLSListID1, "", "",
                                                      TheRefNo, False, tPrint, tEmail, "", "",
                                                      BAddrAR, SAddrAR, "", "",
-                                                     qbCommon.CreditMemoAdd, True, qbCommon.AllowDupDocNumSales, TheSTaxshipdate, "", "", "",
+                                                     qbCommon.CreditMemoAdd, True, qbCommon.AllowDupDocNumSales, TheShipDate, "", "", "",
                                                      "", "", qbCommon.CFTrnsAR, "", "", Date.MinValue, TheSTaxCode, "", bCustSupportsSTax, TheTaxValue, TheTaxable, False, TheSTaxItem, "", "",
                                                      Dept, DeptID, pOutReason)
             If Not DidIt Then
@@ -304,7 +303,7 @@ L0:
                                          Optional ByRef pOutReason As String = "") As Boolean
         On Error GoTo L0
         Dim ARLName As String
-        Dim TheCurr As String
+        Dim PayDate As String
         Dim AcctName As String
         Dim MainAdded As Boolean
         Dim n As Integer
@@ -374,8 +373,8 @@ L0:
 
         ARLName = TheName
 
-        ' TheCurr carries TheDate into the payment call.
-        TheCurr = TheDate
+        ' PayDate carries TheDate into the payment call.
+        PayDate = TheDate
 
         ToPrint = Left(ToPrint, 1)
         Dim CustomerListID As String
@@ -415,7 +414,7 @@ L0:
             n = n
         End If
 
-        DidIt = qbCommon.aQBCom.ReceivePaymentAddSub(qbCommon.ReceivePaymentAdd, ARLName, CustomerListID, TheCurr, TheRefNo, CStr(AmtDec),
+        DidIt = qbCommon.aQBCom.ReceivePaymentAddSub(qbCommon.ReceivePaymentAdd, ARLName, CustomerListID, PayDate, TheRefNo, CStr(AmtDec),
                                                     "",
                                                      pPaymentMethod,
                                                      Memo,

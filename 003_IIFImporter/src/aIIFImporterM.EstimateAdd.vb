@@ -23,9 +23,9 @@ Partial Module aIIFImporterM
         Dim MyTaxCode, MySTaxCode, MyNameIsTaxable, MyCustTaxCode, MyTaxAmtStr As String
         Dim bInvToPrint, bInvToEmail As Boolean
         Dim MyTerms, MyPONum, MyTaxable, tTrackingNum As String
-        Dim MyName, MyDate, MyMemo, MyDateStr, MyShipDateStr, tShipDateStr As String
+        Dim MyName, MyDate, MyMemo, MyDateStr, MyShipVia, tShipDateStr As String
         Dim MyClassID, [MyClass], MyBillAddrUIDStr, MyTrackingNum, MyDepartment As String
-        Dim MyTo1, MyTo2 As String
+        Dim MyToEmail, MyToPrint As String
         ' QBOpen runs before any lookup or add, so the connection is ready for the rest of the
         ' function.
         qbCommon.QBOpen(tTrnsDocNum, "", True, False, "", False, True, "")
@@ -110,7 +110,7 @@ Partial Module aIIFImporterM
             GetFldTrnsNdxIfThere(MyName, pgmfNAME, False, False)
             GetFldTrnsNdxIfThere([MyClass], pgmfClass, False, False)
             GetFldTrnsNdxIfThere(MyMemo, pgmfMEMO, False, False)
-            GetFldTrnsNdxIfThere(MyShipDateStr, pgmfSHIPVIA, False, False)
+            GetFldTrnsNdxIfThere(MyShipVia, pgmfSHIPVIA, False, False)
             GetFldTrnsNdxIfThere(tShipDateStr, pgmfSHIPDATE, False, False)
             FixDate(tShipDateStr, tShipDateStr, False, "")
             GetFldTrnsNdxIfThere(MyTerms, pgmFTERMS, False, False)
@@ -119,14 +119,14 @@ Partial Module aIIFImporterM
             If FixDate(MyDate, MyDate, False, "") = False Then
                 n = n
             End If
-            GetFldTrnsNdxIfThere(MyTo2, pgmfTOPRINT, True, False)
-            GetFldTrnsNdxIfThere(MyTo1, pgmfTOPRINT, True, False)
-            MyTo2 = Left(MyTo2, 1)
-            MyTo1 = Left(MyTo1, 1)
+            GetFldTrnsNdxIfThere(MyToPrint, pgmfTOPRINT, True, False)
+            GetFldTrnsNdxIfThere(MyToEmail, pgmfTOPRINT, True, False)
+            MyToPrint = Left(MyToPrint, 1)
+            MyToEmail = Left(MyToEmail, 1)
             ' The first character T, 1 or Y turns printing on. The form checkbox turns it on
             ' for every record.
-            bInvToPrint = (MyTo2 = "T" OrElse MyTo2 = "1" OrElse MyTo2 = "Y" OrElse FormMain.chkSetToPrint.Checked)
-            bInvToEmail = (MyTo1 = "T" OrElse MyTo1 = "1" OrElse MyTo1 = "Y" OrElse FormMain.chkSetToEmail.Checked)
+            bInvToPrint = (MyToPrint = "T" OrElse MyToPrint = "1" OrElse MyToPrint = "Y" OrElse FormMain.chkSetToPrint.Checked)
+            bInvToEmail = (MyToEmail = "T" OrElse MyToEmail = "1" OrElse MyToEmail = "Y" OrElse FormMain.chkSetToEmail.Checked)
 
             GetFldTrnsNdxIfThere(tShipDateStr, pgmfSHIPDATE, False, False)
             FixDate(tShipDateStr, tShipDateStr, False, "")
@@ -172,7 +172,7 @@ Partial Module aIIFImporterM
             End If
             GetFldTrnsNdxIfThere(tTrackingNum, pgmfTrackingNum, False, False)
 
-            If qbCommon.aQBCom.EstimateAddSub(MyName, MyDate, MyMemo, MyDateStr, "", MyBillAddrUIDStr, "", "", MyShipDateStr, "", "", [MyClass], MyClassID, MyPONum,
+            If qbCommon.aQBCom.EstimateAddSub(MyName, MyDate, MyMemo, MyDateStr, "", MyBillAddrUIDStr, "", "", MyShipVia, "", "", [MyClass], MyClassID, MyPONum,
                                               MyTerms, TheRefNo, False, bInvToPrint, bInvToEmail, "", "", BAddrAR, SAddrAR, EstimateAdd, True, tShipDateStr, "",
                                               MyTaxCode, "", MySTax, MySTaxAmt, True, MySTaxCode, False, CFTrnsAR, AllowDupDocNumSales, Nothing, True, "", MyTrackingNum, MyDepartment, "", "", Nothing, "", pOutReason) = False Then
                 pOutReason = "Failed to Add Estimate " & pOutReason

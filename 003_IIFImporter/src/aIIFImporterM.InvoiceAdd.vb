@@ -39,7 +39,7 @@ Partial Module aIIFImporterM
         Dim myTaxable As String = ""
         Dim ExchangeRateStr As String = ""
         Dim MyCurrency As String = ""
-        Dim myCustClassID As String
+        Dim myCustID As String
         Dim MyTracking As String
         Dim MyDepartmentID As String
 
@@ -175,7 +175,7 @@ Partial Module aIIFImporterM
             ' The bounds check keeps a stale index from being used.
             If ThisCustomerNdx > -1 AndAlso CustomerFNAR IsNot Nothing AndAlso ThisCustomerNdx < CustomerFNAR.Length Then
                 tCust = CustomerFNAR(ThisCustomerNdx)
-                myCustClassID = CustomerIDAR(ThisCustomerNdx)
+                myCustID = CustomerIDAR(ThisCustomerNdx)
             End If
             If ThisClassNdx > -1 AndAlso ClassFNAR IsNot Nothing AndAlso ThisClassNdx < ClassFNAR.Length Then
                 myClassID = ClassIDAR(ThisClassNdx)
@@ -248,7 +248,7 @@ Partial Module aIIFImporterM
             End If
 
             ' On failure the user is told and the function returns False.
-            If Not qbCommon.aQBCom.InvoiceAddSub(tCust, MyDate, TheMemo, mmemo, "", myCustClassID, "", "", mShipVia, rc, "", [MyClass], myClassID, ThePONum, TheTerms, TheRefNo, False, ToBePrinted, ToBeEMailed, "", "", BAddrAR, SAddrAR, qbCommon.InvoiceAdd, True, MyShipDate, MyDueDate, MyAcct, "", TaxCode, "", TaxItem, TaxAmt, bTaxable, ExchangeRateStr, False,
+            If Not qbCommon.aQBCom.InvoiceAddSub(tCust, MyDate, TheMemo, mmemo, "", myCustID, "", "", mShipVia, rc, "", [MyClass], myClassID, ThePONum, TheTerms, TheRefNo, False, ToBePrinted, ToBeEMailed, "", "", BAddrAR, SAddrAR, qbCommon.InvoiceAdd, True, MyShipDate, MyDueDate, MyAcct, "", TaxCode, "", TaxItem, TaxAmt, bTaxable, ExchangeRateStr, False,
                      qbCommon.CFTrnsAR, qbCommon.AllowDupDocNumSales, Nothing, True, "", MyTracking, MyDepartmentID, MyCurrency, "", DateTime.MinValue, deposit, True, True, True, pOutReason) Then
                 pOutReason = "Failed to Add Invoice " & pOutReason
                 ErrLogHandling.DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")

@@ -9,7 +9,7 @@ Partial Module aIIFImporterM
     Public Function JournalEntryAddSubIIF(Optional ByVal pRefNo As String = "", Optional ByVal pLineTaxCode As String = "", Optional ByRef pOutReason As String = "") As Boolean
         Dim MsgStr As String
         On Error GoTo Err_Renamed
-        Dim TheFRec As String
+        Dim TheClass As String
         Dim TheAmountStr As String
         Dim TheAmount As Double
         Dim TheAccountName As String = ""
@@ -28,7 +28,7 @@ Partial Module aIIFImporterM
 
         qbCommon.QBOpen("", "", True, False, "", False, True, "")
 
-        GetFldSNdxIfThere(TheFRec, pgmfClass, False, False, Nothing)
+        GetFldSNdxIfThere(TheClass, pgmfClass, False, False, Nothing)
 
         'now to track down problems
         If TheRefNo <> "" Then
@@ -70,7 +70,7 @@ Partial Module aIIFImporterM
                 GetIfThere(TheAccountName, tNdxAR, pgmfACCNT, TrnsFlds, False, 0, False, True, True, "")
             Else
                 GetFldSNdxIfThere(qbCommon.Memo, pgmfMEMO, False, False, Nothing)
-                GetFldSNdxIfThere(TheFRec, pgmfClass, False, False, Nothing)
+                GetFldSNdxIfThere(TheClass, pgmfClass, False, False, Nothing)
                 GetFldSNdxIfThere(TheAccountName, pgmfACCNT, False, False, Nothing)
             End If
 
@@ -142,7 +142,7 @@ Partial Module aIIFImporterM
                 MsgBoxStyle1 = MsgBoxStyle.YesNo
                 DoErrorsNoReturnCancelStop(pOutReason, MsgStr, ControlName, MsgBoxStyle1, 7, False, False, True, True)
             Else
-                TransactComplete = qbCommon.aQBCom.JournalEntryLineAddSub(TheAmount, qbCommon.IPPLineAR, TheAccountName, AccountID, TheDate, qbCommon.Memo, LineEntityName, LineEntityListId, TheNameTypeStr, Left(TheRefNo, 21), TheFRec, "", "", qbCommon.JournalEntryAdd, DepartmentFullyQualifiedName, DepartmentIDIIF, True, pLineTaxCode, "", "", pOutReason)
+                TransactComplete = qbCommon.aQBCom.JournalEntryLineAddSub(TheAmount, qbCommon.IPPLineAR, TheAccountName, AccountID, TheDate, qbCommon.Memo, LineEntityName, LineEntityListId, TheNameTypeStr, Left(TheRefNo, 21), TheClass, "", "", qbCommon.JournalEntryAdd, DepartmentFullyQualifiedName, DepartmentIDIIF, True, pLineTaxCode, "", "", pOutReason)
                 If TransactComplete = False Then
                     pOutReason = "Failed to created journal line Record#=" & InCntWorkingOn & " " & pOutReason
                 End If

@@ -10,7 +10,7 @@ Partial Module aIIFImporterM
     Public Function PurchaseOrderAddSubIIF(ByRef pNdxAR() As Int16, ByRef pFlds() As String, Optional ByRef pOutReason As String = "") As Boolean
         Dim opF As Boolean = Nothing
         Dim ApAcctFN As String
-        Dim AcctNm As String = "", DateScrub As String = ""
+        Dim PrintFlagStr As String = "", DateScrub As String = ""
         Dim SetToPrint As Boolean = FormMain.chkSetToPrint.Checked
         On Error GoTo Err_
 
@@ -31,10 +31,10 @@ Partial Module aIIFImporterM
         GetFldTrnsNdxIfThere(ShipMeth, pgmfSHIPVIA, False, False)
         ' Only Y, T or 1 in the print field set the print flag. Any other non-empty value leaves
         ' it unset.
-        GetFldTrnsNdxIfThere(AcctNm, pgmfTOPRINT, True, B2)
-        If AcctNm = "" Then
+        GetFldTrnsNdxIfThere(PrintFlagStr, pgmfTOPRINT, True, B2)
+        If PrintFlagStr = "" Then
         Else
-            If AcctNm = "Y" OrElse AcctNm = "T" OrElse AcctNm = "1" Then
+            If PrintFlagStr = "Y" OrElse PrintFlagStr = "T" OrElse PrintFlagStr = "1" Then
                 ToPrintStr = "1"
             End If
         End If
