@@ -18,9 +18,9 @@ Partial Module aIIFImporterM
         ' Any runtime error jumps to ErrorHandler, which reports it as CRITICAL and leaves through
         ' L3457, so the result stays as it was before the error.
         On Error GoTo ErrorHandler
-        Dim ItemAmt As String
-        Dim stax As String
-        Dim TaxCd As String
+        Dim ItemPrice As String
+        Dim LineAmt As String
+        Dim ExtraStr As String
 
         ILASIIFRetry = False
 		' retB is reset so that a value of 2 seen later can only come from calls made in this run.
@@ -28,23 +28,23 @@ Partial Module aIIFImporterM
 		retB = 0
 		pOutReason = ""
 		WhereAT = "ILASIIF Entered " & QBAPIV3Cl.ThisItemNdx
-		TaxCd = ""
+		ExtraStr = ""
 		qty = ""
-		ItemAmt = ""
-		stax = ""
+		ItemPrice = ""
+		LineAmt = ""
 		qbCommon.Item = GetInvItem(Flds, sNdxAR, False, B3, pOutReason)
-        GetIfThere(TaxCd, sNdxAR, pgmfEXTRA, Flds, True, 0, False, True, True, "")
+        GetIfThere(ExtraStr, sNdxAR, pgmfEXTRA, Flds, True, 0, False, True, True, "")
         GetIfThere(qbCommon.Desc, sNdxAR, pgmfMEMO, Flds, False, 0, False, True, True, "")
-        GetFldSNdxIfThere(stax, pgmfAMOUNT, False, False, Nothing)
-        GetFldSNdxIfThere(ItemAmt, pgmfPRICE, False, False, Nothing)
+        GetFldSNdxIfThere(LineAmt, pgmfAMOUNT, False, False, Nothing)
+        GetFldSNdxIfThere(ItemPrice, pgmfPRICE, False, False, Nothing)
         GetFldSNdxIfThere(qty, pgmFQNTY, False, False, Nothing)
         ' Record values are normalized before the caller overrides below, so pPrice and pQty are
         ' used exactly as given.
-        ItemAmt = FixAmt(ItemAmt, False, True)
-        stax = FixAmt(stax, True, False)
+        ItemPrice = FixAmt(ItemPrice, False, True)
+        LineAmt = FixAmt(LineAmt, True, False)
         qty = FixAmt(qty, False, True)
         If pPrice <> "" Then
-            ItemAmt = pPrice
+            ItemPrice = pPrice
         End If
         If pQty <> "" Then
             qty = pQty
@@ -65,11 +65,11 @@ Partial Module aIIFImporterM
         End If
         ' AUTOSTAX, and GST or PST when qbCountry is "CA", go through DoAutoStax instead of the
         ' ordinary line path.
-        If TaxCd = "AUTOSTAX" OrElse (qbCountry = "CA" AndAlso (TaxCd = "GST" OrElse TaxCd = "PST")) Then
-            If Val(Replace(ItemAmt, "%", "")) = 0 Then
-                Call Val(stax)
+        If ExtraStr = "AUTOSTAX" OrElse (qbCountry = "CA" AndAlso (ExtraStr = "GST" OrElse ExtraStr = "PST")) Then
+            If Val(Replace(ItemPrice, "%", "")) = 0 Then
+                Call Val(LineAmt)
             End If
-            If DoAutoStax(CreditMemoAdd, orCreditMemoLineAdd, CreditMemoLineAdd, FixAmt(ItemAmt, False, True), FixAmt(stax, False, True), FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True), qbErrorNumber, pOutReason) Then
+            If DoAutoStax(CreditMemoAdd, orCreditMemoLineAdd, CreditMemoLineAdd, FixAmt(ItemPrice, False, True), FixAmt(LineAmt, False, True), FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True), qbErrorNumber, pOutReason) Then
                 CreditMemoLineAddSubIIF = True
             Else
                 If retB = 2 Then
@@ -89,21 +89,21 @@ Partial Module aIIFImporterM
 
             End If
             GetFldSNdxIfThere(taxCodeString, pgmFTaxCode, False, False, Nothing)
-            If ItemAmt <> "" Then
+            If ItemPrice <> "" Then
 
             End If
 
             qbErrorNumber = -777
             ' The trailing % is stripped so Val reads the percentage figure.
-            If Right(ItemAmt, 1) = "%" Then
-                ItemAmt = Left(ItemAmt, Len(ItemAmt) - 1)
+            If Right(ItemPrice, 1) = "%" Then
+                ItemPrice = Left(ItemPrice, Len(ItemPrice) - 1)
             ElseIf Answer <> "" Then
                 ' With qbPriceDecs = 2, 0.125 becomes 0.13.
-                ItemAmt = CStr(System.Math.Round(Val(ItemAmt), qbPriceDecs, MidpointRounding.AwayFromZero))
+                ItemPrice = CStr(System.Math.Round(Val(ItemPrice), qbPriceDecs, MidpointRounding.AwayFromZero))
             End If
             If qbCommon.Item = "" Then
-                If Val(ItemAmt) <> 0 OrElse Val(qbCommon.CostStr) <> 0 OrElse Val(stax) <> 0 Then
-                    ' A blank item with a nonzero price, cost or tax takes the default item from
+                If Val(ItemPrice) <> 0 OrElse Val(qbCommon.CostStr) <> 0 OrElse Val(LineAmt) <> 0 Then
+                    ' A blank item with a nonzero price, cost or amount takes the default item from
                     ' settings and is written back to the record.
                     If FormSettings.cboItemBlank.Text <> "" Then
                         qbCommon.Item = FormSettings.cboItemBlank.Text
@@ -112,7 +112,7 @@ Partial Module aIIFImporterM
                 End If
             End If
 
-            If Len(qbCommon.Item) > 0 AndAlso Val(ItemAmt) > 0 Then qbErrorNumber = CheckRegItem(qbCommon.Item)
+            If Len(qbCommon.Item) > 0 AndAlso Val(ItemPrice) > 0 Then qbErrorNumber = CheckRegItem(qbCommon.Item)
             orCreditMemoLineAdd = New Intuit.Ipp.Data.Line
             If QBAPIV3Cl.ThisItemNdx > -1 Then
                 If QBAPIV3Cl.ItemXTypeAR(QBAPIV3Cl.ThisItemNdx) <> Intuit.Ipp.Data.ItemTypeEnum.Group Then WhereAT = "ILASIIF Not group"
@@ -120,7 +120,7 @@ Partial Module aIIFImporterM
 L2874:
             ' Credit lines carry negated values, so qty "3" becomes "-3" and "" becomes "0".
             qty = CStr(-Val(qty))
-            stax = CStr(-Val(stax))
+            LineAmt = CStr(-Val(LineAmt))
             If Not DoSalesTrnsLineCommon(Nothing, pCFAR, CreditMemoAdd, "", "", "", "", "", "", "", pOutReason) Then
                 If retB = 2 Then
                     GoTo L3457

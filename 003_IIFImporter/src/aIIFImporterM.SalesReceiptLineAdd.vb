@@ -30,7 +30,7 @@ Partial Module aIIFImporterM
     Public Function SalesReceiptLineAddSubIIF(ByRef pCFAR() As String, Optional ByRef pOutReason As String = "") As Boolean
         Dim BadAmt As Double, Retried As Boolean
 
-        Dim AcctName As String, ThisSLAI As Short
+        Dim ExtraStr As String, ThisSLAI As Short
 
         On Error GoTo ErrorHandler
         Retried = False
@@ -44,7 +44,7 @@ Partial Module aIIFImporterM
 
         qbCommon.Item = GetInvItem(Flds, sNdxAR, False, B3, pOutReason)
 
-        GetIfThere(AcctName, sNdxAR, pgmfEXTRA, Flds, True, 0, False, True, True, "")
+        GetIfThere(ExtraStr, sNdxAR, pgmfEXTRA, Flds, True, 0, False, True, True, "")
         GetIfThere(qbCommon.Desc, sNdxAR, pgmfMEMO, Flds, False, 0, False, True, True, "")
         ' An empty memo falls back to the item's stored description, but only when an item index
         ' was found (ThisItemNdx > -1).
@@ -65,7 +65,7 @@ Partial Module aIIFImporterM
 
         ' Account AUTOSTAX, or GST/PST for Canadian companies, builds a tax line through
         ' DoAutoStax instead of a normal item line.
-        If AcctName = "AUTOSTAX" OrElse (qbCommon.qbCountry = "CA" AndAlso (AcctName = "GST" OrElse AcctName = "PST")) Then
+        If ExtraStr = "AUTOSTAX" OrElse (qbCommon.qbCountry = "CA" AndAlso (ExtraStr = "GST" OrElse ExtraStr = "PST")) Then
             BadAmt = Val(Replace(qbCommon.PriceStr, "%", ""))
             If BadAmt = 0 Then
                 BadAmt = Val(qbCommon.LineAmtStr)
@@ -82,7 +82,7 @@ Partial Module aIIFImporterM
             'NORMAL ITEM
             If Right(qbCommon.PriceStr, 1) = "%" Then
                 qbCommon.PriceStr = Left(qbCommon.PriceStr, Len(qbCommon.PriceStr) - 1)
-            ElseIf AcctName <> "" Then   'Round it to allowed prec.
+            ElseIf ExtraStr <> "" Then   'Round it to allowed prec.
                 ' Rounding is away from zero, e.g. 1.125 at 2 decimals becomes 1.13.
                 qbCommon.PriceStr = Math.Round(Val(qbCommon.PriceStr), qbCommon.QBPriceDecs, MidpointRounding.AwayFromZero)
             End If

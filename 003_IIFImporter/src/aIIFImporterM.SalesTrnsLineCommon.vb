@@ -86,7 +86,7 @@ Partial Module aIIFImporterM
             Dim LType As String
             Dim GlAmt As String
             Dim ApAmt As String
-            Dim CLAmt As String
+            Dim ClassFN As String
             Dim Amt As String
 
             Dim PQtyHad As String
@@ -437,25 +437,25 @@ Partial Module aIIFImporterM
                 DEAddSub(y, pCFAR, "")
             End If
 
-            CLAmt = ""
+            ClassFN = ""
             ClassID = ""
             ItemOnTheLine = ""
-            ' The class is looked up from the record only when no class index is set yet. CLAmt
+            ' The class is looked up from the record only when no class index is set yet. ClassFN
             ' holds the class name from the file until a found class replaces it with the full
             ' name from the class list.
             If QBAPIV3Cl.ThisClassNdx < 0 Then
-                If Not GetFldSNdxIfThere(CLAmt, pgmfClass, False, B4, Nothing) Then
+                If Not GetFldSNdxIfThere(ClassFN, pgmfClass, False, B4, Nothing) Then
                     i = i
                 End If
-                QBAPIV3Cl.ThisClassNdx = QBAPIV3Cl.GetClassNdx(CLAmt, "", True, pOutReason)
+                QBAPIV3Cl.ThisClassNdx = QBAPIV3Cl.GetClassNdx(ClassFN, "", True, pOutReason)
             End If
             If QBAPIV3Cl.ThisClassNdx > -1 Then
                 ClassID = QBAPIV3Cl.ClassIDAR(QBAPIV3Cl.ThisClassNdx)
-                CLAmt = QBAPIV3Cl.ClassFNAR(QBAPIV3Cl.ThisClassNdx)
+                ClassFN = QBAPIV3Cl.ClassFNAR(QBAPIV3Cl.ThisClassNdx)
             End If
             If QBAPIV3Cl.ThisItemNdx > -1 Then ItemOnTheLine = QBAPIV3Cl.ItemXIDAR(QBAPIV3Cl.ThisItemNdx)
 
-            DebugRes = fnDebug("Do Sales Trns Line Common Class=" & CLAmt & "/" & ClassID, 5, False, True, True, False, "")
+            DebugRes = fnDebug("Do Sales Trns Line Common Class=" & ClassFN & "/" & ClassID, 5, False, True, True, False, "")
 
             ' The tax code and taxable flag are decided here in order. First, the "all lines
             ' taxable except" option forces the zero code and Y. Next, a nonzero AUTOSTAX amount
@@ -562,12 +562,12 @@ Partial Module aIIFImporterM
             If TrnsTySt = "SALESRECEIPT" OrElse TrnsTySt = "CASH SALE" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.SalesReceiptLineAddSub(TheName, qbCommon.IPPLineAR, TheDate, TheRefNo, qbCommon.Memo, qbCommon.Item _
                                                                      , pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True _
-                                                                     , "", "", "", "", "", "", "", CLAmt, ClassID, pOutServiceDate, False, "", Nothing, ItemOnTheLine _
+                                                                     , "", "", "", "", "", "", "", ClassFN, ClassID, pOutServiceDate, False, "", Nothing, ItemOnTheLine _
                                                                      , pOutTaxCode, "", pOutTaxable, False, "", False, "", "", "", False, "", "", "" _
                                                                      , "", "", "", "", "", False, Nothing, False, pOutReason)
 
             ElseIf TrnsTySt = "INVOICE" Then
-                DoSalesTrnsLineCommon = qbCommon.aQBCom.InvoiceLineAddSub(TheName, qbCommon.IPPLineAR, TheDate, pOutServiceDate, "", "", qbCommon.Item, True, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, "", True, "", "", "", "", "", "", CLAmt, ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "" _
+                DoSalesTrnsLineCommon = qbCommon.aQBCom.InvoiceLineAddSub(TheName, qbCommon.IPPLineAR, TheDate, pOutServiceDate, "", "", qbCommon.Item, True, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, "", True, "", "", "", "", "", "", ClassFN, ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "" _
                                 , "", False, pOutTaxable, "", "", False, False, Nothing, "", "", pOutReason)
 
 
@@ -586,7 +586,7 @@ Partial Module aIIFImporterM
                     End If
                 End If
 
-                DoSalesTrnsLineCommon = qbCommon.aQBCom.CreditMemoLineAddSub(qbCommon.IPPLineAR, TheName, TheDate, "", qbCommon.Item, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True, pOutTaxable, "", "", "", "", "", "", CLAmt, ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "", "", "", False, "", Nothing, "", pOutReason)
+                DoSalesTrnsLineCommon = qbCommon.aQBCom.CreditMemoLineAddSub(qbCommon.IPPLineAR, TheName, TheDate, "", qbCommon.Item, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True, pOutTaxable, "", "", "", "", "", "", ClassFN, ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "", "", "", False, "", Nothing, "", pOutReason)
 
             ElseIf TrnsTySt = "CREDITCARDCREDIT" OrElse TrnsTySt = "CCARD REFUND" OrElse TrnsTySt = "CCARD CREDIT" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.CreditCardCreditLineAddSub(qbCommon.IPPLineAR, TheName, TheDate, qbCommon.Item _
@@ -596,12 +596,12 @@ Partial Module aIIFImporterM
 
             ElseIf TrnsTySt = "REFUNDRECEIPT" OrElse TrnsTySt = "REFUND RECEIPT" OrElse TrnsTySt = "CREDITCARDCREDIT" OrElse TrnsTySt = "CCARD REFUND" OrElse TrnsTySt = "CCARD CREDIT" Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.RefundReceiptLineAddSub(qbCommon.IPPLineAR _
-                                                            , TheName, TheDate, "", qbCommon.Item, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True, pOutTaxable, "", "", "", "", "", "", CLAmt, ClassID, False, "" _
+                                                            , TheName, TheDate, "", qbCommon.Item, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, True, pOutTaxable, "", "", "", "", "", "", ClassFN, ClassID, False, "" _
                                                                 , qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode, "", "", "", False, "", Nothing, "", pOutReason)
 
             ElseIf TrnsTySt = "Estimate".ToUpper Then
                 DoSalesTrnsLineCommon = qbCommon.aQBCom.EstimateLineAddSub(TheName, qbCommon.IPPLineAR, TheDate, "", "", "", qbCommon.Item _
-                                                                    , True, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, "", True, "", "", "", "", "", "", CLAmt _
+                                                                    , True, pOutQty, pOutPrice, pOutAmt, qbCommon.Desc, "", True, "", "", "", "", "", "", ClassFN _
                                                                         , ClassID, False, "", qbCommon.Memo, "", False, TheRefNo, Nothing, ItemOnTheLine, pOutTaxCode _
                                                                             , "", "", False, pOutTaxable, "", "", False, False, Nothing, "", "", pOutReason)
             Else
