@@ -95,7 +95,7 @@ Partial Module aIIFImporterM
             ' A blank name stops before any service call and returns False.
             If qbCommon.Item = "" Then
                 pOutReason = "Item name is blank" : DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
-                GoTo LeaveFalse
+                GoTo ExitHere
             End If
 
             LItemCat = ""
@@ -157,14 +157,14 @@ Partial Module aIIFImporterM
                     ' exists. The existing item is still handed back in pOutItemRet.
                     If FormMain.chkDONTModListIfThere.Checked Then
                         pOutReason = "List exists but not settings is not to modify " & qbCommon.Item
-                        GoTo LeaveFalse
+                        GoTo ExitHere
                     End If
                     ' Categories are never updated. LRet is set True so the caller treats the skip
                     ' as success, with the reason still filled in.
                     If QBAPIV3Cl.ItemXTypeAR(QBAPIV3Cl.ThisItemNdx) = ItemTypeEnum.Category Then
                         pOutReason = "No update of category "
                         LRet = True
-                        GoTo LeaveFalse
+                        GoTo ExitHere
                     End If
 
                     ' The update sends the cached Id and SyncToken for this item. QuickBooks
@@ -182,7 +182,7 @@ Partial Module aIIFImporterM
                     End If
                     ' The update path reports its own failure and leaves here, so it never reaches
                     ' the add-failure message below.
-                    GoTo LeaveFalse
+                    GoTo ExitHere
                 End If
             End If
 
@@ -201,9 +201,8 @@ Partial Module aIIFImporterM
             DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
         End Try
 
-' Every path after setup ends here, successful ones included, so the label name does not mean the
-' result is False; the function returns LRet.
-LeaveFalse:
+' Every path after setup ends here, successful ones included; the function returns LRet.
+ExitHere:
         ISASIIFLevel -= 1S
         LA = ISASIIFLevel
         fnDebug("ItemService AddSub Exit " & LRet & " " & pOutReason & " ISASIIFLevel=" & ISASIIFLevel, 5, False, True, True, False, "")
