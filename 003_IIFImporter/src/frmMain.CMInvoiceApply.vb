@@ -169,7 +169,7 @@ Partial Friend Class frmMain
         If pReportErr = True Then
           DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & pSPLAmtDbl & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation" _
                 , vbYesNoCancel, 7, False, False, True, True)
-          If retB = 2 Then
+          If retB = ERRCANCEL Then
             lblMsg.Text = "Operation Terminated (CM003E)"
             SetCtls(True)
             GoTo ExitRoutine
@@ -277,7 +277,7 @@ LookMatC:
               , vbYesNo, 7, False, False, True, True)
           ' A retB of 2 ends the import. The function still returns True here, with the reason set
           ' to the terminate message.
-          If retB = 2 Then
+          If retB = ERRCANCEL Then
             CMGetInvoicesFromCust = True
             lblMsg.Text = "Operation Terminate (CM393OD)"
             pOutReason = lblMsg.Text
@@ -445,7 +445,7 @@ NowHasTrns:
                   mAmtD = mAmt
                   If TrnsBalAmtAR(iTrn) <= mAmtD Then mAmtD = TrnsBalAmtAR(iTrn)
                   If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", False, "", pOutReason) = False Then
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                       CMGetInvoicesFromCust = False
                       GoTo ExitRoutine
                     End If
@@ -467,7 +467,7 @@ NowHasTrns:
                         mAmtD = mAmt
                         If TrnsBalAmtAR(iTrn) <= mAmtD Then mAmtD = TrnsBalAmtAR(iTrn)
                         If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", False, "", pOutReason) = False Then
-                          If retB = 2 Then
+                          If retB = ERRCANCEL Then
                             CMGetInvoicesFromCust = False
                             GoTo ExitRoutine
                           End If
@@ -510,7 +510,7 @@ nextst:
                   If TrnsBalAmtAR(iTrn) <= mAmtD Then mAmtD = TrnsBalAmtAR(iTrn)
 
                   If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", False, "", pOutReason) = False Then
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                       CMGetInvoicesFromCust = False
                       GoTo ExitRoutine
                     End If
@@ -558,7 +558,7 @@ nextst:
               mAmtD = mAmt
               If TrnsBalAmtAR(iTrn) <= mAmtD Then mAmtD = TrnsBalAmtAR(iTrn)
               If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, doCMPay, "", fullMatch, "", pOutReason) = False Then
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                   CMGetInvoicesFromCust = False
                   GoTo ExitRoutine
                 End If
@@ -585,7 +585,7 @@ nextst:
 
               B5 = False
               If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, B5, "", True, "", pOutReason) = False Then
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                   CMGetInvoicesFromCust = False
                   GoTo ExitRoutine
                 End If
@@ -642,7 +642,7 @@ done1:
           End If
           WhereAT = "CM CIFC, Do Pay 1 x "
           If DoThisPayment4Line(pFrom, iLeft, mAmt, -3, TDisc, found, DoDisc, "~", iTrn, False, doCMPay, "", True, "", pOutReason) = False Then
-            If retB = 2 Then
+            If retB = ERRCANCEL Then
               CMGetInvoicesFromCust = False
               GoTo ExitRoutine
             End If
@@ -671,7 +671,7 @@ done1:
         If pReportErr = True Then
           DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & pSPLAmtDbl & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation" _
               , vbYesNoCancel, 7, False, False, True, True)
-          If retB = 2 Then
+          If retB = ERRCANCEL Then
             CMGetInvoicesFromCust = False
             lblMsg.Text = "Operation Terminated (CM3939)"
             SetCtls(True)
@@ -721,7 +721,7 @@ normalEndx:
           End If
           WhereAT = "CM CIFC, Do Pay 1 x "
           If DoThisPayment4Line(pFrom, iLeft, mAmt, -3, TDisc, found, DoDisc, "~", iTrn, False, doCMPay, "", True, "", pOutReason) = False Then
-            If retB = 2 Then
+            If retB = ERRCANCEL Then
               CMGetInvoicesFromCust = False
               GoTo ExitRoutine
             End If
@@ -753,7 +753,7 @@ normalEndx:
           If pReportErr = True Then
             DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation" _
                 , vbYesNoCancel, 7, False, False, True, 1, True, "")
-            If retB = 2 Then
+            If retB = ERRCANCEL Then
               lblMsg.Text = "Import Aborted (DCM2743)"
               pOutReason = lblMsg.Text
               GoTo ExitRoutine
@@ -772,7 +772,7 @@ bypassmulti:
     If CMTrnsToPostNdx > 0 Then
       If TheCMTxnID <> "" Then
         If qbCommon.DoCreditInvoiceModPosts(pOutReason) = False Then
-          If retB = 2 Then
+          If retB = ERRCANCEL Then
             GoTo ExitRoutine
           End If
         End If

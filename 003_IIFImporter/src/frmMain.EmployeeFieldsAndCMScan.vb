@@ -260,7 +260,7 @@ L2:
                     iCnt += 1
                     ' When retB is 2 the whole scan stops with a False result. Any other
                     ' failure is counted in iCnt and the scan moves on to the next memo.
-                    If retB = 2 Then GoTo L1
+                    If retB = ERRCANCEL Then GoTo L1
                     GoTo Nextr
                 End If
                 ' Counts the memos that DoCreditMemos handled without failure.

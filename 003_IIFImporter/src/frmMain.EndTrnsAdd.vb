@@ -52,7 +52,7 @@ Partial Friend Class frmMain
             If aIIFImporterM.bStop Then
                 'must reset
                 aIIFImporterM.bStop = False
-                retB = 2
+                retB = ERRCANCEL
                 lblMsg.Text = "Stopped"
                 GoTo ExitFunction
             End If
@@ -67,7 +67,7 @@ Partial Friend Class frmMain
                 ' A failed tax line only aborts when the user cancelled. Otherwise the import
                 ' continues.
                 If Not qbCommon.LineAddSalesTax(TrnsFlds(tNdxAR(pgmfNAME)), "", "", "", "", CStr(aIIFImporterM.dTaxesAR(0)), "", True, "", "", "", "", "", "", False, "", "", "", "", "", "") Then
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         GoTo ExitFunction
                     End If
                 End If
@@ -78,7 +78,7 @@ Partial Friend Class frmMain
             ' A blank reference number is never treated as a duplicate.
             If Len(DocNumStr) > 0 Then
                 AddedRet = DoDupCheck(DocNumStr, "")
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     GoTo ExitFunction
                 End If
                 If AddedRet Then
@@ -131,7 +131,7 @@ Partial Friend Class frmMain
                     ReDim aIIFImporterM.BpVcAmtDblAR(0)  'keep 0 unused
                     ReDim aIIFImporterM.BpVCAPAccntAR(0)
                     ReDim aIIFImporterM.BpVcTxnIDAR(0)
-                    If retB = 2 OrElse retB = 7 Then
+                    If retB = ERRCANCEL OrElse retB = MsgBoxResult.No Then
                         GoTo ExitFunction
                     End If
                 End If
@@ -144,7 +144,7 @@ Partial Friend Class frmMain
                 If aIIFImporterM.bStop Then
                     'must reset
                     aIIFImporterM.bStop = False
-                    retB = 2
+                    retB = ERRCANCEL
                     GoTo ExitFunction
                 End If
 
@@ -197,7 +197,7 @@ Partial Friend Class frmMain
                                         If qbCommon.qbCountry = "US" AndAlso Abs(Round(dTrns, 2)) >= 0.01 AndAlso FormMain.chkTransBalanceDontCheck.Checked = False Then
                                             pOutReason = "Trans is out of balance, TRNS amount=" & RetStr & " SPLs amount=" & Format(dSpls, FormatAmt) & " rec#=" & InCntWorkingOn
                                             DoErrorsNoReturnCancelStop(pOutReason, "WARNING" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                                            If retB = 2 Then
+                                            If retB = ERRCANCEL Then
                                                 GoTo ExitFunction
                                             End If
                                         End If
@@ -253,9 +253,9 @@ SkipBalanceCheck:
                                 If tNdxAR(pgmfTRNSTYPE) < 0 OrElse TrnsFlds(tNdxAR(pgmfTRNSTYPE)) <> "" Then
                                     DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
                                 Else
-                                    retB = 6
+                                    retB = MsgBoxResult.Yes
                                 End If
-                                If retB <> 6 Then
+                                If retB <> MsgBoxResult.Yes Then
                                     GoTo ExitFunction
                                 Else
                                     bOk = True
@@ -300,7 +300,7 @@ SkipBalanceCheck:
                 End If
 
                 If bOk = False Then
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         GoTo ExitFunction
                     End If
 
@@ -321,7 +321,7 @@ SkipBalanceCheck:
                         If TxnDelSub(TermsDiscountCMTxnID, ENTxnDelType.DelSelectedInTxnDelColl, I, "") = False Then
                             Msg = "Payment Credit Memo was not able to be deleted "
                             DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True, "")
-                            If retB = 2 Then GoTo ExitFunction
+                            If retB = ERRCANCEL Then GoTo ExitFunction
                             GoTo SkipOutDelTermsDisc
                         Else
                             TheCountsAR(22) = TheCountsAR(22) + 1
@@ -337,7 +337,7 @@ SkipOutDelTermsDisc:
 
                     ' Failure to add the income-account journal entries only aborts on Cancel.
                     If qbCommon.AddJEsforIncomeAccntsOldForTrans(qbCommon.TrnsObj, pOutReason) = False Then
-                        If retB = 2 Then
+                        If retB = ERRCANCEL Then
                             GoTo ExitFunction
                         End If
                     End If
@@ -350,7 +350,7 @@ SkipOutDelTermsDisc:
                         CreditMemoRet = TrnsObj
                         TheCMTxnID = CreditMemoRet.Id
                         If DoCreditInvoiceModPosts(pOutReason) = False Then
-                            If retB = 2 Then
+                            If retB = ERRCANCEL Then
                                 GoTo ExitFunction
                             End If
                         End If
@@ -385,7 +385,7 @@ SkipOutDelTermsDisc:
                                 I = I
                                 pOutReason = "Failed to create payment for paid invoice " & "Name=" & TheName & " Amt=" & TheAmt & " RefNo=" & TheRefNo & " Record#=" & InCntWorkingOn & " " & pOutReason
                                 DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                                If retB = 2 Then
+                                If retB = ERRCANCEL Then
                                     GoTo ExitFunction
                                 End If
                             Else
@@ -463,7 +463,7 @@ CMRecSkip2:
 
                                 qbCommon.DoingTrns = TempTrnsType
                                 If AddedRet = True Then
-                                    If retB = 2 Then
+                                    If retB = ERRCANCEL Then
                                         GoTo ExitFunction
                                     End If
                                 End If

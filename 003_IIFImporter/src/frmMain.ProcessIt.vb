@@ -671,7 +671,7 @@ Partial Friend Class frmMain
                                 ' do qbo list lookups
                                 If Not DoListLookups(Flds, "L", "", pOutReason) Then
                                     If retB = ERRCANCEL Then GoTo PITExit
-                                    If retB = 7 AndAlso SkipSPLs Then GoTo PITExit
+                                    If retB = MsgBoxResult.No AndAlso SkipSPLs Then GoTo PITExit
                                 End If
 
                                 Dim ItmType As String
@@ -1246,7 +1246,7 @@ Partial Friend Class frmMain
                             ' sort of a record of sorts 3/14/2008
                             If Not SPLAddSub(pOutReason) Then
                                 ' write line now in case User wants to terminate
-                                If retB <> 6 Then
+                                If retB <> MsgBoxResult.Yes Then
                                     ' cust does not exist and create not check
                                     Call SetCtls(True)
                                     GoTo PITExit

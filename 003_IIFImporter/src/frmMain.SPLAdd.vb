@@ -170,7 +170,7 @@ L1:
                 ' A translation failure stops the line only on Cancel; otherwise it goes on with
                 ' the fields as they are.
                 If Not DoCommonTranslate(Flds, pOutReason) Then
-                    If retB = 2 Then GoTo Done
+                    If retB = ERRCANCEL Then GoTo Done
                 End If
                 ' Flds needs at least four elements here; index 4 is read only when present. A
                 ' row blank in fields 1 to 4 is skipped as success.
@@ -400,7 +400,7 @@ getsub:
                                                 DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
                                                 ' Only Cancel stops here; other answers go on and
                                                 ' assign tli as it is.
-                                                If retB = 2 Then GoTo Done
+                                                If retB = ERRCANCEL Then GoTo Done
                                             End If
                                             If TrnsAddObj IsNot Nothing Then
                                                 If Not chkTaxIsLineItem.Checked Then TrnsAddObj.TxnTaxDetail = tli
@@ -438,15 +438,15 @@ getsub:
                     End If
                     strMsg = "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg
                     DoErrorsNoReturn(Msg, strMsg, s & " retrycnt=" & cnt, RetErr, cd, False, False, True, True)
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         lblMsg.Text = "Operation Terminated (SP344)"
                         SetCtls(True) : GoTo Done
-                    ElseIf retB = 6 Then
+                    ElseIf retB = MsgBoxResult.Yes Then
                         If cnt < 5 Then
                             QBAPIV3Cl.ThisItemNdx = QBAPIV3Cl.GetThisItemNdx(Item, -4)
                             GoTo getsub
                         End If
-                    ElseIf retB = 7 Then
+                    ElseIf retB = MsgBoxResult.No Then
                         pOutReason = "Skipping item not found "
                         GoTo Done
                     End If
@@ -467,7 +467,7 @@ haveitem:
 
                         strMsg = "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfACCNT)) & vbTab & Msg
                         DoErrorsNoReturn(Msg, strMsg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                        If retB = 2 Then lblMsg.Text = "Operation Terminated (SP345)" : SetCtls(True)
+                        If retB = ERRCANCEL Then lblMsg.Text = "Operation Terminated (SP345)" : SetCtls(True)
                         GoTo Done
                     End If
                 End If
@@ -527,14 +527,14 @@ haveitem:
                     DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
                     ThisItemTaxYN = ""
                     PutIfThere(ThisItemTaxYN, sNdxAR, pgmfTAXABLE, Flds, False)
-                    If retB = 2 Then lblMsg.Text = "Canceled (SAS002922)" : GoTo Done
+                    If retB = ERRCANCEL Then lblMsg.Text = "Canceled (SAS002922)" : GoTo Done
                 End If
 
                 ' DoEvents lets a Stop click run and set bStop before the line is sent.
                 DoEvents()
                 If bStop Then
                     bStop = True
-                    retB = 2
+                    retB = ERRCANCEL
                     lblMsg.Text = "Cancelled" : GoTo Done
                 End If
                 For cd = 0 To UBound(AccntOverridesAccntIfItsAR)
@@ -642,12 +642,12 @@ haveitem:
                                                 ' row kept, and No (7) also blanks the price first.
                                                 ' Cancel ends the line with False.
                                                 DoErrorsNoReturnCancelStop(Msg, S2, "YES to skip, NO to use the AMOUNT and BLANK out the PRICE, CANCEL to stop Importing", MsgBoxStyle.YesNo, -8, False, False, True, True)
-                                                If retB = 6 Then
+                                                If retB = MsgBoxResult.Yes Then
                                                     S1 = "INFO" & vbTab & InCntWorkingOn & vbTab & TheRefNo & "Skipping Row=" & InCntWorkingOn
                                                     WriteLog(S1, False, False, "", "", "", "", "", "", "")
                                                     SkipSPLs = False
                                                     GoTo Done
-                                                ElseIf retB = 7 Then
+                                                ElseIf retB = MsgBoxResult.No Then
                                                     SkipSPLs = False
                                                     Msg &= " Using the Amount "
                                                     PriceDbl = -Math.Round(DAmt / DQty, MaxPriceDigits, MidpointRounding.AwayFromZero)
@@ -658,7 +658,7 @@ haveitem:
                                                     S1 = "INFO" & vbTab & InCntWorkingOn & vbTab & TheRefNo & vbTab & Msg
                                                     WriteLog(S1, False, False, TheName, x, TheRefNo, DoingTrns, TheDate, "", "")
                                                     GoTo SKPL
-                                                ElseIf retB <> 2 Then
+                                                ElseIf retB <> ERRCANCEL Then
                                                     GoTo SKPL
                                                 Else
                                                     retA = False
@@ -738,7 +738,7 @@ SKPL:
                     If chkDoEstimates.Checked OrElse chkDoAllTrans.Checked Then
                         TrnsTypeDO = "AR"
                         retA = EstimateLineAddSubIIF(CFLIneAR, "")
-                        If retA = False AndAlso retB = 2 Then GoTo Done
+                        If retA = False AndAlso retB = ERRCANCEL Then GoTo Done
                     End If
                 ElseIf S0 = "CHECK" OrElse S0 = "CHEQUE" Then
                     If chkDoChecks.Checked OrElse chkDoAllTrans.Checked Then
@@ -766,7 +766,7 @@ SKPL:
                                 retA = False
                                 ' A failed payment resets the running payment total.
                                 RPTotalSoFarDbl = 0
-                                If retB = 2 Then GoTo Done
+                                If retB = ERRCANCEL Then GoTo Done
                             End If
                         End If
                     End If
@@ -785,7 +785,7 @@ SKPL:
                         If DoBillPMT("") Then
                         Else
                             retA = False
-                            If retB = 2 Then GoTo Done
+                            If retB = ERRCANCEL Then GoTo Done
                         End If
                     End If
                 ElseIf S0 = "BILL" Then
@@ -793,7 +793,7 @@ SKPL:
                         retA = BillLineAddSubIIF(pOutReason)
                         If retA = False Then
                             retA = False
-                            If retB = 2 Then GoTo Done
+                            If retB = ERRCANCEL Then GoTo Done
                         End If
                     End If
                 ElseIf S0 = "BILL REFUND" OrElse S0 = "BILLCRED" OrElse S0 = "VENDORCREDIT" Then
@@ -801,7 +801,7 @@ SKPL:
                         If VendorCreditLineAddSubIIF("") Then
                         Else
                             retA = False
-                            If retB = 2 Then GoTo Done
+                            If retB = ERRCANCEL Then GoTo Done
                         End If
                     End If
                 ElseIf S0 = "ITEMRECEIPT" Then
@@ -839,13 +839,13 @@ SKPL:
                     SkipSPLs = True
                     DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
                     retA = False
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         lblMsg.Text = "Import Canceled (SAS02590)"
                     End If
                 End If
                 ' A failed handler stops the import only on Cancel, and controls are re-enabled
                 ' first.
-                If retA = False AndAlso retB = 2 Then SetCtls(True) : GoTo Done
+                If retA = False AndAlso retB = ERRCANCEL Then SetCtls(True) : GoTo Done
 
                 If retA = True Then
                     ' Income-account journal entries are added only for AR types, skipped for
@@ -855,7 +855,7 @@ SKPL:
                         If TrnsTypeDO = "AR" Then
                             If DoingTrns <> "PAYMENT" Then
                                 If AddJEsforIncomeAccntsByLine("") = False Then
-                                    If retB = 2 Then retA = False : GoTo Done
+                                    If retB = ERRCANCEL Then retA = False : GoTo Done
                                 End If
                             End If
                         End If
@@ -883,7 +883,7 @@ SKPL:
         ' False.
 ' A pending stop overrides any result: the line returns False, retB is set to Cancel and
 ' bStopIgnore is cleared.
-Done:   If bStop Then bStopIgnore = False : retB = 2 : retA = False
+Done:   If bStop Then bStopIgnore = False : retB = ERRCANCEL : retA = False
         fnDebug("SPL Add Sub Exit " & retA & " " & pOutReason, 5, False, True, True, False, "")
         SPLAddSub = retA
     End Function

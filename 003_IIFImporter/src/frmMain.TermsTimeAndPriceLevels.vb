@@ -33,7 +33,7 @@ Partial Friend Class frmMain
             If DoListLookups(CommonM.Flds, "L", sName, sDataIn) = False Then
                 ' Only status 2 from the lookup counts as a failure; any other failed lookup still
                 ' returns True.
-                If CommonM.retB = 2 Then
+                If CommonM.retB = ERRCANCEL Then
                     GoTo ExitFunctionNow
                 End If
             End If

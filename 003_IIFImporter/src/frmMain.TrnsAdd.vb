@@ -385,7 +385,7 @@ cont0:
             CommonM.DoEvents()
             If bStop Then
                 bStopIgnore = False
-                CommonM.retB = 2
+                CommonM.retB = ERRCANCEL
                 GoTo trns_er
             End If
 

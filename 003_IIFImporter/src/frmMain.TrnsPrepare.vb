@@ -68,7 +68,7 @@ Partial Friend Class frmMain
                 NewTy = ReplacedUnknownTypeWith(pOutReason)
                 If NewTy = "" Then
                     ' Exit Try skips the True assignment, so the function returns False.
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         Exit Try
                     End If
                 Else

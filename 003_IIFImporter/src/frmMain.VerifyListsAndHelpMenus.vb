@@ -356,7 +356,7 @@ VerifyAllListsInListsExit:
                         If Not My.Computer.FileSystem.DirectoryExists(tFolder) Then
                             Msg = tFolder & " does not exists Create it?"
                             retB = MsgBox(Msg, MsgBoxStyle.YesNo)
-                            If retB = 6 Then My.Computer.FileSystem.CreateDirectory(tFolder)
+                            If retB = MsgBoxResult.Yes Then My.Computer.FileSystem.CreateDirectory(tFolder)
                         End If
                     End If
 
