@@ -371,7 +371,7 @@ Partial Friend Class frmMain
             End If
 
             If pType.ToUpper = "ITEM" Then
-                If aQBCom.ItemQuerySub(TheName, 1, "", "", "", pDateCreateTo, , "", Nothing, "", False, True, 100, "", Nothing, Nothing, , False, "", "", pCol, True, "", "", , True, , "", "", Nothing, Nothing, Nothing, -33, Nothing, Nothing, False, 0, False, False, "", True, False, False, Nothing, False, False, pOutReason) = False Then
+                If aQBCom.ItemQuerySub(TheName, QBCommonCL.ENActiveStatus.asAll, "", "", "", pDateCreateTo, , "", Nothing, "", False, True, 100, "", Nothing, Nothing, , False, "", "", pCol, True, "", "", , True, , "", "", Nothing, Nothing, Nothing, -33, Nothing, Nothing, False, 0, False, False, "", True, False, False, Nothing, False, False, pOutReason) = False Then
                     lblMsg.Text = pOutReason
                     Exit Function
                 End If
