@@ -180,22 +180,22 @@ ErrHand:
     ''' </summary>
     Private Sub cmdSpecial_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdSpecial.Click
         Dim z3 As Integer
-        Dim y7 As String
+        Dim outReason As String
         Dim aCustomerRet As Intuit.Ipp.Data.Customer = Nothing
-        y7 = ""
+        outReason = ""
 
         Stop
         Dim aCriteria As String = "(%"
         Dim aCustomerList As List(Of Intuit.Ipp.Data.Customer) = Nothing
-        Dim CustomerQueryQuery As String = ""
-        Dim CustomerQueryErrMsg As String = ""
-        Dim cpCustomerName As String = ""
-        Dim cpCustomerCount As Integer = 0
-        Dim cpModifiedDateFrom As DateTime
-        Dim cpModifiedDateTo As DateTime
-        Dim cpMaxReturned As Boolean = False
-        Dim cpOmitAddress As Boolean = False
-        aCustomerList = BRIRORO.QBAPIV3Cl.QBAPICustomerQuerySub(aCriteria, Nothing, aCustomerRet, CustomerQueryQuery, CustomerQueryErrMsg, cpCustomerName, cpCustomerCount, cpModifiedDateFrom, cpModifiedDateTo, cpMaxReturned, cpOmitAddress, Nothing, y7)
+        Dim outId As String = ""
+        Dim outSyncToken As String = ""
+        Dim email As String = ""
+        Dim outCnt As Integer = 0
+        Dim createFrom As DateTime
+        Dim updatedFrom As DateTime
+        Dim doStartingWith As Boolean = False
+        Dim outIsProject As Boolean = False
+        aCustomerList = BRIRORO.QBAPIV3Cl.QBAPICustomerQuerySub(aCriteria, Nothing, aCustomerRet, outId, outSyncToken, email, outCnt, createFrom, updatedFrom, doStartingWith, outIsProject, Nothing, outReason)
 
         qbCommon.CustomerCollection = New Microsoft.VisualBasic.Collection
         For Each aCustomerRet In If(aCustomerList, New List(Of Intuit.Ipp.Data.Customer))

@@ -163,18 +163,18 @@ ExitHere:
             Dt2 = Date.ParseExact(dt2s, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Dt3 = Now
             If Doing = "CUSTOMER" OrElse Doing.StartsWith("C") Then
-                Dim qde As String
+                Dim custName As String
                 Dim custs As List(Of Customer)
                 Dim cust1 As Customer = Nothing
-                Dim qry As String = ""
-                Dim whereParam As String = ""
-                Dim whereLogic As String = ""
-                Dim whereValue As Integer = 0
-                Dim doActive As Boolean = False
-                Dim activeBefore As Boolean = False
-                qde = ""
-                custs = QBAPICustomerQuerySub(qde, Nothing, cust1, qry, whereParam, whereLogic, whereValue,
-                    Dt1, Dt2, doActive, activeBefore, Dt3, ErrMsg)
+                Dim outId As String = ""
+                Dim outSyncToken As String = ""
+                Dim email As String = ""
+                Dim outCnt As Integer = 0
+                Dim doStartingWith As Boolean = False
+                Dim outIsProject As Boolean = False
+                custName = ""
+                custs = QBAPICustomerQuerySub(custName, Nothing, cust1, outId, outSyncToken, email, outCnt,
+                    Dt1, Dt2, doStartingWith, outIsProject, Dt3, ErrMsg)
                 If custs.Count > 0 Then
                     For Each CustomerRet In custs
                         cn = CustomerRet.Id
