@@ -1,6 +1,6 @@
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
-    Private ag As Boolean
+    Private savingSettings As Boolean
 
     ''' <summary>
     ''' Shows the open dialog. Returns True only when the user confirms a file that differs from pFn
@@ -164,14 +164,14 @@ ErrHand:
 
     Private Sub cmdSaveSettings_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdSaveSettings.Click
         If MainComplete = False Then Exit Sub
-        ' ag blocks a second save while one is running. The button is also disabled for that time.
-        If ag Then Exit Sub
-        ag = True
+        ' savingSettings blocks a second save while one is running. The button is also disabled for that time.
+        If savingSettings Then Exit Sub
+        savingSettings = True
         cmdSaveSettings.Enabled = False
         DoSaveSettings(Me)
         lblMsg.Text = "Settings Saved"
         cmdSaveSettings.Enabled = True
-        ag = False
+        savingSettings = False
     End Sub
 
     ''' <summary>
