@@ -441,7 +441,7 @@ ErrorHandler:
 
     End Function
 
-    Public Sub DeleteAsync(ByVal xxx As List(Of Intuit.Ipp.Data.IEntity))
+    Public Sub DeleteAsync(ByVal pEntities As List(Of Intuit.Ipp.Data.IEntity))
 
     End Sub
 End Class
