@@ -308,7 +308,7 @@ ErrorHandler:
             pOutReason = "Load Other Forms Err=" & Err.Number & " " & ex.Message
             If ex.InnerException IsNot Nothing Then pOutReason &= " " & ex.InnerException.Message
             Strings.Right(ex.StackTrace, 20)
-            If MyTesting AndAlso ex.StackTrace IsNot Nothing Then pOutReason &= " " & ex.StackTrace.ToString
+            If MyTesting AndAlso ex.StackTrace IsNot Nothing Then pOutReason &= " " & ex.StackTrace
             If MyTesting Then Stop
 
             DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason,

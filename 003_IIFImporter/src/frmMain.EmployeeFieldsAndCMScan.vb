@@ -150,7 +150,7 @@ Partial Friend Class frmMain
             End If
             If CommonM.MyTesting Then
                 If Not ex.StackTrace Is Nothing Then
-                    pOutReason = pOutReason & " " & ex.StackTrace.ToString
+                    pOutReason = pOutReason & " " & ex.StackTrace
                 End If
             End If
             If CommonM.MyTesting Then Stop

@@ -87,7 +87,7 @@ Partial Friend Class frmMain
     Catch ex As Exception
       pOutReason = "Do Folder Monitor Err=" & Err.Number & " " & ex.Message
       If ex.InnerException IsNot Nothing Then pOutReason = pOutReason & " " & ex.InnerException.Message
-      If ex.StackTrace IsNot Nothing Then pOutReason = pOutReason & " " & ex.StackTrace.ToString()
+      If ex.StackTrace IsNot Nothing Then pOutReason = pOutReason & " " & ex.StackTrace
       If MyTesting Then Stop
       Call ErrLogHandling.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
     End Try
@@ -424,7 +424,7 @@ L1:
     Catch ex As Exception
       pOutReason = "Do Disp Folder Browse Err=" & Err.Number & " " & ex.Message
       If ex.InnerException IsNot Nothing Then pOutReason = pOutReason & " " & ex.InnerException.Message
-      If ex.StackTrace IsNot Nothing Then pOutReason = pOutReason & " " & ex.StackTrace.ToString()
+      If ex.StackTrace IsNot Nothing Then pOutReason = pOutReason & " " & ex.StackTrace
       If MyTesting Then Stop
       Call ErrLogHandling.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
     End Try

@@ -65,7 +65,7 @@ Partial Class frmMain
                 pOutReason = pOutReason & " " & ex.InnerException.Message
             End If
             If ex.StackTrace IsNot Nothing Then
-                pOutReason = pOutReason & " " & ex.StackTrace.ToString
+                pOutReason = pOutReason & " " & ex.StackTrace
             End If
             ' Breaks into the debugger only when MyTesting is set; otherwise execution carries on
             ' to the log call.

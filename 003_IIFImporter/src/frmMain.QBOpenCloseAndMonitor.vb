@@ -389,7 +389,7 @@ TryExit:
                 pOutReason &= " " & ex.InnerException.Message
             End If
             If Not ex.StackTrace Is Nothing Then
-                pOutReason &= " " & ex.StackTrace.ToString
+                pOutReason &= " " & ex.StackTrace
             End If
             If MyTesting Then Stop
             fnDebug(pOutReason, 5, False, True, True, False, "")
