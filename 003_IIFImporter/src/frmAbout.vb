@@ -45,29 +45,29 @@ Partial Friend Class frmAbout
     Private Sub cmdOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpen.Click
         Dim lb As VB6.FileListBox
         Dim i As Short
-        Dim s, sFlags As String
+        Dim s, sOpenFFn As String
 
         For Each lb In filErrDebug
             For i = 0 To lb.Items.Count - 1
                 If lb.GetSelected(i) = True Then
                     s = SlashAdd((lb.Path)) & lb.Items(i)
-                    sFlags = s
+                    sOpenFFn = s
 
                     sAR = Split(s, "\")
                     sarCnt = UBound(sAR)
                     If sarCnt > -1 Then
-                        sFlags = Join(sAR, "\")
+                        sOpenFFn = Join(sAR, "\")
                         ' Error logs are opened through a copy whose name starts with "~", so
                         ' C:\Prod\ErrLog.log is opened as C:\Prod\~ErrLog.log. A name that already
                         ' starts with "~" is opened as it is, so a copy is never copied again.
                         If sAR(sarCnt) <> "" AndAlso Not sAR(sarCnt).StartsWith("~") AndAlso lb.Pattern.Contains("Err") Then
                             sAR(sarCnt) = "~" & sAR(sarCnt)
-                            sFlags = Join(sAR, "\")
+                            sOpenFFn = Join(sAR, "\")
                             ' The error log is closed so this program does not hold the file while
                             ' it is copied. It is then reopened for append so later errors still
                             ' get logged. CopyFile overwrites any earlier copy.
                             CloseErrLog()
-                            My.Computer.FileSystem.CopyFile(s, sFlags, True)
+                            My.Computer.FileSystem.CopyFile(s, sOpenFFn, True)
                             OpenErrLog("APPEND", True, True, "", "")
                         Else
                             L = L
@@ -76,7 +76,7 @@ Partial Friend Class frmAbout
 
                     ' Opens the chosen file, or its copy, with the program Windows associates with
                     ' it.
-                    retB = ShellExecute(0&, vbNullString, sFlags, vbNullString, LorveTorExePath, SW_SHOWNORMAL)
+                    retB = ShellExecute(0&, vbNullString, sOpenFFn, vbNullString, LorveTorExePath, SW_SHOWNORMAL)
                 End If
             Next i
         Next

@@ -31,8 +31,8 @@ Partial Public Class frmFTPSettings
 
         On Error GoTo Err_Handler
 
-        Dim myTmp As String = Nothing
-        Dim Files As String = Nothing
+        Dim myRemoteFn As String = Nothing
+        Dim myFileNameUC As String = Nothing
         Dim myNewFileName As String = Nothing
         Dim myRenameMsg As String = Nothing
 
@@ -78,13 +78,13 @@ Partial Public Class frmFTPSettings
             ' list are kept.
             For X = 0 To UBound(myFilesAR)
 
-                Files = UCase(myFilesAR(X))
+                myFileNameUC = UCase(myFilesAR(X))
 
                 For I = 0 To frmMain.filIIF.Items.Count - 1
 
                     Dim myItemInText As String = UCase(frmMain.filIIF.Items(I))
 
-                    If myItemInText = Files Then
+                    If myItemInText = myFileNameUC Then
                         frmMain.filIIF.SetSelected(I, True)
                     End If
 
@@ -106,35 +106,35 @@ Partial Public Class frmFTPSettings
 
                 For X = 0 To UBound(myFilesAR)
 
-                    myTmp = Trim(myFilesAR(X))
+                    myRemoteFn = Trim(myFilesAR(X))
                     ' This is used only by the date-time prefix option; the move option overwrites
                     ' it.
                     myNewFileName = "_" & GetDateTimeString()
 
                     ' Blank entries are skipped. The options below are tested in order, and only
                     ' the first one that matches applies.
-                    If myTmp <> Nothing Then
+                    If myRemoteFn <> Nothing Then
 
                         If optFTPDispDeleteFile.Checked = True Then
-                            If myFTPClient.FtpDelete(myTmp) = False Then
+                            If myFTPClient.FtpDelete(myRemoteFn) = False Then
                                 I = I
                             End If
 
 
                         ElseIf optFTPDispRenameFileDone.Checked Then
-                            If FTP.Rename(myTmp, myTmp & ".DONE", myRenameMsg, False, True) = True Then
+                            If FTP.Rename(myRemoteFn, myRemoteFn & ".DONE", myRenameMsg, False, True) = True Then
                                 I = I
                             End If
 
                         ElseIf optFTPDispRenameFileTo.Checked And Trim(txtDispRenameFileWithExtension.Text <> Nothing) Then
 
-                            If FTP.Rename(myTmp, myTmp & txtDispRenameFileWithExtension.Text, myRenameMsg, False, True) = True Then
+                            If FTP.Rename(myRemoteFn, myRemoteFn & txtDispRenameFileWithExtension.Text, myRenameMsg, False, True) = True Then
                                 I = I
                             End If
 
                         ElseIf optFTPDispRenameFileWithPrefix.Checked And Trim(txtFTPDispRenameFileWithPrefix.Text <> Nothing) Then
                             ' With prefix "X" and "/a.iif", the new name is "X/a.iif".
-                            If FTP.Rename(myTmp, txtFTPDispRenameFileWithPrefix.Text & myTmp, myRenameMsg, False, True) = True Then
+                            If FTP.Rename(myRemoteFn, txtFTPDispRenameFileWithPrefix.Text & myRemoteFn, myRenameMsg, False, True) = True Then
                                 I = I
                             End If
 
@@ -142,33 +142,33 @@ Partial Public Class frmFTPSettings
                         ElseIf optFTPDispRenameFileWithPrefixDT.Checked And Trim(txtFTPDispRenameFileWithPrefix.Text <> Nothing) Then
                             ' With prefix "X", "/a.iif" becomes "X/a.iif_" followed by the
                             ' date-time string.
-                            If FTP.Rename(myTmp, txtFTPDispRenameFileWithPrefix.Text & myTmp & myNewFileName, myRenameMsg, False, True) = True Then
+                            If FTP.Rename(myRemoteFn, txtFTPDispRenameFileWithPrefix.Text & myRemoteFn & myNewFileName, myRenameMsg, False, True) = True Then
                                 I = I
                             End If
 
                         ElseIf optFTPDispMoveToFolder.Checked And Trim(txtDispMoveFileFolder.Text <> Nothing) Then
 
                             'original moved to
-                            myNewFileName = Replace(txtDispMoveFileFolder.Text & myTmp, "//", "/")
+                            myNewFileName = Replace(txtDispMoveFileFolder.Text & myRemoteFn, "//", "/")
 
                             I = I
 
                             ' The target was already built from the rooted name, so folder
                             ' "/done/" and "/a.iif" give "/done/a.iif". Only the source loses its
                             ' slash.
-                            If myTmp.StartsWith("/") Then
-                                myTmp = Mid(myTmp, 2)
+                            If myRemoteFn.StartsWith("/") Then
+                                myRemoteFn = Mid(myRemoteFn, 2)
                             End If
 
                             ' Only a failed move is reported, and each new failure is placed
                             ' before earlier ones.
-                            If FTP.Rename(myTmp, myNewFileName, pOutReason, False, True) = True Then
+                            If FTP.Rename(myRemoteFn, myNewFileName, pOutReason, False, True) = True Then
                                 I = I
                             Else
 
                                 I = I
 
-                                pOutReason = "Failure to move file on FTP server file" & myTmp & vbCrLf & pOutReason
+                                pOutReason = "Failure to move file on FTP server file" & myRemoteFn & vbCrLf & pOutReason
                             End If
 
 

@@ -7,7 +7,7 @@ Partial Class frmFTPSettings
     ''' This flag is set on the first Load so that one-time setup is not repeated when the form is
     ''' shown again.
     ''' </summary>
-    Private aa As Boolean
+    Private FirstLoadDone As Boolean
 
     Public Function ReadCtlCollectionSub(Optional ByRef pOutReason As Object = Nothing) As Boolean
         Dim sLin As String = 0
@@ -65,10 +65,10 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         lstFTPFileIn.Items.Clear()
-        ' aa limits the ticking, caption and tab pruning to the first Load. The list clear and the
+        ' FirstLoadDone limits the ticking, caption and tab pruning to the first Load. The list clear and the
         ' label update run on every Load.
-        If Not aa Then
-            aa = True
+        If Not FirstLoadDone Then
+            FirstLoadDone = True
             Text = "IIFImporter FTP Settings "
             For x = 0 To lstFolderToUse.Items.Count - 1
                 lstFolderToUse.SetItemChecked(x, True)

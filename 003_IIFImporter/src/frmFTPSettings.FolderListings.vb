@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Partial Public Class frmFTPSettings
     Inherits System.Windows.Forms.Form
 
-    Private dIsCancel As Boolean
+    Private dIsSaving As Boolean
 
     Private Sub DoCMDGetDirectories()
         'code is ready, but server does not seem to allow it
@@ -318,16 +318,16 @@ Err_Renamed:
         End If
     End Sub    'SetCtls
     Private Sub cmdSaveSettings_Click(sender As Object, e As EventArgs) Handles cmdSaveSettings.Click
-        ' dIsCancel blocks a second save while one is running; it is cleared only after
+        ' dIsSaving blocks a second save while one is running; it is cleared only after
         ' SaveSettings returns.
-        If dIsCancel = True Then Exit Sub
-        dIsCancel = True
+        If dIsSaving = True Then Exit Sub
+        dIsSaving = True
         cmdSaveSettings.Enabled = False 'just in case button still enabled after cancel
         iniChanged = True
         Call SaveSettings(Nothing, False, "", "", True, True, "")
         lblMsg.Text = "Settings Saved"
         cmdSaveSettings.Enabled = True
-        dIsCancel = False
+        dIsSaving = False
     End Sub    'cmdSave_Cl
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Call fnDebug("cmdClose FrmFTP _Click Entered ", 5, False, True, True, False, "")
