@@ -201,12 +201,12 @@ HDD_Err:
         Me.Close()
     End Sub
 
-    Private Sub frmSettings_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmHTTPSettings_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         On Error Resume Next
         Me.Hide()
     End Sub
 
-    Private Sub frmSettings_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmHTTPSettings_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim Cancel As Boolean = eventArgs.Cancel
         Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
         ' The form is only hidden, so its instance and values survive for the next call. A close

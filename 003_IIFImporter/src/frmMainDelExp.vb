@@ -5,7 +5,7 @@ Partial Public Class frmMainDelExp
 
     Public cboCol As List(Of ComboBox)
     Private iniRead As Object
-    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmMainDelExp_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim LogMsg As String = ""
         Try
             WhereAT = "Main Load after main "
