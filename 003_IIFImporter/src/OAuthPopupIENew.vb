@@ -54,8 +54,7 @@ Public Class OAuthPopupIENew
         Try
             fnDebug("Login Process Call Back Status for url=" & URL)
         Catch ex As Exception
-            Dim err As System.Exception = ex
-            MsgBox("Login Process Call Back Err=" & err.Message)
+            MsgBox("Login Process Call Back Err=" & ex.Message)
         End Try
 
     End Sub
@@ -94,11 +93,10 @@ Public Class OAuthPopupIENew
             End If
 
         Catch ex As Exception
-            Dim err As System.Exception = ex
-            lReason = "CurrLoginProcess_Complete err=" & err.Message
+            lReason = "CurrLoginProcess_Complete err=" & ex.Message
 
-            If err.InnerException IsNot Nothing Then
-                lReason &= " " & err.InnerException.Message
+            If ex.InnerException IsNot Nothing Then
+                lReason &= " " & ex.InnerException.Message
             End If
             If MyTesting Then Stop
             DoErrorsNoReturn(lReason, "CRITICAL" & vbTab & vbTab & vbTab & lReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, True, False, True, True)
@@ -157,10 +155,9 @@ ExitSub:
             Me.Close()
 
         Catch ex As Exception
-            Dim lEx As System.Exception = ex
-            pOutReason = "Security problem - possible non-matching keys. Update Main Form Err=" & Err.Number & " " & lEx.Message
-            If lEx.InnerException IsNot Nothing Then
-                pOutReason &= " " & lEx.InnerException.Message
+            pOutReason = "Security problem - possible non-matching keys. Update Main Form Err=" & Err.Number & " " & ex.Message
+            If ex.InnerException IsNot Nothing Then
+                pOutReason &= " " & ex.InnerException.Message
             End If
             If MyTesting Then Stop
             Me.DialogResult = Windows.Forms.DialogResult.Cancel

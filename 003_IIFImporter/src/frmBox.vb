@@ -152,7 +152,7 @@ Friend Class frmBox
                     DoVBNo()
                     DoVBCancel()
 
-                Case CInt(VBYesNoOkCancelMine)
+                Case VBYesNoOkCancelMine
                     i = i
                 Case Else
                     DoVBOK()

@@ -368,7 +368,7 @@ L0:
 		pStr = UCase(pFind)
 
 		For Each txt In txtArr
-			IN2 = GetIndex(CType(txt, TextBox))
+			IN2 = GetIndex(txt)
 			If pStartAt >= 0 Then
 				If IN2 < pStartAt Then Continue For 'If pOutInStartAt >= 0 Then is START OF New Code to set a beginning point
 			End If
