@@ -76,9 +76,9 @@ Partial Friend Class frmQBFiles
             IIF_FilesS = lblQBIIFDir(Index).Text
             QBTest = lblQBFile(Index).Text
             ' Rows whose company name or file still shows a "-" placeholder are skipped.
-            ' CheckState 1 means Checked. Flagged names turn red until Logical_load restores their
+            ' Flagged names turn red until Logical_load restores their
             ' colour.
-            If Strings.Left(lblCtl.Text, 1) <> "-" And ResCheck = 1 And (IIF_FilesS = "" Or QBTest = "") And Strings.Left(QBTest, 1) <> "-" Then
+            If Strings.Left(lblCtl.Text, 1) <> "-" And ResCheck = CheckState.Checked And (IIF_FilesS = "" Or QBTest = "") And Strings.Left(QBTest, 1) <> "-" Then
                 lblCtl.ForeColor = System.Drawing.Color.Red
                 Msg = Msg & lblCtl.Text & vbCrLf
             End If

@@ -64,7 +64,7 @@ Friend Class frmSplash
 
     Private Sub Frame1_Click() Handles Frame1.Click
         retB = ShellExecute(0, vbNullString, "http://www.lorvetor.com/QuickBooks_Products.htm", vbNullString,
-                            "", 1)
+                            "", SW_SHOWNORMAL)
     End Sub
 
 

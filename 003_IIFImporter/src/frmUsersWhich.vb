@@ -24,8 +24,8 @@ Public Class frmUsersWhich
     Private Sub cmdQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdQuit.Click
 
         retB = MsgBox("Are your sure you want to Terminate the program?", MsgBoxStyle.YesNo)
-        ' 6 is MsgBoxResult.Yes. Any other answer leaves the program running.
-        If retB = 6 Then
+        ' Any other answer leaves the program running.
+        If retB = MsgBoxResult.Yes Then
             CloseEnd("")
         End If
 
@@ -67,7 +67,7 @@ Public Class frmUsersWhich
         If TheUser <> "" Then
             retB = MsgBox("Are you sure you want to delete QuickBooks User (" & TheUser & ") from the list", MsgBoxStyle.YesNo)
 
-            If retB = 6 Then
+            If retB = MsgBoxResult.Yes Then
 
                 ' Removing by SelectedIndex relies on the list and Oauth2userLO still being in the
                 ' same order.
