@@ -378,10 +378,8 @@ Err_Handler:
     End Function
     Function VB6CopyArray(pAR As Array) As Array
         If pAR Is Nothing Then Return Nothing
-        Dim A1 As Array
         ' Clone copies only the array, so elements that are objects are shared with the original.
-        A1 = CType(pAR.Clone(), Array)
-        Return A1
+        Return CType(pAR.Clone(), Array)
     End Function
     Public Function Parser2StringArray(ByRef pS As String, Optional pDLM As String = ",", Optional pInQuotes As Boolean = True, Optional ByRef pOutReason As String = "") As String()
 

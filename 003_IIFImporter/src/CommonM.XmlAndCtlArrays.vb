@@ -37,8 +37,7 @@ Err_Renamed:
 
 #Region "NameReverse"
     Function RepWNL(pStr As String) As String
-1:      Dim temp As String = Replace(pStr, ">", ">" & vbCrLf)
-9:      Return temp
+1:      Return Replace(pStr, ">", ">" & vbCrLf)
 10: End Function
     Function NameReverse(ByVal pS As String, Optional ByRef pTo As String = "", Optional ByRef pOutReason As String = "") As String
         Dim m As Integer

@@ -93,7 +93,6 @@ ERH:
 
         Dim vAns As Integer = 0
         Dim vUNDid As String = ""
-        Dim vANx As Integer = -9
 
         ' An empty name returns -3 without any lookup.
         If pName = "" Then
@@ -109,8 +108,7 @@ ERH:
             vAcntNum = sAR(0).Trim
         End If
 
-        vANx = QBAPIV3Cl.GetAccountNdx(pName, False, "", True, pAccntNum, CType(-3, AccountTypeEnum), False, AccountTypeEnum.Bank, True, "", "", Nothing, pActiveStr, False, False, False, False, False, pOutReason)
-        Return vANx
+        Return QBAPIV3Cl.GetAccountNdx(pName, False, "", True, pAccntNum, CType(-3, AccountTypeEnum), False, AccountTypeEnum.Bank, True, "", "", Nothing, pActiveStr, False, False, False, False, False, pOutReason)
 
     End Function
 
