@@ -392,7 +392,7 @@ ErrHandler:
             ' A file held by a user-mapped section raises error 75. The first two such failures
             ' are logged and the write retried. Other errors, or a third one, break into the
             ' debugger under MyTesting and retry.
-            If ErrCnt < 3 AndAlso Ern = 75 AndAlso InStr(Erd, "user-mapped section") > 0 Then
+            If ErrCnt < 3 AndAlso Ern = ErrFileInUseEn AndAlso InStr(Erd, "user-mapped section") > 0 Then
                 fnDebug(Msg, 5, False, True, True, False, "")
                 Resume
             End If

@@ -49,27 +49,27 @@ Partial Module CommonM
       TheDebugFFN = ProdPath & TheDebugFN
       ' Output mode truncates the file. With MyTesting the name has no date part, so each run
       ' overwrites Debug.Log.
-      FileOpen(111, TheDebugFFN, OpenMode.Output)
-      PrintLine(111, {Now.ToString("yyyy-MM-dd HH:mm:ss.ffff") & " IIFImporter Debug Log Version " & My.Application.Info.Version.ToString & " " &
+      FileOpen(TheDebugFileNumber, TheDebugFFN, OpenMode.Output)
+      PrintLine(TheDebugFileNumber, {Now.ToString("yyyy-MM-dd HH:mm:ss.ffff") & " IIFImporter Debug Log Version " & My.Application.Info.Version.ToString & " " &
               Beta & " " & My.Application.Info.AssemblyName & " " & AppPath})
       staticStarted = True
     ElseIf pOpen Then
       On Error Resume Next                          'IF ALREADY OPEN WE'll get error which we then ignore
-      FileOpen(111, TheDebugFFN, OpenMode.Append)
+      FileOpen(TheDebugFileNumber, TheDebugFFN, OpenMode.Append)
     End If
     On Error GoTo DoErrorMsg
-    If FnDebug_Msg2Do <> "" Then PrintLine(111, {FnDebug_Msg2Do}) : FnDebug_Msg2Do = "" : FnDebug_MyOutCnt += 1
+    If FnDebug_Msg2Do <> "" Then PrintLine(TheDebugFileNumber, {FnDebug_Msg2Do}) : FnDebug_Msg2Do = "" : FnDebug_MyOutCnt += 1
     If pJustData Then                               'if true, just a line of data (say for a file) else will put time and other info
-      PrintLine(111, {pID})
+      PrintLine(TheDebugFileNumber, {pID})
     Else
       D3 = ""
       If RetryCnt > 0 Then D3 &= " ---DebugRetryCnt=" & RetryCnt
       If pReset Then D3 &= "---DEBUGRESET---"
-      PrintLine(111, {newID2 & D3})
+      PrintLine(TheDebugFileNumber, {newID2 & D3})
     End If
     ' With pClose False, handle 111 stays open. The next call's Append open then fails and that
     ' error is ignored.
-    If pClose Then FileClose(111)
+    If pClose Then FileClose(TheDebugFileNumber)
     On Error GoTo 0
     DoEvents()
     FnDebug_staticRetryCnt = 0                                      'we are ok
@@ -94,7 +94,7 @@ DoErrorMsg:
     If MyTesting Then Stop                            'caught when debugging
     ' Err 70 and 75 retry the same write with Resume. The wait grows with each try: with Ml2=2 the
     ' third retry sleeps 2*1000*3 = 6000 ms. At most Ml1 tries are made.
-    If Ern = 70 AndAlso RetryCnt < Ml1 Then        'file is locked - try to sleep  (but only 30 times regardless)
+    If Ern = ErrFileLockedEn AndAlso RetryCnt < Ml1 Then        'file is locked - try to sleep  (but only 30 times regardless)
       Msg = "Debug File is locked " & Msg
       Dim Sav1 As String = FormMain.lblMsg.Text
       FormMain.lblMsg.Text = "Debug file locked - sleep " & RetryCnt & " seconds then will retry"
@@ -103,7 +103,7 @@ DoErrorMsg:
       FormMain.lblMsg.Text = Sav1
       FormMain.lblMsg.Refresh()
       Resume                                          'see if we got out of file locking
-    ElseIf Ern = 75 AndAlso RetryCnt < Ml1 Then        'file is in use - try to sleep  (but only 30 times regardless)
+    ElseIf Ern = ErrFileInUseEn AndAlso RetryCnt < Ml1 Then        'file is in use - try to sleep  (but only 30 times regardless)
       Msg = "Debug File is in use " & Msg
       Dim Sav1 As String = FormMain.lblMsg.Text
       FormMain.lblMsg.Text = "Debug file in use - sleep " & RetryCnt & " seconds then will retry"

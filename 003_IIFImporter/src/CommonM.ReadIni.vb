@@ -813,7 +813,7 @@ Rerr2:
         Ern = Err.Number
         Erd = Err.Description
         Msg = "Read ini Err=" & Ern & " " & Erd
-        If Ern = 70 Then
+        If Ern = ErrFileLockedEn Then
             Msg = TheFFN & " is held by another process, retry?"
             retB = MyMsgBox(Msg, MsgBoxStyle.YesNo, "IIFImporter", Nothing, Nothing)
             If retB = 7 Then

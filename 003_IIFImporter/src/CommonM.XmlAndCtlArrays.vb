@@ -136,7 +136,7 @@ End Function
 25:         Else
 26:             Msg = qbfcFFN & " was not found in " & OSCommon.AaaTeXEXEPath & ". Do you want to download it from our web site?"
                 ErrLogHandling.DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, True, False, True, True)
-27:             retB = ShellExecute(0, Nothing, "https://www.vendor.example/" & "downloads/" & qbfc, Nothing, OSCommon.AaaTeXEXEPath, 1)
+27:             retB = ShellExecute(0, Nothing, "https://www.vendor.example/" & "downloads/" & qbfc, Nothing, OSCommon.AaaTeXEXEPath, SW_SHOWNORMAL)
 30:         End If
 32:         Sleep(30000)
 33:         retB = MsgBox("Hit Yes AFTER qbFC has been installed or No to terminate. You will have to restart this program.")
@@ -283,7 +283,7 @@ Err_Renamed:
             h = .Height
             tp = .Top
             lf = .Left
-            SetWindowPos(.Handle.ToInt32, -1, .Top, .Left, 0, 0, 0)
+            SetWindowPos(.Handle.ToInt32, HWND_TOPMOST, .Top, .Left, 0, 0, 0)
             .Height = h
             .Width = w
             .Top = tp
@@ -300,7 +300,7 @@ Err_Renamed:
         tp = .Top
         lf = .Left
 
-        Call SetWindowPos(.Handle.ToInt32, -2, .Top, .Left, 0, 0, 0)
+        Call SetWindowPos(.Handle.ToInt32, HWND_NORMAL, .Top, .Left, 0, 0, 0)
         .Height = h
         .Width = w
         .Top = tp
