@@ -48,7 +48,7 @@ Partial Module DoQueriesM
 
             ' The matching items are returned in ItemsRetLO. On failure the reason is prefixed and
             ' no file is written.
-            If Not aQBCom.ItemQuerySub("", CType(1, ENActiveStatus), "", "", "", "", CType(-9, ItemTypeEnum), "", Nothing, "", False, True, 100, "",
+            If Not aQBCom.ItemQuerySub("", ENActiveStatus.asAll, "", "", "", "", CType(-9, ItemTypeEnum), "", Nothing, "", False, True, 100, "",
                                        Nothing, Nothing, CType(-3, ItemTypeEnum), False, "", "", Nothing, True, "", "", CType(-4, ENMatchCriterion), True,
                                        CType(-5, ItemTypeEnum), "", "", Nothing, Nothing, Nothing, -33, Nothing, Nothing, False, 0, False, False, "",
                                        True, False, False, ItemsRetLO, False, False, pOutReason) Then

@@ -136,9 +136,9 @@ Partial Module qbCommon
       WhereAT = "DLL, MyName 11 "
       ' With no current account (index -1) no lookup happens and the function returns True.
       If QBAPIV3Cl.ThisAccntNdx > -1 Then
-        ' Enum value 1, or a colon in the name (QuickBooks' separator for sub-customers), sends
-        ' the name to the customer list.
-        If QBAPIV3Cl.AccountTypeAR(QBAPIV3Cl.ThisAccntNdx) = CType(1, AccountTypeEnum) OrElse MyName.Contains(":") Then
+        ' An AccountsReceivable account, or a colon in the name (QuickBooks' separator for
+        ' sub-customers), sends the name to the customer list.
+        If QBAPIV3Cl.AccountTypeAR(QBAPIV3Cl.ThisAccntNdx) = AccountTypeEnum.AccountsReceivable OrElse MyName.Contains(":") Then
           If aQBCom.CustomerQuerySub(MyName, "", "", "", "", "", "", "", True, 500, Nothing, False, "", False, "", "", Nothing, False, "", "", False, "", Date.MinValue, Date.MinValue, "", False, pOutReason) = False Then
             If FormMain.optAddCustomersIfError.Checked = True Then
               If CustomerAddSubIIFTrns(tNdxAR, MyName, "", pOutReason) = False Then
@@ -156,7 +156,7 @@ Partial Module qbCommon
           Else
             TheNameTypeStr = "Customer"
           End If
-        ElseIf QBAPIV3Cl.AccountTypeAR(QBAPIV3Cl.ThisAccntNdx) = CType(5, AccountTypeEnum) Then
+        ElseIf QBAPIV3Cl.AccountTypeAR(QBAPIV3Cl.ThisAccntNdx) = AccountTypeEnum.AccountsPayable Then
           If aQBCom.VendorQuerySub(MyName, "", "", 1, Nothing, Nothing, True, 100, "", "", "", "", Nothing, "", "", False, True, "", "", Nothing, pOutReason) = False Then
             If FormMain.chkQBIIFSimulation.Checked = True OrElse FormMain.chkAddVendorIfError.Checked = True Then
               If VendorAddSubIIFTrns(tNdxAR, MyName, "", "", "", "", pOutReason) = False Then

@@ -211,7 +211,7 @@ Partial Module qbCommon
                 If lOK Then
                     pOutInEntityType = "Vendor"
                     ' TheCountsAR slots 11, 6 and 14 count vendors, customers and employees added.
-                    TheCountsAR(11) += 1
+                    TheCountsAR(TCVendorsAddedEn) += 1
                     DoWriteLog(pName, "", "", "", "VENDOR", lAddrLn, VendorRet, "Added", "", "")
 
                 End If
@@ -230,7 +230,7 @@ Partial Module qbCommon
                                         "", -49, "", pOutReason)
                 If lOK Then
                     pOutInEntityType = "Customer"
-                    TheCountsAR(6) += 1
+                    TheCountsAR(TCCustomersAddedEn) += 1
                     DoWriteLog(pName, "", "", "", "Customer", lAddrLn, CustomerRet, "Added", "", "")
                     ' Records the added customer under the key Customer_addressline_prefix_name so
                     ' it can be found in the back-out list.
@@ -284,7 +284,7 @@ Partial Module qbCommon
                     ' On success the single letter is replaced by the full type word, and the
                     ' caller receives that through ByRef.
                     pOutInEntityType = "Employee"
-                    TheCountsAR(14) += 1
+                    TheCountsAR(TCEmployeesAddedEn) += 1
                     DoWriteLog(pName, "", "", "", "Employee", lAddrLn, EmployeeRet, "Added", "", "")
                 End If
 

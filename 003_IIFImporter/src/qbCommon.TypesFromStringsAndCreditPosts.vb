@@ -184,7 +184,7 @@ ErrHand:
                 End If
                 If DoneOne Then
                     ' This adds 1 for each entry that is posted and logged here.
-                    TheCountsAR(16) += 1
+                    TheCountsAR(TCTrnsModedEn) += 1
                     DoWriteLog("", "", "", "", "TRNS", "", InvoiceRet, " Changed ", "")
                 End If
 CONTINUE_NEXT:
