@@ -816,7 +816,7 @@ Rerr2:
         If Ern = ErrFileLockedEn Then
             Msg = TheFFN & " is held by another process, retry?"
             retB = MyMsgBox(Msg, MsgBoxStyle.YesNo, "IIFImporter", Nothing, Nothing)
-            If retB = 7 Then
+            If retB = MsgBoxResult.No Then
                 CloseEnd("")
             End If
             Resume Again

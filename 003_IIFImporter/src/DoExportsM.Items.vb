@@ -39,7 +39,7 @@ Partial Module DoExportsM
             ReDim HdrFlds(500)
             ' A failed template load ends the export only when retB is 2; otherwise the export
             ' goes on with whatever TemplateToARs left in HdrFlds.
-            If Not TemplateToARs(DoingTrns, pOutReason) AndAlso retB = 2 Then GoTo ExitFunction
+            If Not TemplateToARs(DoingTrns, pOutReason) AndAlso retB = MsgBoxResult.Cancel Then GoTo ExitFunction
             '    template is returned in hdrflds that is return array of fields - set global array indicator HdrUserFldNamesAR
             'build query for template
 

@@ -34,7 +34,7 @@ Partial Module DoQueriesM
             ' A failed template load only aborts when retB is 2. Any other failure carries on with
             ' whatever the template left in place.
             If Not TemplateToARs(DoingTrns, pOutReason) Then
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     GoTo getout
                 End If
             End If

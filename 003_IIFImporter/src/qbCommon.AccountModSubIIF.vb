@@ -66,10 +66,10 @@ Partial Module qbCommon
 
             qbtChk = AccountTypeFromStr(pType, AccountTypeEnum.Bank)
             If qbtChk < 0 Then
-                If retB = 2 Then GoTo AccountModSubIIFExit
+                If retB = MsgBoxResult.Cancel Then GoTo AccountModSubIIFExit
             End If
             NStr = qbtChk.ToString
-            If retB = 2 Then GoTo AccountModSubIIFExit
+            If retB = MsgBoxResult.Cancel Then GoTo AccountModSubIIFExit
             ' The comparison runs only when ThisAccntNdx points at a cached account; otherwise the
             ' update is always tried. All comparisons ignore case.
             If QBAPIV3Cl.ThisAccntNdx > -1 Then
@@ -115,7 +115,7 @@ DoMod:
                 ' retB = 2 tells callers to stop the import.
                 If bStop Then
                     bStopIgnore = False
-                    retB = 2
+                    retB = MsgBoxResult.Cancel
                     GoTo AccountModSubIIFExit
                 End If
                 ' The description is cut to its first 100 characters. The subtype comes from the
@@ -137,7 +137,7 @@ DoMod:
                     pOutReason = "There Is a lock On the account (" & pName & ") In " & AccntAP & vbCrLf & pOutReason
                     NStr = "YES To RETRY, No To SKIP which might cause other errors, CANCEL To abort import "
                     DoErrorsNoReturnStdCancel(pOutReason, "ERROR", NStr, MsgBoxStyle.YesNoCancel, -9, False, False, True, 1, True, "")
-                    If retB <> 6 Then
+                    If retB <> MsgBoxResult.Yes Then
 
                         GoTo AccountModSubIIFExit
                     End If
@@ -210,7 +210,7 @@ AccountModSubIIFExit:
             Case Else
                 Msg = "Unknown Accnt Type " & pType & " Using BANK Rec=" & InCntWorkingOn
                 DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then Return Nothing
+                If retB = MsgBoxResult.Cancel Then Return Nothing
                 actT = AccountTypeEnum.Bank
         End Select
 

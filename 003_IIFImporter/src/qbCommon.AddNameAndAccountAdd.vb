@@ -49,13 +49,13 @@ Partial Module qbCommon
           Exit Try
         Else
           DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCrLf & "Yes to enter the type, NO to continue AFTER you add the Name to QuickBooks yourself, Cancel to abort import", vbYesNoCancel, -5, False, False, True, 1, True, "")
-          If retB = 2 Then
+          If retB = MsgBoxResult.Cancel Then
             Exit Try
           End If
-          If retB = 7 Then
+          If retB = MsgBoxResult.No Then
             Exit Try
           End If
-          If retB = 6 Then ' yes
+          If retB = MsgBoxResult.Yes Then ' yes
             ' Only C, V or E leaves this loop; an empty reply or any other letter asks again, so
             ' Cancel on the input box does not end it.
             Do While True
@@ -79,7 +79,7 @@ Partial Module qbCommon
             If AddThePayee(MyName, pFlds, Vendor, "Payee", pOutReason) = False Then
               pOutReason = "Failed to add Payee " & MyName & " " & pOutReason
               DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCrLf & "Yes To Continue AFTER you add the Payee To QuickBooks yourself, No To terminate, Cancel To abort the import", vbYesNoCancel, 7, False, False, True, 1, True, "")
-              If retB = 2 Then
+              If retB = MsgBoxResult.Cancel Then
                 bStop = True
                 Exit Try
               End If
@@ -143,7 +143,7 @@ Partial Module qbCommon
             If FormMain.optAddCustomersIfError.Checked = True Then
               If CustomerAddSubIIFTrns(tNdxAR, MyName, "", pOutReason) = False Then
                 pOutReason = "Failed To add Customer " & MyName & pOutReason & " Internal 4770 "
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                   Exit Try
                 End If
                 ' Unless the user cancelled, a failed add still jumps to the success label, so the
@@ -162,7 +162,7 @@ Partial Module qbCommon
               If VendorAddSubIIFTrns(tNdxAR, MyName, "", "", "", "", pOutReason) = False Then
                 pOutReason = "Failed To add Vendor " & MyName & pOutReason
                 QBAPIV3Cl.ThisVendorNdx = QBAPIV3Cl.GetVendorNdx(MyName, False, True, "", "", Nothing, "", "", i)
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                   Exit Try
                 End If
                 GoTo BYPASSNAMEADD
@@ -303,7 +303,7 @@ BYPASSNAMEADD:
 
       If pType = "" Then
         ' With no type given, a Cancel already stored in retB stops here before anything is added.
-        If retB = 2 Then
+        If retB = MsgBoxResult.Cancel Then
           Exit Try
         End If
       End If
@@ -368,7 +368,7 @@ BYPASSNAMEADD:
       '
       If bStop = True Then
         bStopIgnore = False
-        retB = 2
+        retB = MsgBoxResult.Cancel
         Exit Try
       End If
 

@@ -176,7 +176,7 @@ Partial Module qbCommon
             If Not GetCommonAddrArray("B", BAddrAR, iAd, lAddrLn, pgmfADDR1, pgmfFName, pFlds, tNdxAR, "", pOutReason) Then
                 ' A failed address build aborts only when retB is 2. Any other failure carries on
                 ' with what was filled in.
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     GoTo GetOut
                 End If
             End If

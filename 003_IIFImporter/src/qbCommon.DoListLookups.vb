@@ -104,7 +104,7 @@ Partial Module qbCommon
                     If Val(ListAcct) <> 0 AndAlso QBAPIV3Cl.AutomatedSalesTaxSupported AndAlso QBAPIV3Cl.AutomatedSalesTaxSetup Then 'check that this is supported and set up
                         GetIfThere(LongName, sNdxAR, pgmfInvItem, AutoSTAXFlds, True, False)  ' get the tax code
                         If Not TaxCodeAddSub(LongName, "5", "", "", "", "", False, False, True, pOutReason) Then
-                            If retB = 2 Then GoTo badret
+                            If retB = MsgBoxResult.Cancel Then GoTo badret
                             WriteLog("WARNING" & vbTab & InCntWorkingOn & vbTab & vbTab & "Tax code not added " & pOutReason)
                         End If
                     End If
@@ -140,7 +140,7 @@ Partial Module qbCommon
                         If Not AddedNdx Then
                             pOutReason = pOutReason & "Failed to add Payment method " & LongName & Trim(pOutReason & strJ)
                             DoErrorsNoReturnStdFix(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
-                            If retB = 2 Then GoTo badret
+                            If retB = MsgBoxResult.Cancel Then GoTo badret
                         Else
                             'did ADD - track it so can be backed out
                             Dim ret1 As Boolean = BackOutMod.Add2BackOutList("", -70, "", "", "", "PaymentMethod_" & ListAcct & "_" & ListID & "_" & LongName,
@@ -173,10 +173,10 @@ Partial Module qbCommon
                             Not strJ.Contains("The name supplied already exists") Then
                                 pOutReason = pOutReason & "Failed to add Class " & LongName & " " & Trim(pOutReason & " " & strJ)
                                 DoErrorsNoReturnStdFix(pOutReason, "ERROR", "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, -4, False, False, True, 1, True)
-                                If retB = 2 Then GoTo badret
+                                If retB = MsgBoxResult.Cancel Then GoTo badret
                                 ' retB 7 sets SkipSPLs so the split lines are skipped, and the
                                 ' lookup then leaves with False.
-                                If retB = 7 Then
+                                If retB = MsgBoxResult.No Then
                                     SkipSPLs = True
                                     GoTo badret
                                 End If
@@ -199,7 +199,7 @@ Partial Module qbCommon
                     Else ' Class supported but class not found  - not a sim
                         pOutReason = "Class not found in " & AccntAP & " Class=" & LongName & " Name=" & TheName & " Row=" & InCntWorkingOn & " " & pOutReason
                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, "")
-                        If retB = 2 Then GoTo badret
+                        If retB = MsgBoxResult.Cancel Then GoTo badret
                     End If ' not found in list
                 End If
             Else  'class not supported in the company
@@ -220,7 +220,7 @@ Partial Module qbCommon
                         If Not QBAPIV3Cl.QBAPIDepartmentAddSub(LongName, , ListAcct, strJ, , pOutReason) Then
                             pOutReason = "Failed to add department " & pOutReason
                             DoErrorsNoReturnStdFix(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
-                            If retB = 2 Then GoTo badret
+                            If retB = MsgBoxResult.Cancel Then GoTo badret
                         Else
                             DoWriteLog(LongName, , , TheRefNo, "Department", ListAcct, Nothing, "Added")
                             'did ADD - track it so can be backed out
@@ -259,7 +259,7 @@ Partial Module qbCommon
                             DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & pOutReason,
                                           "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
                         End If
-                        If retB = 2 Then GoTo badret
+                        If retB = MsgBoxResult.Cancel Then GoTo badret
                     Else
                         'record the ADD
                         DoWriteLog(qbTermsName, , , , "Terms", ListID, ORTermsRet, "Added")
@@ -325,7 +325,7 @@ Partial Module qbCommon
                                 AccntType = AccountTypeFromStr(ListAcct)
                                 ' A negative result means the type text was not recognised.
                                 ' The lookup leaves only when retB is 2.
-                                If AccntType < 0 AndAlso retB = 2 Then GoTo badret
+                                If AccntType < 0 AndAlso retB = MsgBoxResult.Cancel Then GoTo badret
                             ElseIf TheTrnsType = Check Then
                                 If TypeLineType = "T" Then
                                     AccntType = Intuit.Ipp.Data.AccountTypeEnum.Bank
@@ -368,7 +368,7 @@ Partial Module qbCommon
                                     WhereAT = "DLL, 222 AAAa"
                                     GetFldSNdxIfThere(ListAcct, pgmfACCNTTYPE, False)
                                     AccntType = AccountTypeFromStr(ListAcct)
-                                    If AccntType < 0 AndAlso retB = 2 Then GoTo badret
+                                    If AccntType < 0 AndAlso retB = MsgBoxResult.Cancel Then GoTo badret
                                     ' Accounts are not being imported, so the row is accepted
                                     ' with True right away. All later lookups, including the
                                     ' name lookup, are skipped.
@@ -407,7 +407,7 @@ Partial Module qbCommon
                             If FormMain.chkDynaAddAccnts.Checked Then
                                 If Not AccountAddSubIIF(sNdxAR, LongName, "", AccntTypeName, AccntType, , , , , , , strJ) Then
                                     pOutReason = "Account add Failed " & strJ
-                                    If retB = 2 Then GoTo badret
+                                    If retB = MsgBoxResult.Cancel Then GoTo badret
                                     ' After a failed add, ThisAccntNdx is set to -99, a
                                     ' negative value that later code reads as not found.
                                     QBAPIV3Cl.ThisAccntNdx = -99
@@ -415,7 +415,7 @@ Partial Module qbCommon
                                     ' Any other failure prompts the user.
                                     If Not pOutReason.Contains("The name supplied already exists.") Then
                                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, LongName)
-                                        If retB = 2 Then GoTo badret
+                                        If retB = MsgBoxResult.Cancel Then GoTo badret
                                     Else
                                         WriteErr("WARNING" & vbTab & InCntWorkingOn & vbTab & LongName & vbTab & pOutReason, False, False)
                                     End If
@@ -428,7 +428,7 @@ Partial Module qbCommon
                             Else
                                 pOutReason = "Account Not Found in QuicBooks Online " & LongName & " record#=" & InCntWorkingOn
                                 DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, "")
-                                If retB = 2 Then GoTo badret
+                                If retB = MsgBoxResult.Cancel Then GoTo badret
                             End If
                         End If
                     End If 'Not found account
@@ -449,12 +449,12 @@ L1:
                     If FormMain.chkDynaAddAccnts.Checked Then
                         If Not AccountAddSubIIF(sNdxAR, LongName, "", "", Intuit.Ipp.Data.AccountTypeEnum.OtherAsset, , ListAcct, ListAcct, AccountRet, , , strJ) Then
                             pOutReason = Trim(pOutReason & " " & strJ)
-                            If retB = 2 Then GoTo badret
+                            If retB = MsgBoxResult.Cancel Then GoTo badret
                         End If
                     Else
                         pOutReason = "Account Not Found " & LongName & " record#=" & InCntWorkingOn
                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, "")
-                        If retB = 2 Then GoTo badret
+                        If retB = MsgBoxResult.Cancel Then GoTo badret
                     End If
                 End If
             End If
@@ -468,12 +468,12 @@ L1:
                     If FormMain.chkDynaAddAccnts.Checked Then
                         If Not AccountAddSubIIF(sNdxAR, LongName, "", "", Intuit.Ipp.Data.AccountTypeEnum.CostofGoodsSold, , , , , , , strJ) Then
                             pOutReason = pOutReason & Trim(pOutReason & strJ)
-                            If retB = 2 Then GoTo badret
+                            If retB = MsgBoxResult.Cancel Then GoTo badret
                         End If
                     Else
                         pOutReason = "Account Not Found " & LongName & " record#=" & InCntWorkingOn
                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, "")
-                        If retB = 2 Then GoTo badret
+                        If retB = MsgBoxResult.Cancel Then GoTo badret
                     End If
                 End If
             End If
@@ -553,13 +553,13 @@ L1:
                     FormMain.chkQBIIFSimulation.Checked AndAlso LongName <> "AUTOSTAX" Then
                         If Not ItemServiceAddSubIIF(sNdxAR, pFlds, Item, "", "", "", "", "", "", CogsAcct, "", "", "", "", "", False, False, "", "", "", ItemServiceRet, False, "", "", "", pOutReason) Then
                             pOutReason = "Failed to add item in list lookup " & Item & " Record#=" & InCntWorkingOn & " " & pOutReason
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 GoTo badret
                             Else
                                 DoErrorsNoReturnStdFix(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
                                 ' If the user does not cancel, the item add is abandoned and
                                 ' the row goes straight on to the tax code check.
-                                If retB <> 2 Then GoTo L11
+                                If retB <> MsgBoxResult.Cancel Then GoTo L11
                                 GoTo badret
                             End If
                         End If
@@ -587,7 +587,7 @@ L1:
                             If bIsPartner AndAlso Not QBAPIV3Cl.AutomatedSalesTaxSetup Then
                                 pOutReason = "Sales Tax not yet setup in " & AccntAP
                                 DoErrorsNoReturnStdFix(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
-                                If retB = 2 Then GoTo badret
+                                If retB = MsgBoxResult.Cancel Then GoTo badret
                             End If
                             ' With no tax code on the line, the item name is used as the tax
                             ' code name.
@@ -641,14 +641,14 @@ L1:
                                             ' taxes enabled but no tax services - error out as they should be set up
                                             pOutReason = "Sales tax not yet setup in " & AccntAP
                                             DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TaxCode & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, -3, False, False, True, True)
-                                            If retB = 2 Then GoTo badret
+                                            If retB = MsgBoxResult.Cancel Then GoTo badret
                                         End If
                                     Else
                                         ' Reached when the tax code is missing and the
                                         ' preferences do not specify sales tax use.
                                         pOutReason = "Tax Code (in AUTOSTAX INVITEM SPL line) was not found (TaxCode=" & TaxCode & ") in " & AccntAP & " Record#=" & InCnt
                                         DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TaxCode & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, -3, False, False, True, True)
-                                        If retB = 2 Then GoTo badret
+                                        If retB = MsgBoxResult.Cancel Then GoTo badret
                                         If MyTesting Then
                                             Stop
                                             GetFldSNdxIfThere(LongName, pgmfPRICE, False, False)
@@ -677,7 +677,7 @@ L11:
                         LongName <> "AUTOSTAX" Then
                             pOutReason = "Tax Code not found  " & TaxCode & " in " & AccntAP
                             DoErrorsNoReturnStdFix(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
-                            If retB = 2 Then GoTo badret
+                            If retB = MsgBoxResult.Cancel Then GoTo badret
                         End If
                     End If
                 End If
@@ -721,7 +721,7 @@ L11:
                                         DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & pOutReason,
                                   "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
                                     End If
-                                    If retB = 2 Then GoTo badret
+                                    If retB = MsgBoxResult.Cancel Then GoTo badret
                                 Else
                                     'record the ADD
                                     DoWriteLog(LongName, , , , "Terms", ORTermsRet.Id, ORTermsRet, "Added")
@@ -748,7 +748,7 @@ L11:
                                 If Not ChangedForListChange Then
                                     DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & pOutReason,
                                   "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-                                    If retB = 2 Then GoTo badret
+                                    If retB = MsgBoxResult.Cancel Then GoTo badret
                                 Else
                                     DoWriteLog(LongName, , , , "Terms", QBAPIV3Cl.TermIDAR(QBAPIV3Cl.ThisTermNdx), ORTermsRet, "Changed")
                                 End If
@@ -777,7 +777,7 @@ L11:
                 GetIfThere(LongName, TheNdxAR, pgmfJob, pFlds, False, False)
                 If LongName <> "" Then
                     If Not DoListLookupsName(LongName, TheTrnsType, WhereFromUC, ExtraInfo, LookupObj, pFlds, pWhereFrom, , False, False, , pOutReason) Then
-                        If retB = 2 Then GoTo badret
+                        If retB = MsgBoxResult.Cancel Then GoTo badret
                     End If
                 End If
                 GetIfThere(LongName, TheNdxAR, pgmfEmp, pFlds, False, False)

@@ -150,15 +150,15 @@ Partial Module qbCommon
                                                                       False, False, True, True)
                             ' retB follows MsgBoxResult: 2 is Cancel, 6 Yes, 7 No. Cancel here
                             ' returns False.
-                            If CommonM.retB = 2 Then GoTo DLLF2CCardDone
+                            If CommonM.retB = MsgBoxResult.Cancel Then GoTo DLLF2CCardDone
                             ' No asks for a number instead. InputBox returns "" when cancelled, so
                             ' a blank entry stops the whole import.
-                            If CommonM.retB = 7 Then
+                            If CommonM.retB = MsgBoxResult.No Then
                                 Do
                                     nameIDRet = ""
                                     nameIDRet = InputBox("Enter number of customer to use" & vbCr & vbLf & tmpName, "", "1")
                                     If nameIDRet = "" Then
-                                        CommonM.retB = 2
+                                        CommonM.retB = MsgBoxResult.Cancel
                                         aIIFImporterM.bStop = True
                                         GoTo DLLF2CCardDone
                                     End If
@@ -166,8 +166,8 @@ Partial Module qbCommon
                                     ' 2 and stops the import.
                                     If Not Integer.TryParse(nameIDRet, listNdx) Then
                                         CommonM.retB = MsgBox("Invalid Number " & nameIDRet & ". Try again?", MsgBoxStyle.YesNo)
-                                        If CommonM.retB = 7 Then
-                                            CommonM.retB = 2
+                                        If CommonM.retB = MsgBoxResult.No Then
+                                            CommonM.retB = MsgBoxResult.Cancel
                                             aIIFImporterM.bStop = True
                                             GoTo DLLF2CCardDone
                                         End If
@@ -177,8 +177,8 @@ Partial Module qbCommon
                                     ' numbers printed in the list.
                                     If listNdx > CustomerList.Count OrElse listNdx < 1 Then
                                         CommonM.retB = MsgBox("Number not in range" & nameIDRet & ". Try again?", MsgBoxStyle.YesNo)
-                                        If CommonM.retB = 7 Then
-                                            CommonM.retB = 2
+                                        If CommonM.retB = MsgBoxResult.No Then
+                                            CommonM.retB = MsgBoxResult.Cancel
                                             aIIFImporterM.bStop = True
                                             GoTo DLLF2CCardDone
                                         End If
@@ -500,7 +500,7 @@ Partial Module qbCommon
                                             ErrLogHandling.DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCr & vbLf & "Yes, to continue AFTER you add the customer to QuickBooks yourself, No to Terminate, Cancel to abort import",
                                      MsgBoxStyle.YesNoCancel, 7, False, False,
                                       True, 1, True)
-                                            If CommonM.retB = 2 Then GoTo DLLF2CCardDone
+                                            If CommonM.retB = MsgBoxResult.Cancel Then GoTo DLLF2CCardDone
 
                                         End If
 
@@ -516,7 +516,7 @@ Partial Module qbCommon
                                             ErrLogHandling.DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCr & vbLf & "Yes, to continue AFTER you add the customer to QuickBooks yourself, No to Terminate, Cancel to abort import",
                                                              MsgBoxStyle.YesNoCancel, 7, False, False,
                                                              True, 1, True)
-                                            If CommonM.retB = 2 Then GoTo DLLF2CCardDone
+                                            If CommonM.retB = MsgBoxResult.Cancel Then GoTo DLLF2CCardDone
                                         Else
                                             aIIFImporterM.TheNameTypeUsed = "Customer"
                                             aIIFImporterM.TheNameListId = AddedCustId
@@ -536,12 +536,12 @@ Partial Module qbCommon
                                             ErrLogHandling.DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCr & vbLf & "Yes to enter the type, NO to continue AFTER you add the Payee to QuickBooks yourself, Cancel to abort import",
                                                              MsgBoxStyle.YesNoCancel, -5, False, False,
                                                              True, 1, True)
-                                            If CommonM.retB = 2 Then GoTo DLLF2CCardDone
-                                            If CommonM.retB = 0 OrElse CommonM.retB = 1 Then
+                                            If CommonM.retB = MsgBoxResult.Cancel Then GoTo DLLF2CCardDone
+                                            If CommonM.retB = 0 OrElse CommonM.retB = MsgBoxResult.Ok Then
                                                 'skip
-                                            ElseIf CommonM.retB = 7 Then
+                                            ElseIf CommonM.retB = MsgBoxResult.No Then
                                                 GoTo DLLF2CCardDone
-                                            ElseIf CommonM.retB = 6 Then
+                                            ElseIf CommonM.retB = MsgBoxResult.Yes Then
 
                                                 Do
                                                     NameTypeStr = ""
@@ -554,7 +554,7 @@ Partial Module qbCommon
                                                         Case "C", "V", "E"
                                                             Exit Do
                                                         Case ""
-                                                            CommonM.retB = 2
+                                                            CommonM.retB = MsgBoxResult.Cancel
                                                             aIIFImporterM.bStop = True
                                                             GoTo DLLF2CCardDone
                                                     End Select
@@ -566,11 +566,11 @@ Partial Module qbCommon
                                    MsgBoxStyle.YesNoCancel, 7, False, False,
                                     True, 1, True)
 
-                                                    If CommonM.retB = 2 Then
+                                                    If CommonM.retB = MsgBoxResult.Cancel Then
                                                         aIIFImporterM.bStop = True
                                                         GoTo DLLF2CCardDone
-                                                    ElseIf CommonM.retB = 7 OrElse
-                                                                                   CommonM.retB = 1 Then
+                                                    ElseIf CommonM.retB = MsgBoxResult.No OrElse
+                                                                                   CommonM.retB = MsgBoxResult.Ok Then
                                                         'skip
                                                     End If
                                                 End If
@@ -623,7 +623,7 @@ CheckNameOnFile:
                                             ErrLogHandling.DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCr & vbLf & "Yes, To Continue AFTER you add the vendor To QuickBooks yourself, No To Terminate, Cancel To abort import",
                                                                      MsgBoxStyle.YesNoCancel, 7, False, False,
                                                                       True, 1, True)
-                                            If CommonM.retB = 2 Then
+                                            If CommonM.retB = MsgBoxResult.Cancel Then
                                                 GoTo DLLF2CCardDone
                                             End If
                                         Else
@@ -633,7 +633,7 @@ CheckNameOnFile:
                                             If Not BackOutMod.Add2BackOutList("", -11, "", "", "",
                                        "Vendor_" & nameIDRet & "_" & NameTypeStr & "_" & MyName,
                                                    "Vendor_" & MyName, "") Then
-                                                If CommonM.retB = 2 Then
+                                                If CommonM.retB = MsgBoxResult.Cancel Then
                                                     GoTo DLLF2CCardDone
                                                 End If
                                             End If
@@ -676,7 +676,7 @@ CheckNameOnFile:
                                                 ErrLogHandling.DoErrorsNoReturnStdCancel(pOutReason, "ERROR", vbCr & vbLf & "Yes, To Continue AFTER you add the customer To QuickBooks yourself, No To Terminate, Cancel To abort import",
                                                                              MsgBoxStyle.YesNoCancel, 7, False, False,
                                                                              True, 1, True)
-                                                If CommonM.retB = 2 Then
+                                                If CommonM.retB = MsgBoxResult.Cancel Then
                                                     GoTo DLLF2CCardDone
                                                 End If
 

@@ -142,7 +142,7 @@ Partial Module qbCommon
                             JournalEntryAddsPostNormalLO(ThisJEPostNdx) = Nothing
                             ' A retB of 2 is vbCancel, meaning the run is being cancelled, so
                             ' leave without a further prompt.
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 GoTo AddJEsforIncomeAccntsByLineExit
                             End If
                             pOutReason = "Unable To create Journal To match IIF accnt To Item accnt " &
@@ -154,7 +154,7 @@ Partial Module qbCommon
                                 BRIRORO.QBAPIV3Cl.ItemXFNAR(i) & vbTab &
                                        pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
 
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 GoTo AddJEsforIncomeAccntsByLineExit
                             End If
                             GoTo AddJEsforIncomeAccntsByLineExit
@@ -171,7 +171,7 @@ Partial Module qbCommon
                                                                    Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
                                                                    "", False, False, False, pOutReason) Then
                 WhereAT = "AJEbyL4IA Done NG JE " & j
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     GoTo AddJEsforIncomeAccntsByLineExit
                 End If
                 pOutReason = "Unable To add journal entry line (1) For item vs file income account " &
@@ -200,7 +200,7 @@ Partial Module qbCommon
                                                                    Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
                                                                    "", False, False, False, pOutReason) Then
                 WhereAT = "AJEbyL4IA Done OK JE " & j
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     GoTo AddJEsforIncomeAccntsByLineExit
                 End If
                 pOutReason = "Unable To add journal entry For line (2) item vs file income account " &
@@ -252,7 +252,7 @@ Partial Module qbCommon
                 Item & vbTab &
                 pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
 
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 GoTo AddJEsforIncomeAccntsByLineExit
             End If
         End Try
@@ -426,7 +426,7 @@ AddJEsforIncomeAccntsByLineExit:
 
             ' Marks the run as cancelled for callers that check retB; the function returns
             ' False.
-            retB = 2 ' vbCancel
+            retB = MsgBoxResult.Cancel ' vbCancel
         End Try
 
 TaxCodeAddSubExit:

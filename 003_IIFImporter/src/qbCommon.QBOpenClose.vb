@@ -237,7 +237,7 @@ vbErrorHandler:
                     GoTo vbExitFunction
                 End If
                 ' retB was set to 0 above, so a value of 2 here was set while the dialog ran.
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     FormMain.lblMsg.Text = FormQBConnectDist.lblMsg.Text
                     GoTo vbExitFunction
                 End If
@@ -253,7 +253,7 @@ vbErrorHandler:
 
                 ' If the connection has failed in the last form in a way that you have to exit
                 ' Then exit this forms loading
-                If Not QBOpened AndAlso retB = 2 Then ' the company qb file was not loaded in the last form
+                If Not QBOpened AndAlso retB = MsgBoxResult.Cancel Then ' the company qb file was not loaded in the last form
                     GoTo vbExitFunction
                 End If
 
@@ -337,7 +337,7 @@ vbExitFunction:
 
             ' If failed or notFound process as in Menu 2 Create GLContainer files then 1 to view and or modify
             Dim LogicalForm = frmQBConnectDist.ShowDialog ' may want to order these so that processing is in order in list
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 FormMain.lblMsg.Text = FormQBConnectDist.lblMsg.Text
                 GoTo vbExitFunction
             End If
@@ -359,7 +359,7 @@ vbExitFunction:
 
             ' If the connection has failed in the last form in a way that you have to exit
             ' Then exit this forms loading
-            If Not QBOpened AndAlso retB = 2 Then ' the company qb file was not loaded in the last form
+            If Not QBOpened AndAlso retB = MsgBoxResult.Cancel Then ' the company qb file was not loaded in the last form
                 GoTo vbExitFunction
             End If
 

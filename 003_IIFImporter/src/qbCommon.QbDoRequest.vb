@@ -50,7 +50,7 @@ Partial Module qbCommon
 
         ' Leave only when the refresh test fails and retB is 2. A failed test with any other retB
         ' carries on with the post.
-        If Not TestIfRefreshRequired(False, "QB Do Request", pOutReason) AndAlso retB = 2 Then ' 20190813
+        If Not TestIfRefreshRequired(False, "QB Do Request", pOutReason) AndAlso retB = MsgBoxResult.Cancel Then ' 20190813
             GoTo ExitRequest
         End If
         If DoingTrns = "" Then
@@ -88,7 +88,7 @@ retry:
             ' caller treats the item as not posted.
             If bStop Then
                 bStopIgnore = False
-                retB = 2
+                retB = MsgBoxResult.Cancel
                 Exit Try
             End If
             Select Case DoingTrns

@@ -86,7 +86,7 @@ SkipTools:
         Try
             Dim strError As String = "manage Profile Entered " & DoThisRealmID
             fnDebug(strError, 5, False, True, True, False, "")
-            If Not CallService(False, "", pOutReason) AndAlso retB = 2 Then GoTo SkipTools
+            If Not CallService(False, "", pOutReason) AndAlso retB = MsgBoxResult.Cancel Then GoTo SkipTools
             If thisPV >= 9 Then
                 If DoThisRealmID <> "" Then 'if command is for a realmID then find it
                     For Each pf As Oauth2Profile In Oauth2Profiles
@@ -380,7 +380,7 @@ SkipTools:
                     GoTo SkipTools
                 ElseIf response.Content = "" Then
                     pOutReason = "Unable to connect to server LorveTor.net "
-                    retB = 2
+                    retB = MsgBoxResult.Cancel
                     GoTo SkipTools
                 Else
                     If Left(response.Content, 50).ToUpper.Contains("DOCTYPE") Then
