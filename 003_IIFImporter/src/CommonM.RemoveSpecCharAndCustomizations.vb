@@ -83,7 +83,7 @@ Module Customizations
     '=======================================================
     Public Function DoCustomization(pRecsAR() As String, ByRef pOutTrnsRecsAR() As String, Optional ByRef pOutReason As String = "") As Boolean
         Dim vTblI As Int32
-        Dim vTvTP As Int32
+        Dim vAmtNdx As Int32
         Dim vAItem As String
         Dim vAmt As String
         Dim vFLD As String = ""
@@ -114,7 +114,7 @@ Module Customizations
                     If pRec.StartsWith("!TRNS") Then
                         'for this we will count on the excel template to make a header row so we don't have to do it here
                         WhereAT = "Do Customization !TRNS "
-                        vTvTP = Array.IndexOf(recAR, "AMOUNT")
+                        vAmtNdx = Array.IndexOf(recAR, "AMOUNT")
                         Array.IndexOf(recAR, "DATE")
                         Array.IndexOf(recAR, "NAME")
                         Array.IndexOf(recAR, "ACCNT")
@@ -148,7 +148,7 @@ Module Customizations
                         ' The amount is read at the AMOUNT column index taken from the !TRNS
                         ' header, so SPL rows must carry their amount at that same column
                         ' position.
-                        vAmt = recAR(vTvTP)
+                        vAmt = recAR(vAmtNdx)
                         Dim decAmt As Decimal
                         If Decimal.TryParse(vAmt, decAmt) = False Then 'we will always log these
                             pOutReason = "Customization SPL has an invalid amount - not numeric " & vAmt & " Row=" & Ix
@@ -183,7 +183,7 @@ Module Customizations
                                 ' When DOCNUM changes, the group just finished is emitted with its
                                 ' own ENDTRNS. Its TRNS amount is the negation of the split total:
                                 ' splits 40.00 and 60.00 give -100.
-                                newTRNSAR(vTvTP) = -GroupTotal.ToString(FormatAmt)
+                                newTRNSAR(vAmtNdx) = -GroupTotal.ToString(FormatAmt)
                                 newTRNSList(0) = Join(newTRNSAR, vbTab)
                                 GroupTotal = 0.00
                                 newOutputRecsList.AddRange(newTRNSList)
@@ -194,7 +194,7 @@ Module Customizations
                                 newTRNSList.Add(Join(newTRNSAR, vbTab))
                             End If
                             Dim decAmt As Decimal
-                            If Decimal.TryParse(DR.ItemArray(vTvTP), decAmt) Then
+                            If Decimal.TryParse(DR.ItemArray(vAmtNdx), decAmt) Then
                                 GroupTotal += decAmt
                             Else
                                 pOutReason = "Customization SPL amount is not numeric " & vAItem
@@ -212,7 +212,7 @@ Module Customizations
                         ' The final group is closed with the current ENDTRNS record.
                         If newTRNSList.Count > 0 AndAlso Not newTRNSList.Last.StartsWith("ENDTRNS") Then newTRNSList.Add(pRec)
                         If newTRNSList.Count > 0 Then
-                            newTRNSAR(vTvTP) = -GroupTotal.ToString(FormatAmt)
+                            newTRNSAR(vAmtNdx) = -GroupTotal.ToString(FormatAmt)
                             newTRNSList(0) = Join(newTRNSAR, vbTab)
                             newOutputRecsList.AddRange(newTRNSList)
                             newTRNSList.Clear()

@@ -30,8 +30,8 @@ Module DoDeletesM
     ''' </summary>
     Public Function DoDeleteByType(pType As String, pIsList As Boolean, Optional ByRef pLO As Object = Nothing,
                                    Optional ByRef pCol As Collection = Nothing, Optional ByRef pOutReason As String = "") As Object
-        Dim OneSdt As String = ""      'used to filter list
-        Dim DT3sdt As String = ""      'for the same reason 'not used 2016
+        Dim ItemFullName As String = ""      'used to filter list
+        Dim FullNameFilter As String = ""      'for the same reason 'not used 2016
         Dim success As Boolean
         Dim MyListObj As Object
         Dim rc As Boolean = False
@@ -81,9 +81,9 @@ Module DoDeletesM
                     sAR = tostring.Split(".")
                     tostring = sAR.Last
                     If pIsList Then
-                        OneSdt = mylistitem.FullyQualifiedName
+                        ItemFullName = mylistitem.FullyQualifiedName
                     End If
-                    If DT3sdt <> "" AndAlso Not OneSdt Like DT3sdt.ToUpper Then
+                    If FullNameFilter <> "" AndAlso Not ItemFullName Like FullNameFilter.ToUpper Then
                         NotDeletecCnt += 1
                     Else
                         ' The error state is cleared per record so an earlier record's error is

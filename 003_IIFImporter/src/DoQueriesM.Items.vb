@@ -18,7 +18,7 @@ Partial Module DoQueriesM
         Dim sOutFld As String
         Dim fldValue As String
         Dim vQBRec As Item
-        Dim sDLY2 As New List(Of String)
+        Dim OutLines As New List(Of String)
         HdrUserFldNamesAR = Nothing
         Dim ReturnStatus As Boolean
         Dim tLS As String
@@ -213,10 +213,10 @@ Partial Module DoQueriesM
 
                 ' Join covers every slot of Flds, so each row has 501 fields (500 delimiters),
                 ' even when the template fills fewer columns.
-                sDLY2.Add(Join(Flds, pDLM))
+                OutLines.Add(Join(Flds, pDLM))
             Next
 
-            ReturnStatus = WriteFile(sDLY2, ",", False, pOutReason)
+            ReturnStatus = WriteFile(OutLines, ",", False, pOutReason)
         Catch ex As Exception
             Ern = Err.Number
             Erd = ex.Message
@@ -234,7 +234,7 @@ Partial Module DoQueriesM
 ' the number of rows built, whether or not they were written.
 getout:
         fldValue = "None"
-        If Not sDLY2 Is Nothing Then fldValue = sDLY2.Count
+        If Not OutLines Is Nothing Then fldValue = OutLines.Count
         fnDebug("Do Query Items Exit " & ReturnStatus & " " & pOutReason & " Count=" & fldValue, 5, False, True, True, False, "")
         Return ReturnStatus
     End Function

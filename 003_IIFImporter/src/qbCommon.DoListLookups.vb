@@ -612,12 +612,12 @@ L1:
                                                             'only the first tax agency is used
                                                             GetFldSNdxIfThere(strJ, pgmfInvItem, False)
                                                             If strJ = "" Then strJ = TaxCode
-                                                            Dim gwAg As String = "5"
-                                                            GetFldSNdxIfThere(gwAg, pgmfPRICE, False, B)  'fetch the % out of the Price field
-                                                            If gwAg = "" OrElse Not gwAg.EndsWith("%") Then GoTo L11
-                                                            gwAg = gwAg.Trim("%"c)
+                                                            Dim TaxRateStr As String = "5"
+                                                            GetFldSNdxIfThere(TaxRateStr, pgmfPRICE, False, B)  'fetch the % out of the Price field
+                                                            If TaxRateStr = "" OrElse Not TaxRateStr.EndsWith("%") Then GoTo L11
+                                                            TaxRateStr = TaxRateStr.Trim("%"c)
 
-                                                            If QBAPIV3Cl.TaxServiceAddSub(gwAg, ListAcct, TaxCode, LongName, "Sales", Nothing, strJ, ListID, pOutReason) Then
+                                                            If QBAPIV3Cl.TaxServiceAddSub(TaxRateStr, ListAcct, TaxCode, LongName, "Sales", Nothing, strJ, ListID, pOutReason) Then
 
                                                                 'did ADD - track it so can be backed out
                                                                 Dim ret1 As Boolean = BackOutMod.Add2BackOutList("", -80, "", "", "", "TaxService_" & ListAcct & "_" & ListID & "_" & TaxCode,
