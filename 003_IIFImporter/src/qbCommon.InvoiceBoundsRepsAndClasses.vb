@@ -305,8 +305,8 @@ ErrHandler:
                              Optional ByRef pOutReason As String = "") As Integer
 
 
-        Const ZorroMask = -4
-        Const MaskBlank As Integer = ZorroMask + 1 ' -3
+        Const MaskNotFound = -4
+        Const MaskBlank As Integer = MaskNotFound + 1 ' -3
         Dim nextBounds As Integer
         Dim i As Integer
         Dim n As Integer
@@ -315,7 +315,7 @@ ErrHandler:
 
         ' Return values: -4 for not found or error, -3 for a blank name, otherwise the zero-based
         ' position in ClassCollection.
-        GetClassNdx = ZorroMask
+        GetClassNdx = MaskNotFound
 
         On Error GoTo ErrHandler
 
@@ -418,11 +418,11 @@ ErrHandler:
 
         ' When preferences are missing or the setting is unspecified, account numbers are
         ' compared.
-        Dim aca As Boolean = True
+        Dim UseAcctNums As Boolean = True
 
         If ThePreferences Is Nothing = False Then
             If ThePreferences.AccountingInfoPrefs.UseAccountNumbersSpecified Then
-                aca = ThePreferences.AccountingInfoPrefs.UseAccountNumbers
+                UseAcctNums = ThePreferences.AccountingInfoPrefs.UseAccountNumbers
             End If
         End If
 
@@ -431,7 +431,7 @@ ErrHandler:
 
         ' AccountRet is module-wide. On a match it is left holding the matched account.
         For Each AccountRet In AccountCollection
-            If aca Then
+            If UseAcctNums Then
                 QBGetVal(AccountRet.AcctNum, i, False, False, False)
                 ' A blank account number is replaced by a dash filler so that a blank pAccnt
                 ' cannot match through the number. It can then only match through Name.
@@ -472,18 +472,18 @@ ExitHandler:
             GoTo ExitHandler
         End If
 
-        Dim aca As Boolean = True
+        Dim UseAcctNums As Boolean = True
 
         If ThePreferences Is Nothing = False Then
             If ThePreferences.AccountingInfoPrefs.UseAccountNumbersSpecified Then
-                aca = ThePreferences.AccountingInfoPrefs.UseAccountNumbers
+                UseAcctNums = ThePreferences.AccountingInfoPrefs.UseAccountNumbers
             End If
         End If
 
         i = UCase(pAccnt)
 
         For Each AccountRet In AccountCollection
-            If aca Then
+            If UseAcctNums Then
                 aQBCom.QBGetVal(AccountRet.AcctNum, u, False, False, False)
                 If u = "" Then u = "----------------------------------------------------------------------"
             Else
