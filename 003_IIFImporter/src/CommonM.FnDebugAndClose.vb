@@ -19,7 +19,7 @@ Partial Module CommonM
 
     Dim newID2 As String
     Dim TmrD_Num As Double
-    Dim Right6D As String
+    Dim UseAmtIfDiffStr As String
     On Error GoTo DoErrorMsg
     ' Verbose is the level under its other name; an error line says so first.
     If Verbose >= 0 Then pLevel = Verbose
@@ -33,11 +33,11 @@ Partial Module CommonM
     ' Timer counts seconds since midnight, so D6 is the time since the last call: 100.5 then
     ' 102.75 gives "0002.25000".
     If staticTmrLast = 0 Then D6 = "0000.00" Else D6 = Format(TmrD_Num - staticTmrLast, "0000.00000")
-    Right6D = " chkUseAmtIfDiff="
-    If FormMain IsNot Nothing Then Right6D &= FormMain.chkUseAmtIfDiff.Checked
+    UseAmtIfDiffStr = " chkUseAmtIfDiff="
+    If FormMain IsNot Nothing Then UseAmtIfDiffStr &= FormMain.chkUseAmtIfDiff.Checked
     newID2 = Format(Now, "yyyy-MM-dd HH:mm:ss.ffff") & " " & D6 & "-" & If(flgIsError, "ERROR ", "") & pID & " where=" & WhereAT & "//Skip=" & SkipSPLs &
       "//AErrs=" & bAnyTransErrs & " row=" & InCntWorkingOn & " T=" & pvTrial & "/" & thisPV &
-      " Main Comp=" & MainComplete & Right6D
+      " Main Comp=" & MainComplete & UseAmtIfDiffStr
     If aQB IsNot Nothing Then newID2 &= " Comp=" & QBAPIV3Cl.QBCompanyName
     D2 = ""
     If Not staticStarted Then

@@ -26,7 +26,7 @@ Partial Module DoExportsM
 
         Dim wRet As String
         Dim wTmp As Boolean
-        Dim wID, wSparseName As String
+        Dim wID, wValue As String
         Dim wrkRows As New List(Of String)
         Dim wDepositRets As List(Of Deposit)
         Dim wDepCnt As Integer
@@ -102,8 +102,8 @@ Partial Module DoExportsM
                 ' ExportType is copied first on every row, ahead of the deposit's own fields.
                 Copy2Fld(DoingTrns, "ExportType", -3, , , , True, , wRet)
                 wID = "ID"
-                wSparseName = DepositRet.Id
-                Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                wValue = DepositRet.Id
+                Copy2Fld(wValue, wID, -3, , , , , , wRet)
                 ' Each copied value's result is appended with pReasonDlm. The text therefore grows
                 ' by one entry per field per deposit and per line.
                 pOutReason &= wRet & pReasonDlm
@@ -114,8 +114,8 @@ Partial Module DoExportsM
                 If DepositRet.DocNumber Is Nothing Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.DocNumber
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.DocNumber
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
 
@@ -123,40 +123,40 @@ Partial Module DoExportsM
                 If DepositRet.TxnDateSpecified = False Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.TxnDate
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.TxnDate
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 wID = "TotalAmt"
                 If DepositRet.TotalAmtSpecified = False Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.TotalAmt
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.TotalAmt
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 wID = "TotalTax"
                 If DepositRet.TxnTaxDetail Is Nothing OrElse DepositRet.TxnTaxDetail.TotalTaxSpecified = False Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.TxnTaxDetail.TotalTax
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.TxnTaxDetail.TotalTax
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 wID = "DepartmentRef.Name"
                 If DepositRet.DepartmentRef Is Nothing Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.DepartmentRef.name
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.DepartmentRef.name
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 wID = "CurrencyRef.Name"
                 If DepositRet.CurrencyRef Is Nothing Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.CurrencyRef.name
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.CurrencyRef.name
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 ' DepositStatus and the later status column both come from the same status
@@ -165,32 +165,32 @@ Partial Module DoExportsM
                 If DepositRet.statusSpecified = False Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.status.ToString
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.status.ToString
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 wID = "TxnStatus"
                 If DepositRet.TxnStatus Is Nothing Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.TxnStatus.ToString
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.TxnStatus.ToString
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 wID = "PrivateNote"
                 If DepositRet.PrivateNote Is Nothing Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.PrivateNote
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.PrivateNote
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
                 wID = "status"
                 If DepositRet.statusSpecified = False Then
                     Copy2Fld("", wID, -3,,, True)
                 Else
-                    wSparseName = DepositRet.status.ToString
-                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                    wValue = DepositRet.status.ToString
+                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                     pOutReason &= wRet & pReasonDlm
                 End If
 
@@ -208,42 +208,42 @@ Partial Module DoExportsM
                     For Each wLine In DepositRet.Line
                         wLineCnt += 1
                         Array.Copy(wHdrVals, Flds, wHdrVals.Length)
-                        wSparseName = ""
+                        wValue = ""
                         wID = "Line.Description"
                         If wLine.Description Is Nothing Then
                             Copy2Fld("", wID, -3,,, True)
                         Else
-                            wSparseName = wLine.Description
-                            Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                            wValue = wLine.Description
+                            Copy2Fld(wValue, wID, -3, , , , , , wRet)
                             pOutReason &= wRet & pReasonDlm
                         End If
 
-                        wSparseName = ""
+                        wValue = ""
                         wID = "Line.Amount"
                         If wLine.AmountSpecified = False Then
                             Copy2Fld("", wID, -3,,, True)
                         Else
-                            wSparseName = wLine.Amount
-                            Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                            wValue = wLine.Amount
+                            Copy2Fld(wValue, wID, -3, , , , , , wRet)
                             pOutReason &= wRet & pReasonDlm
                         End If
-                        wSparseName = ""
+                        wValue = ""
                         wID = "Line.DetailType"
                         If wLine.DetailTypeSpecified = False Then
                             Copy2Fld("", wID, -3,,, True)
                         Else
-                            wSparseName = wLine.DetailType.ToString
-                            Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                            wValue = wLine.DetailType.ToString
+                            Copy2Fld(wValue, wID, -3, , , , , , wRet)
                             pOutReason &= wRet & pReasonDlm
                         End If
 
-                        wSparseName = ""
+                        wValue = ""
                         wID = "Line.Received"
                         If wLine.ReceivedSpecified = False Then
                             Copy2Fld("", wID, -3,,, True)
                         Else
-                            wSparseName = wLine.Received
-                            Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                            wValue = wLine.Received
+                            Copy2Fld(wValue, wID, -3, , , , , , wRet)
                             pOutReason &= wRet & pReasonDlm
                         End If
 
@@ -257,8 +257,8 @@ Partial Module DoExportsM
                                 If wBillLine.AccountRef Is Nothing Then
                                     Copy2Fld("", wID, -3,,, True)
                                 Else
-                                    wSparseName = wBillLine.AccountRef.name
-                                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                                    wValue = wBillLine.AccountRef.name
+                                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                                     pOutReason &= wRet & pReasonDlm
                                 End If
 
@@ -266,8 +266,8 @@ Partial Module DoExportsM
                                 If wBillLine.CheckNum Is Nothing Then
                                     Copy2Fld("", wID, -3,,, True)
                                 Else
-                                    wSparseName = wBillLine.CheckNum
-                                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                                    wValue = wBillLine.CheckNum
+                                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                                     pOutReason &= wRet & pReasonDlm
                                 End If
 
@@ -275,8 +275,8 @@ Partial Module DoExportsM
                                 If wBillLine.ClassRef Is Nothing Then
                                     Copy2Fld("", wID, -3,,, True)
                                 Else
-                                    wSparseName = wBillLine.ClassRef.name
-                                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                                    wValue = wBillLine.ClassRef.name
+                                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                                     pOutReason &= wRet & pReasonDlm
                                 End If
                                 ' Entity is written as its name only.
@@ -284,32 +284,32 @@ Partial Module DoExportsM
                                 If wBillLine.Entity Is Nothing Then
                                     Copy2Fld("", wID, -3,,, True)
                                 Else
-                                    wSparseName = wBillLine.Entity.name
-                                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                                    wValue = wBillLine.Entity.name
+                                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                                     pOutReason &= wRet & pReasonDlm
                                 End If
                                 wID = "Line.PaymentMethodRef.name"
                                 If wBillLine.PaymentMethodRef Is Nothing Then
                                     Copy2Fld("", wID, -3,,, True)
                                 Else
-                                    wSparseName = wBillLine.PaymentMethodRef.name
-                                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                                    wValue = wBillLine.PaymentMethodRef.name
+                                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                                     pOutReason &= wRet & pReasonDlm
                                 End If
                                 wID = "Line.TaxCodeRef.name"
                                 If wBillLine.TaxCodeRef Is Nothing Then
                                     Copy2Fld("", wID, -3,,, True)
                                 Else
-                                    wSparseName = wBillLine.TaxCodeRef.name
-                                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                                    wValue = wBillLine.TaxCodeRef.name
+                                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                                     pOutReason &= wRet & pReasonDlm
                                 End If
                                 wID = "Line.TxnType"
                                 If wBillLine.TxnTypeSpecified = False Then
                                     Copy2Fld("", wID, -3,,, True)
                                 Else
-                                    wSparseName = wBillLine.TxnType.ToString
-                                    Copy2Fld(wSparseName, wID, -3, , , , , , wRet)
+                                    wValue = wBillLine.TxnType.ToString
+                                    Copy2Fld(wValue, wID, -3, , , , , , wRet)
                                     pOutReason &= wRet & pReasonDlm
                                 End If
 
@@ -349,10 +349,10 @@ Finished:
             ' unless the file had already been written.
             DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
         End Try
-        wSparseName = "None"
+        wValue = "None"
         ' Counts rows built, not rows written.
-        If wrkRows IsNot Nothing Then wSparseName = wrkRows.Count
-        wStatus = "Do Export Deposits Exit " & wTmp & " " & pOutReason & " Count=" & wSparseName
+        If wrkRows IsNot Nothing Then wValue = wrkRows.Count
+        wStatus = "Do Export Deposits Exit " & wTmp & " " & pOutReason & " Count=" & wValue
         fnDebug(wStatus)
 
         Return wTmp
