@@ -225,7 +225,7 @@ ErrorHandler:
 
         QBGetVal(pRet.AcctNum, CustomerAccntNoAR(pNdx), False, False, False)
         CustomerSyncTokenAR(pNdx) = pRet.SyncToken
-        CustomerIDAR(pNdx) = pRet.Id                                                '#428
+        CustomerIDAR(pNdx) = pRet.Id
         If pMarkConfirmed Then CustomerConfirmedAR(pNdx) = True
 
         WhereAT = "AD2ARFR, Get Tax " & pNdx & "/" & CustomerNdx
