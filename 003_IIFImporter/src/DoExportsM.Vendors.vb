@@ -93,9 +93,7 @@ Optional ByRef pOutReason As String = "") As Object 'Export List of Vendors
                 Copy2Fld("Vendor", "ExportType", -3, Nothing, "", True, True, False, FldReason)
                 FldValue = ""
                 FldTitle = "ID"
-                ' Id comes from IntuitEntity and the name fields from NameBase, so the vendor is
-                ' cast to each base type to reach them.
-                FldValue = CType(VendorRet, IntuitEntity).Id
+                FldValue = VendorRet.Id
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 ' The delimiter is appended after every field even when FldReason is empty, so
                 ' pOutReason grows by at least one pReasonDlm per field.
@@ -104,52 +102,52 @@ Optional ByRef pOutReason As String = "") As Object 'Export List of Vendors
                 FldTitle = "Active"
                 ' Active is Boolean and is assigned to a String, so the column holds the text True
                 ' or False.
-                FldValue = CType(VendorRet, NameBase).Active
+                FldValue = VendorRet.Active
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "DisplayName"
-                FldValue = CType(VendorRet, NameBase).DisplayName
+                FldValue = VendorRet.DisplayName
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "FamilyName"
-                FldValue = CType(VendorRet, NameBase).FamilyName
+                FldValue = VendorRet.FamilyName
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "GivenName"
-                FldValue = CType(VendorRet, NameBase).GivenName
+                FldValue = VendorRet.GivenName
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "Title"
-                FldValue = CType(VendorRet, NameBase).Title
+                FldValue = VendorRet.Title
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "MiddleName"
-                FldValue = CType(VendorRet, NameBase).MiddleName
+                FldValue = VendorRet.MiddleName
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "Suffix"
-                FldValue = CType(VendorRet, NameBase).Suffix
+                FldValue = VendorRet.Suffix
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "PrintOnCheckName"
-                FldValue = CType(VendorRet, NameBase).PrintOnCheckName
+                FldValue = VendorRet.PrintOnCheckName
                 Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                 pOutReason = pOutReason & FldReason & pReasonDlm
                 FldValue = ""
                 FldTitle = "PrimaryEmailAddr"
                 ' A missing email object still writes an empty column, which keeps the later
                 ' columns in place. No reason text is appended on this path.
-                If CType(VendorRet, NameBase).PrimaryEmailAddr Is Nothing Then
+                If VendorRet.PrimaryEmailAddr Is Nothing Then
                     Copy2Fld("", FldTitle, -3, Nothing, "", True, False, False, "")
                 Else
-                    FldValue = CType(VendorRet, NameBase).PrimaryEmailAddr.Address
+                    FldValue = VendorRet.PrimaryEmailAddr.Address
                     Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                     pOutReason = pOutReason & FldReason & pReasonDlm
                 End If
@@ -157,10 +155,10 @@ Optional ByRef pOutReason As String = "") As Object 'Export List of Vendors
                 FldTitle = "PrimaryPhone"
                 ' Same rule as the email: a missing phone object gives an empty column and adds
                 ' nothing to pOutReason.
-                If CType(VendorRet, NameBase).PrimaryPhone Is Nothing Then
+                If VendorRet.PrimaryPhone Is Nothing Then
                     Copy2Fld("", FldTitle, -3, Nothing, "", True, False, False, "")
                 Else
-                    FldValue = CType(VendorRet, NameBase).PrimaryPhone.FreeFormNumber
+                    FldValue = VendorRet.PrimaryPhone.FreeFormNumber
                     Copy2Fld(FldValue, FldTitle, -3, Nothing, "", True, False, False, FldReason)
                     pOutReason = pOutReason & FldReason & pReasonDlm
                 End If

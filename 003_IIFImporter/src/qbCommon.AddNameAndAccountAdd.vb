@@ -392,7 +392,7 @@ BYPASSNAMEADD:
         DoWriteLog(TheName, "", "", "", "Accnt", pOutListId, pOutRetObj, "Added", "", "")
         ' The back-out key is "Accnt_" plus list id, sync token and name, e.g. id 42, token 0 and
         ' name Rent give "Accnt_42_0_Rent".
-        If Not Add2BackOutList("", -11, "", "", "", "Accnt_" & pOutListId & "_" & DirectCast(pOutRetObj, IntuitEntity).SyncToken & "_" & TheName, "Accnt_" & pOutListId, "") Then
+        If Not Add2BackOutList("", -11, "", "", "", "Accnt_" & pOutListId & "_" & pOutRetObj.SyncToken & "_" & TheName, "Accnt_" & pOutListId, "") Then
           i = i
         End If
       End If
