@@ -4,7 +4,7 @@ Imports Intuit.Ipp.Data
 Imports BRIRORO.QBAPIV3Cl
 Imports RestSharp
 
-Module _000WorkingOn
+Module DeleteFromLogM
     Public TrnsTypeNirmalSignDict As Dictionary(Of String, Integer)
     Public TrnsTypeReverseDict As New Dictionary(Of String, String)
     Public Function DoDeleteFromLog(pFfn As String, Optional ByRef pOutReason As String = "") As Boolean
