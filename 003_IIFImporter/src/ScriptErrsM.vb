@@ -8,7 +8,7 @@ Module ScriptErrsM
         For LEye = 1 To 2000 'i think i do this a couple times to make sure there's not a page error box first which is harmless but blocks the script error click
 ocn:
             ' Always False, so the Webpage Error step never runs.
-            If CBool(False) = CBool(True) Then
+            If False = True Then
                 os = "Webpage Error" 'gets rid of webpage error but i disabled because it was breaking other instances
                 Call Sleep(200)
                 On Error Resume Next

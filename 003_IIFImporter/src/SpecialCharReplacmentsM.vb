@@ -359,7 +359,7 @@ ErrHand:
                 ' Every "&" is escaped, including ones already starting an entity.
                 S = Replace(Replace(S, "&", "&amp;"), "®", "TM ")
             Else
-                S = CStr(Replace(Replace(S, "&amp;", "&"), "®", "TM "))
+                S = Replace(Replace(S, "&amp;", "&"), "®", "TM ")
             End If
         End If
 
