@@ -138,8 +138,7 @@ Finished:
 
 Finished:
         ' Logs the module's next free index, not the slot that was updated.
-        Dim LsDoneDtTm = "File Name Update Exit " & FileNameUpdate & ", Reason=" & pOutReason & " FFn=" & pFfn & " ndx=" & FileNameDoneNdx
-        fnDebug(LsDoneDtTm, 5, False, True, True, False, "")
+        fnDebug("File Name Update Exit " & FileNameUpdate & ", Reason=" & pOutReason & " FFn=" & pFfn & " ndx=" & FileNameDoneNdx, 5, False, True, True, False, "")
     End Function
 
     'Called From FileNameMarkDone
@@ -191,8 +190,7 @@ Finished:
         End If
 
 Finished:
-        Dim LsDoneDtTm = "File Name Is It done exit " & FileNameIsItDone & ", Reason=" & pOutReason & " date=" & pOutDateDone & " status" & pOutStatus & " msg=" & pOutMsg & " ndx=" & pOutNdx
-        fnDebug(LsDoneDtTm, 5, False, True, True, False, "")
+        fnDebug("File Name Is It done exit " & FileNameIsItDone & ", Reason=" & pOutReason & " date=" & pOutDateDone & " status" & pOutStatus & " msg=" & pOutMsg & " ndx=" & pOutNdx, 5, False, True, True, False, "")
     End Function
 
     'pal=0-no increase, normally set by pInitVal when first created
