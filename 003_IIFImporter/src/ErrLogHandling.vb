@@ -27,7 +27,7 @@ Module ErrLogHandling
     Public Sub CloseErrLog()
         On Error GoTo ErrHandler
         If ErrLogOpened Then
-            FileClose(122)
+            FileClose(TheErrFileNumber)
             ErrLogOpened = False
         End If
         Exit Sub
@@ -90,12 +90,12 @@ ErrHandler:
         MyFile = ErrLogPrefix & MyFile & ErrLogPostfix & ErrorLogDtTimeStr & ".LOG"
 
         If Mode = "REOPEN" Then
-            FileClose(122) : Mode = "OUTPUT" : ErrLogOpened = False
+            FileClose(TheErrFileNumber) : Mode = "OUTPUT" : ErrLogOpened = False
             ' A new timestamp gives REOPEN a new file name instead of emptying the current log.
             ErrorLogDtTimeStr = "_" & GetDateTimeString(Nothing, Nothing, "", Nothing)
             MyFile = ErrLogPrefix & MyFile & ErrLogPostfix & ErrorLogDtTimeStr & ".LOG"
         ElseIf Mode = "REOPENAPPEND" Then
-            FileClose(122) : Mode = "APPEND" : ErrLogOpened = False
+            FileClose(TheErrFileNumber) : Mode = "APPEND" : ErrLogOpened = False
 
         End If
         ' An APPEND on a log that is already named keeps TheErrFFN. Any other case, or no name
@@ -116,12 +116,12 @@ L0:     If Not ErrLogOpened Then
             If UCase(Mode) = "OUTPUT" Then
                 ' Output empties an existing file of the same name, while Append keeps it. File
                 ' number 122 is shared with WriteErr and CloseErrLog.
-                FileOpen(122, TheErrFFN, OpenMode.Output)
-                PrintLine(122, Rpt)
+                FileOpen(TheErrFileNumber, TheErrFFN, OpenMode.Output)
+                PrintLine(TheErrFileNumber, Rpt)
                 ErrLogOpened = True
             ElseIf UCase(Mode) = "APPEND" Then
-                FileOpen(122, TheErrFFN, OpenMode.Append)
-                PrintLine(122, Rpt)
+                FileOpen(TheErrFileNumber, TheErrFFN, OpenMode.Append)
+                PrintLine(TheErrFileNumber, Rpt)
                 ErrLogOpened = True
             Else
                 retB = MyMsgBox("Program err - invalid log open " & Mode, MsgBoxStyle.Critical, "IIFImporter", Nothing, Nothing)
@@ -479,7 +479,7 @@ AskAgain:
         If Not pJustData Then msg1 = Now.ToString("yyyy-MM-dd HH:mm:ss")
 
 
-        If ErrLogOpened Then PrintLine(122, msg1 & vbTab & pMsg)
+        If ErrLogOpened Then PrintLine(TheErrFileNumber, msg1 & vbTab & pMsg)
         If pDisplay Then MsgBox(pMsg)
 
         Exit Sub
@@ -571,7 +571,7 @@ err_:
         End If
         ' retB 1 is MsgBoxResult.Ok. When no prompt is shown it never equals the default pTermOn
         ' of No (7), so callers carry on.
-        retB = 1
+        retB = MsgBoxResult.Ok
         'LOOK IN THE TEXT TO FIND THE DISPLAY LEVEL
 
         If ErrCode = "ERROR" Then
@@ -584,7 +584,7 @@ err_:
         ElseIf ErrCode = "INFO" Then
             iErrLvl = 2
         End If
-        retB = 1
+        retB = MsgBoxResult.Ok
 
 
         ReDim RowAr(0)

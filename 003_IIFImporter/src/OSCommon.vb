@@ -349,9 +349,9 @@ Module OSCommon
       End If
       If OsIsVista Then
         LorveTorPublicPath = PublicPath & "Documents\LorveTor\" 'Vista C:\Users\Public\Documents\LorveTor\
-        ' 7 is the No result of a Yes/No message box. End stops the process at once without
+        ' A No answer of a Yes/No message box ends the process. End stops it at once without
         ' running any further code.
-        If retB = 7 Then
+        If retB = MsgBoxResult.No Then
           End 'stops error box
         End If
         LorveTorPublicDocumentsPath = LorveTorPublicPath
@@ -1104,8 +1104,8 @@ L0:
       If ex.Message.Contains("not allowed") Then
 
         retB = MsgBox("Set IE Key for Web Browser Control Application Settings Failed  " & ex.Message & vbCrLf & vbCrLf & "There is a workaround for this.  You must download a 'fix' program then login as the Windows Administrator to run it. " & vbCrLf & vbCrLf & "at www.LorveTor.example/downloads/QBORegistryFixAdmin.exe" & vbCrLf & vbCrLf & "Yes to download it", vbYesNo)
-        ' 6 is the Yes result. The downloaded program still has to be run by an administrator.
-        If retB = 6 Then retB = ShellExecute(0, vbNullString, "https://www.LorveTor.example/downloads/QBORegistryFixAdmin.exe", vbNullString, AaaTeXEXEPath, 1) : MsgBox("You still must run it by logging into Windows as the Administrator")
+        ' The downloaded program still has to be run by an administrator.
+        If retB = MsgBoxResult.Yes Then retB = ShellExecute(0, vbNullString, "https://www.LorveTor.example/downloads/QBORegistryFixAdmin.exe", vbNullString, AaaTeXEXEPath, SW_SHOWNORMAL) : MsgBox("You still must run it by logging into Windows as the Administrator")
 
       End If
 
