@@ -92,7 +92,7 @@ Optional ByRef pOutReason As String = "") As Boolean
         Dim TheMissingReport As String
         Dim TheMissingRecords As String
         Dim DefUserFiles As String
-        Dim TheU9ndx As Short
+        Dim TheLinesARU As Short
         Dim TheLinesAR() As String
         Dim sx As String
 
@@ -147,19 +147,19 @@ Optional ByRef pOutReason As String = "") As Boolean
                 ' Lines are split on CRLF only, so a file with bare LF line ends is read as a
                 ' single line.
                 TheLinesAR = Split(s.ReadAll, vbCrLf)
-                TheU9ndx = UBound(TheLinesAR)
+                TheLinesARU = UBound(TheLinesAR)
                 s.Close()
                 s = Nothing
 
                 ' The arrays are sized one above the line count so every line can be stored. They
                 ' are trimmed after the loop.
-                ReDim CompaniesIIFFolderAR(TheU9ndx + 1)
-                ReDim CompaniesQBFFNAR(TheU9ndx + 1)
-                ReDim CompaniesQBCodeAR(TheU9ndx + 1)
-                ReDim CompaniesIIFFnAR(TheU9ndx + 1)
+                ReDim CompaniesIIFFolderAR(TheLinesARU + 1)
+                ReDim CompaniesQBFFNAR(TheLinesARU + 1)
+                ReDim CompaniesQBCodeAR(TheLinesARU + 1)
+                ReDim CompaniesIIFFnAR(TheLinesARU + 1)
                 CompaniesNdx = 0
                 InCntWorkingOn = 0
-                For x = 0 To TheU9ndx
+                For x = 0 To TheLinesARU
                     InCntWorkingOn = InCntWorkingOn + 1
                     fnDebug("File Map Load Companies File Rec=" & TheLinesAR(x))
                     sAR2 = Split(TheLinesAR(x), vbTab)
