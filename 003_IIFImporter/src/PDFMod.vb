@@ -44,7 +44,7 @@ Module PDFMod
         Dim OutDT As New DataTable
 
         Try
-            Dim retB As Integer
+            Dim SpaceAt As Integer
             Dim myLine As String
             Dim myarr() As String
             Dim page As Integer
@@ -120,16 +120,16 @@ Module PDFMod
                             ' start and TheDate keeps the date of the previous dated line. Before
                             ' any dated line, TheDate holds its default value.
                             Dim myToken As String = myLine & ""
-                            retB = myLine.IndexOf(" ")
+                            SpaceAt = myLine.IndexOf(" ")
                             ' A line with no space, or one starting with a space, is skipped.
-                            If retB > 0 Then
-                                myarr9(0) = Mid(myLine, 1, retB)
-                                MyStr = myLine.Substring(0, retB)
+                            If SpaceAt > 0 Then
+                                myarr9(0) = Mid(myLine, 1, SpaceAt)
+                                MyStr = myLine.Substring(0, SpaceAt)
                                 If MyStr.Contains("/") Then
                                     ' Only MM/dd/yy is accepted; "1/5/21" throws and goes to the
                                     ' per-line handler.
                                     TheDate = Date.ParseExact(MyStr, "MM/dd/yy", System.Globalization.DateTimeFormatInfo.InvariantInfo)
-                                    myToken = myLine.Substring(retB + 1)
+                                    myToken = myLine.Substring(SpaceAt + 1)
                                 End If
                             Else
                                 Continue For
@@ -137,24 +137,24 @@ Module PDFMod
                             ' Pro#, Chk/Dep and Amount must each be one word followed by a single
                             ' space. An empty column leaves two spaces, IndexOf returns 0, and the
                             ' line is dropped.
-                            retB = myToken.IndexOf(" ")
-                            If retB > 0 Then
-                                ProNo = myToken.Substring(0, retB)
-                                myToken = myToken.Substring(retB + 1)
+                            SpaceAt = myToken.IndexOf(" ")
+                            If SpaceAt > 0 Then
+                                ProNo = myToken.Substring(0, SpaceAt)
+                                myToken = myToken.Substring(SpaceAt + 1)
                             Else
                                 Continue For
                             End If
-                            retB = myToken.IndexOf(" ")
-                            If retB > 0 Then
-                                ChkNo = myToken.Substring(0, retB)
-                                myToken = myToken.Substring(retB + 1)
+                            SpaceAt = myToken.IndexOf(" ")
+                            If SpaceAt > 0 Then
+                                ChkNo = myToken.Substring(0, SpaceAt)
+                                myToken = myToken.Substring(SpaceAt + 1)
                             Else
                                 Continue For
                             End If
-                            retB = myToken.IndexOf(" ")
-                            If retB > 0 Then
-                                Amount = myToken.Substring(0, retB)
-                                myToken = myToken.Substring(retB + 1)
+                            SpaceAt = myToken.IndexOf(" ")
+                            If SpaceAt > 0 Then
+                                Amount = myToken.Substring(0, SpaceAt)
+                                myToken = myToken.Substring(SpaceAt + 1)
                             Else
                                 Continue For
                             End If
