@@ -117,12 +117,12 @@ namespace OAuthAppLib
 
         public static float ToSingle(object value)
         {
-            return IsSingle(value) ? System.Convert.ToSingle(value) : (float)0;
+            return IsSingle(value) ? System.Convert.ToSingle(value) : 0;
         }
 
         public static double ToDouble(object value)
         {
-            return IsDouble(value) ? System.Convert.ToDouble(value) : (double)0;
+            return IsDouble(value) ? System.Convert.ToDouble(value) : 0;
         }
 
         public static decimal ToDecimal(object value)
