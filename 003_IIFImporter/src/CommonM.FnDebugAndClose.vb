@@ -264,7 +264,7 @@ DoErrorMsg:
     If thisPV >= 8 Then frmHTTPSettings.Logical_Form_Load(-1, "")
     SaveSettingsDoIt(FormMain, True, False, pJustDump, pFFn, "")                             'MDI parent first .Else we get an error. This open main
     SaveSettingsDoIt(frmInternal, False, False, pJustDump, pFFn, "")
-    If MyTesting Then SaveSettingsDoIt(FormMailDelExp, False, False, pJustDump, pFFn, "")
+    If MyTesting Then SaveSettingsDoIt(FormMainDelExp, False, False, pJustDump, pFFn, "")
     ' The FTP and HTTP forms are saved only when thisPV is 8 or more.
     If thisPV >= 8 Then
       SaveSettingsDoIt(frmFTPSettings, False, False, pJustDump, pFFn, "")                            'v4.19 REALLY need to do this now that save qbo keys

@@ -16,7 +16,7 @@ Module DoDeletesM
     ''' This is evaluated once, when the module is first touched, so the form's type list must
     ''' already be filled by then.
     ''' </summary>
-    Public DeletedTotalsEn As Integer = FromDeleteDT.FormMailDelExp.lstOptTypes.Items.Count - 1
+    Public DeletedTotalsEn As Integer = FromDeleteDT.FormMainDelExp.lstOptTypes.Items.Count - 1
     Public Const DeletedTotalsCon As Integer = 40
     Dim DeletecCnt As Integer
     Dim DeleteCnt As Integer
@@ -120,8 +120,8 @@ Module DoDeletesM
                         ' The label is redrawn every 10 handled records (10, 20, 30 ...). Refresh
                         ' repaints it at once, since this loop holds the UI thread.
                         If ((DeleteCnt + NotDeletecCnt) Mod 10 = 0) Then
-                            FromDeleteDT.FormMailDelExp.lblMsg.Text = pType & "Complete Total=" & MyListObj.Count & " deleted=" & DeleteCnt & " not deleted=" & NotDeletecCnt & " combined=" & DeleteCnt + NotDeletecCnt & " togo=" & MyListObj.Count - (DeleteCnt + NotDeletecCnt)
-                            FromDeleteDT.FormMailDelExp.lblMsg.Refresh()
+                            FromDeleteDT.FormMainDelExp.lblMsg.Text = pType & "Complete Total=" & MyListObj.Count & " deleted=" & DeleteCnt & " not deleted=" & NotDeletecCnt & " combined=" & DeleteCnt + NotDeletecCnt & " togo=" & MyListObj.Count - (DeleteCnt + NotDeletecCnt)
+                            FromDeleteDT.FormMainDelExp.lblMsg.Refresh()
                         End If
                     End If
                 Next

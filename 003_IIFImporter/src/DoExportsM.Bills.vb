@@ -59,9 +59,9 @@ Partial Module DoExportsM
 
             ' Unpaid is tested first, so it wins if both boxes are checked. If neither is checked,
             ' pPaidStatus stays 0.
-            If FromDeleteDT.FormMailDelExp.chkUnPaidOnly.Checked Then
+            If FromDeleteDT.FormMainDelExp.chkUnPaidOnly.Checked Then
                 pPaidStatus = QBCommonCL.enPaidStatus.Unpaid
-            ElseIf FromDeleteDT.FormMailDelExp.chkPaidOnly.Checked Then
+            ElseIf FromDeleteDT.FormMainDelExp.chkPaidOnly.Checked Then
                 pPaidStatus = QBCommonCL.enPaidStatus.Paid
             End If
             ' Only the creation-date string and the paid status are filled in. pOutReason is
@@ -351,7 +351,7 @@ Partial Module DoExportsM
                 ' Each row repeats the bill's header fields before the line fields. For example, a
                 ' bill with 3 lines yields 3 rows. A bill whose Line list is empty yields no row
                 ' in this mode.
-                If FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
+                If FromDeleteDT.FormMainDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
                     LineCount = 0
                     ' LineCount is reset per bill and counted here, but no output in this method
                     ' uses it. Each line starts again from the bill's header values, so a field this

@@ -196,7 +196,7 @@ Partial Module DoExportsM
 
                 ' When the first export option is checked, line detail is skipped and each deposit
                 ' gives exactly one row.
-                If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then
+                If Not FormMainDelExp.lstOptExportOptions.GetItemChecked(0) Then
 
                     Dim wLineCnt As Integer = 0
 

@@ -71,9 +71,9 @@ Partial Module DoExportsM
             Dim PaidStatus As QBAPIV3Cl.enPaidStatus = QBAPIV3Cl.enPaidStatus.None
             ' If both boxes are checked, UnPaid wins because it is tested first. If neither is
             ' checked, PaidStatus stays None.
-            If FormMailDelExp.chkUnPaidOnly.Checked Then
+            If FormMainDelExp.chkUnPaidOnly.Checked Then
                 PaidStatus = QBAPIV3Cl.enPaidStatus.UnPaid
-            ElseIf FormMailDelExp.chkPaidOnly.Checked Then
+            ElseIf FormMainDelExp.chkPaidOnly.Checked Then
                 PaidStatus = QBAPIV3Cl.enPaidStatus.Paid
             End If
 
@@ -535,7 +535,7 @@ Partial Module DoExportsM
                 ' header fields. Unchecked means one row per invoice line and no separate header
                 ' row, so an invoice with an empty Line list adds no row at all. If Line is
                 ' Nothing, For Each throws and the Catch ends the whole export.
-                If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then   'just header
+                If Not FormMainDelExp.lstOptExportOptions.GetItemChecked(0) Then   'just header
                     ' Each line starts again from the invoice's header values, so a field this
                     ' line leaves unset does not repeat the previous line's value.
                     Dim HdrVals As Array = CType(Flds.Clone, Array)

@@ -178,7 +178,7 @@ Partial Module DoExportsM
                 ' header fields repeat on each record. Each line starts again from those header
                 ' fields, so a Line.* field it leaves unset stays empty. A payment with no lines
                 ' then yields no record.
-                If FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
+                If FromDeleteDT.FormMainDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
                     NumLines = 0
                     Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each Line1 As Intuit.Ipp.Data.Line In If(ReceivePaymentRet.Line, New Intuit.Ipp.Data.Line() {})

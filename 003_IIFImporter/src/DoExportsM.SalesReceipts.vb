@@ -541,7 +541,7 @@ Partial Module DoExportsM
 
                 ' With the first export option unchecked, every receipt line becomes its own row.
                 ' With it checked, each receipt gives a single row of header fields.
-                If FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
+                If FromDeleteDT.FormMainDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
 
                     i = 0
                     ' A For Each over a Nothing Line collection throws, and the Catch handles it

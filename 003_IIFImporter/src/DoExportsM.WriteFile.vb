@@ -16,7 +16,7 @@ Partial Module DoExportsM
             As Boolean
 
         'If not force and user wants just 1 output, just gather the records and save for later
-        If Not pForce AndAlso FormMailDelExp.chkAllIn1File.Checked Then
+        If Not pForce AndAlso FormMainDelExp.chkAllIn1File.Checked Then
             ' Nothing is written here. The caller later passes the gathered records with
             ' pForce set to get one file.
             RecsAllLO.AddRange(pRecsLO)
@@ -36,7 +36,7 @@ Partial Module DoExportsM
             ' Runs before either write below, both of which write to TheFFN.
             FileNameCreate()
 
-            If FormMailDelExp.chkDontWriteHeaderRecord.Checked Then
+            If FormMainDelExp.chkDontWriteHeaderRecord.Checked Then
                 ' Records are joined with CRLF and the file has no trailing line break.
                 File.WriteAllText(TheFFN, Join(pRecsLO.ToArray, vbCrLf))
             Else

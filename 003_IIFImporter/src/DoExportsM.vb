@@ -14,22 +14,22 @@ Partial Module DoExportsM
 
     Public RecsAllLO As List(Of String)
     ''' <summary>
-    ''' Shows pText on pLabel and always on formMailDelExp.lblMsg as well. Logged messages skip
+    ''' Shows pText on pLabel and always on FormMainDelExp.lblMsg as well. Logged messages skip
     ''' fnDebug.
     ''' </summary>
     Private Sub LabelUpdate(ByVal pText As String, Optional ByVal pLabel As Label = Nothing,
                             Optional ByVal pDoFNDebug As Boolean = True,
                             Optional ByVal pLogIt As Boolean = False, Optional ByVal pDebugLevel As Integer = 5)
 
-        If pLabel Is Nothing Then pLabel = formMailDelExp.lblMsg
+        If pLabel Is Nothing Then pLabel = FormMainDelExp.lblMsg
         ' Empty text leaves both labels, the log and debug output untouched.
         If pText = "" Then Exit Sub
         pLabel.Text = pText
         ' Refresh repaints now, so the message appears before the next step runs rather than
         ' waiting for the message loop.
         pLabel.Refresh()
-        formMailDelExp.lblMsg.Text = pText
-        formMailDelExp.lblMsg.Refresh()
+        FormMainDelExp.lblMsg.Text = pText
+        FormMainDelExp.lblMsg.Refresh()
         If pLogIt Then
             WriteLog("INFO" & vbTab & vbTab & vbTab & pText)
             Exit Sub

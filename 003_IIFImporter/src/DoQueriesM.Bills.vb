@@ -45,8 +45,8 @@ Partial Module DoQueriesM
             Dim TxnStatus As QBAPIV3Cl.enPaidStatus
             ' Unpaid-only wins when both boxes are checked. With neither box checked, TxnStatus
             ' keeps the enum's default value.
-            If FormMailDelExp.chkUnPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.UnpaidOnly _
-                Else If FormMailDelExp.chkPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.PaidOnly
+            If FormMainDelExp.chkUnPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.UnpaidOnly _
+                Else If FormMainDelExp.chkPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.PaidOnly
 
             BillRets = QBAPIBillQuerySub(, , , CutOff, , , , , , , , , , TxnStatus, "", "", Nothing, Nothing, , pOutReason)
             ' When no bills come back, no file is written and False is returned. pOutReason keeps
@@ -233,7 +233,7 @@ Partial Module DoQueriesM
                 End If
 
                 'these repeat 
-                If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(lstOptExportOptionsEn.ExcludeLines) Then
+                If Not FormMainDelExp.lstOptExportOptions.GetItemChecked(lstOptExportOptionsEn.ExcludeLines) Then
                     Dim LineNum As Integer = 0
                     Dim HdrVals As Array = CType(Flds.Clone, Array)
                     ' A bill whose Line list is empty adds no row at all unless header-only output

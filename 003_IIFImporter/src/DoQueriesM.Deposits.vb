@@ -208,7 +208,7 @@ Partial Module DoQueriesM
                 ' Checking item 0 of the export options switches lines off and gives one row per
                 ' deposit. Otherwise each deposit gives one row per line, and a deposit with no
                 ' lines gives no row at all.
-                If FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
+                If FromDeleteDT.FormMainDelExp.lstOptExportOptions.GetItemChecked(0) = False Then
                     Dim ln As Integer = 0
                     ' Each line starts again from the deposit's header values, so a field this line
                     ' leaves unset does not repeat the previous line's value.

@@ -60,9 +60,9 @@ Partial Module DoQueriesM
 
             ' Unpaid takes precedence when both boxes are checked. With neither checked, PStatus
             ' stays 0.
-            If FromDeleteDT.FormMailDelExp.chkUnPaidOnly.Checked Then
+            If FromDeleteDT.FormMainDelExp.chkUnPaidOnly.Checked Then
                 PStatus = BRIRORO.QBCommonCL.enPaidStatus.Open
-            ElseIf FromDeleteDT.FormMailDelExp.chkPaidOnly.Checked Then
+            ElseIf FromDeleteDT.FormMainDelExp.chkPaidOnly.Checked Then
                 PStatus = BRIRORO.QBCommonCL.enPaidStatus.Paid
             End If
 
@@ -551,7 +551,7 @@ Partial Module DoQueriesM
                 ' Otherwise each invoice line yields its own row, and an invoice with no lines
                 ' yields no row at all.
                 Dim LineCount As Int32 = 0
-                If Not FromDeleteDT.FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then
+                If Not FromDeleteDT.FormMainDelExp.lstOptExportOptions.GetItemChecked(0) Then
                     ' The Line collection is read without a Nothing check; a missing collection
                     ' raises an exception into the Catch. Each line starts again from the invoice's
                     ' header values, so a field this line leaves unset does not repeat the

@@ -132,7 +132,7 @@ Partial Module DoQueriesM
                 End If
                 ' Unchecked gives one row per payment line with the line fields appended. Checked
                 ' gives a single row per payment with header fields only.
-                If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then
+                If Not FormMainDelExp.lstOptExportOptions.GetItemChecked(0) Then
                     rowline = 0
                     Dim HdrVals As Array = CType(Flds.Clone, Array)
                     For Each row As Intuit.Ipp.Data.Line In ReceivePaymentRet.Line : rowline += 1 'rowline>1 means has rest of the "Lines"

@@ -583,7 +583,7 @@ Partial Module DoQueriesM
 
                 ' ******************************************************************************************
 
-                If Not FormMailDelExp.lstOptExportOptions.GetItemChecked(0) Then ' no the big export
+                If Not FormMainDelExp.lstOptExportOptions.GetItemChecked(0) Then ' no the big export
 
                     Dim r As Integer = 0
                     ' SalesReceiptRet.Line is walked without a null check. For Each over Nothing

@@ -5,14 +5,14 @@ Partial Module DoQueriesM
     Public pDoExport As Boolean
     Private Sub LabelUpdate(pText As String, Optional pLabel As Label = Nothing, Optional pDoFNDebug As Boolean = True,
                             Optional pLogIt As Boolean = False, Optional pDebugLevel As Integer = 5)
-        If pLabel Is Nothing Then pLabel = FromDeleteDT.FormMailDelExp.lblMsg
+        If pLabel Is Nothing Then pLabel = FromDeleteDT.FormMainDelExp.lblMsg
         ' Empty text leaves both labels unchanged and logs nothing.
         If pText = "" Then Exit Sub
         pLabel.Text = pText
         pLabel.Refresh()
         ' The main message label is always updated, even when another label was passed in.
-        FromDeleteDT.FormMailDelExp.lblMsg.Text = pText
-        FromDeleteDT.FormMailDelExp.lblMsg.Refresh()
+        FromDeleteDT.FormMainDelExp.lblMsg.Text = pText
+        FromDeleteDT.FormMainDelExp.lblMsg.Refresh()
         ' Logging and debug output exclude each other. With pLogIt set, fnDebug is not called.
         If pLogIt Then
             ErrLogHandling.WriteLog("INFO" & vbTab & vbTab & vbTab & pText)

@@ -117,7 +117,7 @@ csvexit:
     End Function
 
     Public Sub FileNameCreate()
-        TheFFN = DataPath & FormMailDelExp.txtDefaultOutFn.Text
+        TheFFN = DataPath & FormMainDelExp.txtDefaultOutFn.Text
         ' Replace here is case-sensitive, so only lower-case placeholders are filled.
         TheFFN = Replace(TheFFN, "%date%", Today.ToString(FormatDateTMS))
         TheFFN = Replace(TheFFN, "%time%", Now.ToString(FormatTimeTMS))
@@ -155,7 +155,7 @@ csvexit:
         Dim ndx As Integer = -10
         ' With the box checked, an EXPORTTYPE value in any case is dropped and FldPtr is not
         ' moved.
-        If FormMailDelExp.chkDontWriteEntityType.Checked = True AndAlso UCase(pData) = "EXPORTTYPE" Then Exit Function
+        If FormMainDelExp.chkDontWriteEntityType.Checked = True AndAlso UCase(pData) = "EXPORTTYPE" Then Exit Function
         ' The default -3 means the next free slot, FldPtr.
         If pNdx < 0 Then pNdx = FldPtr
         ' A header already in HdrFlds chooses the column, and then the pointer does not advance.

@@ -1,5 +1,5 @@
 Module FromDeleteDT
-    Public FormMailDelExp As frmMainDelExp = frmMainDelExp
+    Public FormMainDelExp As frmMainDelExp = frmMainDelExp
 
     Public TheRefNoFrom As String, TheRefNoTo As String, TheDateCreatedFrom$, TheDateCreatedTo$, TheDateModifiedFrom$, TheDateModifiedTo$, TheDateTxnFrom$, TheDateTxnTo$
     Public TheDateCreatedFromDt As Date, TheDateCreatedToDt As Date, TheDateModifiedFromDt As Date, TheDateModifiedToDt As Date, TheDateTxnFromDt As Date, TheDateTxnToDt As Date
@@ -14,9 +14,9 @@ Module FromDeleteDT
 
         DoingTrns = "INVOICE"
         ' An empty combo keeps the earlier TheName.
-        If FormMailDelExp._cboCol_1.Text <> "" Then TheName = FormMailDelExp._cboCol_1.Text
+        If FormMainDelExp._cboCol_1.Text <> "" Then TheName = FormMainDelExp._cboCol_1.Text
         DoDeleteInvoices = Nothing
-        If FormMailDelExp._cboCol_10.Text = "" Then
+        If FormMainDelExp._cboCol_10.Text = "" Then
             ' Modified dates pass with the time removed, while created dates keep their time part.
             BRIRORO.QBAPIV3Cl.QBAPIInvoiceQuerySub(TheName _
                 , "" _

@@ -289,7 +289,7 @@ ErrorHandler:
             End If
 
             If MyTesting Then
-                FormMailDelExp.Logical_Form_Load()
+                FormMainDelExp.Logical_Form_Load()
             End If
 
             frmListMappings.Logical_Form_Load()
