@@ -12,13 +12,13 @@ Partial Friend Class frmMain
 		InitializeComponent()
 	End Sub
 	' Set once Form_Terminate_Renamed has run, so Dispose runs it only once.
-	Private af As Boolean
+	Private TerminateDone As Boolean
 	'Form overrides dispose to clean up the component list.
 	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
 		If Disposing Then
-			If Not af Then
+			If Not TerminateDone Then
 				Form_Terminate_Renamed()
-				af = True
+				TerminateDone = True
 			End If
 			If Not components Is Nothing Then
 				components.Dispose()
