@@ -541,12 +541,12 @@ err_:
         End If
 
         ' The counters match the first four letters without regard to case, but the level and stop
-        ' tests below need the exact code. For example, "Error" adds to TheCountsAR(0) but sets no
+        ' tests below need the exact code. For example, "Error" adds to TheCountsAR(TCErrCntEn) but sets no
         ' iErrLvl and does not trigger optStopOnError.
         If UCase(Left(Msg2File, 4)) = "ERRO" Then
-            If pAddToErrCnt Then TheCountsAR(0) = TheCountsAR(0) + 1
+            If pAddToErrCnt Then TheCountsAR(TCErrCntEn) = TheCountsAR(TCErrCntEn) + 1
         ElseIf UCase(Left(Msg2File, 4)) = "WARN" Then
-            If pAddToErrCnt Then TheCountsAR(1) = TheCountsAR(1) + 1
+            If pAddToErrCnt Then TheCountsAR(TCWarnCntEn) = TheCountsAR(TCWarnCntEn) + 1
         End If
 
         Msg1 = Replace(Msg2File, vbCrLf, vbTab)

@@ -278,7 +278,7 @@ Err_:
             If retB = MsgBoxResult.Cancel Then GoTo Exit_
         Else
             ' Incremented only when a transfer is created.
-            TheCountsAR(4) += 1
+            TheCountsAR(TCTrnsAddedEn) += 1
             TransferAddSubIIF = True
         End If
 

@@ -31,7 +31,7 @@ Partial Module aIIFImporterM
             qbCommon.ItemType = ""
             Msg = "Status: Code = " & qbCommon.Response.StatusCode & ", Message = " & qbCommon.Response.StatusMessage & ", Severity = " & qbCommon.Response.StatusSeverity & vbCrLf & "rec=" & InCnt
             If (qbCommon.Response.StatusCode = 0) OrElse qbCommon.Response.StatusCode = 530 Then 'Found
-                TheCountsAR(4) += 1
+                TheCountsAR(TCTrnsAddedEn) += 1
                 ItemAdded = True
                 qbCommon.ItemObj = qbCommon.Response.Detail
                 qbCommon.ItemType = CStr(3)

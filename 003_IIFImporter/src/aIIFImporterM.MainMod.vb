@@ -400,7 +400,7 @@ Partial Module aIIFImporterM
 
         Pth = ProdPath
 
-        ReDim TheCountsAR(32)
+        ReDim TheCountsAR(TCCntMaxEn)
         ReDim TheAmtsAR(32)
 
 

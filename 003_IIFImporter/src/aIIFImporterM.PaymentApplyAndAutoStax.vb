@@ -103,7 +103,7 @@ ItFDone:
                 If retB = vbCancel Then GoTo NextRecDone
             Else
                 ' Slot 16 of TheCountsAR counts invoices changed by a posted credit.
-                TheCountsAR(16) += 1
+                TheCountsAR(TCTrnsModedEn) += 1
                 qbCommon.InvoiceRet = qbCommon.Response.Detail
                 DoWriteLog("", "", "", "", "TRNS", "", qbCommon.InvoiceRet, " Changed ", "", "")
             End If

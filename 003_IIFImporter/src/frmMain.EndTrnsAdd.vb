@@ -324,14 +324,14 @@ SkipBalanceCheck:
                             If retB = ERRCANCEL Then GoTo ExitFunction
                             GoTo SkipOutDelTermsDisc
                         Else
-                            TheCountsAR(22) = TheCountsAR(22) + 1
+                            TheCountsAR(TDCMDeletedEn) = TheCountsAR(TDCMDeletedEn) + 1
                         End If
 SkipOutDelTermsDisc:
                         Response = JustAdded
                     End If
                 Else
-                    TheCountsAR(4) += 1
-                    TheCountsAR(2) += 1
+                    TheCountsAR(TCTrnsAddedEn) += 1
+                    TheCountsAR(TCTrnsCntEn) += 1
                     'import log record
                     DoWriteLog("", "", "", "", "TRNS", TxnId, TrnsObj, "Added", "", "")
 
@@ -389,7 +389,7 @@ SkipOutDelTermsDisc:
                                     GoTo ExitFunction
                                 End If
                             Else
-                                TheCountsAR(2) += 1
+                                TheCountsAR(TCTrnsCntEn) += 1
                                 DoWriteLog("", "", "", "", "TRNS", RetlST, Payment, "Added", "", "")
                             End If
                         End If
@@ -456,8 +456,8 @@ CMRecSkip2:
                                 ' These counts and the log record are written only when the
                                 ' entry was added.
                                 If AddedRet = True Then
-                                    TheCountsAR(4) += 1
-                                    TheCountsAR(2) += 1
+                                    TheCountsAR(TCTrnsAddedEn) += 1
+                                    TheCountsAR(TCTrnsCntEn) += 1
                                     DoWriteLog("", "", "", "", "TRNS", LineStr, JEAddedRet, "Added", "", "")
                                 End If
 

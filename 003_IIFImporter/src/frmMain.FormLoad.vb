@@ -767,10 +767,10 @@ LoadOthrForms:
                     End If
                     fnDebug("Load -Completed Process Folders File ", 5, False, True, True, False, "")
                     fnDebug("Load - Batch Companies Completed  " & CloseDownWhenDoneBol & ",CloseDownWhenDoneIfNoErrorsBol" & CloseDownWhenDoneIfNoErrorsBol & ",CloseDownWhenDoneIfNoErrWarnsBol=" & CloseDownWhenDoneIfNoErrWarnsBol, 5, False, True, True, False, "")
-                    ' The close rules use TheCountsAR(0) for the no-errors option and both
-                    ' TheCountsAR(0) and TheCountsAR(1) for the no-errors-or-warnings option.
-                    If CloseDownWhenDoneBol OrElse (CloseDownWhenDoneIfNoErrorsBol AndAlso (TheCountsAR(0) = 0)) OrElse
-                            (CloseDownWhenDoneIfNoErrWarnsBol AndAlso (TheCountsAR(0) = 0) AndAlso (TheCountsAR(1) = 0)) Then
+                    ' The close rules use TheCountsAR(TCErrCntEn) for the no-errors option and both
+                    ' TheCountsAR(TCErrCntEn) and TheCountsAR(TCWarnCntEn) for the no-errors-or-warnings option.
+                    If CloseDownWhenDoneBol OrElse (CloseDownWhenDoneIfNoErrorsBol AndAlso (TheCountsAR(TCErrCntEn) = 0)) OrElse
+                            (CloseDownWhenDoneIfNoErrWarnsBol AndAlso (TheCountsAR(TCErrCntEn) = 0) AndAlso (TheCountsAR(TCWarnCntEn) = 0)) Then
 
                         fnDebug("Close Down from main (2)", 5, False, True, True, False, "")
 
@@ -1126,8 +1126,8 @@ LoadMonitor:
             End If
 
             ' The same close-down rules apply after a command-line run with a connection.
-            If CloseDownWhenDoneBol OrElse (CloseDownWhenDoneIfNoErrorsBol AndAlso (TheCountsAR(0) = 0)) OrElse
-                    (CloseDownWhenDoneIfNoErrWarnsBol AndAlso (TheCountsAR(0) = 0) AndAlso (TheCountsAR(1) = 0)) Then
+            If CloseDownWhenDoneBol OrElse (CloseDownWhenDoneIfNoErrorsBol AndAlso (TheCountsAR(TCErrCntEn) = 0)) OrElse
+                    (CloseDownWhenDoneIfNoErrWarnsBol AndAlso (TheCountsAR(TCErrCntEn) = 0) AndAlso (TheCountsAR(TCWarnCntEn) = 0)) Then
 
                 fnDebug("Close Down from main", 5, False, True, True, False, "")
 

@@ -198,7 +198,7 @@ Partial Friend Class frmMain
                         DoInvItem = ItemServiceAddSubIIF(sNdxAR, Flds, pName, pOutReason:=pOutReason)
                 End Select
                 If DoInvItem Then
-                    TheCountsAR(10) += 1
+                    TheCountsAR(TCItemsAddedEn) += 1
                     WriteLog("INFO" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & "Item added", False)
                 End If
             ElseIf chkDONTModListIfThere.Checked Then
@@ -208,7 +208,7 @@ Partial Friend Class frmMain
                 If pObj Is Nothing AndAlso Not aQBCom.ItemQuerySub(pName, pOutObj:=pObj, pOutReason:=pOutReason) Then pObj = Nothing
                 DoInvItem = ItemModSubIIF(pObj, sNdxAR, Flds, QBAPIV3Cl.ItemXIDAR(Ndx), QBAPIV3Cl.ItemXSyncTokenAR(Ndx), 1, pOutReason)
                 If DoInvItem Then
-                    TheCountsAR(17) += 1
+                    TheCountsAR(TCItemsModedEn) += 1
                     WriteLog("INFO" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & "Item changed", False)
                 End If
             End If
@@ -246,7 +246,7 @@ Partial Friend Class frmMain
                 pObj.Id = pListID
                 pObj.SyncToken = pEditSequence
                 Ret = TheDataService.Update(pObj)
-                If Ret IsNot Nothing Then TheCountsAR(7) += 1
+                If Ret IsNot Nothing Then TheCountsAR(TCCustomersModedEn) += 1
             Else
                 Ret = TheDataService.Add(pObj)
             End If

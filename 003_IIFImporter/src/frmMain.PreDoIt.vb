@@ -50,7 +50,7 @@ Partial Friend Class frmMain
             End If
 
             ' The counters of this run: errors, warnings, adds and changes by kind.
-            ReDim TheCountsAR(32)
+            ReDim TheCountsAR(TCCntMaxEn)
             dTotaAmtThisRun = 0
             SetCtls(False)
 
@@ -70,9 +70,9 @@ Partial Friend Class frmMain
             End If
             PreDoIt = AllOK AndAlso retB <> ERRCANCEL
 
-            lblMsg.Text = "Import complete, Files=" & Files.Count & ", errs=" & TheCountsAR(0) & ", warnings=" & TheCountsAR(1) &
-                ", Trans Added=" & TheCountsAR(4) & ", Customers Added=" & TheCountsAR(6) & ", Vendors Added=" & TheCountsAR(11) &
-                ", Items Added=" & TheCountsAR(10) & ", Total Amt=" & Format(dTotaAmtThisRun, "$#,##0.00") & If(PreDoIt, "", " " & pOutReason)
+            lblMsg.Text = "Import complete, Files=" & Files.Count & ", errs=" & TheCountsAR(TCErrCntEn) & ", warnings=" & TheCountsAR(TCWarnCntEn) &
+                ", Trans Added=" & TheCountsAR(TCTrnsAddedEn) & ", Customers Added=" & TheCountsAR(TCCustomersAddedEn) & ", Vendors Added=" & TheCountsAR(TCVendorsAddedEn) &
+                ", Items Added=" & TheCountsAR(TCItemsAddedEn) & ", Total Amt=" & Format(dTotaAmtThisRun, "$#,##0.00") & If(PreDoIt, "", " " & pOutReason)
             WriteErr("INFO" & vbTab & vbTab & vbTab & lblMsg.Text, False)
 
             If Not RunSilent Then LoadImportResults()
@@ -190,10 +190,10 @@ ExitFunction:
                 End If
             End If
 
-            WriteLog("INFO" & vbTab & InCnt & vbTab & vbTab & "Completed " & pFFn & ", Records=" & InCnt & ", errs=" & TheCountsAR(0) & ", warnings=" & TheCountsAR(1) & If(Cancelled, " (cancelled)", ""), False)
+            WriteLog("INFO" & vbTab & InCnt & vbTab & vbTab & "Completed " & pFFn & ", Records=" & InCnt & ", errs=" & TheCountsAR(TCErrCntEn) & ", warnings=" & TheCountsAR(TCWarnCntEn) & If(Cancelled, " (cancelled)", ""), False)
             If Cancelled Then Return False
 
-            If Not (chkDispDontMoveIfErr.Checked AndAlso TheCountsAR(0) > 0) Then
+            If Not (chkDispDontMoveIfErr.Checked AndAlso TheCountsAR(TCErrCntEn) > 0) Then
                 If Not DoFileDisposition(pFFn, Reason) Then
                     WriteLog("WARNING" & vbTab & vbTab & vbTab & Reason, False)
                 End If

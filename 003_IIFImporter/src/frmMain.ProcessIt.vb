@@ -207,11 +207,11 @@ Partial Friend Class frmMain
                     WhereAT = "PIT-6522"
                     Ndx = UBound(TrnsRecsAR)
                     lblMsg.Text = "Doing Rec#=" & InCnt & " out of " & CStr(Ndx) & ", Trns=" & _
-                    TheCountsAR(2) & ", errs=" & _
-                    TheCountsAR(0) & ", date=" & sBuf & ", warnings=" & _
-                    TheCountsAR(1) & ", Items = " & _
-                    TheCountsAR(3) & ", Trans =" & _
-                    TheCountsAR(2) & ", Not Modified = " & _
+                    TheCountsAR(TCTrnsCntEn) & ", errs=" & _
+                    TheCountsAR(TCErrCntEn) & ", date=" & sBuf & ", warnings=" & _
+                    TheCountsAR(TCWarnCntEn) & ", Items = " & _
+                    TheCountsAR(TCInvCntEn) & ", Trans =" & _
+                    TheCountsAR(TCTrnsCntEn) & ", Not Modified = " & _
                     TheCountsAR(19) & ", Any Type ProcessIt_Cnt=" & CStr(TheCountsAR(20)) & ", Total Amt=" & Format(dTotaAmtThisRun, "$#,##0.00")
                     ProcessIt_Cnt = 0
 
@@ -1255,15 +1255,15 @@ Partial Friend Class frmMain
                                     If SPLRecCnt > 49 Then
                                         SPLRecCnt = 0
                                         lblMsg.Text = "Doing SPL Record#=" & InCntWorkingOn & " Errs=" & _
-                                                TheCountsAR(0) & " Warnings=" & _
-                                                TheCountsAR(1) & " Trans Added=" & _
-                                                Format(TheCountsAR(4), FormatLarge) & _
-                                                " Customers Added=" & Format(TheCountsAR(6), FormatLarge) & _
-                                                " Customers Changed=" & Format(TheCountsAR(7), FormatLarge) & _
-                                                " Vendors Added=" & Format(TheCountsAR(11), FormatLarge) & _
-                                                " Vendors Changed=" & Format(TheCountsAR(12), FormatLarge) & _
-                                                " Items Added=" & Format(TheCountsAR(10), FormatLarge) & _
-                                                " Items Changed=" & Format(TheCountsAR(17), FormatLarge)
+                                                TheCountsAR(TCErrCntEn) & " Warnings=" & _
+                                                TheCountsAR(TCWarnCntEn) & " Trans Added=" & _
+                                                Format(TheCountsAR(TCTrnsAddedEn), FormatLarge) & _
+                                                " Customers Added=" & Format(TheCountsAR(TCCustomersAddedEn), FormatLarge) & _
+                                                " Customers Changed=" & Format(TheCountsAR(TCCustomersModedEn), FormatLarge) & _
+                                                " Vendors Added=" & Format(TheCountsAR(TCVendorsAddedEn), FormatLarge) & _
+                                                " Vendors Changed=" & Format(TheCountsAR(TCVendorsModedEn), FormatLarge) & _
+                                                " Items Added=" & Format(TheCountsAR(TCItemsAddedEn), FormatLarge) & _
+                                                " Items Changed=" & Format(TheCountsAR(TCItemsModedEn), FormatLarge)
 
                                         Call lblMsg.Refresh()
                                         If InCnt <= PB.Maximum Then PB.Value = InCnt
@@ -1281,15 +1281,15 @@ Partial Friend Class frmMain
                         ElseIf Flds(0) = "ENDTRNS" Then
                             SPLRecCnt = 0
                             lblMsg.Text = "Doing Trans Record#=" & InCntWorkingOn & " Errs=" & _
-                                    TheCountsAR(0) & " Warnings=" & _
-                                    TheCountsAR(1) & " Trans Added=" & _
-                                    Format(TheCountsAR(4), FormatLarge) & _
-                                    " Customers Added=" & Format(TheCountsAR(6), FormatLarge) & _
-                                    " Customers Changed=" & Format(TheCountsAR(7), FormatLarge) & _
-                                    " Vendors Added=" & Format(TheCountsAR(11), FormatLarge) & _
-                                    " Vendors Changed=" & Format(TheCountsAR(12), FormatLarge) & _
-                                    " Items Added=" & Format(TheCountsAR(10), FormatLarge) & _
-                                    " Items Changed=" & Format(TheCountsAR(17), FormatLarge)
+                                    TheCountsAR(TCErrCntEn) & " Warnings=" & _
+                                    TheCountsAR(TCWarnCntEn) & " Trans Added=" & _
+                                    Format(TheCountsAR(TCTrnsAddedEn), FormatLarge) & _
+                                    " Customers Added=" & Format(TheCountsAR(TCCustomersAddedEn), FormatLarge) & _
+                                    " Customers Changed=" & Format(TheCountsAR(TCCustomersModedEn), FormatLarge) & _
+                                    " Vendors Added=" & Format(TheCountsAR(TCVendorsAddedEn), FormatLarge) & _
+                                    " Vendors Changed=" & Format(TheCountsAR(TCVendorsModedEn), FormatLarge) & _
+                                    " Items Added=" & Format(TheCountsAR(TCItemsAddedEn), FormatLarge) & _
+                                    " Items Changed=" & Format(TheCountsAR(TCItemsModedEn), FormatLarge)
                             Call lblMsg.Refresh()
                             Try
                                 ' The bar moves only while its value stays below Maximum.

@@ -193,7 +193,7 @@ DoIt:
             End If
             DoingTrns = "TimeActivity"
             ' Counter 21 tallies added time activities and only moves after a successful add.
-            TheCountsAR(21) += 1
+            TheCountsAR(TCTimeTrackAddedEn) += 1
 
             DoWriteLog(TheName, TheDate, "", "", "TRNS", "", Nothing, "Added", "", "")
 
