@@ -267,7 +267,7 @@ DoneDeleteFromLog:
             If pQBO Is Nothing OrElse pQBO.Count = 0 Then Exit Try
             Dim DeleteResultsB() As Boolean
             If Not aQB.QBAPIDeleteFromTxnSub(pQBO, "", False, DeleteResultsB, 0, 0, Nothing, pOutReason) Then
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     GoTo DoneDeleteT
                 End If
             Else
@@ -313,7 +313,7 @@ DoneDeleteT:
             End If
             Dim DeleteResultsB() As Boolean
             If Not aQB.QBAPIDeleteFromListSub(pQBO, "", False, DeleteResultsB, 0, 0, Nothing, pOutReason) Then
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                 Else
                     GoTo DoneDeleteL
                 End If

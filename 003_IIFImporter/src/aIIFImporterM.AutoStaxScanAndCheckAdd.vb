@@ -402,7 +402,7 @@ ErrHand:
         End If
 
         ' retB holds the last dialog result. The check is still attempted unless it is 2.
-        If GetCommonAddrArray("B", BAddrAR, iAd, lIsToPrint, pgmfADDR1, pgmfFName, TrnsFlds, tNdxAR, "", pOutReason) OrElse retB <> 2 Then
+        If GetCommonAddrArray("B", BAddrAR, iAd, lIsToPrint, pgmfADDR1, pgmfFName, TrnsFlds, tNdxAR, "", pOutReason) OrElse retB <> ERRCANCEL Then
             TypeOfCheck = ""
             Call GetFldTrnsNdxIfThere(lIsToPrint, pgmfTOPRINT, True, B3)
 

@@ -127,11 +127,11 @@ Partial Module aIIFImporterM
                     ' The answers are MsgBoxResult values: 2 (Cancel) sets bStop and ends this
                     ' memo, and 7 (No) keeps the tax. Any other answer leaves TaxStat as it was
                     ' set above.
-                    If CommonM.retB = 2 Then
+                    If CommonM.retB = ERRCANCEL Then
                         bStop = True
                         GoTo L0
                     Else
-                        If CommonM.retB = 7 Then
+                        If CommonM.retB = vbNo Then
                             TaxStat = "TAX"
                         End If
                     End If

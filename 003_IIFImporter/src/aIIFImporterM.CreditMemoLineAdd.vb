@@ -72,7 +72,7 @@ Partial Module aIIFImporterM
             If DoAutoStax(CreditMemoAdd, orCreditMemoLineAdd, CreditMemoLineAdd, FixAmt(ItemPrice, False, True), FixAmt(LineAmt, False, True), FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True), qbErrorNumber, pOutReason) Then
                 CreditMemoLineAddSubIIF = True
             Else
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
 
                 End If
             End If
@@ -122,14 +122,14 @@ L2874:
             qty = CStr(-Val(qty))
             LineAmt = CStr(-Val(LineAmt))
             If Not DoSalesTrnsLineCommon(Nothing, pCFAR, CreditMemoAdd, "", "", "", "", "", "", "", pOutReason) Then
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     GoTo L3457
                 Else
                     pOutReason = "Unable to add credit memo line " & pOutReason & " from record#=" & InCntWorkingOn & " item=" & qbCommon.Item & " Cust=" & TheName
 
                     ' If the user continues here, the function still returns True below.
                     ErrLogHandling.DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         GoTo L3457
                     End If
                 End If

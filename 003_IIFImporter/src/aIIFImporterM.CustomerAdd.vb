@@ -146,7 +146,7 @@ Partial Module aIIFImporterM
             ' A failed common check stops this record only when the user chose Cancel. Otherwise
             ' the lookup below still runs.
             If DoCustomerAddModCommonIIF(Nothing, pNdxAR, pName, pParent, Flds, "M", False, pOutReason) = False Then  'problem may have null EL and caller does not expect
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     Exit Try
                 End If
             End If
@@ -171,7 +171,7 @@ Partial Module aIIFImporterM
                     retMsg = "INFO"  'cannot change when simulating
                 End If
                 DoErrorsNoReturnCancelStop(pOutReason, retMsg & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     Exit Try
                 End If
                 mCompany = mID
@@ -186,10 +186,10 @@ Partial Module aIIFImporterM
                         mEmail = ""
                     Else
                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to enter new email, NO to use BLANK, Cancel to cancel import ", MsgBoxStyle.YesNoCancel, -4, False, False, True, 1, False, "")
-                        If retB = 2 Then
+                        If retB = ERRCANCEL Then
                             Exit Try
                         End If
-                        If retB = 6 Then 'yes
+                        If retB = vbYes Then 'yes
                             Do While Not mEmail = ""
                                 mEmail = InputBox("Enter a valid email address for " & TheName & " blank to not use an email address", , mEmail)
                                 If mEmail = "" Then
@@ -257,11 +257,11 @@ Partial Module aIIFImporterM
                         FormMain.lblMsg.Refresh()
                         fnDebug(FormMain.lblMsg.Text, 5, False, True, True, False, "")
                         Sleep(2000)
-                        retB = 6
+                        retB = vbYes
                     End If
                     ' retrycnt is counted before this test, so there are at most 5 modify
                     ' attempts. The fifth failure gives retrycnt = 5, which ends the loop.
-                    If retB = 6 AndAlso retrycnt < 5 Then
+                    If retB = vbYes AndAlso retrycnt < 5 Then
                         'get query to reset the local edit sequence then retry
                         If Not aQBCom.CustomerQuerySub(pName, "", ListID, "", "", "", "", "", True, 500, Nothing, False, "", False, "", EditSequence, Nothing, False, "", "", False, "", Date.MinValue, Date.MinValue, "", False, mOutErr) Then
                             pOutReason = "Failed to query customer to get new Sync Token " & vbCrLf & vbCrLf & pOutReason & vbCrLf & vbCrLf & mOutErr

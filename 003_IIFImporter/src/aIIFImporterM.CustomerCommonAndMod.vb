@@ -44,11 +44,11 @@ Partial Module aIIFImporterM
                 lbMAddr5 = pgmfADDR5
             End If
 
-            ' A stop request ends here with retB = 2, which tells CustomerModSubIIF to skip
+            ' A stop request ends here with retB = ERRCANCEL, which tells CustomerModSubIIF to skip
             ' sending. bStopIgnore is cleared so the stop takes effect.
             If bStop Then
                 bStopIgnore = False
-                retB = 2
+                retB = ERRCANCEL
                 GoTo L0
             End If
 
@@ -216,9 +216,9 @@ L0:
         pNotes = Replace(Replace(Replace(Replace(pNotes, NLc, vbCrLf), CRc, vbCr), LFc, vbLf), Tabc, vbTab)
 
         If Not DoCustomerAddModCommonIIF(qbCommon.CustomerMod, pNdxAR, pName, pParent, Flds, "M", True, pOutReason) Then
-            ' Only a stop (retB = 2) skips the send. Other failures of the common fill still go on
+            ' Only a stop (retB = ERRCANCEL) skips the send. Other failures of the common fill still go on
             ' to modify the customer.
-            If retB = 2 Then GoTo L0
+            If retB = ERRCANCEL Then GoTo L0
         End If
 
         Dim lCustomer As Customer = Nothing

@@ -94,7 +94,7 @@ Partial Module aIIFImporterM
                 ' created: the flag is cleared, retB is set to 2 and no customer is added.
                 If bStop = True Then
                     bStop = False
-                    retB = 2
+                    retB = ERRCANCEL
                     GoTo L0
                 End If
 
@@ -309,9 +309,9 @@ L3:
             Resume Next
         End If
         DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-        ' VB reads this as L = (retB = 6), so the result is True only when retB equals 6, the
-        ' value of MsgBoxResult.Yes; any other value returns False.
-        L = retB = 6
+        ' VB reads this as L = (retB = vbYes), so the result is True only when retB equals vbYes;
+        ' any other value returns False.
+        L = retB = vbYes
         ' Leaves through L2 so the nesting level is still decremented after an error.
         Resume L2
     End Function

@@ -320,7 +320,7 @@ L_ERR:
                 DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
 
                 ' A retB of 2 is read as Cancel from the Yes/No/Cancel prompt.
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     frm.lblMsg.Text = "Operation canceled (AITC 120)"
                     pOutReason = frm.lblMsg.Text
                 Else

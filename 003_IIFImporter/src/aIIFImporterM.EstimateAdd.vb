@@ -76,10 +76,10 @@ Partial Module aIIFImporterM
                     pOutReason = "NameIsTaxable set as no tax actual value in file=(" & MyNameIsTaxable & ") but there is a tax amount=value in file=(" & MyTaxAmtStr & ")" & vbCrLf & vbCrLf & "Name=" & TheName & " RefNo=" & TheRefNo & " Record#=" & InCntWorkingOn & vbCrLf & vbCrLf & "Accept as is with no tax (you can correct in QuickBooks later), " & vbCrLf & vbCrLf &
                         "No to attempt to add the tax, Cancel to cancel import"
                     DoErrorsNoReturnStdCancel(pOutReason, "WARNING", "", vbYesNoCancel, -4, False, False, True, 1, True, "")
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         bStop = True
                         GoTo AllDone
-                    ElseIf retB = 7 Then
+                    ElseIf retB = vbNo Then
                         MyTaxable = "TAX"
                     End If
                 Else
@@ -204,7 +204,7 @@ MyEH:
         If Ern = -2147220725 OrElse Ern = 438 Then Resume Next
         DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True, "")
         ' retB 2 means the user chose Cancel.
-        If retB = 2 Then
+        If retB = ERRCANCEL Then
             FormMain.lblMsg.Text = "Operation Canceled (IASI05097)"
         End If
         pOutReason = Msg
@@ -264,7 +264,7 @@ MyEH:
         If MyExtra = "AUTOSTAX" OrElse (qbCommon.qbCountry = "CA" AndAlso (tTaxCodeRef = "GST" OrElse tTaxCodeRef = "PST")) Then
             If DoAutoStax(qbCommon.InvoiceAdd, qbCommon.orInvoiceLineAdd, qbCommon.InvoiceLineAdd, PriceStr, LineAmtStr, TrnsFlds(tNdxAR(pgmfAMOUNT)), MyTaxCodeExtra, pOutReason) = False Then
                 ' On Cancel (retB 2) the function leaves with False and no further prompt.
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     GoTo AllDone
                 End If
             Else
@@ -307,12 +307,12 @@ MyEH:
                 End If
             End If
             If DoSalesTrnsLineCommon(Nothing, pCFAR, qbCommon.InvoiceAdd, "", "", "", "", "", "", "", pOutReason) = False Then
-                If retB = 2 Then
+                If retB = ERRCANCEL Then
                     GoTo AllDone
                 Else
                     Msg = "Unable to add invoice line " & pOutReason & " from record#=" & InCntWorkingOn & " item=" & Item & " Cust=" & TheName
                     DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-                    If retB = 2 Then
+                    If retB = ERRCANCEL Then
                         GoTo AllDone
                     End If
                 End If

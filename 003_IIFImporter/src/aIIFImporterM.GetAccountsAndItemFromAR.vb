@@ -160,7 +160,7 @@ Partial Module aIIFImporterM
                                              False, False, "", True, False, False, Nothing, False, False, "") Then
                             CommonM.Msg = "Get Item From AR Item Not found in QuickBooks item=" & nameX & " on row=" & CommonM.InCntWorkingOn & " aQB.ItemXndx=" & CStr(QBAPIV3Cl.ItemXndx)
                             ErrLogHandling.DoErrorsNoReturn(CommonM.Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                            CommonM.retB = 2
+                            CommonM.retB = ERRCANCEL
                             GoTo ExitGFIAR
                         End If
                     End With
@@ -181,7 +181,7 @@ Partial Module aIIFImporterM
                                      False, False, "", True, False, False, Nothing, False, False, pOutReason) Then
                     CommonM.Msg = "Get Item From AR Item  Not found in QuickBooks item=" & nameX & " row=" & CommonM.InCntWorkingOn & vbNewLine & pOutReason
                     ErrLogHandling.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    CommonM.retB = 2
+                    CommonM.retB = ERRCANCEL
                     GoTo ExitGFIAR
                 Else
                     If Not QBAPIV3Cl.AddItemToARandCollection(pName, aItemIn, CType(8, ItemTypeEnum), pItemObjOut, -9999, False, Nothing, False, pOutReason) Then

@@ -124,13 +124,13 @@ Partial Module aIIFImporterM
 
             If Not DoSalesTrnsLineCommon(Nothing, pCFAR, qbCommon.InvoiceAdd, "", "", "", "", TransType, "", "", pOutReason) Then
                 ' A retB of 2 leaves at once, without the error prompt.
-                If retB = 2 Then GoTo PreReturn
+                If retB = ERRCANCEL Then GoTo PreReturn
                 '=1 means Item not in QBO
                 Msg = "Unable to add invoice line " + pOutReason + " from record#=" + CStr(InCntWorkingOn) + " item=" + qbCommon.Item + " Cust=" + TheName
                 DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & TheName & vbTab & Msg,
                               "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
                 ' Any other answer falls through and the line still counts as added.
-                If retB = 2 Then GoTo PreReturn
+                If retB = ERRCANCEL Then GoTo PreReturn
             End If
             InvoiceLineAddSubIIF = True
 

@@ -72,7 +72,7 @@ DoEndGrpErr:
         If Ern = 43 Then Resume Next
         DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
         ' The label is only updated when retB is 2 after the prompt.
-        If retB = 2 Then FormMain.lblMsg.Text = "Canceled (ab48475) " & Msg
+        If retB = ERRCANCEL Then FormMain.lblMsg.Text = "Canceled (ab48475) " & Msg
 
     End Function
 

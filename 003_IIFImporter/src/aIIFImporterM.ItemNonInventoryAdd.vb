@@ -151,7 +151,7 @@ L3:
         If Err.Number = &H8004030B Then Resume Next 'This error is where the number of items excedes the number permited on the version of the QB being used
         Msg = ThisModName & " err " & Ern & " " & Erd
         ' In testing, Resume retries the statement that failed.
-        If MyTesting Then Stop : retB = 2 : Resume
+        If MyTesting Then Stop : retB = ERRCANCEL : Resume
         If Ern = &H80040403 Then Msg = "Something may be missing from the QuickBooks request or feature not turned on in QuickBooks Online" & vbCrLf & Msg
         If Ern < 0 Then Msg = QBGetEnglishMsg("", 0, "", Ern, Erd, False, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, -8)
         If bInItemGroup Then CloseWmsg(Msg & vbCrLf & "In Item Grp")

@@ -208,14 +208,14 @@ ExitFunction:
             retVal = DoSalesTrnsLineCommon(Nothing, pCFAR, RefundReceiptAdd,,,,,,,, pOutReason)
             If Not retVal Then
                 ' A retB of 2 is the Cancel result, and the function then returns False.
-                If retB = 2 Then GoTo ExitFunction
+                If retB = ERRCANCEL Then GoTo ExitFunction
 
                 pOutReason = "Unable to add Refund Receipt line " & pOutReason & " from record#=" & InCntWorkingOn & " item=" & qbCommon.Item & " Cust=" & TheName
                 DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation",
                                            MsgBoxStyle.YesNo, 7, False, False, True, True)
                 ' If the user chose Yes or No instead of Cancel, control falls through and returns
                 ' True, so the import goes on past the failed line.
-                If retB = 2 Then GoTo ExitFunction
+                If retB = ERRCANCEL Then GoTo ExitFunction
             End If
 
             retVal = True
@@ -283,11 +283,11 @@ ExitFunction:
                                  vbCrLf & vbCrLf & "Accept as is with no tax (you can correct in QuickBooks later), " & vbCrLf & vbCrLf _
                                  & "No to attempt to add the tax, Cancel to cancel import"
                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", , MsgBoxStyle.YesNoCancel, -4, False, False, True, 1, True)
-                        If retB = 2 Then
+                        If retB = ERRCANCEL Then
                             bStop = True
                             GoTo ExitFunction
                         End If
-                        If retB = 7 Then
+                        If retB = vbNo Then
                             TaxCodeRef = DefaultTaxableSalesTaxCode
                         End If
                     End If

@@ -117,11 +117,11 @@ Partial Friend Module aIIFImporterM
                         DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "", MsgBoxStyle.YesNoCancel, -4, False, False, True,
                                                   1, True, "")
                         ' 2 is Cancel, which stops the whole import. 7 is No, which keeps the tax.
-                        If retB = 2 Then
+                        If retB = ERRCANCEL Then
                             bStop = True
                             Exit Try
                         End If
-                        If retB = 7 Then ThisTaxable = "TAX" Else AmntDec = 0 'sets to correct tax code
+                        If retB = vbNo Then ThisTaxable = "TAX" Else AmntDec = 0 'sets to correct tax code
                         SkipSPLs = False
                     Else
                         ThisTaxable = "NON"
@@ -226,8 +226,8 @@ Partial Friend Module aIIFImporterM
                 TaxCodeStr = GetTaxCodeBasedOnRate("", pOutReason)
             End If
 
-            ' A stop requested earlier ends this record with retB = 2 before anything is posted.
-            If bStop Then bStopIgnore = False : retB = 2 : Exit Try
+            ' A stop requested earlier ends this record with retB = ERRCANCEL before anything is posted.
+            If bStop Then bStopIgnore = False : retB = ERRCANCEL : Exit Try
 
             ' When tax is zero, the code, list and amount are all blanked so the receipt carries
             ' no tax.

@@ -71,9 +71,9 @@ Partial Module aIIFImporterM
                 BadAmt = Val(qbCommon.LineAmtStr)
             End If
             If Not DoAutoStax(qbCommon.SalesReceiptAdd, qbCommon.orSalesReceiptLineAdd, qbCommon.SalesReceiptLineAdd, qbCommon.PriceStr, qbCommon.LineAmtStr, TrnsFlds(tNdxAR(pgmfAMOUNT)), ThisSLAI, pOutReason) Then
-                ' With retB = 2 the result is still False, so the failure message at L1ASI is
+                ' With retB = ERRCANCEL the result is still False, so the failure message at L1ASI is
                 ' shown.
-                If retB = 2 Then GoTo L1ASI
+                If retB = ERRCANCEL Then GoTo L1ASI
             Else
                 SalesReceiptLineAddSubIIF = True
             End If
@@ -121,11 +121,11 @@ Partial Module aIIFImporterM
             qbCommon.LineAmtStr = -Val(qbCommon.LineAmtStr)
 
             If Not DoSalesTrnsLineCommon(Nothing, pCFAR, qbCommon.SalesReceiptAdd, "", "", "", "", "", "", "", pOutReason) Then
-                If retB = 2 Then GoTo L1ASI
+                If retB = ERRCANCEL Then GoTo L1ASI
                 pOutReason = "Failed to add Sales Receipt Line " & pOutReason & " Name=" & TheName & " Record#=" & InCntWorkingOn
                 DoErrorsNoReturnCancelStop(pOutReason,
                                            "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then GoTo L1ASI
+                If retB = ERRCANCEL Then GoTo L1ASI
             End If
             SalesReceiptLineAddSubIIF = True
 

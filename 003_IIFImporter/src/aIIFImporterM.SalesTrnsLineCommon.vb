@@ -54,7 +54,7 @@ Partial Module aIIFImporterM
         Try
             S = "Do Sales Trrns Line Common Entered outAmt=" & pOutAmt & " ooutPrice=" & pOutPrice
             DebugRes = fnDebug(S, 5, False, True, True, False, "")
-            ' Cleared for this line. Later steps treat retB = 2 as a request to stop.
+            ' Cleared for this line. Later steps treat retB = ERRCANCEL as a request to stop.
             retB = 0
             pOutReason = ""
 
@@ -355,7 +355,7 @@ Partial Module aIIFImporterM
             ' when it set retB to 2.
             If PaySalesTax >= 0 Then
                 If Not Taxes.DoLineTax(y, pOutTaxable, pOutReason) Then
-                    If retB = 2 Then Exit Try
+                    If retB = ERRCANCEL Then Exit Try
                 End If
             End If
 
@@ -622,11 +622,11 @@ Partial Module aIIFImporterM
             DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
 
         End Try
-        ' A stop request set anywhere during the line forces False and retB = 2, overriding a
+        ' A stop request set anywhere during the line forces False and retB = ERRCANCEL, overriding a
         ' successful add.
         If bStop = True Then
             bStopIgnore = False
-            retB = 2
+            retB = ERRCANCEL
             DoSalesTrnsLineCommon = False
         End If
         DebugRes = fnDebug("Do Sales Trns Line Common Exit " & DoSalesTrnsLineCommon & " " & pOutReason & " outAmt=" & pOutAmt & " ooutPrice=" & pOutPrice, 5, False, True, True, False, "")
