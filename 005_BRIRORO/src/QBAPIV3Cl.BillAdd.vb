@@ -217,7 +217,7 @@ Partial Public Class QBAPIV3Cl
         SpecTaxLineDetails = New TxnTaxDetail
 
         If (pTaxAmt <> 0) OrElse (pDoTax = True) Then
-            SpecTaxLineDetails = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
+            SpecTaxLineDetails = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, pOutReason)
             If SpecTaxLineDetails IsNot Nothing Then
                 pBill.TxnTaxDetail = SpecTaxLineDetails
             Else

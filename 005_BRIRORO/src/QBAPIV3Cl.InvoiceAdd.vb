@@ -218,7 +218,7 @@ Partial Public Class QBAPIV3Cl
             ' that contains "not found" stops the build. Any other reason lets it go on without
             ' TxnTaxDetail.
             If pTaxAmt <> 0 OrElse pDoTax = True Then
-                myTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
+                myTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, pOutReason)
                 If myTxnTaxDetail IsNot Nothing Then 'don't crush the default Tax calc on the Company
                     pOutInvoice.TxnTaxDetail = myTxnTaxDetail
 

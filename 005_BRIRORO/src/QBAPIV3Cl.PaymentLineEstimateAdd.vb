@@ -204,7 +204,7 @@ err0:
         ' pTaxAmt <> Nothing means a nonzero amount. With pDoTax defaulting to True, tax detail is
         ' normally attempted.
         If pTaxAmt <> Nothing OrElse pDoTax Then
-            tTax = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
+            tTax = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, pOutReason)
             If tTax IsNot Nothing Then
                 pOutEstimate.TxnTaxDetail = tTax
             Else

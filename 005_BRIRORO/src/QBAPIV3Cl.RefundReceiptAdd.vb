@@ -152,7 +152,7 @@ Partial Public Class QBAPIV3Cl
         ' Tax detail is built whenever pDoTax is True, which is the default, or a tax amount is
         ' given. A nonzero pTaxAmt is put on the receipt as the total tax.
         If pTaxAmt <> 0 OrElse (pDoTax = True) Then
-            lTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
+            lTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, pOutReason)
             If lTxnTaxDetail IsNot Nothing Then
                 If pTaxAmt <> 0 Then
                     lTxnTaxDetail.TotalTax = pTaxAmt
@@ -160,9 +160,8 @@ Partial Public Class QBAPIV3Cl
                 End If
                 pOutRefundReceipt.TxnTaxDetail = lTxnTaxDetail
             Else
-                ' A Nothing tax detail aborts only if pOutReason already holds "not found"
-                ' (case-insensitive). QBAPITaxLineAdd does not receive pOutReason. Otherwise the
-                ' receipt goes on without TxnTaxDetail.
+                ' A Nothing tax detail aborts only if the reason QBAPITaxLineAdd gives holds "not
+                ' found" (case-insensitive). Otherwise the receipt goes on without TxnTaxDetail.
                 If pOutReason <> "" AndAlso pOutReason.ToLower.Contains("not found") Then
                     GoTo ExitFunction
                 End If

@@ -156,7 +156,7 @@ Partial Public Class QBAPIV3Cl
 		' A Decimal default of Nothing is 0, so tax detail is requested for any nonzero pTaxAmt,
 		' or whenever pDoTax is True (its default).
 		If pTaxAmt <> Nothing OrElse pDoTax Then
-			theTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, "")
+			theTxnTaxDetail = QBAPITaxLineAdd(pTaxCode, pTaxCodeID, "", "", False, pOutReason)
 			If theTxnTaxDetail IsNot Nothing Then
 				If pTaxAmt <> 0 Then
 					theTxnTaxDetail.TotalTax = pTaxAmt

@@ -203,6 +203,15 @@ Public Class BriroroTests
         Assert.Equal(DeptId, VC.DepartmentRef.Value)
     End Sub
 
+    ' A vendor credit naming a tax code the company does not hold is refused with the reason.
+    <Fact>
+    Public Sub AVendorCreditWithAnUnknownTaxCodeIsRefused()
+        Dim Reason As String = "", VC As VendorCredit = Nothing
+        Assert.True(Com.VendorAddSub("Paper Mill", pOutReason:=Reason), Reason)
+        Assert.False(QBAPIV3Cl.QBAPIVendorCreditAddSub(VC, Nothing, "Paper Mill", "2024-03-01", "VC-1", pTaxCode:="Luxury", pOutReason:=Reason))
+        Assert.Contains("not found Luxury", Reason)
+    End Sub
+
     ' A terms name such as "Net5" with no due days given takes its due days from the name.
     <Fact>
     Public Sub NetTermsWithoutDueDaysTakeThemFromTheName()
