@@ -319,18 +319,18 @@ TheError:
         ' DepartmentNameAR must not be Nothing, since Length is read with no error handler. The
         ' bound check uses the name array only and relies on all four arrays having equal length.
         If pNdx > -1 AndAlso pNdx < DepartmentNameAR.Length Then
-            RemoveFromSTRArray(DepartmentNameAR, pNdx, val1)
-            RemoveFromSTRArray(DepartmentFNAR, pNdx, v4)
-            RemoveFromSTRArray(DepartmentIDAR, pNdx, v5)
-            RemoveFromSTRArray(DepartmentSyncTokenAR, pNdx, v6)
+            DepartmentNameAR = RemoveFromSTRArray(DepartmentNameAR, pNdx, val1)
+            DepartmentFNAR = RemoveFromSTRArray(DepartmentFNAR, pNdx, v4)
+            DepartmentIDAR = RemoveFromSTRArray(DepartmentIDAR, pNdx, v5)
+            DepartmentSyncTokenAR = RemoveFromSTRArray(DepartmentSyncTokenAR, pNdx, v6)
             ' Collection is 1-based while the arrays are 0-based. This requires the collection to
             ' hold the departments in the same order as the arrays.
             DepartmentCollection.Remove(pNdx + 1)
             pOutReason = val1 & "/" & v4 & "/" & v5 & "/" & v6
         End If
-        ' The result is True only when every removed value is empty. An index out of range removes
-        ' nothing and also yields True.
-        RemoveDepartmentEntry = pOutReason.Replace("/", "") = ""
+        ' The result is True only when an entry was removed and no array gave a reason. An index
+        ' out of range removes nothing and yields False.
+        RemoveDepartmentEntry = pOutReason <> "" AndAlso pOutReason.Replace("/", "") = ""
         fnDebug("Remove Department Entry exit " & RemoveDepartmentEntry & " " & pOutReason, 5, False, True, True, False, False)
     End Function
 End Class

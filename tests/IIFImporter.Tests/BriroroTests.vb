@@ -127,6 +127,16 @@ Public Class BriroroTests
         Assert.True(QBAPIV3Cl.QBAPIDepartmentAddSub("East:North:Shop", pOutReason:=Reason), Reason)
     End Sub
 
+    ' A department taken off the lists is no longer found there; an index outside them removes nothing.
+    <Fact>
+    Public Sub ARemovedDepartmentIsNoLongerInTheLists()
+        Dim Reason As String = ""
+        QBAPIV3Cl.AddDepartmentToARFromObj(New Department With {.Name = "East", .FullyQualifiedName = "East", .Id = "7"})
+        Assert.True(QBAPIV3Cl.RemoveDepartmentEntry(QBAPIV3Cl.GetDepartmentNdx("", "7", False, False), Reason), Reason)
+        Assert.True(QBAPIV3Cl.GetDepartmentNdx("", "7", False, False) < 0)
+        Assert.False(QBAPIV3Cl.RemoveDepartmentEntry(-1))
+    End Sub
+
     ' A customer's web address that starts with https is stored as given.
     <Fact>
     Public Sub CustomerWebAddressKeepsItsHttpsScheme()
