@@ -352,11 +352,11 @@ TheExit:
                 ' class not in the cache is left as is.
                 myIndex = Array.IndexOf(ClassFNAR, pObj.FullyQualifiedName)
                 If myIndex > -1 Then
-                    RemoveFromSTRArray(ClassFNAR, myIndex, Compiy1)
-                    RemoveFromSTRArray(ClassNameAR, myIndex, Comp1)
-                    RemoveFromSTRArray(ClassIDAR, myIndex, Comp2)
-                    RemoveFromSTRArray(ClassSyncTokenAR, myIndex, Temporary)
-                    RemoveFromBolArray(ClassConfirmedAR, myIndex, pOutReason)
+                    ClassFNAR = RemoveFromSTRArray(ClassFNAR, myIndex, Compiy1)
+                    ClassNameAR = RemoveFromSTRArray(ClassNameAR, myIndex, Comp1)
+                    ClassIDAR = RemoveFromSTRArray(ClassIDAR, myIndex, Comp2)
+                    ClassSyncTokenAR = RemoveFromSTRArray(ClassSyncTokenAR, myIndex, Temporary)
+                    ClassConfirmedAR = RemoveFromBolArray(ClassConfirmedAR, myIndex, pOutReason)
                 Else
                     myIndex = myIndex
                 End If

@@ -189,10 +189,10 @@ L2:
                 DidFind = Array.IndexOf(DepartmentNameAR, pObj.FullyQualifiedName)
                 If DidFind > -1 Then
                     ' After an update the cached entry is dropped rather than refreshed.
-                    RemoveFromSTRArray(DepartmentNameAR, DidFind, DepNameIdx)
-                    RemoveFromSTRArray(DepartmentFNAR, DidFind, DepFNIdx)
-                    RemoveFromSTRArray(DepartmentIDAR, DidFind, DepIdIdx)
-                    RemoveFromSTRArray(DepartmentSyncTokenAR, DidFind, DepSyncTokenIdx)
+                    DepartmentNameAR = RemoveFromSTRArray(DepartmentNameAR, DidFind, DepNameIdx)
+                    DepartmentFNAR = RemoveFromSTRArray(DepartmentFNAR, DidFind, DepFNIdx)
+                    DepartmentIDAR = RemoveFromSTRArray(DepartmentIDAR, DidFind, DepIdIdx)
+                    DepartmentSyncTokenAR = RemoveFromSTRArray(DepartmentSyncTokenAR, DidFind, DepSyncTokenIdx)
                     ' A VB Collection is 1-based while the arrays are 0-based, hence DidFind + 1.
                     ' All four arrays and the collection must stay aligned by index.
                     DepartmentCollection.Remove(DidFind + 1)
