@@ -61,7 +61,7 @@ Partial Public Class QBAPIV3Cl
         oColOR = Nothing
         Try
             ' Only the first matching filter is used, in this order: id, id list, document number,
-            ' transaction dates, create dates, modify dates, then paid status alone.
+            ' transaction dates, create dates, modify dates, then vendor name and paid status.
             If pId <> "" Then
                 ' An id lookup is not a range query. QBOPageSize is cleared, so one call is made.
                 lvWS = "SELECT * FROM Bill WHERE Id = '" & EscapeQBOFld(pId) & "' MaxResults 2"
@@ -159,8 +159,13 @@ Partial Public Class QBAPIV3Cl
                     lvWSand = " AND "
                 End If
             Else
-                If aIsNil(pName) AndAlso aIsNil(pId) AndAlso aIsNil(pDocNum) Then
+                If aIsNil(pId) AndAlso aIsNil(pDocNum) Then
                     lvWS = "SELECT * FROM Bill "
+                    ' A name alone asks for the bills of that vendor.
+                    If Not aIsNil(pName) Then
+                        If GetVendorNdx(pName, False, True, lvWSI) < 0 Then pOutReason = "Vendor not found " & pName : GoTo fini
+                        lvWS &= lvWSand & " VendorRef = '" & EscapeQBOFld(lvWSI) & "' " : lvWSand = " AND "
+                    End If
                     If pPaidStatus <> enPaidStatus.psAll Then
                         If pPaidStatus = enPaidStatus.psPaidOnly Then
                             lvWS &= lvWSand & " Balance = 0 "

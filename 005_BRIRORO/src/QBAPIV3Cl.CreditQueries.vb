@@ -17,8 +17,8 @@ Partial Public Class QBAPIV3Cl
 #Region "VendorCredit Series"
     ''' <summary>
     ''' Returns vendor credits for the first filter given, in this order: Id, DocNumber, transaction
-    ''' dates, create dates, modified dates, then no filter with an optional paid status. Results
-    ''' are read in pages of QBOGetLimit rows when no Id or DocNumber is given.
+    ''' dates, create dates, modified dates, then the vendor name or no filter, with an optional paid
+    ''' status. Results are read in pages of QBOGetLimit rows when no Id or DocNumber is given.
     ''' </summary>
     Public Shared Function QBAPIVendorCreditQuerySub(Optional ByVal pName As String = Nothing, Optional ByVal pId As String = Nothing, Optional ByVal pDocNum As String = Nothing, Optional ByVal pTxnDateFrom As String = Nothing, Optional ByVal pTxnDateTo As String = Nothing,
                     Optional ByVal pModDateFrom As String = Nothing, Optional ByVal pModTimeFrom As String = Nothing, Optional ByVal pModDateTo As String = Nothing, Optional ByVal pModTimeTo As String = Nothing, Optional ByVal pCreateDateFrom As String = Nothing, Optional ByVal pCreateTimeFrom As String = Nothing,
@@ -142,10 +142,15 @@ Partial Public Class QBAPIV3Cl
                     sqlstr = sqlstr & wherestr & " MetaData.LastUpdatedTime <='" & Replace(Format(EndDate, "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                     wherestr = " AND "
                 End If
-            ElseIf aIsNil(pName) AndAlso aIsNil(pId) AndAlso aIsNil(pDocNum) Then
+            ElseIf aIsNil(pId) AndAlso aIsNil(pDocNum) Then
                 sqlstr = "SELECT * FROM VendorCredit "
-                ' Paid status is applied only in this no-filter branch. It is ignored when an Id,
-                ' DocNumber or date filter is given.
+                ' A name alone asks for the credits of that vendor.
+                If Not aIsNil(pName) Then
+                    If GetVendorNdx(pName, False, True, wId) < 0 Then pOutReason = "Vendor not found " & pName : GoTo Lgetout
+                    sqlstr = sqlstr & wherestr & " VendorRef = '" & EscapeQBOFld(wId) & "' " : wherestr = " AND "
+                End If
+                ' Paid status is applied only in this name or no-filter branch. It is ignored when an
+                ' Id, DocNumber or date filter is given.
                 If Not pPaidStatus = enPaidStatus.psAll Then
                     If pPaidStatus = enPaidStatus.psPaidOnly Then
                         sqlstr = sqlstr & wherestr & " Balance = 0 "
@@ -348,6 +353,12 @@ Lgetout:
             ElseIf Not (pIDAR Is Nothing) Then
                 IDList = "'" & Join(pIDAR, "','") & "'"
                 sqlstr = "SELECT * FROM CreditMemo WHERE Id IN (" & IDList & ") "
+                wherestr = " AND "
+                QBOLimit = QBOGetLimit
+            Else
+                ' A name alone asks for the credit memos of that customer.
+                If GetCustomerNdx(pName, True, False, "", True, wId) < 0 Then pOutReason = "Customer not found " & pName : GoTo Lgetout
+                sqlstr = "SELECT * FROM CreditMemo WHERE CustomerRef = '" & EscapeQBOFld(wId) & "' "
                 wherestr = " AND "
                 QBOLimit = QBOGetLimit
             End If

@@ -155,6 +155,19 @@ Public Class BriroroTests
         Assert.True(Found IsNot Nothing AndAlso Found.Single().DocNumber = "VC-1", Reason)
     End Sub
 
+    ' The bill payment import asks for the bills of a vendor by the vendor's name alone.
+    <Fact>
+    Public Sub BillsAndVendorCreditsAreFoundByTheVendorNameAlone()
+        Dim Reason As String = "", Id As String = "", Other As String = ""
+        Assert.True(Com.VendorAddSub("Paper Mill", pOutListId:=Id, pOutReason:=Reason), Reason)
+        Assert.True(Com.VendorAddSub("Ink Works", pOutListId:=Other, pOutReason:=Reason), Reason)
+        QBAPIV3Cl.TheDataService.Add(New Bill With {.DocNumber = "B-1", .VendorRef = New ReferenceType With {.Value = Id}})
+        QBAPIV3Cl.TheDataService.Add(New Bill With {.DocNumber = "B-2", .VendorRef = New ReferenceType With {.Value = Other}})
+        QBAPIV3Cl.TheDataService.Add(New VendorCredit With {.DocNumber = "VC-1", .VendorRef = New ReferenceType With {.Value = Id}})
+        Assert.Equal("B-1", QBAPIV3Cl.QBAPIBillQuerySub(pName:="Paper Mill", pOutReason:=Reason)?.Single().DocNumber)
+        Assert.Equal("VC-1", QBAPIV3Cl.QBAPIVendorCreditQuerySub(pName:="Paper Mill", pOutReason:=Reason)?.Single().DocNumber)
+    End Sub
+
     ' The credit memo scan asks for those changed since a day, given as a date and a date and time.
     <Fact>
     Public Sub TheCreditMemoScanFindsACreditMemoChangedToday()
