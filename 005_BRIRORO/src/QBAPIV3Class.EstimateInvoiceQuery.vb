@@ -185,7 +185,7 @@ Recheck:
                     i = i
 
                 Else
-                    If pName = "" And pId = "" And pDocNum = "" Then
+                    If pName = "" And pId = "" And pDocNum = "" And pIDAR Is Nothing Then
                         GoTo CheckAgain
                     End If
 
@@ -489,7 +489,7 @@ Recheck:
                         End If
                     End If
                 Else
-                    If pName = "" And pId = "" And pDocNum = "" Then
+                    If pName = "" And pId = "" And pDocNum = "" And pIDAR Is Nothing Then
                         GoTo CheckAgain
                     End If
 

@@ -271,4 +271,18 @@ Public Class BriroroTests
         Assert.True(Found IsNot Nothing, Reason)
         Assert.Equal("D-1", Found.Single().DocNumber)
     End Sub
+
+    ' Estimates and invoices asked for by a list of ids alone come back as just those.
+    <Fact>
+    Public Sub EstimatesAndInvoicesAreFoundByAnIdListAlone()
+        Dim Reason As String = "", Id As String = ""
+        Assert.True(Com.CustomerAddSub("Acme Stores", pOutListID:=Id, pOutReason:=Reason), Reason)
+        Dim Cust As New ReferenceType With {.Value = Id}
+        Dim Est As Estimate = QBAPIV3Cl.TheDataService.Add(New Estimate With {.DocNumber = "E-1", .CustomerRef = Cust})
+        QBAPIV3Cl.TheDataService.Add(New Estimate With {.DocNumber = "E-2", .CustomerRef = Cust})
+        Dim Inv As Invoice = QBAPIV3Cl.TheDataService.Add(New Invoice With {.DocNumber = "I-1", .CustomerRef = Cust})
+        QBAPIV3Cl.TheDataService.Add(New Invoice With {.DocNumber = "I-2", .CustomerRef = Cust})
+        Assert.Equal("E-1", QBAPIV3Cl.QBAPIEstimateQuerySub(pIDAR:={Est.Id}, pOutReason:=Reason).Single().DocNumber)
+        Assert.Equal("I-1", QBAPIV3Cl.QBAPIInvoiceQuerySub(pIDAR:={Inv.Id}, pOutReason:=Reason).Single().DocNumber)
+    End Sub
 End Class
