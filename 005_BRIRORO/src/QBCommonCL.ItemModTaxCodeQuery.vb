@@ -375,7 +375,6 @@ ErrHand:
             j += 1
         Next
         j = 0
-        ReDim pAR(j)
         ReDim pTaxableAR(j)
         ReDim pActiveAR(j)
         MyRet = True

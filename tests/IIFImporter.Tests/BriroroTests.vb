@@ -285,4 +285,13 @@ Public Class BriroroTests
         Assert.Equal("E-1", QBAPIV3Cl.QBAPIEstimateQuerySub(pIDAR:={Est.Id}, pOutReason:=Reason).Single().DocNumber)
         Assert.Equal("I-1", QBAPIV3Cl.QBAPIInvoiceQuerySub(pIDAR:={Inv.Id}, pOutReason:=Reason).Single().DocNumber)
     End Sub
+
+    ' A sales tax code found by name comes back with its name in the name list.
+    <Fact>
+    Public Sub ASalesTaxCodeFoundByNameGivesItsName()
+        QBAPIV3Cl.TheDataService.Add(New TaxCode With {.Name = "Tax", .Active = True})
+        Dim Names() As String = Nothing, Reason As String = ""
+        Assert.True(Com.SalesTaxCodeQuerySub("Tax", pAR:=Names, pOutReason:=Reason), Reason)
+        Assert.Equal("Tax", Names(0))
+    End Sub
 End Class
