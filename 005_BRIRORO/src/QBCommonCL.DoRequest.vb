@@ -107,6 +107,7 @@ RetryRequest:
                 ' Request source order is the special-character XML on the first pass, then the
                 ' XML string, then the request object.
                 If formSpecialchkRepSpecCharsB4DoChecked AndAlso (formSpecialchkRepSpecCharsChecked OrElse frmSpecialchkRepAllSpecCharsChecked) AndAlso bFirstPass Then
+                    SpecXML = ReqMsgSet.ToXMLString
                     CommonStubNew.fnDebug("QuickBooks Do Request - Doing the Request XML string " & SpecXML, 5, False, True, True, False, False)
                     pResponseMsgSet = QBSessionManager.DoRequestsFromXMLString(SpecXML)
                     bFirstPass = False

@@ -294,4 +294,25 @@ Public Class BriroroTests
         Assert.True(Com.SalesTaxCodeQuerySub("Tax", pAR:=Names, pOutReason:=Reason), Reason)
         Assert.Equal("Tax", Names(0))
     End Sub
+
+    ' With the special-character options checked, the first pass sends the prepared request.
+    <Fact>
+    Public Sub ARequestWithTheSpecialCharacterOptionsSendsThePreparedRequest()
+        Dim Session As New SessionStandIn
+        Com.QBSessionManager = Session
+        Com.qbDoRequest("Test", pRequestMsgSet:=Session, formSpecialchkRepSpecCharsB4DoChecked:=True, formSpecialchkRepSpecCharsChecked:=True)
+        Assert.Equal(Session.ToXMLString(), Session.Sent)
+    End Sub
+
+    ' The desktop session manager and its request set in one: keeps the XML it was sent.
+    Public Class SessionStandIn
+        Public Sent As String = "none"
+        Public Function ToXMLString() As String
+            Return "<QBXMLMsgsRq/>"
+        End Function
+        Public Function DoRequestsFromXMLString(pXml As String) As Object
+            Sent = pXml
+            Return Nothing
+        End Function
+    End Class
 End Class
