@@ -182,7 +182,26 @@ Recheck:
 
 
                 ElseIf pModDateFrom <> "" Or pModDateTo <> "" Or pModTimeFrom <> "" Or pModTimeTo <> "" Then
-                    i = i
+                    If pModDateFrom <> "" Then
+                        If Not IsDate(pModDateFrom) Then
+                            pOutReason = "Mod Date From not a date " & pModDateFrom
+                            GoTo finish
+                        End If
+                        If pModTimeFrom = "" Then
+                            Sql = Sql & PWhere & "MetaData.LastUpdatedTime >= '" & QBOQueryText(pModDateFrom) & "' "
+                            PWhere = " AND "
+                        End If
+                    End If
+                    If pModDateTo <> "" Then
+                        If Not IsDate(pModDateTo) Then
+                            pOutReason = "Mod Date To not a date " & pModDateTo
+                            GoTo finish
+                        End If
+                        If pModTimeTo = "" Then
+                            Sql = Sql & PWhere & "MetaData.LastUpdatedTime <= '" & QBOQueryText(pModDateTo) & "' "
+                            PWhere = " AND "
+                        End If
+                    End If
 
                 Else
                     If pName = "" And pId = "" And pDocNum = "" And pIDAR Is Nothing Then

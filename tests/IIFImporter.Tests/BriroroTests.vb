@@ -286,6 +286,17 @@ Public Class BriroroTests
         Assert.Equal("I-1", QBAPIV3Cl.QBAPIInvoiceQuerySub(pIDAR:={Inv.Id}, pOutReason:=Reason).Single().DocNumber)
     End Sub
 
+    ' Estimates asked for by a change date range come back only when changed within it.
+    <Fact>
+    Public Sub EstimatesAreFoundByTheirLastUpdatedDate()
+        Dim Reason As String = "", Id As String = ""
+        Assert.True(Com.CustomerAddSub("Acme Stores", pOutListID:=Id, pOutReason:=Reason), Reason)
+        QBAPIV3Cl.TheDataService.Add(New Estimate With {.DocNumber = "E-1", .CustomerRef = New ReferenceType With {.Value = Id}})
+        Dim Found = QBAPIV3Cl.QBAPIEstimateQuerySub(pModDateTo:=Date.Today.AddDays(-1).ToString("yyyy-MM-dd"), pOutReason:=Reason)
+        Assert.True(Found IsNot Nothing, Reason)
+        Assert.Empty(Found)
+    End Sub
+
     ' A sales tax code found by name comes back with its name in the name list.
     <Fact>
     Public Sub ASalesTaxCodeFoundByNameGivesItsName()
