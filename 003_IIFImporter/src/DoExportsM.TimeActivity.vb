@@ -46,11 +46,12 @@ Partial Module DoExportsM
 
             LabelUpdate(DoingTrns & " Export Started - query " & AccntAP, Nothing, True, False, 5)
 
-            ' Every filter is passed empty or Nothing. pOutReason is passed ByRef, so any text the
-            ' query adds is kept in front of the field values.
-            TimeActivityRetList = BRIRORO.QBAPIV3Cl.QBAPITimeActivityQuerySub("", "", "", "", "", "", "", "", "", "", "", "", "",
+            ' The transaction and modified from-dates and the starting-with text are passed; the
+            ' query has no create-date filter. pOutReason is passed ByRef, so any text the query
+            ' adds is kept in front of the field values.
+            TimeActivityRetList = BRIRORO.QBAPIV3Cl.QBAPITimeActivityQuerySub(pDoStartingWith, "", "", "", "", "", "", If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), ""), "", If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), "", "", "",
                                             Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
-                                            "", "", Nothing, Nothing, "", False, False, "", pOutReason)
+                                            "", "", Nothing, Nothing, "", False, pDoStartingWith <> "", "", pOutReason)
             ' Nothing and an empty list are treated alike: no file is written and RetCode stays
             ' False.
             If TimeActivityRetList Is Nothing OrElse
