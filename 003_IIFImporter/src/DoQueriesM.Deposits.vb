@@ -53,19 +53,20 @@ Partial Module DoQueriesM
 
             Dim ReturnedData As System.Collections.Generic.List(Of Intuit.Ipp.Data.Deposit)
 
-            ' The created-date text is the only filter taken from this function's parameters.
-            ' pOutReason is passed ByRef, so the query can add its own reason text to it.
+            ' The transaction, modified and created from-dates are passed; a date left at its
+            ' default passes no filter. pOutReason is passed ByRef, so the query can add its own
+            ' reason text to it.
             ReturnedData = BRIRORO.QBAPIV3Cl.QBAPIDepositQuerySub("",
                                                             "",
                                                             "",
                                                             "",
                                                             "",
                                                             CType(-3, PaymentTypeEnum),
+                                                            If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString, ""),
                                                             "",
+                                                            If(pFromModDate > Date.MinValue, pFromModDate.ToString, ""),
                                                             "",
                                                             sThisCoCreatedDt,
-                                                            "",
-                                                            "",
                                                             "",
                                                             Nothing,
                                                             "",
