@@ -77,18 +77,16 @@ Partial Module DoExportsM
                 GoTo Done
             End If
 
-            ' The creation date is passed to the query as text in the current culture's format.
-            ' When the argument is omitted it is the default Date value, so its text is the first
-            ' day of year 1.
-            thekey = pFromCreateDateTime.ToString
+            ' A creation date left at the default Date value passes no filter.
+            thekey = If(pFromCreateDateTime > Date.MinValue, pFromCreateDateTime.ToString("yyyy-MM-ddTHH:mm:ss"), "")
 
             LabelUpdate(DoingTrns & " Export Started - query " & AccntAP, Nothing, True, False, 5)
 
 
-            qbtxndate = ""
+            qbtxndate = If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), "")
             qbWhere = ""
 
-            SalesReceiptRetList = QBAPIV3Cl.QBAPISalesReceiptQuerySub(qbtxndate, Nothing, Nothing, Nothing, thekey, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _
+            SalesReceiptRetList = QBAPIV3Cl.QBAPISalesReceiptQuerySub("", Nothing, Nothing, Nothing, qbtxndate, Nothing, If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), Nothing, Nothing, Nothing, thekey, Nothing, _
                                                  Nothing, Nothing, Nothing, "", "", Nothing, qbWhere, True, True, False, pOutReason)
             ' Nothing and an empty list are treated alike. The query's own reason text is kept
             ' after the prefix, and nothing is written.

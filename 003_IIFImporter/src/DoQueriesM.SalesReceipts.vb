@@ -50,17 +50,15 @@ Partial Module DoQueriesM
                 GoTo Finished
             End If
 
-            ' With pFromCreateDateTime left at Nothing, this holds the text of Date.MinValue (for
-            ' example "1/1/0001 12:00:00 AM" under en-US), not an empty string. That text is what
-            ' goes to the query below.
-            vReasonOut = pFromCreateDateTime.ToString
+            ' A create date left at Nothing (Date.MinValue) passes no filter.
+            vReasonOut = If(pFromCreateDateTime > Date.MinValue, pFromCreateDateTime.ToString("yyyy-MM-ddTHH:mm:ss"), "")
             LabelUpdate(DoingTrns & " Export Started - query " & AccntAP)
 
             Dim vEntity As Intuit.Ipp.Data.SalesReceipt
             ' pOutReason is passed ByRef into the query, so any text the query writes there is
             ' kept and built on below.
             Dim vEntities As List(Of Intuit.Ipp.Data.SalesReceipt) =
-            QBAPISalesReceiptQuerySub("", Nothing, Nothing, Nothing, vReasonOut, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
+            QBAPISalesReceiptQuerySub("", Nothing, Nothing, Nothing, If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), ""), Nothing, If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), Nothing, Nothing, Nothing, vReasonOut, Nothing, Nothing, Nothing,
                                       Nothing, "", "", Nothing, "", True, True, False, pOutReason)
 
             ' An empty or missing result writes no file and returns False. The query's own text is
