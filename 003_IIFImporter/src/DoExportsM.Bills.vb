@@ -10,8 +10,8 @@ Partial Module DoExportsM
     ''' Exports every bill returned by the query as comma-delimited rows. It returns the Boolean
     ''' from WriteFile, or False when nothing is written. pOutReason is ByRef and collects the
     ''' query's reason text and each exported value, separated by pReasonDlm. Of the date
-    ''' parameters, only pFromCreateDateTime reaches the query. The #12:00:00 AM# defaults equal
-    ''' Date.MinValue.
+    ''' parameters, each one given reaches the query. The #12:00:00 AM# defaults equal
+    ''' Date.MinValue and pass no filter.
     ''' </summary>
     Function DoExportBills(Optional ByVal pDLM As String = ",",
                            Optional ByVal pFromTxnDate As Date = #12:00:00 AM#,
@@ -51,9 +51,8 @@ Partial Module DoExportsM
                 GoTo EarlyExit
             End If
 
-            ' ToString formats with the current culture. With the default argument this is
-            ' Date.MinValue as text, for example "1/1/0001 12:00:00 AM" under US settings.
-            CurrDate1 = pFromCreateDateTime.ToString()
+            ' The transaction from-date; a date left at the default passes no filter.
+            CurrDate1 = If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), "")
 
             LabelUpdate(qbCommon.DoingTrns & " Export Started - query " & AccntAP, Nothing, True, False, 5)
 
@@ -64,9 +63,9 @@ Partial Module DoExportsM
             ElseIf FromDeleteDT.FormMainDelExp.chkPaidOnly.Checked Then
                 pPaidStatus = QBCommonCL.enPaidStatus.Paid
             End If
-            ' Only the creation-date string and the paid status are filled in. pOutReason is
-            ' passed ByRef, so the query can put its own reason text into it.
-            RetListBills = QBAPIV3Cl.QBAPIBillQuerySub("", Nothing, Nothing, CurrDate1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, pPaidStatus, "", "", Nothing, Nothing, "", pOutReason)
+            ' The transaction, modified and created from-dates and the paid status are filled in.
+            ' pOutReason is passed ByRef, so the query can put its own reason text into it.
+            RetListBills = QBAPIV3Cl.QBAPIBillQuerySub("", Nothing, Nothing, CurrDate1, Nothing, If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), Nothing, Nothing, Nothing, If(pFromCreateDateTime > Date.MinValue, pFromCreateDateTime.ToString("yyyy-MM-ddTHH:mm:ss"), ""), Nothing, Nothing, Nothing, pPaidStatus, "", "", Nothing, Nothing, "", pOutReason)
             ' An empty or missing result still reaches EarlyExit and logs. OutRet is still False,
             ' and pOutReason now starts with "No Bills returned".
             If RetListBills Is Nothing OrElse RetListBills.Count = 0 Then

@@ -27,12 +27,12 @@ Partial Module DoExportsM
             If bStop Then
                 LabelUpdate(DoingTrns & " Export Stopped", , True) : Exit Try
             End If
-            ' When the caller omits pFromCreateDateTime, this holds the text of the default Date
-            ' value, not an empty string.
-            CreateDateTime = pFromCreateDateTime.ToString
+            ' The payment query filters by transaction date only; a date left at the default
+            ' passes no filter.
+            CreateDateTime = If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), "")
 
             LabelUpdate(DoingTrns & " Export Started - query " & CommonM.AccntAP, , True)
-            ' Of the date arguments, only the create date-time is passed to the query here.
+            ' Of the date arguments, only the transaction date is passed to the query here.
             PaymentList = BRIRORO.QBAPIV3Cl.QBAPIPaymentQuerySub(, , , , , CreateDateTime, , , , , , , , , , , , , , , , , , pOutReason)
             ' A null or empty result leaves ans False and puts the "No ReceivePayments" text in
             ' front of any reason from the query.

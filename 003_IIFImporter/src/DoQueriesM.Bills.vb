@@ -37,10 +37,9 @@ Partial Module DoQueriesM
 
             fnDebug("Do Query Bills Entered DLM=" & pDLM & " " & pFromCreateDateTime & "/" & pFromModDate & "/" & pDoStartingWith)
             If bStop Then LabelUpdate($"{qbCommon.DoingTrns} Export Stopped") : GoTo AllDone
-            ' Only pFromCreateDateTime reaches the query. It is turned into text in the current
-            ' culture's date format. When it is omitted, the Date default (midnight, 1 January of
-            ' year 1) is still passed on as the cutoff.
-            CutOff = pFromCreateDateTime.ToString
+            ' The transaction from-date is the cutoff; the modified and created from-dates are
+            ' passed as well. A date left at the default passes no filter.
+            CutOff = If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), "")
             LabelUpdate($"{qbCommon.DoingTrns} Export Started - query {AccntAP}")
             Dim TxnStatus As QBAPIV3Cl.enPaidStatus
             ' Unpaid-only wins when both boxes are checked. With neither box checked, TxnStatus
@@ -48,7 +47,7 @@ Partial Module DoQueriesM
             If FormMainDelExp.chkUnPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.UnpaidOnly _
                 Else If FormMainDelExp.chkPaidOnly.Checked Then TxnStatus = QBAPIV3Cl.enPaidStatus.PaidOnly
 
-            BillRets = QBAPIBillQuerySub(, , , CutOff, , , , , , , , , , TxnStatus, "", "", Nothing, Nothing, , pOutReason)
+            BillRets = QBAPIBillQuerySub(, , , CutOff, , If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), , , , If(pFromCreateDateTime > Date.MinValue, pFromCreateDateTime.ToString("yyyy-MM-ddTHH:mm:ss"), ""), , , , TxnStatus, "", "", Nothing, Nothing, , pOutReason)
             ' When no bills come back, no file is written and False is returned. pOutReason keeps
             ' the query's own message after the prefix.
             If BillRets Is Nothing OrElse BillRets.Count = 0 Then

@@ -53,9 +53,8 @@ Partial Module DoQueriesM
                 GoTo DoneExit
             End If
 
-            ' When pFromModDate is omitted it is Date.MinValue, and that value is still sent as
-            ' text. ToString uses the current culture's date format.
-            FromDateToUse = pFromModDate.ToString
+            ' A date left at Date.MinValue passes no filter; the query has no create-date filter.
+            FromDateToUse = If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), "")
             LabelUpdate(qbCommon.DoingTrns & " Export Started - query " & AccntAP, Nothing, True, False, 5)
 
             ' Unpaid takes precedence when both boxes are checked. With neither checked, PStatus
@@ -68,7 +67,7 @@ Partial Module DoQueriesM
 
             ' pOutReason is passed through so the query can report its own reason. That text is
             ' kept as the tail of the message below.
-            TGot = QBAPIInvoiceQuerySub("", "", "", "", "", "", "", FromDateToUse, "", "", "", "", "", Nothing, Nothing, Nothing, Nothing, Nothing, PStatus, "", "", Nothing, Nothing, "", False, False, "", False, pOutReason)
+            TGot = QBAPIInvoiceQuerySub("", "", "", "", "", "", "", FromDateToUse, "", If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), "", "", "", Nothing, Nothing, Nothing, Nothing, Nothing, PStatus, "", "", Nothing, Nothing, "", False, False, "", False, pOutReason)
             ' With no invoices, RetVal stays False and no file is written.
             If TGot Is Nothing OrElse TGot.Count = 0 Then
 

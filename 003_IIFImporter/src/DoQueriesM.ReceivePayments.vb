@@ -24,9 +24,9 @@ Partial Module DoQueriesM
             If bStop Then
                 LabelUpdate(DoingTrns & " Export Stopped") : Exit Try
             End If
-            ' The date is turned into text by the current culture's format before it is passed as
-            ' the query's DocNumStart.
-            DocNumStart = pFromCreateDateTime.ToString
+            ' The payment query filters by transaction date only; a date left at the default
+            ' passes no filter.
+            DocNumStart = If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), "")
             LabelUpdate(DoingTrns & " Export Started - query " & CommonM.AccntAP)
 
             Dim lReceivePayments = BRIRORO.QBAPIV3Cl.QBAPIPaymentQuerySub(, , , , , DocNumStart,,,,,,,,,,,,,,,,,, pOutReason)
