@@ -491,4 +491,26 @@ Public Class ImportTests
         End Try
         Assert.Equal("Widget", CType(Query(Of CreditMemo)("CreditMemo", "CM-B").Line(0).AnyIntuitObject, SalesItemLineDetail).ItemRef?.name)
     End Sub
+
+    ' An export from a date leaves out what is older: deposits and time activities by
+    ' transaction date, sales receipts by create date.
+    <Fact>
+    Public Sub AnExportFromADateLeavesOutOlderOnes()
+        Dim Svc = BRIRORO.QBAPIV3Cl.TheDataService, Jan As Date = #1/5/2024#, Mar As Date = #3/5/2024#, Reason As String = ""
+        Dim L = Function() {New Line With {.Amount = 1D, .AmountSpecified = True}}
+        Dim Dep = {Svc.Add(New Deposit With {.TxnDate = Jan, .TxnDateSpecified = True, .Line = L()}).Id, Svc.Add(New Deposit With {.TxnDate = Mar, .TxnDateSpecified = True, .Line = L()}).Id}
+        Dim Tim = {Svc.Add(New TimeActivity With {.TxnDate = Jan, .TxnDateSpecified = True}).Id, Svc.Add(New TimeActivity With {.TxnDate = Mar, .TxnDateSpecified = True}).Id}
+        Svc.Add(New SalesReceipt With {.Line = L(), .CustomerRef = New ReferenceType With {.Value = Svc.Add(New Customer With {.DisplayName = "Walk In"}).Id}})
+        DoQueriesM.pDoExport = True : FormMainDelExp.txtDefaultOutFn.Text = "exp_%type%.csv"
+        Try
+            DoExportDeposits(",", #3/1/2024#) : DoExportTimeActivity(",", #3/1/2024#)
+            Assert.False(CBool(DoQuerySalesReceipts(",", Nothing, Today.AddDays(1), Nothing, "", "|", Reason)), Reason)
+        Finally
+            DoQueriesM.pDoExport = False
+        End Try
+        For Each K In {("Deposit", Dep), ("TimeActivities", Tim)}
+            Dim Ids = File.ReadAllLines(OSCommon.DataPath & "exp_" & K.Item1 & ".csv").Skip(1).Select(Function(R) R.Split(","c)(1)).ToList()
+            Assert.Contains(K.Item2(1), Ids) : Assert.DoesNotContain(K.Item2(0), Ids)
+        Next
+    End Sub
 End Class
