@@ -307,7 +307,7 @@ Module CommonHeaderM
         n = n + 1
         pgmfSCountry = n
         n = n + 1
-        pgmfSCountry = n
+        pgmfsNote = n
         n = n + 1
         pgmfCOGSACCNT = n
         n = n + 1
@@ -808,7 +808,7 @@ ErrHandler:
         pName = "SCOUNTRY"
         AddName(pName, pgmfSCountry)
         pName = "SNOTE"
-        AddName(pName, pgmfSCountry)
+        AddName(pName, pgmfsNote)
 
         pName = "COGSACCNT"
         AddName(pName, pgmfCOGSACCNT)
