@@ -190,7 +190,7 @@ Partial Module aIIFImporterM
                 n = n
             End If
             DidIt = CommonM.GetFldTrnsNdxIfThere(ToPrint, pgmfTOPRINT, True, False)
-            DidIt = CommonM.GetFldTrnsNdxIfThere(Email, pgmfTOPRINT, True, False)
+            DidIt = CommonM.GetFldTrnsNdxIfThere(Email, pgmFToSend, True, False)
 
             ToPrint = Left(ToPrint, 1)
             Email = Left(Email, 1)

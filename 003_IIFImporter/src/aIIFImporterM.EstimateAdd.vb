@@ -120,7 +120,7 @@ Partial Module aIIFImporterM
                 n = n
             End If
             GetFldTrnsNdxIfThere(MyToPrint, pgmfTOPRINT, True, False)
-            GetFldTrnsNdxIfThere(MyToEmail, pgmfTOPRINT, True, False)
+            GetFldTrnsNdxIfThere(MyToEmail, pgmFToSend, True, False)
             MyToPrint = Left(MyToPrint, 1)
             MyToEmail = Left(MyToEmail, 1)
             ' The first character T, 1 or Y turns printing on. The form checkbox turns it on
