@@ -67,6 +67,7 @@ vbErrorHandler:
         Dim pName As String
         Dim n As Integer
         Dim pQty As String
+        Dim D As Double
         Dim pStr As String
         Dim pItemObject As Object
         Dim IsOk As Boolean

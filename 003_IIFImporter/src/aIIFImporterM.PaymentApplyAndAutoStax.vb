@@ -14,6 +14,7 @@ Partial Module aIIFImporterM
                                        Optional pDoCMCreate As Boolean = False, Optional pCMTxnID As String = "", Optional pForceDoAddLine As Boolean = False,
                                        Optional ByRef pOutTxnID As String = "", Optional ByRef pOutReason As String = "") As Boolean
         Dim retCMTxnID As String
+        Dim D As Double
         Dim InitEndTrns As Integer = 0
         Dim TrnsAR() As String = Nothing
         Dim ItemNm As String = ""

@@ -49,6 +49,7 @@ Partial Module aIIFImporterM
         Dim ISTDr1 As String
         Dim IPrice1 As String
         Dim IQty1 As Double
+        Dim D As Double
         Dim ItemX As String
 
         Try
