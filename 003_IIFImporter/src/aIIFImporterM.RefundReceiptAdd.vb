@@ -21,6 +21,7 @@ Partial Module aIIFImporterM
         Dim retval As Boolean
         Dim RefundReceiptType As String = ""
         Dim PrintFlag As String
+        Dim SendFlag As String
         Dim DueDate2 As String
         Dim CreditCard As String
         Dim TrnsDesc As String
@@ -67,13 +68,16 @@ Partial Module aIIFImporterM
             FixDate(ShipDate, ShipDate)
             GetFldTrnsNdxIfThere(PONum, PgmFPONum, False, False)
             GetFldTrnsNdxIfThere(RefundReceiptType, pgmfACCNT, False, False)
+            GetFldTrnsNdxIfThere(PrintFlag, pgmfTOPRINT, True, False)
+            GetFldTrnsNdxIfThere(SendFlag, pgmFToSend, True, False)
             PrintFlag = Left(PrintFlag, 1)
-            ' CStr of the Boolean gives "True" or "False". A file flag of T, 1 or Y turns on both
-            ' printing and emailing. Only the two checkboxes set each one on its own.
+            SendFlag = Left(SendFlag, 1)
+            ' CStr of the Boolean gives "True" or "False". A print or send flag of T, 1 or Y turns
+            ' on printing or emailing; each checkbox turns its own one on for every record.
             ToBePrinted = CStr(PrintFlag = "T" OrElse PrintFlag = "1" _
                  OrElse PrintFlag = "Y" OrElse FormMain.chkSetToPrint.Checked)
-            ToBeEmailed = CStr(PrintFlag = "T" OrElse PrintFlag = "1" _
-                OrElse PrintFlag = "Y" OrElse FormMain.chkSetToEmail.Checked)
+            ToBeEmailed = CStr(SendFlag = "T" OrElse SendFlag = "1" _
+                OrElse SendFlag = "Y" OrElse FormMain.chkSetToEmail.Checked)
 
             ' The index is checked against both -1 and the array length. CustomerIDAR is read with
             ' the same index, so it must be at least as long as CustomerFNAR.
