@@ -22,6 +22,7 @@ Partial Module aIIFImporterM
         Dim RefundReceiptType As String = ""
         Dim PrintFlag As String
         Dim SendFlag As String
+        Dim TxnDate As String
         Dim DueDate2 As String
         Dim CreditCard As String
         Dim TrnsDesc As String
@@ -67,6 +68,8 @@ Partial Module aIIFImporterM
             GetFldTrnsNdxIfThere(ShipDate, pgmfSHIPDATE, False, False)
             FixDate(ShipDate, ShipDate)
             GetFldTrnsNdxIfThere(PONum, PgmFPONum, False, False)
+            GetFldTrnsNdxIfThere(TxnDate, pgmfDATE, False, False)
+            FixDate(TxnDate, TxnDate)
             GetFldTrnsNdxIfThere(RefundReceiptType, pgmfACCNT, False, False)
             GetFldTrnsNdxIfThere(PrintFlag, pgmfTOPRINT, True, False)
             GetFldTrnsNdxIfThere(SendFlag, pgmFToSend, True, False)
@@ -97,7 +100,7 @@ Partial Module aIIFImporterM
             ' Bill-to address fields come first, then ship-to fields.
             DoTrnsAddr(Nothing, pgmfADDR1, pgmfADDR2, pgmfADDR3, pgmfADDR4, pgmfADDR5, tNdxAR, TrnsFlds, pOutReason)
             DoTrnsAddr(Nothing, pgmfSADDR1, pgmfSADDR2, pgmfSADDR3, pgmfSADDR4, pgmfSADDR5, tNdxAR, TrnsFlds, pOutReason)
-            If Not QBAPIV3Cl.QBAPIRefundReceiptAddSub(RefundReceiptAdd, CustomerID, CustomerFN, ClassIDX, TheRefNo, False, TrnsDesc, CreditCard,
+            If Not QBAPIV3Cl.QBAPIRefundReceiptAddSub(RefundReceiptAdd, CustomerID, CustomerFN, TxnDate, TheRefNo, False, TrnsDesc, CreditCard,
                 BAddrAR, SAddrAR, ClassID, ClassName, "", ShipVia, ShipDate, ToBePrinted, ToBeEmailed,
                 RefundReceiptType, , , , , , , , , , , , , , , , , GlobalTaxCalculationEnum.NotApplicable, DueDate2, , pOutReason) Then
 
