@@ -365,6 +365,28 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Invoice)("Invoice", "7002").TotalAmt)
         Assert.Contains("Customer name is missing", LogText())
     End Sub
+    ' An invoice line with a price in cents and no amount is worth price times quantity.
+    <Fact>
+    Public Sub AnInvoiceLineWithNoAmountTakesThePriceInCents()
+        Import("iif", Lists.Concat(Invoice("7101", "Widget").Select(Function(L) L.Replace("-50" & T & "7101" & T & "" & T & "Widget" & T & "-2" & T & "25", "" & T & "7101" & T & "" & T & "Widget" & T & "-2" & T & "12.50"))).ToArray())
+        Assert.Equal(25D, Query(Of Invoice)("Invoice", "7101").TotalAmt)
+    End Sub
+    ' An estimate and a credit memo to print but not to send are not marked for e-mail.
+    <Fact>
+    Public Sub ToPrintWithoutToSendDoesNotMarkForEmail()
+        Import("iif", Lists.Take(12).Concat({Lists(12) & T & "TOPRINT" & T & "ToSend", Lists(13), Lists(14),
+            "TRNS" & T & "ESTIMATE" & T & "03/01/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "50" & T & "E-P" & T & "" & T & "Y" & T & "N",
+            "SPL" & T & "ESTIMATE" & T & "03/01/2024" & T & "Sales" & T & "" & T & "-50" & T & "E-P" & T & "" & T & "Widget" & T & "-2" & T & "25",
+            "ENDTRNS"}).Concat(CreditMemo("CM-P", "Acme Stores", "03/06/2024").Select(Function(L) If(L.StartsWith("TRNS"), L & T & "Y" & T & "N", L))).ToArray())
+        Assert.Equal(EmailStatusEnum.NotSet, Query(Of Estimate)("Estimate", "E-P").EmailStatus)
+        Assert.Equal(EmailStatusEnum.NotSet, Query(Of CreditMemo)("CreditMemo", "CM-P").EmailStatus)
+    End Sub
+    ' A customer first met on an invoice takes the ship-to country of the invoice's line.
+    <Fact>
+    Public Sub ACustomerAddedFromAnInvoiceTakesTheShipToCountry()
+        Import("iif", Lists.Take(12).Concat({Lists(12) & T & "SADDR1" & T & "SCOUNTRY", Lists(13), Lists(14)}).Concat(Invoice("7201", "Widget").Select(Function(L) If(L.StartsWith("TRNS"), L.Replace("Acme Stores", "Omega Farms") & T & "9 Farm Ln" & T & "Canada", L))).ToArray())
+        Assert.Equal("Canada", New Intuit.Ipp.QueryFilter.QueryService(Of Customer)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Customer Where DisplayName = 'Omega Farms'").Single().ShipAddr?.Country)
+    End Sub
     ' Credit memos with the Auto apply option, after a payment file of the run, are added and
     ' each applied to its own customer's invoice.
     <Fact>
