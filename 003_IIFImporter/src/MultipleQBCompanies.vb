@@ -386,10 +386,11 @@ ExitFunction:
                 ii = System.Array.IndexOf(CompaniesQBCodeAR, DoThisRealmID)
             End If
             ' A company name overrides a realm when choosing the start row. IndexOf gives -1 for a
-            ' value that is not in the list.
+            ' value that is not in the list; the run then starts at the first row.
             If DoThisQBCompanyName <> "" Then
                 ii = System.Array.IndexOf(CompaniesQBFFNAR, DoThisQBCompanyName)
             End If
+            If ii < 0 Then ii = 0
             For fi = ii To UBound(CompaniesIIFFolderAR)
                 ThisCompaniesNdx = fi
                 If fi >= CompaniesIIFFolderAR.Length Then

@@ -535,4 +535,24 @@ Public Class ImportTests
             Assert.Contains(K.Item2(1), Ids) : Assert.DoesNotContain(K.Item2(0), Ids)
         Next
     End Sub
+
+    ' The first File > Process Companies of a session, not concurrent, with a companies file that
+    ' names the open company in other letters (so it is not found there), runs from its first row.
+    <Fact>
+    Public Sub ProcessCompaniesStartsAtTheFirstRowWhenTheOpenCompanyIsNotListed()
+        Dim Folder As String = Path.Combine(ProgramFixture.Dir, "co" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        File.WriteAllText(ProdPath & FormMain.txtFileMappingFFn.Text, Folder & T & "TEST CO" & T & "4620816365" & vbCrLf)
+        File.WriteAllLines(Path.Combine(Folder, "a.iif"), {"!CUST" & T & "NAME", "CUST" & T & "Unlisted Run Co"})
+        FormMain.txtPattern.Text = "*.iif"
+        thisPV = pvDiamond
+        MultipleQBCompanies.ThisCompaniesNdx = -9
+        FormMain.chkMultipleCompaniesConcurrant.Checked = False
+        Try
+            FormMain.ProcessCompaniesToolStripMenuItem.PerformClick()
+        Finally
+            FormMain.chkMultipleCompaniesConcurrant.Checked = True
+        End Try
+        Assert.Contains("Unlisted Run Co", File.ReadAllText(Path.Combine(S.Store, "4620816365", "Customer.json")))
+    End Sub
 End Class
