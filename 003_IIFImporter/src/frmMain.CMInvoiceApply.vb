@@ -431,7 +431,7 @@ NowHasTrns:
         For iTrn = 0 To itrnNdx - 1
           If UCase(TrnsNoAR(iTrn)) = UCase(InvNoStr) Then
             If TrnsBalAmtAR(iTrn) <> 0 Then
-              If OSCommon.StartsWith(TrnsIDAR(iTrn), "~", True) Then
+              If Not OSCommon.StartsWith(TrnsIDAR(iTrn), "~", True) Then
                 If CMTrnsToPostNdx > UBound(CMTrnsToPostRefNoAR) Then
                   ReDim Preserve CMTrnsToPostRefNoAR(CMTrnsToPostNdx + 5)
                   ReDim Preserve CMTrnsToPostTxnIDAR(CMTrnsToPostNdx + 5)
@@ -444,7 +444,7 @@ NowHasTrns:
                   mAmt = TrnsBalAmtAR(iTrn)
                   mAmtD = mAmt
                   If TrnsBalAmtAR(iTrn) <= mAmtD Then mAmtD = TrnsBalAmtAR(iTrn)
-                  If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", False, "", pOutReason) = False Then
+                  If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", True, "", pOutReason) = False Then
                     If retB = ERRCANCEL Then
                       CMGetInvoicesFromCust = False
                       GoTo ExitRoutine
@@ -466,7 +466,7 @@ NowHasTrns:
                         CMTrnsToPostAmtAR(CMTrnsToPostNdx) = mAmtD
                         mAmtD = mAmt
                         If TrnsBalAmtAR(iTrn) <= mAmtD Then mAmtD = TrnsBalAmtAR(iTrn)
-                        If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", False, "", pOutReason) = False Then
+                        If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", True, "", pOutReason) = False Then
                           If retB = ERRCANCEL Then
                             CMGetInvoicesFromCust = False
                             GoTo ExitRoutine
@@ -506,10 +506,11 @@ nextst:
                     ReDim Preserve CMTrnsToPostEditSequenceAR(CMTrnsToPostNdx + 5)
                     ReDim Preserve CMTrnsToPostAmtAR(CMTrnsToPostNdx + 5)
                   End If
+                  mAmt = TrnsBalAmtAR(iTrn) + TDisc
                   mAmtD = mAmt
                   If TrnsBalAmtAR(iTrn) <= mAmtD Then mAmtD = TrnsBalAmtAR(iTrn)
 
-                  If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", False, "", pOutReason) = False Then
+                  If DoThisPayment4Line(pFrom, iLeft, mAmt, iTrn, TDisc, found, DoDisc, "~", iTrn, True, False, "", True, "", pOutReason) = False Then
                     If retB = ERRCANCEL Then
                       CMGetInvoicesFromCust = False
                       GoTo ExitRoutine

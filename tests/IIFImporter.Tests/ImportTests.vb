@@ -555,4 +555,21 @@ Public Class ImportTests
         End Try
         Assert.Contains("Unlisted Run Co", File.ReadAllText(Path.Combine(S.Store, "4620816365", "Customer.json")))
     End Sub
+    ' Auto applied credit memos: one whose split names an open invoice is applied to that invoice,
+    ' not the oldest; with "matching amounts first", one equal to a balance pays that invoice.
+    <Fact>
+    Public Sub ACreditMemoIsAppliedToTheInvoiceItNamesOrOfItsAmount()
+        Import("iif", Lists.Concat(Invoice("XI-1", "Widget")).Concat(Invoice("XI-2", "Widget")).Select(Function(L) L.Replace("Acme Stores", "Xi Co")).ToArray())
+        FormMain.optCMApplyAuto.Checked = True
+        Try
+            Import("iif", Headers.Concat(CreditMemo("CMX-1", "Xi Co", "03/06/2024").Select(Function(L) If(L.StartsWith("SPL"), L.Replace("CMX-1", "XI-2"), L))).ToArray())
+            Assert.Equal(0D, Query(Of Invoice)("Invoice", "XI-2").Balance)
+            FormMain.chkCMMultiDoMatchingAmtsFirst.Checked = True
+            Import("iif", Headers.Concat(CreditMemo("CMX-2", "Xi Co", "03/07/2024")).ToArray())
+        Finally
+            FormMain.chkCMMultiDoMatchingAmtsFirst.Checked = False
+            FormMain.optCMApplyDont.Checked = True
+        End Try
+        Assert.Equal(0D, Query(Of Invoice)("Invoice", "XI-1").Balance)
+    End Sub
 End Class
