@@ -225,7 +225,7 @@ Partial Public Class QBAPIV3Cl
                 Else
                     If (pName = "") AndAlso (pId = "") AndAlso (pDocNum = "") Then
                         SLimit = QBOGetLimit
-                        SQuery = "SELECT * FROM SalesReceipt "
+                        If SQuery = "" Then SQuery = "SELECT * FROM SalesReceipt "
                     End If
                 End If
             End If

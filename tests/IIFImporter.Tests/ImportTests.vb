@@ -515,7 +515,7 @@ Public Class ImportTests
     End Sub
 
     ' An export from a date leaves out what is older: deposits and time activities by
-    ' transaction date, sales receipts by create date.
+    ' transaction date, sales receipts by create and by transaction date.
     <Fact>
     Public Sub AnExportFromADateLeavesOutOlderOnes()
         Dim Svc = BRIRORO.QBAPIV3Cl.TheDataService, Jan As Date = #1/5/2024#, Mar As Date = #3/5/2024#, Reason As String = ""
@@ -527,6 +527,7 @@ Public Class ImportTests
         Try
             DoExportDeposits(",", #3/1/2024#) : DoExportTimeActivity(",", #3/1/2024#)
             Assert.False(CBool(DoQuerySalesReceipts(",", Nothing, Today.AddDays(1), Nothing, "", "|", Reason)), Reason)
+            Assert.False(CBool(DoQuerySalesReceipts(",", Today.AddDays(1), Nothing, Nothing, "", "|", Reason)), Reason)
         Finally
             DoQueriesM.pDoExport = False
         End Try
