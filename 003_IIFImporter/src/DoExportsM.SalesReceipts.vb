@@ -138,9 +138,8 @@ Partial Module DoExportsM
                     pOutReason = pOutReason & outstr & pReasonDlm
                 End If
 
-                ' CustomerRef is read without a Nothing check, so a receipt without one raises
-                ' here and the Catch ends the run.
-                Fld = "CustomerRef.Name" : FldV = SalesReceiptRet.CustomerRef.name
+                ' CustomerRef is optional on receipts, so a missing one is written as an empty field.
+                Fld = "CustomerRef.Name" : FldV = SalesReceiptRet.CustomerRef?.name
                 Fld = "CustomerRef.Name" : Copy2Fld(FldV, Fld, -3, Nothing, "", True, False, False, outstr)
                 pOutReason = pOutReason & outstr & pReasonDlm
 

@@ -365,6 +365,7 @@ Public Class ImportTests
         Assert.Equal(50D, Query(Of Invoice)("Invoice", "7002").TotalAmt)
         Assert.Contains("Customer name is missing", LogText())
     End Sub
+
     ' An invoice line with a price in cents and no amount is worth price times quantity.
     <Fact>
     Public Sub AnInvoiceLineWithNoAmountTakesThePriceInCents()
@@ -515,7 +516,8 @@ Public Class ImportTests
     End Sub
 
     ' An export from a date leaves out what is older: deposits and time activities by
-    ' transaction date, sales receipts by create and by transaction date.
+    ' transaction date, sales receipts by create and by transaction date. A receipt with no
+    ' customer is exported too.
     <Fact>
     Public Sub AnExportFromADateLeavesOutOlderOnes()
         Dim Svc = BRIRORO.QBAPIV3Cl.TheDataService, Jan As Date = #1/5/2024#, Mar As Date = #3/5/2024#, Reason As String = ""
@@ -526,6 +528,8 @@ Public Class ImportTests
         DoQueriesM.pDoExport = True : FormMainDelExp.txtDefaultOutFn.Text = "exp_%type%.csv"
         Try
             DoExportDeposits(",", #3/1/2024#) : DoExportTimeActivity(",", #3/1/2024#)
+            Svc.Add(New SalesReceipt With {.Line = L()})
+            Assert.True(CBool(DoExportSalesReceipts(",", pOutReason:=Reason)), Reason)
             Assert.False(CBool(DoQuerySalesReceipts(",", Nothing, Today.AddDays(1), Nothing, "", "|", Reason)), Reason)
             Assert.False(CBool(DoQuerySalesReceipts(",", Today.AddDays(1), Nothing, Nothing, "", "|", Reason)), Reason)
         Finally
@@ -556,6 +560,7 @@ Public Class ImportTests
         End Try
         Assert.Contains("Unlisted Run Co", File.ReadAllText(Path.Combine(S.Store, "4620816365", "Customer.json")))
     End Sub
+
     ' Auto applied credit memos: one whose split names an open invoice is applied to that invoice,
     ' not the oldest; with "matching amounts first", one equal to a balance pays that invoice.
     <Fact>
