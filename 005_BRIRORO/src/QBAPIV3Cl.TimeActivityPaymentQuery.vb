@@ -196,9 +196,12 @@ Partial Public Class QBAPIV3Cl
 
                             If String.IsNullOrEmpty(pModTimeFrom) Then  ' No time (day increment). Will not allow a time less than (it is greater than a day).
                                 ' Unlike TxnDate, the date text goes in as typed and is only
-                                ' escaped. When a mod time is also given, no lower bound is added
-                                ' here.
+                                ' escaped. When a mod time is also given, the bound is the date
+                                ' and time together.
                                 sSQL = sSQL & sWhere & "MetaData.LastUpdatedTime >= '" & CommonStubNew.EscapeQBOFld(pModDateFrom) & "' "
+                                sWhere = " AND "
+                            Else
+                                sSQL = sSQL & sWhere & "MetaData.LastUpdatedTime >= '" & Replace(Format(CDate(pModDateFrom & " " & pModTimeFrom), "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
                                 sWhere = " AND "
                             End If
 
@@ -211,6 +214,9 @@ Partial Public Class QBAPIV3Cl
                         Else
                             If String.IsNullOrEmpty(pModTimeTo) Then  ' no time given so a range by day
                                 sSQL = sSQL & sWhere & "MetaData.LastUpdatedTime <= '" & CommonStubNew.EscapeQBOFld(pModDateTo) & "' "
+                                sWhere = " AND "
+                            Else
+                                sSQL = sSQL & sWhere & "MetaData.LastUpdatedTime <= '" & Replace(Format(CDate(pModDateTo & " " & pModTimeTo), "yyyy-MM-dd HH:mm:ss"), " ", "T") & "' "
                                 sWhere = " AND "
                             End If
                         End If

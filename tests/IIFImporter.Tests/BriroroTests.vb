@@ -297,6 +297,16 @@ Public Class BriroroTests
         Assert.Empty(Found)
     End Sub
 
+    ' Time activities asked for by a change date and time come back only when changed within them.
+    <Fact>
+    Public Sub TimeActivitiesAreFoundByTheirLastUpdatedDateAndTime()
+        QBAPIV3Cl.TheDataService.Add(New TimeActivity With {.Description = "Work"})
+        Dim Reason As String = "", Tomorrow As String = Date.Today.AddDays(1).ToString("yyyy-MM-dd")
+        Assert.Empty(QBAPIV3Cl.QBAPITimeActivityQuerySub(pModDateFrom:=Tomorrow, pModTimeFrom:="08:00:00", pOutReason:=Reason))
+        Assert.Empty(QBAPIV3Cl.QBAPITimeActivityQuerySub(pModDateTo:=Date.Today.AddDays(-1).ToString("yyyy-MM-dd"), pModTimeTo:="23:00:00", pOutReason:=Reason))
+        Assert.Single(QBAPIV3Cl.QBAPITimeActivityQuerySub(pModDateFrom:=Date.Today.ToString("yyyy-MM-dd"), pModTimeFrom:="00:00:00", pModDateTo:=Tomorrow, pModTimeTo:="08:00:00", pOutReason:=Reason))
+    End Sub
+
     ' A sales tax code found by name comes back with its name in the name list.
     <Fact>
     Public Sub ASalesTaxCodeFoundByNameGivesItsName()
