@@ -352,9 +352,9 @@ Partial Public Class QBAPIV3Cl
 			End If
 
 
-			' By default no line is built. The payment is either returned unsent, or sent without
-			' lines when pDoQBReq is set.
-			If Not pDoNotAddLine Then
+			' With pDoNotAddLine set no line is built. The payment is either returned unsent, or
+			' sent without lines when pDoQBReq is set.
+			If pDoNotAddLine Then
 				If Not pDoQBReq Then
 					IsOk = True
 					GoTo DoExit

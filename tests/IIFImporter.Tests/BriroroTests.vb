@@ -307,6 +307,17 @@ Public Class BriroroTests
         Assert.Single(QBAPIV3Cl.QBAPITimeActivityQuerySub(pModDateFrom:=Date.Today.ToString("yyyy-MM-dd"), pModTimeFrom:="00:00:00", pModDateTo:=Tomorrow, pModTimeTo:="08:00:00", pOutReason:=Reason))
     End Sub
 
+    ' A payment for a paid invoice, as the import sends it (PAID=Y, "Mark Invoice Paid via
+    ' Payment"), is linked to that invoice and pays it.
+    <Fact>
+    Public Sub APaymentForAPaidInvoicePaysThatInvoice()
+        Dim Reason As String = "", Id As String = "", Pmt As Payment = Nothing, Sent As Payment = Nothing
+        Assert.True(Com.CustomerAddSub("Acme Stores", pOutListID:=Id, pOutReason:=Reason), Reason)
+        Dim Inv As Invoice = QBAPIV3Cl.TheDataService.Add(New Invoice With {.DocNumber = "I-1", .CustomerRef = New ReferenceType With {.Value = Id}, .Line = {New Line With {.Amount = 50D, .AmountSpecified = True}}})
+        Assert.True(Com.ReceivePaymentAddSub(Pmt, "", Id, "2024-03-01", "I-1", "50", pAutoApply:="BYTXNID", pTxnID:=Inv.Id, pOutRetObj:=Sent, pDoQBReq:=True, pOutReason:=Reason), Reason)
+        Assert.Equal(0D, QBAPIV3Cl.QBAPIInvoiceQuerySub(pId:=Inv.Id, pOutReason:=Reason).Single().Balance)
+    End Sub
+
     ' A sales tax code found by name comes back with its name in the name list.
     <Fact>
     Public Sub ASalesTaxCodeFoundByNameGivesItsName()
