@@ -259,7 +259,7 @@ Partial Public Class QBAPIV3Cl
 
 
                     If pTypeStr <> "" Then
-                        theSQL += AddCriteria & " Type='" & EscapeQBOFld(pTypeStr) & "' "
+                        theSQL += AddCriteria & " Type" & If(pTypeNot, "<>", "=") & "'" & EscapeQBOFld(pTypeStr) & "' "
                         AddCriteria = " AND "
 
                     End If

@@ -318,6 +318,15 @@ Public Class BriroroTests
         Assert.Equal(0D, QBAPIV3Cl.QBAPIInvoiceQuerySub(pId:=Inv.Id, pOutReason:=Reason).Single().Balance)
     End Sub
 
+    ' An item query that excludes one type gives the items of the other types.
+    <Fact>
+    Public Sub AnItemQueryExcludingATypeGivesTheOtherItems()
+        QBAPIV3Cl.TheDataService.Add(New Item With {.Name = "Hourly Work", .Type = ItemTypeEnum.Service, .TypeSpecified = True})
+        QBAPIV3Cl.TheDataService.Add(New Item With {.Name = "Box", .Type = ItemTypeEnum.NonInventory, .TypeSpecified = True})
+        Dim Reason As String = ""
+        Assert.Equal("Box", QBAPIV3Cl.QBAPIItemQuerySub("", pTypeStr:="Service", pTypeNot:=True, pOutReason:=Reason).Single().Name)
+    End Sub
+
     ' A sales tax code found by name comes back with its name in the name list.
     <Fact>
     Public Sub ASalesTaxCodeFoundByNameGivesItsName()
