@@ -498,14 +498,13 @@ theJEExit:
         End Try
 
         Try
-            ' lStartPos is still 1 here, so EndNdx equals Val(lmaxVal). A non-numeric pMaxResults
-            ' gives Val 0.
-            Dim EndNdx As Integer = lStartPos + Val(lmaxVal) - 1
+            ' lStartPos is still 1 here, so EndNdx allows 100,000 pages of Val(lmaxVal) rows. A
+            ' non-numeric pMaxResults gives Val 0, and then nothing is fetched.
+            Dim EndNdx As Integer = lStartPos + Val(lmaxVal) * 100000 - 1
             Dim maxVal As Integer = Val(lmaxVal)
 
-            ' With the values computed above this loop runs exactly once. For example, lmaxVal
-            ' "1000" gives EndNdx 1000 and Step 1000, so only lStartPos 1 is fetched and the
-            ' result is capped at one page of lmaxVal rows.
+            ' Page after page is fetched until one comes back empty. For example, lmaxVal "1000"
+            ' fetches from lStartPos 1, 1001, 2001 and so on.
             For lStartPos = 1 To EndNdx Step maxVal
                 lRetSQL = Replace(Replace(strSQL, "%max%", lmaxVal), "%start%", lStartPos)
 
@@ -528,6 +527,8 @@ theJEExit:
                         End If
                     Next
 
+                Else
+                    Exit For
                 End If
                 lDebugStr = "AB API Bill Payment Query Sub - Loop 1 Start=" & lStartPos & " Max=" & lmaxVal & " Sql=" & lRetSQL
 

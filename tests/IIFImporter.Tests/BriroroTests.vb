@@ -327,6 +327,16 @@ Public Class BriroroTests
         Assert.Equal("Box", QBAPIV3Cl.QBAPIItemQuerySub("", pTypeStr:="Service", pTypeNot:=True, pOutReason:=Reason).Single().Name)
     End Sub
 
+    ' A bill payment query whose matches fill more than one page gives them all.
+    <Fact>
+    Public Sub BillPaymentsBeyondTheFirstPageAreFound()
+        For Each DocNum As String In {"BP-1", "BP-2", "BP-3"}
+            QBAPIV3Cl.TheDataService.Add(New BillPayment With {.DocNumber = DocNum})
+        Next
+        Dim Reason As String = ""
+        Assert.Equal(3, QBAPIV3Cl.QBAPIBillPaymentQuerySub(pMaxResults:="2", pOutReason:=Reason).Count)
+    End Sub
+
     ' A sales tax code found by name comes back with its name in the name list.
     <Fact>
     Public Sub ASalesTaxCodeFoundByNameGivesItsName()
