@@ -288,7 +288,7 @@ ListDisplayModSubERRORMod:
     ''' Only active customer types go into pColl. Returns True when at least one active type was
     ''' found.
     ''' </summary>
-    Public Function CustomerTypeQuerySub(Optional ByVal pName As String = "", Optional ByVal pListID As String = "", Optional ByVal pActive As ENActiveStatus = ENActiveStatus.asAll, Optional ByRef pColl As Collection = Nothing, Optional pOutLO As List(Of Intuit.Ipp.Data.CustomerType) = Nothing, Optional ByRef pOutRet As Intuit.Ipp.Data.CustomerType = Nothing, Optional ByRef pOutListID As String = "", Optional ByRef pOutName As String = "", Optional ByRef pOutReason As String = "") As Boolean
+    Public Function CustomerTypeQuerySub(Optional ByVal pName As String = "", Optional ByVal pListID As String = "", Optional ByVal pActive As ENActiveStatus = ENActiveStatus.asAll, Optional ByRef pColl As Collection = Nothing, Optional ByRef pOutLO As List(Of Intuit.Ipp.Data.CustomerType) = Nothing, Optional ByRef pOutRet As Intuit.Ipp.Data.CustomerType = Nothing, Optional ByRef pOutListID As String = "", Optional ByRef pOutName As String = "", Optional ByRef pOutReason As String = "") As Boolean
         Dim vLocalIOCount2 As Integer = 0 'ok to comment out
         Dim vLocalIOCount3 As Integer = 0 'ok to comment out
         Dim vLocalQBOEIOCount As Integer = 0 'ok to comment out 

@@ -346,6 +346,15 @@ Public Class BriroroTests
         Assert.Equal("Tax", Names(0))
     End Sub
 
+    ' Customer types asked for come back in the caller's list.
+    <Fact>
+    Public Sub CustomerTypesComeBackInTheCallersList()
+        QBAPIV3Cl.TheDataService.Add(New CustomerType With {.Name = "Retail", .Active = True})
+        Dim Types As List(Of CustomerType) = Nothing, Reason As String = ""
+        Assert.True(Com.CustomerTypeQuerySub("Retail", pOutLO:=Types, pOutReason:=Reason), Reason)
+        Assert.Equal("Retail", Types?.Single().Name)
+    End Sub
+
     ' With the special-character options checked, the first pass sends the prepared request.
     <Fact>
     Public Sub ARequestWithTheSpecialCharacterOptionsSendsThePreparedRequest()
