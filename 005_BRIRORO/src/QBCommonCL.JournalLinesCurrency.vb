@@ -203,11 +203,12 @@ L1:
                 vCnt = QBAPIV3Cl.CompanyCurrencyNameAR.Length
                 Array.Copy(QBAPIV3Cl.CompanyCurrencyNameAR, pFNAR, vCnt)
                 Array.Copy(QBAPIV3Cl.CompanyCurrencyNameAR, pNmAR, vCnt)
-                ' Array.Copy takes vCnt from the name array, so the code and active arrays must be
-                ' at least as long. A shorter one raises an exception, which the Catch below
+                ' Array.Copy takes vCnt from the name array, so the code, active and id arrays must
+                ' be at least as long. A shorter one raises an exception, which the Catch below
                 ' reports while the result stays False.
                 Array.Copy(QBAPIV3Cl.CompanyCurrencyCodeAR, pCodeAR, vCnt)
                 Array.Copy(QBAPIV3Cl.CompanyCurrencyActiveBolAR, pOutActiveAR, vCnt)
+                Array.Copy(QBAPIV3Cl.CompanyCurrencyIDAR, pOutIDAR, vCnt)
             End If
             ' The result is True only when the query returned at least one currency.
             CurrencyQuerySub = vCompanyCurrencyRetList IsNot Nothing AndAlso vCompanyCurrencyRetList.Count > 0

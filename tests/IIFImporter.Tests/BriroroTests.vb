@@ -355,6 +355,15 @@ Public Class BriroroTests
         Assert.Equal("Retail", Types?.Single().Name)
     End Sub
 
+    ' The currencies come back with their ids.
+    <Fact>
+    Public Sub CurrenciesComeBackWithTheirIds()
+        Dim Euro As CompanyCurrency = QBAPIV3Cl.TheDataService.Add(New CompanyCurrency With {.Code = "EUR", .Name = "Euro", .Active = True})
+        Dim Ids() As String = Nothing, Reason As String = ""
+        Assert.True(Com.CurrencyQuerySub(pOutIDAR:=Ids, pOutReason:=Reason), Reason)
+        Assert.Equal(Euro.Id, Ids(0))
+    End Sub
+
     ' With the special-character options checked, the first pass sends the prepared request.
     <Fact>
     Public Sub ARequestWithTheSpecialCharacterOptionsSendsThePreparedRequest()
