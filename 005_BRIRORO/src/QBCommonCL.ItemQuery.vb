@@ -86,6 +86,7 @@ Partial Public Class QBCommonCL
         Dim Cnt As Integer = 0
         Dim SqNum As Short
         Dim WhereStr As String
+        Dim IdSqlStr As String = ""
 
         Dim Quit As Boolean
 
@@ -198,11 +199,14 @@ Partial Public Class QBCommonCL
         If pListID <> "" Then
             ItemQuery.Id = pListID
         Else
-            If Len(pListIDAR) Then
+            If Not CommonStubNew.aIsNothingOrEmpty(pListIDAR) Then
                 Quit = True
+                ' The ids go to the query as one list, e.g. Id IN ('4','7').
                 For Ndx = 0 To UBound(pListIDAR)
                     ItemQuery.Id = pListIDAR(Ndx)
+                    IdSqlStr &= IIf(Ndx = 0, "SELECT * FROM Item WHERE Id IN (", ",") & "'" & CommonStubNew.EscapeQBOFld(ItemQuery.Id) & "'"
                 Next Ndx
+                IdSqlStr &= ")"
             Else
                 If pName <> "" Then
                     If pMatchCriteria < 0 Then
@@ -242,9 +246,9 @@ SkipCase:
         ' no remaining items.
         Do While ItemCountRem <> 0
             ' Only the name, ListID, type, name type, created-from date and the add-to-array flag
-            ' go to the query. The OR-type list, created-to date and subname match are applied to
-            ' each returned item below.
-            ItemsRetList = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, "", False, pType, pNameTypeStr, Nothing, True, True, False, ENMatchCriterion.mcNone, "", "", False, "", False, Nothing, 0, -33, CType(-3, ItemTypeEnum), Nothing, Nothing, pAddToARandCollection, "", "", "", "", "", "", pFromCreatedDate, "", "", "", False, "", pOutReason)
+            ' go to the query, or the ids alone when a list of them is given. The OR-type list,
+            ' created-to date and subname match are applied to each returned item below.
+            ItemsRetList = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, IdSqlStr, False, pType, pNameTypeStr, Nothing, True, True, False, ENMatchCriterion.mcNone, "", "", False, "", False, Nothing, 0, -33, CType(-3, ItemTypeEnum), Nothing, Nothing, pAddToARandCollection, "", "", "", "", "", "", pFromCreatedDate, "", "", "", False, "", pOutReason)
             If UseBulk Then
                 If DoingQBOE = False Then
                     IterationIDStr = Response.iteratorID

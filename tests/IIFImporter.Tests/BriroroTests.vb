@@ -364,6 +364,16 @@ Public Class BriroroTests
         Assert.Equal(Euro.Id, Ids(0))
     End Sub
 
+    ' Items asked for by a list of ids come back as just those.
+    <Fact>
+    Public Sub ItemsAreFoundByAnIdListAlone()
+        AddSaleables()
+        Dim Reason As String = "", Id As String = "", Found As List(Of Item) = Nothing
+        Assert.True(Com.ItemServiceAddSub("Gadget", "A gadget", "5", "Sales", pOutId:=Id, pOutReason:=Reason), Reason)
+        Assert.True(Com.ItemQuerySub(pListIDAR:={Id}, pOutItemsLO:=Found, pOutReason:=Reason), Reason)
+        Assert.Equal("Gadget", Found.Single().Name)
+    End Sub
+
     ' With the special-character options checked, the first pass sends the prepared request.
     <Fact>
     Public Sub ARequestWithTheSpecialCharacterOptionsSendsThePreparedRequest()
