@@ -160,11 +160,14 @@ Partial Public Class QBCommonCL
             ' matching on name, use in query
         End If
 
-        If Len(pListIDAR) Then
+        If Not aIsNothingOrEmpty(pListIDAR) Then
             lUseListIDAR = True
+            ' The ids go to the query as one list, e.g. Id IN ('4','7').
             For i = 0 To UBound(pListIDAR)
                 lItem.Id = pListIDAR(i)
+                lListIDS &= IIf(i = 0, "SELECT * FROM Item WHERE Id IN (", ",") & "'" & EscapeQBOFld(lItem.Id) & "'"
             Next
+            lListIDS &= ")"
         Else
             QBAddVal(lItem.Id, pListID)
         End If
@@ -178,7 +181,7 @@ Partial Public Class QBCommonCL
         Else
             FullName = ""
         End If
-        lItems = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, , , , , , , , , , FullName, , , , , , , , , , , , , , pFromModDate, , , , , , , , , , pOutReason)
+        lItems = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, lListIDS, , , , , , , , , FullName, , , , , , , , , , , , , , pFromModDate, , , , , , , , , , pOutReason)
         If lItems Is Nothing OrElse lItems.Count = 0 Then
             pOutReason = "Return is nothing or empty"
         Else

@@ -368,10 +368,12 @@ Public Class BriroroTests
     <Fact>
     Public Sub ItemsAreFoundByAnIdListAlone()
         AddSaleables()
-        Dim Reason As String = "", Id As String = "", Found As List(Of Item) = Nothing
+        Dim Reason As String = "", Id As String = "", Found As List(Of Item) = Nothing, Col As Collection = Nothing
         Assert.True(Com.ItemServiceAddSub("Gadget", "A gadget", "5", "Sales", pOutId:=Id, pOutReason:=Reason), Reason)
         Assert.True(Com.ItemQuerySub(pListIDAR:={Id}, pOutItemsLO:=Found, pOutReason:=Reason), Reason)
         Assert.Equal("Gadget", Found.Single().Name)
+        Assert.True(Com.ItemInventoryQuerySub(pListIDAR:={Id}, pCol:=Col, pOutReason:=Reason), Reason)
+        Assert.Equal("Gadget", Col.Cast(Of Item).Single().Name)
     End Sub
 
     ' With the special-character options checked, the first pass sends the prepared request.
