@@ -27,7 +27,8 @@ Partial Public Class QBCommonCL
         ReDim pAR(t)
         QBOpen("", True, False, "", False, True, "XML", "")
         QBAPIV3Cl.ItemServiceRetList = QBAPIV3Cl.QBAPIItemQuerySub(CStr(pItem), CStr(pListID), "", False, -1, "", Nothing, True, True, False, -4, "", "", False, "", False, Nothing, 0, -33, -3, Nothing, Nothing, False, "", "", "", "", "", "", "", "", "", "", False, "", pOutReason)
-        Response = ResponseMsgSetD.ResponseList(0)
+        ' Only a desktop session fills ResponseMsgSetD; the online query above leaves it Nothing.
+        If ResponseMsgSetD IsNot Nothing Then Response = ResponseMsgSetD.ResponseList(0)
         If QBAPIV3Cl.ItemServiceRetList IsNot Nothing Then
             ' True whenever a list comes back, even an empty one. On error the result stays False.
             ItemServiceQuerySub = True

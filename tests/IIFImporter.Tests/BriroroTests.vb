@@ -376,6 +376,15 @@ Public Class BriroroTests
         Assert.Equal("Gadget", Col.Cast(Of Item).Single().Name)
     End Sub
 
+    ' An item service query finds the item by name.
+    <Fact>
+    Public Sub AnItemServiceQueryFindsTheItemByName()
+        AddSaleables()
+        Dim Reason As String = "", Col As Collection = Nothing
+        Assert.True(Com.ItemServiceQuerySub("Widget", pCol:=Col, pOutReason:=Reason), Reason)
+        Assert.Equal("Widget", Col.Cast(Of Item).Single().Name)
+    End Sub
+
     ' With the special-character options checked, the first pass sends the prepared request.
     <Fact>
     Public Sub ARequestWithTheSpecialCharacterOptionsSendsThePreparedRequest()
