@@ -19,14 +19,22 @@ Partial Public Class QBCommonCL
         Dim lIndex As Integer
         On Error GoTo ErrHandler
         Dim t As Integer
+        Dim lIdSql As String = ""
         pOutReason = ""
         CommonStubNew.fnDebug("Item Service QuerySub entered " & pItem, 5, False, True, True, False, False)
         CommonStubNew.CollectionClear(pCol)
         pOutRetObj = Nothing
         t = 0
         ReDim pAR(t)
+        If Not CommonStubNew.aIsNothingOrEmpty(pListIDAR) Then
+            ' The ids go to the query as one list, e.g. Id IN ('4','7').
+            For Each lId As String In pListIDAR
+                lIdSql &= IIf(lIdSql = "", "SELECT * FROM Item WHERE Id IN (", ",") & "'" & CommonStubNew.EscapeQBOFld(lId) & "'"
+            Next
+            lIdSql &= ")"
+        End If
         QBOpen("", True, False, "", False, True, "XML", "")
-        QBAPIV3Cl.ItemServiceRetList = QBAPIV3Cl.QBAPIItemQuerySub(CStr(pItem), CStr(pListID), "", False, -1, "", Nothing, True, True, False, -4, "", "", False, "", False, Nothing, 0, -33, -3, Nothing, Nothing, False, "", "", "", "", "", "", "", "", "", "", False, "", pOutReason)
+        QBAPIV3Cl.ItemServiceRetList = QBAPIV3Cl.QBAPIItemQuerySub(CStr(pItem), CStr(pListID), lIdSql, False, -1, "", Nothing, True, True, False, -4, "", "", False, "", False, Nothing, 0, -33, -3, Nothing, Nothing, False, "", "", "", "", "", "", "", "", "", "", False, "", pOutReason)
         ' Only a desktop session fills ResponseMsgSetD; the online query above leaves it Nothing.
         If ResponseMsgSetD IsNot Nothing Then Response = ResponseMsgSetD.ResponseList(0)
         If QBAPIV3Cl.ItemServiceRetList IsNot Nothing Then

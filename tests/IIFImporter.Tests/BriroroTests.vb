@@ -374,6 +374,8 @@ Public Class BriroroTests
         Assert.Equal("Gadget", Found.Single().Name)
         Assert.True(Com.ItemInventoryQuerySub(pListIDAR:={Id}, pCol:=Col, pOutReason:=Reason), Reason)
         Assert.Equal("Gadget", Col.Cast(Of Item).Single().Name)
+        Assert.True(Com.ItemServiceQuerySub(pListIDAR:={Id}, pCol:=Col, pOutReason:=Reason), Reason)
+        Assert.Equal("Gadget", Col.Cast(Of Item).Single().Name)
     End Sub
 
     ' An item service query finds the item by name.
