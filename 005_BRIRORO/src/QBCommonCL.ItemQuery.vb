@@ -221,12 +221,14 @@ Partial Public Class QBCommonCL
                 End If
                 If pFromModDate <> "" Or pToModDate <> "" Then
                     If pFromModTime <> "" Then
-                        ' This builds the form year-MM-dd HH:mm:ss, with month, day and time parts
-                        ' padded to two digits.
-                        WhereStr = Year(pFromModDate) & "-" & Format(Month(pFromModDate), "00") & "-" & Format(DateAndTime.Day(pFromModDate), "00") & " " & Format(Hour(pFromModTime), "00") & ":" & Format(Minute(pFromModTime), "00") & ":" & Format(Second(pFromModTime), "00")
+                        ' The date goes on as year-MM-dd and the time as HH:mm:ss, which the query
+                        ' joins with a space, with month, day and time parts padded to two digits.
+                        pFromModDate = Year(pFromModDate) & "-" & Format(Month(pFromModDate), "00") & "-" & Format(DateAndTime.Day(pFromModDate), "00")
+                        pFromModTime = Format(Hour(pFromModTime), "00") & ":" & Format(Minute(pFromModTime), "00") & ":" & Format(Second(pFromModTime), "00")
                     End If
                     If pToModTime <> "" Then
-                        WhereStr = Year(pToModDate) & "-" & Format(Month(pToModDate), "00") & "-" & Format(DateAndTime.Day(pToModDate), "00") & " " & Format(Hour(pToModTime), "00") & ":" & Format(Minute(pToModTime), "00") & ":" & Format(Second(pToModTime), "00")
+                        pToModDate = Year(pToModDate) & "-" & Format(Month(pToModDate), "00") & "-" & Format(DateAndTime.Day(pToModDate), "00")
+                        pToModTime = Format(Hour(pToModTime), "00") & ":" & Format(Minute(pToModTime), "00") & ":" & Format(Second(pToModTime), "00")
                     End If
 
                     GoTo SkipCase
@@ -245,10 +247,11 @@ SkipCase:
         ' after the first batch ends the loop. In bulk mode it repeats until the response reports
         ' no remaining items.
         Do While ItemCountRem <> 0
-            ' Only the name, ListID, type, name type, created-from date and the add-to-array flag
-            ' go to the query, or the ids alone when a list of them is given. The OR-type list,
-            ' created-to date and subname match are applied to each returned item below.
-            ItemsRetList = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, IdSqlStr, False, pType, pNameTypeStr, Nothing, True, True, False, ENMatchCriterion.mcNone, "", "", False, "", False, Nothing, 0, -33, CType(-3, ItemTypeEnum), Nothing, Nothing, pAddToARandCollection, "", "", "", "", "", "", pFromCreatedDate, "", "", "", False, "", pOutReason)
+            ' Only the name, ListID, type, name type, modified dates, created-from date and the
+            ' add-to-array flag go to the query, or the ids alone when a list of them is given. The
+            ' OR-type list, created-to date and subname match are applied to each returned item
+            ' below.
+            ItemsRetList = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, IdSqlStr, False, pType, pNameTypeStr, Nothing, True, True, False, ENMatchCriterion.mcNone, "", "", False, "", False, Nothing, 0, -33, CType(-3, ItemTypeEnum), Nothing, Nothing, pAddToARandCollection, "", "", pFromModDate, pFromModTime, pToModDate, pToModTime, pFromCreatedDate, "", "", "", False, "", pOutReason)
             If UseBulk Then
                 If DoingQBOE = False Then
                     IterationIDStr = Response.iteratorID

@@ -387,6 +387,17 @@ Public Class BriroroTests
         Assert.Equal("Widget", Col.Cast(Of Item).Single().Name)
     End Sub
 
+    ' Items asked for by a change date and time come back only when changed within them.
+    <Fact>
+    Public Sub ItemsAreFoundByTheirLastUpdatedDate()
+        AddSaleables()
+        Dim Reason As String = "", Found As List(Of Item) = Nothing, Before As Date = Now.AddHours(-1)
+        Com.ItemQuerySub(pToModDate:=Format(Before, "yyyy-MM-dd"), pToModTime:=Format(Before, "HH:mm:ss"), pOutItemsLO:=Found, pOutReason:=Reason)
+        Assert.Empty(Found)
+        Assert.True(Com.ItemQuerySub(pFromModDate:=Format(Before, "yyyy-MM-dd"), pFromModTime:=Format(Before, "HH:mm:ss"), pOutItemsLO:=Found, pOutReason:=Reason), Reason)
+        Assert.Equal("Widget", Found.Single().Name)
+    End Sub
+
     ' With the special-character options checked, the first pass sends the prepared request.
     <Fact>
     Public Sub ARequestWithTheSpecialCharacterOptionsSendsThePreparedRequest()
