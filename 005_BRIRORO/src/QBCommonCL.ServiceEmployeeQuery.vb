@@ -34,7 +34,7 @@ Partial Public Class QBCommonCL
             lIdSql &= ")"
         End If
         QBOpen("", True, False, "", False, True, "XML", "")
-        QBAPIV3Cl.ItemServiceRetList = QBAPIV3Cl.QBAPIItemQuerySub(CStr(pItem), CStr(pListID), lIdSql, False, -1, "", Nothing, True, True, False, -4, "", "", False, "", False, Nothing, 0, -33, -3, Nothing, Nothing, False, "", "", "", "", "", "", "", "", "", "", False, "", pOutReason)
+        QBAPIV3Cl.ItemServiceRetList = QBAPIV3Cl.QBAPIItemQuerySub(CStr(pItem), CStr(pListID), lIdSql, False, -1, "", Nothing, True, True, False, -4, "", "", False, "", False, Nothing, 0, -33, -3, Nothing, Nothing, False, "", "", CStr(pFromModDate), "", CStr(pToModDate), "", CStr(pFromCreatedDate), CStr(pToCreatedDate), "", "", False, "", pOutReason)
         ' Only a desktop session fills ResponseMsgSetD; the online query above leaves it Nothing.
         If ResponseMsgSetD IsNot Nothing Then Response = ResponseMsgSetD.ResponseList(0)
         If QBAPIV3Cl.ItemServiceRetList IsNot Nothing Then

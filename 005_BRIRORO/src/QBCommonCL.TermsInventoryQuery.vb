@@ -181,7 +181,7 @@ Partial Public Class QBCommonCL
         Else
             FullName = ""
         End If
-        lItems = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, lListIDS, , , , , , , , , FullName, , , , , , , , , , , , , , pFromModDate, , , , , , , , , , pOutReason)
+        lItems = QBAPIV3Cl.QBAPIItemQuerySub(pName, pListID, lListIDS, , , , , , , , , FullName, , , , , , , , , , , , , , pFromModDate, pFromModTime, pToModDate, pToModTime, pFromCreatedDate, pToCreatedDate, , , , , pOutReason)
         If lItems Is Nothing OrElse lItems.Count = 0 Then
             pOutReason = "Return is nothing or empty"
         Else

@@ -396,6 +396,11 @@ Public Class BriroroTests
         Assert.Empty(Found)
         Assert.True(Com.ItemQuerySub(pFromModDate:=Format(Before, "yyyy-MM-dd"), pFromModTime:=Format(Before, "HH:mm:ss"), pOutItemsLO:=Found, pOutReason:=Reason), Reason)
         Assert.Equal("Widget", Found.Single().Name)
+        Dim Col As Collection = Nothing
+        Com.ItemInventoryQuerySub(pToModDate:=Format(Before, "yyyy-MM-dd"), pToModTime:=Format(Before, "HH:mm:ss"), pCol:=Col)
+        Assert.Empty(Col)
+        Assert.True(Com.ItemServiceQuerySub(pToModDate:=Format(Now.AddDays(-1), "yyyy-MM-dd"), pCol:=Col, pOutReason:=Reason), Reason)
+        Assert.Empty(Col)
     End Sub
 
     ' With the special-character options checked, the first pass sends the prepared request.
