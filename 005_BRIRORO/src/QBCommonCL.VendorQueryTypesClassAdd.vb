@@ -77,16 +77,16 @@ Partial Public Class QBCommonCL
                 If pFromModDate <> "" Then
                     If pFromModTime <> "" Then pTimeToModTimeToModTimeStr = "T" & pFromModTime
 
-                    pFromDateTimeToModDateStr = pFromModDate & "T" & pFromModTime
+                    pFromDateTimeToModDateStr = pFromModDate & " " & pFromModTime
                 End If
 
                 pFromTimeToModTimeStr = ""
                 pTimeToModTimeToModTimeStr = ""
                 If pToModDate <> "" Then
                     If pToModTime <> "" Then pTimeToModTimeToModTimeStr = "T" & pToModTime
-                    ' The value is the date, then "T", then the time. With an empty time the
-                    ' string ends in a bare "T".
-                    pFromTimeToModTimeStr = pToModDate & "T" & pToModTime
+                    ' The value is the date, a space, then the time, which the query reads as one
+                    ' date and time. With an empty time it is the date alone.
+                    pFromTimeToModTimeStr = pToModDate & " " & pToModTime
                 End If
 
                 VendorRetList = QBAPIV3Cl.QBAPIVendorQuerySub(pName, pListID, pDateTimeCreateFromStr, pDateTimeCreateToStr, pFromDateTimeToModDateStr, pFromTimeToModTimeStr, "", "", Nothing, pOutReason)

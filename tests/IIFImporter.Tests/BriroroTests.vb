@@ -403,6 +403,15 @@ Public Class BriroroTests
         Assert.Empty(Col)
     End Sub
 
+    ' Vendors asked for by a change date alone come back when changed since then.
+    <Fact>
+    Public Sub VendorsAreFoundByAChangeDateAlone()
+        Dim Reason As String = "", Found As Vendor = Nothing
+        Assert.True(Com.VendorAddSub("Paper Mill", pOutReason:=Reason), Reason)
+        Assert.True(Com.VendorQuerySub(pFromModDate:=Format(Now.AddDays(-1), "yyyy-MM-dd"), pOutRetObj:=Found, pOutReason:=Reason), Reason)
+        Assert.Equal("Paper Mill", Found.DisplayName)
+    End Sub
+
     ' With the special-character options checked, the first pass sends the prepared request.
     <Fact>
     Public Sub ARequestWithTheSpecialCharacterOptionsSendsThePreparedRequest()
