@@ -189,8 +189,10 @@ Recheck:
                         End If
                         If pModTimeFrom = "" Then
                             Sql = Sql & PWhere & "MetaData.LastUpdatedTime >= '" & QBOQueryText(pModDateFrom) & "' "
-                            PWhere = " AND "
+                        Else
+                            Sql = Sql & PWhere & "MetaData.LastUpdatedTime >= '" & Replace(Format(CDate(pModDateFrom & " " & pModTimeFrom), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                         End If
+                        PWhere = " AND "
                     End If
                     If pModDateTo <> "" Then
                         If Not IsDate(pModDateTo) Then
@@ -199,8 +201,10 @@ Recheck:
                         End If
                         If pModTimeTo = "" Then
                             Sql = Sql & PWhere & "MetaData.LastUpdatedTime <= '" & QBOQueryText(pModDateTo) & "' "
-                            PWhere = " AND "
+                        Else
+                            Sql = Sql & PWhere & "MetaData.LastUpdatedTime <= '" & Replace(Format(CDate(pModDateTo & " " & pModTimeTo), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                         End If
+                        PWhere = " AND "
                     End If
 
                 Else
@@ -493,8 +497,11 @@ Recheck:
                             ' The date is checked with IsDate but sent as given, escaped, and is
                             ' not reformatted like the transaction dates.
                             Sql = Sql & PWhere & "MetaData.LastUpdatedTime >= '" & QBOQueryText(pModDateFrom) & "' "
-                            PWhere = " AND "
+                        Else
+                            ' With a time, the date and the time are sent as one date-time.
+                            Sql = Sql & PWhere & "MetaData.LastUpdatedTime >= '" & Replace(Format(CDate(pModDateFrom & " " & pModTimeFrom), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                         End If
+                        PWhere = " AND "
                     End If
 
                     If pModDateTo <> "" Then
@@ -504,8 +511,10 @@ Recheck:
                         End If
                         If pModTimeTo = "" Then
                             Sql = Sql & PWhere & "MetaData.LastUpdatedTime <= '" & QBOQueryText(pModDateTo) & "' "
-                            PWhere = " AND "
+                        Else
+                            Sql = Sql & PWhere & "MetaData.LastUpdatedTime <= '" & Replace(Format(CDate(pModDateTo & " " & pModTimeTo), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                         End If
+                        PWhere = " AND "
                     End If
                 Else
                     If pName = "" And pId = "" And pDocNum = "" And pIDAR Is Nothing Then

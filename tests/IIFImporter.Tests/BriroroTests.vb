@@ -337,6 +337,20 @@ Public Class BriroroTests
         Assert.Equal(3, QBAPIV3Cl.QBAPIBillPaymentQuerySub(pMaxResults:="2", pOutReason:=Reason).Count)
     End Sub
 
+    ' Estimates and invoices asked for by a change date with a time come back only when changed
+    ' within those bounds.
+    <Fact>
+    Public Sub EstimatesAndInvoicesAreFoundByAChangeTimeOrACreateDate()
+        Dim Reason As String = "", Id As String = ""
+        Dim Yesterday As String = Date.Today.AddDays(-1).ToString("yyyy-MM-dd"), Tomorrow As String = Date.Today.AddDays(1).ToString("yyyy-MM-dd")
+        Assert.True(Com.CustomerAddSub("Acme Stores", pOutListID:=Id, pOutReason:=Reason), Reason)
+        QBAPIV3Cl.TheDataService.Add(New Estimate With {.DocNumber = "E-1", .CustomerRef = New ReferenceType With {.Value = Id}})
+        QBAPIV3Cl.TheDataService.Add(New Invoice With {.DocNumber = "I-1", .CustomerRef = New ReferenceType With {.Value = Id}})
+        Assert.Empty(QBAPIV3Cl.QBAPIEstimateQuerySub(pModDateFrom:=Tomorrow, pModTimeFrom:="08:00", pOutReason:=Reason))
+        Assert.Empty(QBAPIV3Cl.QBAPIInvoiceQuerySub(pModDateTo:=Yesterday, pModTimeTo:="23:00", pOutReason:=Reason))
+        Assert.Equal("I-1", QBAPIV3Cl.QBAPIInvoiceQuerySub(pModDateFrom:=Yesterday, pModTimeFrom:="08:00", pOutReason:=Reason).Single().DocNumber)
+    End Sub
+
     ' A sales tax code found by name comes back with its name in the name list.
     <Fact>
     Public Sub ASalesTaxCodeFoundByNameGivesItsName()
