@@ -77,10 +77,11 @@ Partial Module DoExportsM
                 PaidStatus = QBAPIV3Cl.enPaidStatus.Paid
             End If
 
-            ' The only filters passed are the transaction and modified from-dates (the query has
-            ' no create-date filter) and PaidStatus; every other criterion is empty or Nothing.
-            ' pOutReason is passed ByRef so the query can leave its own message in it.
-            InvoiceRetList = QBAPIInvoiceQuerySub("", "", "", "", "", "", "", FromDateStr, "", If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), "", "", "", Nothing, Nothing, Nothing, Nothing, Nothing, PaidStatus, "", "", Nothing, Nothing, "", False, False, "", False, pOutReason)
+            ' The only filters passed are the transaction, modified and create from-dates, the
+            ' starting-with text (matched at the start of the customer name) and PaidStatus; every
+            ' other criterion is empty or Nothing. pOutReason is passed ByRef so the query can leave
+            ' its own message in it.
+            InvoiceRetList = QBAPIInvoiceQuerySub(pDoStartingWith, "", "", "", "", "", "", FromDateStr, "", If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), "", "", "", If(pFromCreateDateTime > Date.MinValue, pFromCreateDateTime.ToString("yyyy-MM-ddTHH:mm:ss"), ""), Nothing, Nothing, Nothing, Nothing, PaidStatus, "", "", Nothing, Nothing, "", False, pDoStartingWith <> "", "", False, pOutReason)
 
             ' A missing or empty result is not an error. The service message already in pOutReason
             ' is kept after the prefix, and the function returns False with an empty outList.

@@ -18,8 +18,8 @@ Partial Module DoQueriesM
     ''' <summary>
     ''' Exports every invoice returned by one online query as delimited rows, and returns the
     ''' Boolean from the file write (boxed as Object). pOutReason collects the copied values and any
-    ''' failure text. Only pFromModDate reaches the query; the other date and "starting with"
-    ''' arguments appear only in the entry debug line.
+    ''' failure text. The from-dates and the "starting with" text (matched at the start of the
+    ''' customer name) are passed to the query.
     ''' </summary>
     Public Function DoQueryInvoices(Optional pDLM As String = ",", Optional pFromTxnDate As Date = Nothing, Optional pFromModDate As Date = Nothing, Optional pFromCreateDateTime As Date = Nothing, Optional pDoStartingWith As String = "", Optional pReasonDlm As String = "|", Optional ByRef pOutReason As String = "") As Object
         Dim RetVal As Boolean
@@ -53,7 +53,7 @@ Partial Module DoQueriesM
                 GoTo DoneExit
             End If
 
-            ' A date left at Date.MinValue passes no filter; the query has no create-date filter.
+            ' A date left at Date.MinValue passes no filter.
             FromDateToUse = If(pFromTxnDate > Date.MinValue, pFromTxnDate.ToString("yyyy-MM-dd"), "")
             LabelUpdate(qbCommon.DoingTrns & " Export Started - query " & AccntAP, Nothing, True, False, 5)
 
@@ -67,7 +67,7 @@ Partial Module DoQueriesM
 
             ' pOutReason is passed through so the query can report its own reason. That text is
             ' kept as the tail of the message below.
-            TGot = QBAPIInvoiceQuerySub("", "", "", "", "", "", "", FromDateToUse, "", If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), "", "", "", Nothing, Nothing, Nothing, Nothing, Nothing, PStatus, "", "", Nothing, Nothing, "", False, False, "", False, pOutReason)
+            TGot = QBAPIInvoiceQuerySub(pDoStartingWith, "", "", "", "", "", "", FromDateToUse, "", If(pFromModDate > Date.MinValue, pFromModDate.ToString("yyyy-MM-ddTHH:mm:ss"), ""), "", "", "", If(pFromCreateDateTime > Date.MinValue, pFromCreateDateTime.ToString("yyyy-MM-ddTHH:mm:ss"), ""), Nothing, Nothing, Nothing, Nothing, PStatus, "", "", Nothing, Nothing, "", False, pDoStartingWith <> "", "", False, pOutReason)
             ' With no invoices, RetVal stays False and no file is written.
             If TGot Is Nothing OrElse TGot.Count = 0 Then
 

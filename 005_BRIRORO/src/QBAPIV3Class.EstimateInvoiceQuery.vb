@@ -206,6 +206,15 @@ Recheck:
                         End If
                         PWhere = " AND "
                     End If
+                ElseIf pCreateDateFrom <> "" Or pCreateDateTo <> "" Then
+                    If pCreateDateFrom <> "" Then
+                        Sql = Sql & PWhere & "MetaData.CreateTime >= '" & Replace(Format(CDate(Trim(pCreateDateFrom & " " & pCreateTimeFrom)), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
+                        PWhere = " AND "
+                    End If
+                    If pCreateDateTo <> "" Then
+                        Sql = Sql & PWhere & "MetaData.CreateTime <= '" & Replace(Format(CDate(Trim(pCreateDateTo & " " & pCreateTimeTo)), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
+                        PWhere = " AND "
+                    End If
 
                 Else
                     If pName = "" And pId = "" And pDocNum = "" And pIDAR Is Nothing Then
@@ -457,9 +466,9 @@ Recheck:
                     End If
                 End If
 
-                ' Transaction dates take precedence over modification dates. When either
-                ' transaction date is given, the modification-date and ID-list branches are not
-                ' used.
+                ' Transaction dates take precedence over modification dates, and those over create
+                ' dates. When either transaction date is given, the modification-date, create-date
+                ' and ID-list branches are not used.
                 If pTxnDateFrom <> "" Or pTxnDateTo <> "" Then
                     MaxPerPage = QBOGetLimit
                     If Sql = "" Then
@@ -514,6 +523,16 @@ Recheck:
                         Else
                             Sql = Sql & PWhere & "MetaData.LastUpdatedTime <= '" & Replace(Format(CDate(pModDateTo & " " & pModTimeTo), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                         End If
+                        PWhere = " AND "
+                    End If
+                ElseIf pCreateDateFrom <> "" Or pCreateDateTo <> "" Then
+                    ' A create date is sent with its time, when one is given, as one date-time.
+                    If pCreateDateFrom <> "" Then
+                        Sql = Sql & PWhere & "MetaData.CreateTime >= '" & Replace(Format(CDate(Trim(pCreateDateFrom & " " & pCreateTimeFrom)), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
+                        PWhere = " AND "
+                    End If
+                    If pCreateDateTo <> "" Then
+                        Sql = Sql & PWhere & "MetaData.CreateTime <= '" & Replace(Format(CDate(Trim(pCreateDateTo & " " & pCreateTimeTo)), "yyyy-MM-dd HH':'mm':'ss"), " ", "T") & "' "
                         PWhere = " AND "
                     End If
                 Else

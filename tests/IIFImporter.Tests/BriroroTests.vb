@@ -337,8 +337,8 @@ Public Class BriroroTests
         Assert.Equal(3, QBAPIV3Cl.QBAPIBillPaymentQuerySub(pMaxResults:="2", pOutReason:=Reason).Count)
     End Sub
 
-    ' Estimates and invoices asked for by a change date with a time come back only when changed
-    ' within those bounds.
+    ' Estimates and invoices asked for by a change date with a time, or by a create date (with or
+    ' without a time), come back only when changed or made within those bounds.
     <Fact>
     Public Sub EstimatesAndInvoicesAreFoundByAChangeTimeOrACreateDate()
         Dim Reason As String = "", Id As String = ""
@@ -348,6 +348,8 @@ Public Class BriroroTests
         QBAPIV3Cl.TheDataService.Add(New Invoice With {.DocNumber = "I-1", .CustomerRef = New ReferenceType With {.Value = Id}})
         Assert.Empty(QBAPIV3Cl.QBAPIEstimateQuerySub(pModDateFrom:=Tomorrow, pModTimeFrom:="08:00", pOutReason:=Reason))
         Assert.Empty(QBAPIV3Cl.QBAPIInvoiceQuerySub(pModDateTo:=Yesterday, pModTimeTo:="23:00", pOutReason:=Reason))
+        Assert.Empty(QBAPIV3Cl.QBAPIEstimateQuerySub(pCreateDateTo:=Yesterday, pCreateTimeTo:="23:00", pOutReason:=Reason))
+        Assert.Empty(QBAPIV3Cl.QBAPIInvoiceQuerySub(pCreateDateFrom:=Tomorrow, pOutReason:=Reason))
         Assert.Equal("I-1", QBAPIV3Cl.QBAPIInvoiceQuerySub(pModDateFrom:=Yesterday, pModTimeFrom:="08:00", pOutReason:=Reason).Single().DocNumber)
     End Sub
 

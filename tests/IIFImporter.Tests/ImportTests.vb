@@ -541,6 +541,30 @@ Public Class ImportTests
         Next
     End Sub
 
+    ' An invoice export or query from a create date leaves out the older invoices; one "starting
+    ' with" a text keeps to the invoices of customers whose names start so.
+    <Fact>
+    Public Sub AnExportFromACreateDateOrStartingWithANameKeepsToIt()
+        Dim Svc = BRIRORO.QBAPIV3Cl.TheDataService, Reason As String = ""
+        Dim L = Function() {New Line With {.Amount = 1D, .AmountSpecified = True}}
+        Dim C = {"Yankee Hotel", "Other Hotel"}.Select(Function(N) New ReferenceType With {.Value = Svc.Add(New Customer With {.DisplayName = N}).Id}).ToArray()
+        Dim Inv = C.Select(Function(R) Svc.Add(New Invoice With {.CustomerRef = R, .Line = L()}).Id).ToArray()
+        Dim Keeps = Sub(pDone As Object, pKind As String, pIds As String())
+                        Assert.True(CBool(pDone), Reason)
+                        Dim Ids = File.ReadAllLines(OSCommon.DataPath & "exp_" & pKind & ".csv").Skip(1).Select(Function(R) R.Split(","c)(1)).ToList()
+                        Assert.Contains(pIds(0), Ids) : Assert.DoesNotContain(pIds(1), Ids)
+                    End Sub
+        DoQueriesM.pDoExport = True : FormMainDelExp.txtDefaultOutFn.Text = "exp_%type%.csv"
+        Try
+            Assert.False(CBool(DoExportInvoices(",", pFromCreateDateTime:=Today.AddDays(1), pOutReason:=Reason)), Reason)
+            Assert.False(CBool(DoQueryInvoices(",", pFromCreateDateTime:=Today.AddDays(1), pOutReason:=Reason)), Reason)
+            Keeps(DoExportInvoices(",", pDoStartingWith:="yankee", pOutReason:=Reason), "Invoice", Inv)
+            Keeps(DoQueryInvoices(",", pDoStartingWith:="yankee", pOutReason:=Reason), "Invoice", Inv)
+        Finally
+            DoQueriesM.pDoExport = False
+        End Try
+    End Sub
+
     ' The first File > Process Companies of a session, not concurrent, with a companies file that
     ' names the open company in other letters (so it is not found there), runs from its first row.
     <Fact>
