@@ -109,6 +109,8 @@ Partial Module DoExportsM
                     GoTo Done
                 End If
 
+                ' With a starting-with text, only receipts whose customer name starts with it are kept.
+                If pDoStartingWith <> "" AndAlso Not (SalesReceiptRet.CustomerRef?.name & "").StartsWith(pDoStartingWith, StringComparison.OrdinalIgnoreCase) Then Continue For
                 cntr = cntr + 1
 
 

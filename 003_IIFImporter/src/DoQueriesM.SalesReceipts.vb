@@ -82,6 +82,8 @@ Partial Module DoQueriesM
                     LabelUpdate(DoingTrns & " Export Stopped")
                     GoTo Finished
                 End If
+                ' With a starting-with text, only receipts whose customer name starts with it are kept.
+                If pDoStartingWith <> "" AndAlso Not (SalesReceiptRet.CustomerRef?.name & "").StartsWith(pDoStartingWith, StringComparison.OrdinalIgnoreCase) Then Continue For
                 vCnt += 1
                 ' ******************************************************************************************
                 Call Copy2Fld("SalesReceipt", "ExportType", -3, Nothing, , True, True, , vResult)

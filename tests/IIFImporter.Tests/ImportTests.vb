@@ -542,13 +542,14 @@ Public Class ImportTests
     End Sub
 
     ' An invoice export or query from a create date leaves out the older invoices; one "starting
-    ' with" a text keeps to the invoices of customers whose names start so.
+    ' with" a text keeps to the invoices and sales receipts of customers whose names start so.
     <Fact>
     Public Sub AnExportFromACreateDateOrStartingWithANameKeepsToIt()
         Dim Svc = BRIRORO.QBAPIV3Cl.TheDataService, Reason As String = ""
         Dim L = Function() {New Line With {.Amount = 1D, .AmountSpecified = True}}
         Dim C = {"Yankee Hotel", "Other Hotel"}.Select(Function(N) New ReferenceType With {.Value = Svc.Add(New Customer With {.DisplayName = N}).Id}).ToArray()
         Dim Inv = C.Select(Function(R) Svc.Add(New Invoice With {.CustomerRef = R, .Line = L()}).Id).ToArray()
+        Dim Sr = C.Select(Function(R) Svc.Add(New SalesReceipt With {.CustomerRef = R, .Line = L()}).Id).ToArray()
         Dim Keeps = Sub(pDone As Object, pKind As String, pIds As String())
                         Assert.True(CBool(pDone), Reason)
                         Dim Ids = File.ReadAllLines(OSCommon.DataPath & "exp_" & pKind & ".csv").Skip(1).Select(Function(R) R.Split(","c)(1)).ToList()
@@ -560,6 +561,8 @@ Public Class ImportTests
             Assert.False(CBool(DoQueryInvoices(",", pFromCreateDateTime:=Today.AddDays(1), pOutReason:=Reason)), Reason)
             Keeps(DoExportInvoices(",", pDoStartingWith:="yankee", pOutReason:=Reason), "Invoice", Inv)
             Keeps(DoQueryInvoices(",", pDoStartingWith:="yankee", pOutReason:=Reason), "Invoice", Inv)
+            Keeps(DoExportSalesReceipts(",", pDoStartingWith:="yankee", pOutReason:=Reason), "SalesReceipt", Sr)
+            Keeps(DoQuerySalesReceipts(",", pDoStartingWith:="yankee", pOutReason:=Reason), "SalesReceipt", Sr)
         Finally
             DoQueriesM.pDoExport = False
         End Try
