@@ -347,11 +347,13 @@ L0:
             Amt = pAmt
         End If
 
-        ' A parse failure only records a reason and processing goes on. AmtDec then stays 0, and
-        ' CStr sends "0".
+        ' A parse failure is reported and the payment is not added.
         If Amt <> System.String.Empty Then
             If Not Decimal.TryParse(Amt, AmtDec) Then
                 pOutReason = "TRNS AMOUNT is invalid " & Amt
+                DidIt = ErrLogHandling.DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation",
+                                                                 MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True, "")
+                Return False
             End If
         End If
 

@@ -605,4 +605,15 @@ Public Class ImportTests
         End Try
         Assert.Equal(0D, Query(Of Invoice)("Invoice", "XI-1").Balance)
     End Sub
+
+    ' A payment whose amount is mistyped is logged as an error and not stored with amount zero.
+    <Fact>
+    Public Sub APaymentWithAMistypedAmountIsNotStored()
+        Import("iif", {"!ACCNT" & T & "NAME" & T & "ACCNTTYPE", "ACCNT" & T & "Undeposited Funds" & T & "OCASSET"}.Concat(Lists).Concat({
+            "TRNS" & T & "PAYMENT" & T & "03/05/2024" & T & "Undeposited Funds" & T & "Acme Stores" & T & "4x5" & T & "PX-1" & T & "",
+            "SPL" & T & "PAYMENT" & T & "03/05/2024" & T & "Accounts Receivable" & T & "Acme Stores" & T & "-45" & T & "I-903" & T & "",
+            "ENDTRNS"}).ToArray())
+        Assert.Contains("ERROR", LogText())
+        Assert.Empty(New Intuit.Ipp.QueryFilter.QueryService(Of Payment)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Payment Where DocNumber = 'PX-1'"))
+    End Sub
 End Class
