@@ -118,9 +118,9 @@ Partial Module aIIFImporterM
                 qbItemRet = qbCommon.ItemRet   ' this is the orginally returned Item array from Reading Items
                 ListIDStr = QBAPIV3Cl.ItemXIDAR(QBAPIV3Cl.ThisItemNdx)
                 EditSequenceStr = QBAPIV3Cl.ItemXSyncTokenAR(QBAPIV3Cl.ThisItemNdx)
-                ' With this option set, the function returns False with a reason but shows no
-                ' error dialog.
-                If FormMain.chkDONTModListIfThere.Checked Then
+                ' With this option set, or only an add asked for, the function returns False with
+                ' a reason but shows no error dialog.
+                If FormMain.chkDONTModListIfThere.Checked OrElse pAddOnly Then
                     pOutReason = "List exists but not settings is not to modify " & qbCommon.Item
                     GoTo L2
                 End If

@@ -153,9 +153,10 @@ Partial Module aIIFImporterM
                     pOutItemRet = qbCommon.ItemRet
                     LItemXID = QBAPIV3Cl.ItemXIDAR(QBAPIV3Cl.ThisItemNdx)
                     LItemXSyncToken = QBAPIV3Cl.ItemXSyncTokenAR(QBAPIV3Cl.ThisItemNdx)
-                    ' With the don't-modify option set, this returns False even though the item
-                    ' exists. The existing item is still handed back in pOutItemRet.
-                    If FormMain.chkDONTModListIfThere.Checked Then
+                    ' With the don't-modify option set, or only an add asked for, this returns
+                    ' False even though the item exists. The existing item is still handed back in
+                    ' pOutItemRet.
+                    If FormMain.chkDONTModListIfThere.Checked OrElse pAddOnly Then
                         pOutReason = "List exists but not settings is not to modify " & qbCommon.Item
                         GoTo ExitHere
                     End If

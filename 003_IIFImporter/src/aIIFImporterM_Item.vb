@@ -229,9 +229,9 @@ Partial Module aIIFImporterM
                 ' SyncToken.
                 TmpItemId = BRIRORO.QBAPIV3Cl.ItemXIDAR(BRIRORO.QBAPIV3Cl.ThisItemNdx)
                 TmpItemSyncToken = BRIRORO.QBAPIV3Cl.ItemXSyncTokenAR(BRIRORO.QBAPIV3Cl.ThisItemNdx)
-                ' With this option set, an existing item is left untouched and the call returns
-                ' False without a prompt.
-                If (FormMain.chkDONTModListIfThere.Checked) Then
+                ' With this option set, or only an add asked for, an existing item is left
+                ' untouched and the call returns False without a prompt.
+                If (FormMain.chkDONTModListIfThere.Checked OrElse pAddOnly) Then
                     pOutReason = "List exists but not settings is not to modify " & Item
                     GoTo FuncExit ' now blow on up
                 End If
