@@ -188,6 +188,14 @@ Optional ByRef pOutReason As String = "") As Boolean
                     Loop While pRent < 2
                     TheName = UCase(sAR2(1))
 
+                    ' A bare folder name (no backslash, not rooted) is a folder beside the IIF
+                    ' folder, so the base path goes on before the folder is looked for and stored.
+                    sAR = Split(sAR2(0), "\")
+                    sarCnt = UBound(sAR)
+                    If sarCnt = 0 AndAlso sAR2(0) <> "" AndAlso Not IO.Path.IsPathRooted(sAR2(0)) Then
+                        sAR2(0) = ThePath & sAR2(0)
+                    End If
+
                     If Not My.Computer.FileSystem.DirectoryExists(sAR2(0)) Then
                         ' Record numbers here are one-based (InCntWorkingOn), while the
                         ' incomplete-record list below uses the zero-based x.
@@ -207,8 +215,7 @@ Optional ByRef pOutReason As String = "") As Boolean
                             Next
                         End If
                     End If
-                    ' The folder is stored exactly as read from column A. The ThePath prefix
-                    ' applied below changes only sAR2(0).
+                    ' The folder is stored as column A gives it, a bare name with the base path.
                     CompaniesIIFFolderAR(CompaniesNdx) = sAR2(0) 'Path
                     ' This pads the row to four elements so columns B and C can be read. sar2Cnt
                     ' keeps the original count for the checks below.
@@ -226,12 +233,6 @@ Optional ByRef pOutReason As String = "") As Boolean
                     ' Nothing here turns it off.
                     If sar2Cnt > 4 Then
                         If sAR2(4) <> "" Then CompaniesUsingFNPattern = True
-                    End If
-
-                    sAR = Split(sAR2(0), "\")
-                    sarCnt = UBound(sAR)
-                    If sarCnt = 0 Then
-                        sAR2(0) = ThePath & sAR2(0)
                     End If
 
                     CompaniesQBFFNAR(CompaniesNdx) = sAR2(1)

@@ -588,6 +588,25 @@ Public Class ImportTests
         Assert.Contains("Unlisted Run Co", File.ReadAllText(Path.Combine(S.Store, "4620816365", "Customer.json")))
     End Sub
 
+    ' File > Process Companies with a companies row whose folder is a bare name: the folder is the
+    ' one of that name beside the IIF folder, and its file is imported.
+    <Fact>
+    Public Sub ProcessCompaniesFindsABareFolderNameBesideTheIifFolder()
+        Dim Name As String = "co" & Guid.NewGuid().ToString("N"), WasLabel As String = FormMain.labIIFFolder.Text
+        Directory.CreateDirectory(Path.Combine(ProgramFixture.Dir, Name))
+        File.WriteAllText(ProdPath & FormMain.txtFileMappingFFn.Text, Name & T & "Test Co" & T & "4620816365" & vbCrLf)
+        File.WriteAllLines(Path.Combine(ProgramFixture.Dir, Name, "a.iif"), {"!CUST" & T & "NAME", "CUST" & T & "Bare Folder Co"})
+        FormMain.txtPattern.Text = "*.iif"
+        FormMain.labIIFFolder.Text = ProgramFixture.Dir & "\iif"
+        thisPV = pvDiamond
+        Try
+            FormMain.ProcessCompaniesToolStripMenuItem.PerformClick()
+        Finally
+            FormMain.labIIFFolder.Text = WasLabel
+        End Try
+        Assert.Contains("Bare Folder Co", File.ReadAllText(Path.Combine(S.Store, "4620816365", "Customer.json")))
+    End Sub
+
     ' Auto applied credit memos: one whose split names an open invoice is applied to that invoice,
     ' not the oldest; with "matching amounts first", one equal to a balance pays that invoice.
     <Fact>
