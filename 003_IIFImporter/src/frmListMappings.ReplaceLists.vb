@@ -254,7 +254,7 @@ Partial Friend Class frmListMappings
 								IN3 = IN3 'TESTING
 								strRep = Me.cboRepVendor(IVendor).Text
 								Flds(PtrFlds) = strRep
-								sNdxAR(PtrIIFHdr) = ListRepVendorHeaders1stPtrAR(ISt)
+								If PtrIIFHdr >= 0 Then sNdxAR(PtrIIFHdr) = ListRepVendorHeaders1stPtrAR(ISt)
 								For IN3 = PtrFlds + 1 To UBound(Flds)
 									If Flds(IN3) = "" Then
 										PtrFlds = IN3

@@ -185,6 +185,27 @@ Public Class ImportTests
         Assert.Contains("Travel", Found)
         Assert.Contains("Meals, Staff", Found)
     End Sub
+    ' Vendors from a CSV file whose column "Co" two vendor mapping rows name, the second with a
+    ' drop-down name the import doesn't know (CUSTFLD4): the vendor goes in with no error.
+    <Fact>
+    Public Sub AVendorColumnMappedTwiceWithOneUnknownTargetIsStillMapped()
+        Dim R As String
+        FormMain.cboInputType.Text = "Vendors"
+        FormListMappings.chkRepActiveVendors.Checked = True
+        FormListMappings.txtRepListVendor(0).Text = "Co" : FormListMappings.cboRepVendor(0).Text = "NAME"
+        FormListMappings.txtRepListVendor(1).Text = "Co" : FormListMappings.cboRepVendor(1).Text = "CUSTFLD4"
+        Try
+            R = Import("csv", "Co", "Twice Mapped Supply")
+        Finally
+            FormMain.cboInputType.Text = "IIF"
+            FormListMappings.chkRepActiveVendors.Checked = False
+            FormListMappings.txtRepListVendor(0).Text = "" : FormListMappings.cboRepVendor(0).Text = ""
+            FormListMappings.txtRepListVendor(1).Text = "" : FormListMappings.cboRepVendor(1).Text = ""
+        End Try
+        Dim Log As String = LogText()
+        Assert.True(R = "" AndAlso Not Log.Contains("ERROR"), R & Log)
+        Assert.True(New Intuit.Ipp.QueryFilter.QueryService(Of Vendor)(BRIRORO.QBAPIV3Cl.theContext).ExecuteIdsQuery("Select * From Vendor Where DisplayName = 'Twice Mapped Supply'").Any(), Log)
+    End Sub
     ' Rows the code refuses are reported and left out while the rest of the file goes in: an
     ' unknown account (accounts not added when missing), a document number already in the
     ' company (option: error), a record of no known type.
