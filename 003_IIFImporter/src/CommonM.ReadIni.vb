@@ -675,7 +675,7 @@ Xit2:
                                     k1 = InStr(KeyVal, ":")
                                     If k > 0 AndAlso k1 > 0 Then
                                         k = InStr(KeyVal, " ")
-                                        KeyVal = Trim(Left(KeyVal, k - 1))
+                                        KeyVal = Trim(Mid(KeyVal, k + 1))
                                     ElseIf k > 0 AndAlso k1 = 0 Then
                                         GoTo NxtRec
                                     End If
@@ -690,14 +690,15 @@ Xit2:
                                     Else
                                         ' An AM suffix is dropped, 12 AM becoming hour 0. A PM suffix
                                         ' is dropped and 12 hours added but to 12 PM, e.g. "3:00 PM"
-                                        ' becomes 15:00 before the value is parsed again.
+                                        ' becomes 15:00 before the value is parsed again. A time
+                                        ' alone is taken on today's date.
                                         If KeyVal.EndsWith("AM") Then
                                             KeyVal = Trim(Left(KeyVal, KeyVal.Length - 2))
-                                            dt = CDate(KeyVal)
+                                            dt = Date.Parse(KeyVal)
                                             If dt.Hour = 12 Then KeyVal = DateAdd(DateInterval.Hour, -12, dt).ToString(FormatDateTimeYYYY)
                                         ElseIf KeyVal.EndsWith("PM") Then
                                             KeyVal = Trim(Left(KeyVal, KeyVal.Length - 2))
-                                            dt = CDate(KeyVal)
+                                            dt = Date.Parse(KeyVal)
                                             If dt.Hour < 12 Then dt = DateAdd(DateInterval.Hour, 12, dt)
                                             KeyVal = dt.ToString(FormatDateTimeYYYY)
                                         End If

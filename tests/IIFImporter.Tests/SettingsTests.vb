@@ -6,7 +6,7 @@ Imports IIFImporter
 ''' dialog was cancelled, so frmMain_Load ended before LoadOtherForms; the ini is written and read back,
 ''' with the column mappings (frmListMappings), the company files (frmQBFiles), the price decimals, which
 ''' the settings form's read at a start (Logical_Form_Load, after MainMod set 5) applies, and date-times
-''' in the 12 o'clock hours.
+''' in the 12 o'clock hours, with a time picker's time.
 ''' </summary>
 Public Class SettingsTests
     Implements IClassFixture(Of ProgramFixture)
@@ -24,6 +24,7 @@ Public Class SettingsTests
         ' Date-times are saved in the regional format, as on a US machine "12/15/2026 12:07:49 AM".
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         FormMain.dtpInventoryStart.Value = #12/15/2026 12:07:49 AM# : FormSettingsBase.dtpCacheLastQDateNew.Value = #12/15/2026 12:07:49 PM#
+        FormMain.dtpScanCM.Format = Windows.Forms.DateTimePickerFormat.Time : FormMain.dtpScanCM.Value = #12/15/2026 2:30:00 PM#
         SaveSettings()
         Assert.True(My.Computer.FileSystem.FileExists(iniFFn), iniFFn)
         Assert.False(My.Computer.FileSystem.FileExists(iniFFn & "~"))
@@ -32,7 +33,7 @@ Public Class SettingsTests
         FormListMappings._txtRepListVendor_0.Text = "" : FormListMappings._cboRepVendor_0.SelectedIndex = -1
         FormQBFiles._txtQBCode_0.Text = ""
         FormSettingsBase.txtWordingPriceDecimals.Text = "" : QBPriceDecs = 5
-        FormMain.dtpInventoryStart.Value = Today : FormSettingsBase.dtpCacheLastQDateNew.Value = Today
+        FormMain.dtpInventoryStart.Value = Today : FormSettingsBase.dtpCacheLastQDateNew.Value = Today : FormMain.dtpScanCM.Value = Today
         Assert.True(ReadIni(FormSettings, False, False, Nothing, True, ""))
         Assert.True(ReadIni(FormMain, False, False, Nothing, True, ""))
         Assert.True(ReadIni(FormListMappings, False, False, Nothing, True, ""))
@@ -49,6 +50,8 @@ Public Class SettingsTests
         Assert.Equal(4S, QBPriceDecs) : Assert.Equal("0.00##", FormatPrice)
         Assert.Equal(#12/15/2026 12:07:49 AM#, FormMain.dtpInventoryStart.Value)
         Assert.Equal(#12/15/2026 12:07:49 PM#, FormSettingsBase.dtpCacheLastQDateNew.Value)
+        Assert.Equal(New TimeSpan(14, 30, 0), FormMain.dtpScanCM.Value.TimeOfDay)
+        FormMain.dtpScanCM.Format = Windows.Forms.DateTimePickerFormat.Custom
         FormListMappings._txtRepListVendor_0.Text = "" : FormListMappings._cboRepVendor_0.SelectedIndex = -1
         FormQBFiles._txtQBCode_0.Text = ""
         FormSettingsBase.txtWordingPriceDecimals.Text = Decs : QBPriceDecs = WasDecs : FormatPrice = WasFormat
