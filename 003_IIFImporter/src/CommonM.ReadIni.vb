@@ -646,7 +646,9 @@ Xit2:
                                         End If
 
                                     Else
-                                        k = Val(FAttr)
+                                        ' With no bracket name the value is added as a new item
+                                        ' below, and k is the index that item takes.
+                                        k = LST.Items.Count
                                         If LST.Items.Count > k Then
                                             LST.SetSelected(k, True)
                                         End If

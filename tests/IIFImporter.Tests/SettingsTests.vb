@@ -6,7 +6,7 @@ Imports IIFImporter
 ''' dialog was cancelled, so frmMain_Load ended before LoadOtherForms; the ini is written and read back,
 ''' with the column mappings (frmListMappings), the company files (frmQBFiles), the price decimals, which
 ''' the settings form's read at a start (Logical_Form_Load, after MainMod set 5) applies, and date-times
-''' in the 12 o'clock hours, with a time picker's time.
+''' in the 12 o'clock hours, with a time picker's time, and a multi-select list's added item.
 ''' </summary>
 Public Class SettingsTests
     Implements IClassFixture(Of ProgramFixture)
@@ -34,6 +34,14 @@ Public Class SettingsTests
         FormQBFiles._txtQBCode_0.Text = ""
         FormSettingsBase.txtWordingPriceDecimals.Text = "" : QBPriceDecs = 5
         FormMain.dtpInventoryStart.Value = Today : FormSettingsBase.dtpCacheLastQDateNew.Value = Today : FormMain.dtpScanCM.Value = Today
+        ' A multi-select list's line with no bracket name adds its value as an item, which is the one selected.
+        Dim Lst As New Windows.Forms.ListBox With {.Tag = "lstSettingsTest", .SelectionMode = Windows.Forms.SelectionMode.MultiExtended}
+        Lst.Items.Add("First") : FormMain.Controls.Add(Lst)
+        Dim Ctls As Collection = CtlCollectionAR.First(Function(c) c IsNot Nothing AndAlso c.Count > 0 AndAlso c(1) Is FormMain)
+        Ctls.Add(Lst)
+        Dim Lines As List(Of String) = File.ReadAllLines(iniFFn).ToList()
+        Lines.Insert(Lines.IndexOf("[frmMain]") + 1, "lstSettingsTest=Added")
+        File.WriteAllLines(iniFFn, Lines)
         Assert.True(ReadIni(FormSettings, False, False, Nothing, True, ""))
         Assert.True(ReadIni(FormMain, False, False, Nothing, True, ""))
         Assert.True(ReadIni(FormListMappings, False, False, Nothing, True, ""))
@@ -51,6 +59,8 @@ Public Class SettingsTests
         Assert.Equal(#12/15/2026 12:07:49 AM#, FormMain.dtpInventoryStart.Value)
         Assert.Equal(#12/15/2026 12:07:49 PM#, FormSettingsBase.dtpCacheLastQDateNew.Value)
         Assert.Equal(New TimeSpan(14, 30, 0), FormMain.dtpScanCM.Value.TimeOfDay)
+        Assert.False(Lst.GetSelected(0)) : Assert.True(Lst.GetSelected(1))
+        Ctls.Remove(Ctls.Count) : FormMain.Controls.Remove(Lst)
         FormMain.dtpScanCM.Format = Windows.Forms.DateTimePickerFormat.Custom
         FormListMappings._txtRepListVendor_0.Text = "" : FormListMappings._cboRepVendor_0.SelectedIndex = -1
         FormQBFiles._txtQBCode_0.Text = ""
