@@ -809,6 +809,17 @@ L0:
 
     End Function
 
+    ''' <summary>
+    ''' The item query for a list of ids, each escaped, e.g. SELECT * FROM Item WHERE Id IN ('4','7').
+    ''' </summary>
+    Public Function ItemIdListSql(ByVal pIDAR As Object) As String
+        Dim Ids As New List(Of String)
+        For Each Id As Object In pIDAR
+            Ids.Add("'" & EscapeQBOFld(CStr(Id)) & "'")
+        Next
+        Return "SELECT * FROM Item WHERE Id IN (" & String.Join(",", Ids) & ")"
+    End Function
+
     'arr error so pass the object
     Public Function aIsNothingOrEmpty(ByVal pListOf As Object, Optional ByRef pOutReason As String = "") As Boolean
         pOutReason = ""

@@ -201,12 +201,11 @@ Partial Public Class QBCommonCL
         Else
             If Not CommonStubNew.aIsNothingOrEmpty(pListIDAR) Then
                 Quit = True
-                ' The ids go to the query as one list, e.g. Id IN ('4','7').
                 For Ndx = 0 To UBound(pListIDAR)
                     ItemQuery.Id = pListIDAR(Ndx)
-                    IdSqlStr &= IIf(Ndx = 0, "SELECT * FROM Item WHERE Id IN (", ",") & "'" & CommonStubNew.EscapeQBOFld(ItemQuery.Id) & "'"
                 Next Ndx
-                IdSqlStr &= ")"
+                ' The ids go to the query as one list.
+                IdSqlStr = CommonStubNew.ItemIdListSql(pListIDAR)
             Else
                 If pName <> "" Then
                     If pMatchCriteria < 0 Then

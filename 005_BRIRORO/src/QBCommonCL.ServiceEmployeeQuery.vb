@@ -26,13 +26,8 @@ Partial Public Class QBCommonCL
         pOutRetObj = Nothing
         t = 0
         ReDim pAR(t)
-        If Not CommonStubNew.aIsNothingOrEmpty(pListIDAR) Then
-            ' The ids go to the query as one list, e.g. Id IN ('4','7').
-            For Each lId As String In pListIDAR
-                lIdSql &= IIf(lIdSql = "", "SELECT * FROM Item WHERE Id IN (", ",") & "'" & CommonStubNew.EscapeQBOFld(lId) & "'"
-            Next
-            lIdSql &= ")"
-        End If
+        ' The ids go to the query as one list.
+        If Not CommonStubNew.aIsNothingOrEmpty(pListIDAR) Then lIdSql = CommonStubNew.ItemIdListSql(pListIDAR)
         QBOpen("", True, False, "", False, True, "XML", "")
         QBAPIV3Cl.ItemServiceRetList = QBAPIV3Cl.QBAPIItemQuerySub(CStr(pItem), CStr(pListID), lIdSql, False, -1, "", Nothing, True, True, False, -4, "", "", False, "", False, Nothing, 0, -33, -3, Nothing, Nothing, False, "", "", CStr(pFromModDate), "", CStr(pToModDate), "", CStr(pFromCreatedDate), CStr(pToCreatedDate), "", "", False, "", pOutReason)
         ' Only a desktop session fills ResponseMsgSetD; the online query above leaves it Nothing.

@@ -162,12 +162,11 @@ Partial Public Class QBCommonCL
 
         If Not aIsNothingOrEmpty(pListIDAR) Then
             lUseListIDAR = True
-            ' The ids go to the query as one list, e.g. Id IN ('4','7').
             For i = 0 To UBound(pListIDAR)
                 lItem.Id = pListIDAR(i)
-                lListIDS &= IIf(i = 0, "SELECT * FROM Item WHERE Id IN (", ",") & "'" & EscapeQBOFld(lItem.Id) & "'"
             Next
-            lListIDS &= ")"
+            ' The ids go to the query as one list.
+            lListIDS = ItemIdListSql(pListIDAR)
         Else
             QBAddVal(lItem.Id, pListID)
         End If
